@@ -1,0 +1,301 @@
+Imports System.Xml
+Imports System.IO
+
+Partial Public Class BPAMSCommon
+
+    ''' <summary>
+    ''' ToͼǩȫֱKey
+    ''' </summary>
+    ''' <param name="XmlDocument">BodyXML</param>
+    ''' <returns>Ͱload</returns>
+    Public Shared Function GetTGKey(ByVal XmlDocument As XmlDocument) As XmlElement
+        ' The element is created by this document but not attached, so the caller must append it
+        ' where the grid expects its Cfg node.
+        GetTGKey = XmlDocument.CreateElement("Cfg")
+        GetTGKey.SetAttribute("Code", "TREEGRID_LICENSE_CODE")
+    End Function
+
+    ''' <summary>
+    ''' ͼǩĿXML
+    ''' </summary>
+    Public Shared Function GetTGBlank() As String
+        ' An empty grid: the same Cfg code, IO Result 0 and a Body with one empty B node.
+        GetTGBlank = "<Grid><Cfg Code=""TREEGRID_LICENSE_CODE""/><IO Result=""0""/><Body><B></B></Body></Grid>"
+    End Function
+
+    ''' <summary>
+    ''' Returns "Latest Drawing is set." only when approved .dwg rows exist, Nothing when there are
+    ''' none, and the exception message on failure, so callers must tell these apart by the string.
+    ''' </summary>
+    Public Function setDWG(ByVal piMessageId As String, ByVal pobjPage As System.Web.UI.Page, Optional ByVal iAttachOrder As Integer = -1) As String
+        Dim objVMsgDocument As New CSMsgFLow.VMsgDocument
+        Dim objFileManagment As Object
+        Dim objAppendixA As New RALNETEC.BPAMS.ProposalAppendixA
+        Dim objRecordLocation As New CoServer.VRecordLocation
+        Dim i As Integer
+        Dim AttachCount As Integer
+        Dim sFileName As String
+        Dim sGetPath_NewRepo As String
+        Dim sDWGPath As String
+        Dim sFilePath As String
+        Dim sFullPath As String
+        Dim sDrawingsPath As String
+
+        ' To get data from AttachmentA
+        Dim attachID As Integer
+        Dim appendixdt As New DataTable
+
+        Dim sRepoPhysicalPath_Attachments As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath()
+
+        Dim objBP As New RALNETEC.BPAMS.BP_ColonyMaster
+        Dim BPplot As New RALNETEC.BPAMS.BP_ColonyPlots
+
+        Dim PathART() As String
+        Dim PathARTCnt As Integer
+
+        Dim objDrawingsManagment As Object
+        Dim objDrawingFile As Object
+        Dim objLatestFile As Object
+        Dim objAttachFile As Object
+        Dim sFlwID As String
+        Dim sSurveyNo As String
+        Dim sBreadth As String
+        Dim strrootPath As String
+        Dim PlotNo As String
+        Dim strFileDirectory, Myfile, FileName, FileExt, FileNamenew As String
+
+        Try
+            objAppendixA.getTMCProposalAppendixA(2, piMessageId)
+
+            If Not objAppendixA Is Nothing Then
+                attachID = objAppendixA.DocID
+                sFilePath = getFilePath(objAppendixA.ProposalID)
+            End If
+
+            objFileManagment = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+
+            sGetPath_NewRepo = sRepoPhysicalPath_Attachments + sFilePath
+
+            ' FileSystemObject.CreateFolder makes one level only, so the proposal folder has to
+            ' exist before the Drawings folder below it is created.
+            If Not objFileManagment.FolderExists(sGetPath_NewRepo) Then
+                objFileManagment.CreateFolder(sGetPath_NewRepo)
+                objFileManagment = Nothing
+            End If
+
+            objDrawingsManagment = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+            strrootPath = sRepoPhysicalPath_Attachments + sFilePath + "\Drawings"
+            If Not objDrawingsManagment.FolderExists(strrootPath) Then
+                objDrawingsManagment.CreateFolder(strrootPath)
+                objDrawingsManagment = Nothing
+            End If
+            sFullPath = sRepoPhysicalPath_Attachments + sFilePath
+
+            objFileManagment = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+
+            Dim fullPath As String
+            Dim wholeName As String
+            Dim oldFile As String
+
+            Dim objFolder = objFileManagment.GetFolder(sGetPath_NewRepo)
+            Dim objfiles = objFolder.Files
+
+            ' Every drawing already in the proposal folder is moved into Drawings, so afterwards
+            ' only the drawings copied below are left in the proposal folder.
+            For Each objfile In objfiles
+
+                fullPath = sGetPath_NewRepo & "\" & objfile.Name
+
+                ' Only the last three characters are compared, case-insensitively, so "plan.DWG"
+                ' matches, and so does any name that ends in "dwg" without a dot.
+                If UCase(fullPath.Substring(fullPath.Length - 3)) = "DWG" Then
+
+                    wholeName = objfile.Name
+                    oldFile = sGetPath_NewRepo & "\" & Replace(objfile.Name, fullPath, wholeName)
+                    objDrawingFile = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+                    If Not objDrawingFile.FileExists(sFullPath & "\Drawings\" & wholeName) Then
+
+                        objFileManagment.MoveFile(fullPath, sFullPath & "\Drawings\" & wholeName)
+                    Else
+
+                        ' MoveFile fails when the target exists, so a same-named file in Drawings
+                        ' is deleted first and the newer file replaces it.
+                        objDrawingFile.DeleteFile(sFullPath & "\Drawings\" & wholeName)
+                        objFileManagment.MoveFile(fullPath, sFullPath & "\Drawings\" & wholeName)
+                    End If
+                End If
+            Next
+            sFullPath = sRepoPhysicalPath_Attachments + sFilePath
+
+            appendixdt = CSMsgFLow.VMsgDocument.GetApprovedDrawing(piMessageId, iAttachOrder, 0, "AttachId", False, ".dwg").Tables(0)
+
+            If appendixdt.Rows.Count > 0 Then
+                ' With the default -1 only row 0 is copied, while with a given order every
+                ' returned row is copied.
+                If iAttachOrder = -1 Then
+
+                    setVartualPath(appendixdt, sFilePath, sFilePath & "\Drawings\")
+
+                    sFileName = appendixdt.Rows(0)("AttachedFileName")
+
+                    sDWGPath = appendixdt.Rows(0)("Attachment")
+
+                    objLatestFile = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+                    If Not objLatestFile.FileExists(sFullPath & "\" & sFileName) Then
+                        ' A destination ending in "\" keeps the source file's name, so the
+                        ' existence check by AttachedFileName only matches when that name equals
+                        ' the file name in Attachment.
+                        objLatestFile.Copyfile((sRepoPhysicalPath_Attachments & sDWGPath), sFullPath & "\")
+                    Else
+                        objLatestFile.DeleteFile(sFullPath & "\" & sFileName)
+                        objLatestFile.Copyfile((sRepoPhysicalPath_Attachments & sDWGPath), sFullPath & "\")
+                    End If
+                    objLatestFile = Nothing
+                Else
+
+                    setVartualPath(appendixdt, sFilePath, sFilePath & "\Drawings\", True)
+
+                    For AttachCount = 0 To appendixdt.Rows.Count - 1
+
+                        sFileName = appendixdt.Rows(AttachCount)("AttachedFileName")
+
+                        sDWGPath = appendixdt.Rows(AttachCount)("Attachment")
+
+                        objAttachFile = pobjPage.Server.CreateObject("Scripting.FileSystemObject")
+                        If Not objAttachFile.FileExists(sFullPath & "\" & sFileName) Then
+                            objAttachFile.Copyfile((sRepoPhysicalPath_Attachments & sDWGPath), sFullPath & "\")
+                        Else
+                            objAttachFile.DeleteFile(sFullPath & "\" & sFileName)
+                            objAttachFile.Copyfile((sRepoPhysicalPath_Attachments & sDWGPath), sFullPath & "\")
+                        End If
+                        objAttachFile = Nothing
+
+                    Next
+                End If
+
+                objFileManagment = Nothing
+                Return "Latest Drawing is set."
+            End If
+
+        Catch ex As Exception
+            Return (ex.Message)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' In single mode row 0 is pointed at the main folder and every other row at Drawings.
+    ''' </summary>
+    Public Sub setVartualPath(ByVal dt As DataTable, ByVal sMainPath As String, ByVal sDrawingsPath As String, Optional ByVal bMultiple As Boolean = False)
+
+        Dim objAttachment As CSMsgFLow.Attachment
+        Dim objVMsgDocument As CSMsgFLow.VMsgDocument
+        Dim dtNew As DataTable = dt
+        Dim k As Integer
+        Dim l As Integer
+
+        If bMultiple = True Then
+            objVMsgDocument = New CSMsgFLow.VMsgDocument()
+            ' Multiple mode reloads all approved drawings for the message, so dt must hold at
+            ' least one row for Rows(0) to exist.
+            dtNew = CSMsgFLow.VMsgDocument.GetApprovedDrawing(dt.Rows(0)("MsgId"), -1, 0, "AttachId", False, ".dwg").Tables(0)
+        End If
+
+        For k = 0 To dtNew.Rows.Count - 1
+            If k = 0 And bMultiple = False Then
+                objAttachment.UpdateVitualPath(dtNew.Rows(k)("AttachID"), sMainPath & "\")
+            Else
+                objAttachment.UpdateVitualPath(dtNew.Rows(k)("AttachID"), sDrawingsPath)
+            End If
+        Next
+
+        ' This runs after the loop that pointed every drawing at Drawings, so the passed rows end
+        ' up on the main folder and the rest stay on Drawings.
+        If bMultiple = True Then
+            For l = 0 To dt.Rows.Count - 1
+                objAttachment.UpdateVitualPath(dt.Rows(l)("AttachID"), sMainPath & "\")
+            Next
+        End If
+    End Sub
+
+    Public Sub SetRecordVirtualPath(ByVal iReferenceId As Integer, ByVal sNewPath As String, ByVal iRecordType As Integer, ByVal iRecordSubType As Integer,
+                                    Optional ByVal sFlowID As String = "", Optional ByVal sProposalID As Integer = 0)
+
+        ' Errors are swallowed, so rows handled before a failure keep their new path while the
+        ' rest keep the old one.
+        Try
+
+
+            Dim ds As DataSet
+            Dim objBPRecordAttachments As New CSWorkFlow.Record_Attachments
+            Dim dr As DataRow
+
+
+            ds = objBPRecordAttachments.GetRecordAttachment(iReferenceId, iRecordType, iRecordSubType, sFlowID, sProposalID, -1, "", "", CSWorkFlow.Record_Attachments.SortOrd.Ascending)
+            If Not ds Is Nothing Then
+                If ds.Tables(0).Rows.Count > 0 Then
+
+                    For Each dr In ds.Tables(0).Rows
+                        setRecordAttachFile(objBPRecordAttachments, dr("AttachID"), dr("Attachment").ToString(), sNewPath)
+                    Next
+                End If
+            End If
+
+        Catch ex As Exception
+
+        End Try
+
+
+    End Sub
+
+    Public Sub setRecordAttachFile(ByVal objRecord_Attachments As CSWorkFlow.Record_Attachments, ByVal iAttachID As Integer, ByVal sSourcePath As String, ByVal sNewPath As String)
+
+
+        Try
+
+
+            Dim sSeparator As String = "_"
+            Dim sRepoPhysicalPath_Attachments As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath()
+            Dim sAttachmentName As String
+            Dim sDestinationpath, sFilePath As String
+
+            ' For example, sNewPath "P1" and source "X\a.dwg" give the stored path
+            ' "Proposal\P1\a.dwg".
+            sFilePath = "Proposal\" & sNewPath
+            sDestinationpath = sRepoPhysicalPath_Attachments + sFilePath
+
+            ' The stored Attachment path is relative to the repository root.
+            sSourcePath = sRepoPhysicalPath_Attachments + sSourcePath
+
+            If Not Directory.Exists(sDestinationpath) Then
+                Directory.CreateDirectory(sDestinationpath)
+            End If
+
+
+            sAttachmentName = Path.GetFileName(sSourcePath)
+
+
+            'this variable contains path + file name to be saved 
+            'on the repository with the new file name
+            sFilePath = sFilePath & "\" & sAttachmentName
+
+
+            'this variable contains physical path + file name to be saved 
+            'on the repository with the new file name
+            sDestinationpath = sDestinationpath & "\" & sAttachmentName
+
+            ' The copy overwrites an existing file, and because an exception skips the update
+            ' below, the record only changes once the copy has succeeded.
+            File.Copy(sSourcePath, sDestinationpath, True)
+
+
+            objRecord_Attachments.UpdateRecordVitualPath(iAttachID, sFilePath)
+
+
+        Catch ex As Exception
+
+        End Try
+
+
+    End Sub
+
+End Class

@@ -1,0 +1,119 @@
+Imports CSWorkFlow
+Imports CsMsgFlow
+Imports seConfigBPAMS
+Imports System.Transactions
+Imports System.IO
+
+Public Class Messages
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        seConfigBPAMS.Web.Config.IniPage(Page, "")
+        If Not IsPostBack Then
+            fillNotification()
+        End If
+    End Sub
+
+    Private Sub fillNotification()
+        Dim strcls() As String = "headingMain#headingFSI#headingArea#headingCoverage#headingOther".Split("#"c)
+        Dim sTable As String = ""
+        sTable = "<table>"
+
+        Dim objNotification As New RALNETEC.Notification.clsNotification
+        Dim dtrNotification As DataRow
+        Dim dst As DataSet
+
+        Dim Index As Integer = 0
+        Dim dt As New DataTable
+        Dim obj_att As New Record_Attachments
+
+        Dim strValue As String = ""
+
+        dst = objNotification.GetAllNotification(RALNETEC.Notification.clsNotification.enModeType.bytRaisedTo, _
+                                                  Config_Session.SessionValue(Config_Session.enConfigKeys.seUserID), True, "", _
+                                                  Config_Session.SessionValue(Config_Session.enConfigKeys.seUserCategoryID), "", "TCDataSource")
+
+
+        If dst.Tables(0).Rows.Count > 0 Then
+            For Each dtrNotification In dst.Tables(0).Rows
+                If Not IsDBNull(dtrNotification("Subject")) Then
+                    If Not IsDBNull(dtrNotification("Target")) And Not dtrNotification("Target").ToString().Trim() = "" Then
+                        If dtrNotification("TargetClsID").ToString().Trim() = "2" Then
+                            strValue = strValue & "<tr" & " style='font-size:14pt;font-family:SHREE-DEV-0708;color:" & dtrNotification("Target").ToString() & "'><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                        Else
+                            strValue = strValue & "<tr" & " style='font-size:8pt;font-family:Verdana;color:" & dtrNotification("Target").ToString() & "'><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body")
+
+                            dt = obj_att.GetRecordAttachment(dtrNotification("ID"), Types.Inboxfiles, "1", "", 0, -1, "", "", Record_Attachments.SortOrd.Ascending).Tables(0)
+                            If dt.Rows.Count > 0 Then
+                                For i As Integer = 0 To dt.Rows.Count - 1
+                                    strValue = strValue & "<a class='smallfont' style='color:Blue;' href='#' onclick='clkDownload(""" & dt.Rows(i)("Attachment").ToString().Replace("\", "##") & """,""" & dt.Rows(i)("VirtualPath").ToString().Replace("\", "##") & """)'><u>click here <br/></u></a></td></tr>"
+
+                                Next
+                            End If
+                        End If
+                    Else
+                        If dtrNotification("TargetClsID").ToString().Trim() = "2" Then
+                            strValue = strValue & "<tr style='font-size:14pt;font-family:SHREE-DEV-0708;' class=" & strcls(Index).ToString() & "><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                        Else
+                            strValue = strValue & "<tr style='font-size:8pt;font-family:Verdana;' class=" & strcls(Index).ToString() & "><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                        End If
+                    End If
+                Else
+                    strValue = "<tr class=headingMain><td>You have no new message.</td></tr>"
+                End If
+                Index = Index + 1
+                If Index > 4 Then
+                    Index = 0
+                End If
+            Next
+        Else
+            strValue = "<tr class=headingMain><td>You have no new message.</td></tr>"
+        End If
+
+        litHTML.Text = sTable & strValue & "<tr height='20'><td></td></tr>" & "</table>"
+
+    End Sub
+
+    Public Sub Attached12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attached12.Click
+
+        Dim sVirtualPath As String = Config_Session.UploadedFilePhysicalPath() & "\" & hisAttachment.Value.Replace("##", "\")
+
+        Dim sOldSavedPhysicalPath As String = Config_Session.UploadedFilePhysicalPath() & "\" & hidVirtualPath.Value.Replace("##", "\")
+        If IsInsideUploadFolder(sOldSavedPhysicalPath) AndAlso File.Exists(sOldSavedPhysicalPath) Then
+            sVirtualPath = sOldSavedPhysicalPath
+        End If
+
+        If IsInsideUploadFolder(sVirtualPath) AndAlso File.Exists(sVirtualPath) Then
+            Dim CHecklist As New FileInfo(sVirtualPath)
+            If CHecklist.Exists Then
+
+                Response.Clear()
+
+                Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(Path.GetFileName(sVirtualPath), "$_$")(1).ToString())
+
+                Response.AddHeader("Content-Length", CHecklist.Length.ToString())
+                Response.ContentType = "application/octet-stream"
+
+                Response.WriteFile(CHecklist.FullName)
+
+            Else
+
+            End If
+
+        Else
+
+        End If
+
+    End Sub
+
+    Private Function IsInsideUploadFolder(ByVal sPath As String) As Boolean
+        Try
+            Dim sBase As String = Path.GetFullPath(Config_Session.UploadedFilePhysicalPath() & "\")
+            Dim sFull As String = Path.GetFullPath(sPath)
+            Return sFull.StartsWith(sBase, StringComparison.OrdinalIgnoreCase)
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+End Class

@@ -1,0 +1,258 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Public Class TG_Bldg
+
+    '''<summary>
+    '''Head1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents Head1 As Global.System.Web.UI.HtmlControls.HtmlHead
+
+    '''<summary>
+    '''frmBuildingdetails control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents frmBuildingdetails As Global.System.Web.UI.HtmlControls.HtmlForm
+
+    '''<summary>
+    '''btnAdd control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnAdd As Global.System.Web.UI.HtmlControls.HtmlButton
+
+    '''<summary>
+    '''lblerr control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblerr As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''btnSave control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnSave As Global.System.Web.UI.HtmlControls.HtmlButton
+
+    '''<summary>
+    '''lblerrbldgmsg control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblerrbldgmsg As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''lblalertMsg control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblalertMsg As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''hdnBuildingName control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnBuildingName As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnValidateBuildingHeight control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnValidateBuildingHeight As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnValidateBuildingFloors control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnValidateBuildingFloors As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnBuildingId control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnBuildingId As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnDelayReasons control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnDelayReasons As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnDelayKeys control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnDelayKeys As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidPropopsalID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidPropopsalID As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnGridXML control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnGridXML As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnUseEnums control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnUseEnums As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnUseEnumKeys control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnUseEnumKeys As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnTypeEnum control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnTypeEnum As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdntypeEnumKeys control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdntypeEnumKeys As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hdnSaveStatus control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnSaveStatus As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidMOS control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidMOS As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidShowHide control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidShowHide As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidsOrgName control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidsOrgName As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidBuildingType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidBuildingType As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidBUAForBuilding control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidBUAForBuilding As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''hidmode control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hidmode As Global.System.Web.UI.WebControls.HiddenField
+
+    '''<summary>
+    '''save control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents save As Global.System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''RadAjaxManager1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents RadAjaxManager1 As Global.Telerik.WebControls.RadAjaxManager
+End Class

@@ -1,0 +1,2 @@
+Partial Public Class UC_DocumentChecklist
+End Class

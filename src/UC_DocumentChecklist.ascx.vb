@@ -1,0 +1,9 @@
+Imports System.Web.UI.WebControls
+
+Partial Public Class UC_DocumentChecklist
+    Inherits System.Web.UI.UserControl
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    End Sub
+
+End Class

@@ -1,0 +1,30 @@
+Public Class fnserver
+    Inherits System.Web.UI.Page
+
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+    Private designerPlaceholderDeclaration As System.Object
+
+
+#End Region
+
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+
+    ''' <summary>
+    ''' Load does nothing; the page only runs the empty designer setup called from Page_Init.
+    ''' </summary>
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    End Sub
+
+End Class
