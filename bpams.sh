@@ -1,0 +1,78 @@
+#!/usr/bin/env bash
+# Build, test, start and stop the site.
+#   ./bpams.sh install                 Debian packages (run as root)
+#   ./bpams.sh build                   build src/ (and lib/, stubs/) into src/bin
+#   ./bpams.sh test                    build, then run the tests in tests/
+#   ./bpams.sh start [PORT] [DATADIR]  build and serve the site on 127.0.0.1:PORT (default 8080);
+#                                      DATADIR holds the database and uploads (default src/App_Data)
+#   ./bpams.sh stop [PORT]
+set -euo pipefail
+ROOT=$(cd "$(dirname "$0")" && pwd)
+SRC=$ROOT/src
+
+build() { dotnet build "$SRC/BPAMSCommon.vbproj" -nologo -v q; }
+
+start() {
+    local port=${1:-8080} data=${2:-$SRC/App_Data}
+    local run=$ROOT/.run/$port fport=$((port + 1000))
+    mkdir -p "$data/UploadedFiles" "$run/tmp"
+    data=$(cd "$data" && pwd)
+    stop "$port" >/dev/null 2>&1 || true
+    cat > "$run/nginx.conf" <<CONF
+worker_processes 1;
+pid $run/nginx.pid;
+error_log $run/nginx-error.log;
+events { worker_connections 64; }
+http {
+    include /etc/nginx/mime.types;
+    access_log $run/nginx-access.log;
+    client_body_temp_path $run/tmp/body; fastcgi_temp_path $run/tmp/fastcgi; proxy_temp_path $run/tmp/proxy;
+    uwsgi_temp_path $run/tmp/uwsgi; scgi_temp_path $run/tmp/scgi;
+    client_max_body_size 100m;
+    server {
+        listen 127.0.0.1:$port;
+        root $SRC;
+        index Default.aspx;
+        location /UploadedFiles/ { alias $data/UploadedFiles/; }
+        location / {
+            fastcgi_pass 127.0.0.1:$fport;
+            include /etc/nginx/fastcgi_params;
+            fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+            fastcgi_param PATH_INFO "";
+            fastcgi_index Default.aspx;
+        }
+    }
+}
+CONF
+    PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all BPAMS_DATA="$data" setsid fastcgi-mono-server4 \
+        /applications=/:"$SRC" /socket=tcp:127.0.0.1:$fport /printlog=true > "$run/mono.log" 2>&1 < /dev/null &
+    echo $! > "$run/mono.pid"
+    nginx -c "$run/nginx.conf" -p "$run"
+    for _ in $(seq 1 120); do
+        if [ "$(curl -s -o /dev/null -w '%{http_code}' "http://127.0.0.1:$port/")" = 200 ]; then
+            echo "Login: http://127.0.0.1:$port/"
+            return 0
+        fi
+        sleep 1
+    done
+    echo "The site did not answer; see $run/mono.log" >&2
+    return 1
+}
+
+stop() {
+    local run=$ROOT/.run/${1:-8080}
+    [ -f "$run/nginx.pid" ] && nginx -c "$run/nginx.conf" -p "$run" -s stop 2>/dev/null || true
+    [ -f "$run/mono.pid" ] && kill -- -"$(cat "$run/mono.pid")" 2>/dev/null || true
+    rm -f "$run/nginx.pid" "$run/mono.pid"
+}
+
+case "${1:-}" in
+    install)
+        apt-get update
+        DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light curl ;;
+    build) build ;;
+    test) build && dotnet test "$ROOT/tests/BPAMS.Tests.vbproj" -nologo ;;
+    start) shift; build && start "$@" ;;
+    stop) shift; stop "$@" ;;
+    *) sed -n '2,9p' "$0"; exit 2 ;;
+esac

@@ -1,0 +1,264 @@
+Imports System.IO
+Imports System.Web
+Imports System.Web.Hosting
+Imports System.Xml.XPath
+
+Namespace seConfigBPAMS
+    ''' <summary>
+    ''' The session and settings of the pages: session values by key, the organisation's settings
+    ''' (ConfigParameters.xml in its config folder), the application settings and the site's paths.
+    ''' </summary>
+    Public Class Config_Session
+
+        Public Enum enAppType
+            BPAMS = 1
+        End Enum
+
+        ''' <summary>
+        ''' Session keys. The pages name one value by several keys (the login writes the designation
+        ''' as ConsoleID, the pages read it as DesigId, DESIGNATIONID, iDesignationID...); such keys
+        ''' share one number, so they read and write the same session value.
+        ''' </summary>
+        Public Enum enConfigKeys
+            UserInfo = 1
+            SS_LoginUserID = UserInfo
+            UserTypeAndID = UserInfo
+            UserType = 2
+            SS_Login_UserType = UserType
+            mnUserType = UserType
+            UserClass = UserType
+            UserId = 3
+            SS_ExpertID = UserId
+            SS_EmployeeID = UserId
+            iUserId = UserId
+            nUserId = UserId
+            VUserID = UserId
+            LoggedInUserID = UserId
+            seUserID = UserId
+            AS_PSN_ID = UserId
+            PersonId = UserId
+            ExpertID = UserId
+            nUserPersonid = UserId
+            AbsPersonID = UserId
+            NUUserID = UserId
+            User_Id = UserId
+            iUserMasterId = UserId
+            Login_ExpertID = UserId
+            LOGIN_ARCHITECT_ID = UserId
+            CURRENTUSER = UserId
+            AZURE_USER_ID = UserId
+            LoginID = UserId
+            LoggedInEmployee = UserId
+            RoleID = 4
+            SS_RoleID = RoleID
+            iRoleId = RoleID
+            OfficeID = 5
+            SS_POSTID = OfficeID
+            LoggedOfficeID = OfficeID
+            OfficeInContext = OfficeID
+            AS_POI_ID = OfficeID
+            LocationId = OfficeID
+            OrgID = 6
+            SS_ORGID = OrgID
+            Org_ID = OrgID
+            iOrgID = OrgID
+            intOrgId = OrgID
+            mnOrgId = OrgID
+            LoggedInOrgId = OrgID
+            SelectedOrgId = OrgID
+            BPAMS_ORGANIZATION_ID = OrgID
+            LoggedInAuthorityId = OrgID
+            OwnerOrgUnitID = OrgID
+            COMPANY_ID = OrgID
+            OrgShortName = 7
+            SS_ORGNAME = OrgShortName
+            ORGShortNm = OrgShortName
+            OrganisationShortName = OrgShortName
+            OrganizationShortName = OrgShortName
+            SessionOrgShortName = OrgShortName
+            ORG_Short_Name = OrgShortName
+            OrgCode = OrgShortName
+            AuthorityCode = OrgShortName
+            ORGKey = OrgShortName
+            MC = OrgShortName
+            ProjectCode = OrgShortName
+            LOGIN_PROJECT_SHORTNAME = OrgShortName
+            ClientName = OrgShortName
+            CityCorp = OrgShortName
+            ORGFullNm = 8
+            OrgName = ORGFullNm
+            Org_Name = ORGFullNm
+            Organization = ORGFullNm
+            UserName = 9
+            SS_USERNAME = UserName
+            ApplicantUserName = UserName
+            ConsoleID = 10
+            SS_DESIGNATIONID = ConsoleID
+            DesignationId = ConsoleID
+            DesigId = ConsoleID
+            Designation = ConsoleID
+            DesignationCode = ConsoleID
+            iDesignationID = ConsoleID
+            lDesignationID = ConsoleID
+            nUserDesigId = ConsoleID
+            DesgID = ConsoleID
+            UserDesignationId = ConsoleID
+            CurrentDesignationID = ConsoleID
+            BPAMS_CURRENT_DESIG_ID = ConsoleID
+            lstDesignationId = ConsoleID
+            iLoginDesignationId = ConsoleID
+            LOGIN_DESIG = ConsoleID
+            SessionType = ConsoleID
+            LoginRole = ConsoleID
+            Role = ConsoleID
+            BP_Type = ConsoleID
+            DepartmentId = 11
+            SS_DEPARTMENTID = DepartmentId
+            iDepartmentID = DepartmentId
+            DeptID = DepartmentId
+            DeapertmentID = DepartmentId
+            Department = DepartmentId
+            DEPARTMENTCODE = DepartmentId
+            nUserDepartmentId = DepartmentId
+            enDepartmentID = DepartmentId
+            OfficeName = 12
+            SS_POSTDESGIN = OfficeName
+            Url = 13
+            SS_Login_HomePage = Url
+            DefaultApp = Url
+            LoginIdent = 14
+            SS_LoginName = LoginIdent
+            LoginName = LoginIdent
+            LoginNm = LoginIdent
+            PostID = 15
+            lPostID = PostID
+            AS_PST_ID = PostID
+            CurrentPostID = PostID
+            SS_PostGroupID = PostID
+            PROPOSALID = 16
+            nProposalId = PROPOSALID
+            CurrentProposalId = PROPOSALID
+            piProposalId = PROPOSALID
+            HidPrjId = PROPOSALID
+            iObject_ID = PROPOSALID
+            ProposalKey = PROPOSALID
+            SessionID = 17
+            iSessionID = SessionID
+            AppSessionID = SessionID
+            ADTPID = 100
+            ApprovedDocumentID = 101
+            AppTypeID = 102
+            AssignedID = 103
+            BPAMSID = 104
+            BPMode = 105
+            ConfigId = 106
+            CurrentActivityID = 107
+            DBNAME = 108
+            ddo = 109
+            DesignationName = 110
+            DYCEID = 111
+            ExpertOnSession = 112
+            GroupID = 113
+            HasEmpCode = 114
+            iAuthenticateFlag = 115
+            LicenceType = 116
+            LOGIN_CURRENT_BCPNO = 117
+            LOGIN_LOCATION_SHORTNAME = 118
+            NameID = 119
+            ParentOfficeID = 120
+            Path_CustomerSpecific_Challan_ReceiptMode = 121
+            PersonCodeValidFor = 122
+            PortalOrgName = 123
+            PortalToMonitoring = 124
+            Profileid = 125
+            Project = 126
+            ProjectName = 127
+            sAppObjValue = 128
+            SearchType = 129
+            SessionDP = 130
+            seUserCategoryID = 131
+            SS_YEAR = 132
+            SS_ZONE_ID = 133
+            TownPlanningSectionName = 134
+            USER_SEC_SECID = 135
+            YearInContext = 136
+        End Enum
+
+        ''' <summary>A session value by key; Nothing when it was never set.</summary>
+        Public Shared Property SessionValue(ByVal key As enConfigKeys) As Object
+            Get
+                If HttpContext.Current Is Nothing OrElse HttpContext.Current.Session Is Nothing Then Return Nothing
+                Return HttpContext.Current.Session("seConfig" & CInt(key))
+            End Get
+            Set(ByVal value As Object)
+                HttpContext.Current.Session("seConfig" & CInt(key)) = value
+            End Set
+        End Property
+
+        Public Shared Function GetSessionValue(ByVal key As enConfigKeys) As Object
+            Return SessionValue(key)
+        End Function
+
+        ''' <summary>Starts a session: the organisation of the site until a login sets the user's.</summary>
+        Public Shared Sub Initialize(ByVal appType As enAppType)
+            If SessionValue(enConfigKeys.OrgShortName) Is Nothing Then
+                SessionValue(enConfigKeys.OrgShortName) = GetConfigAPPValue("OrgShortName")
+            End If
+        End Sub
+
+        ''' <summary>An appSettings value of Web.config.</summary>
+        Public Shared Function GetConfigAPPValue(ByVal psKey As String) As String
+            Return System.Configuration.ConfigurationManager.AppSettings(psKey)
+        End Function
+
+        ''' <summary>
+        ''' A setting of the organisation: the value of &lt;add key=.. value=..&gt; under &lt;summary&gt; in
+        ''' ConfigParameters.xml; "" when the file or the key is missing.
+        ''' </summary>
+        Public Shared Function GetConfigValue(ByVal psKey As String) As String
+            Dim sPath As String = ORGConfigPhysicalPath() & "/" & GetConfigAPPValue("OrgShortName") & "/ConfigParameters.xml"
+            If Not File.Exists(sPath) Then Return ""
+            Dim nav As XPathNavigator = New XPathDocument(sPath).CreateNavigator()
+            For Each oNode As XPathNavigator In nav.Select("summary/add")
+                If oNode.GetAttribute("key", "") = psKey Then Return oNode.GetAttribute("value", "")
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>The folder of the organisations' config XML files.</summary>
+        Public Shared Function ORGConfigPhysicalPath() As String
+            Return HostingEnvironment.MapPath("~/BPAMSClient/seConfigFiles/ConfigXML")
+        End Function
+
+        ''' <summary>URL of the images folder, ending with "/".</summary>
+        Public Shared Function ImagePath() As String
+            Return VirtualPathUtility.ToAbsolute("~/images/")
+        End Function
+
+        Public Shared Function ImagePhysicalPath() As String
+            Return HostingEnvironment.MapPath("~/images")
+        End Function
+
+        ''' <summary>Root folder of the uploaded files (UploadedFiles under BPAMS_DATA, else the site's).</summary>
+        Public Shared Function UploadedFilePhysicalPath() As String
+            Dim sDir As String = Environment.GetEnvironmentVariable("BPAMS_DATA")
+            If String.IsNullOrEmpty(sDir) Then Return HostingEnvironment.MapPath("~/UploadedFiles")
+            Return Path.Combine(sDir, "UploadedFiles")
+        End Function
+
+        ''' <summary>URL of the uploaded files' root.</summary>
+        Public Shared ReadOnly Property UploadedFilePAth() As String
+            Get
+                Return VirtualPathUtility.ToAbsolute("~/UploadedFiles")
+            End Get
+        End Property
+
+        ''' <summary>The connection name the data classes take.</summary>
+        Public Shared ReadOnly Property DataSource() As String
+            Get
+                Return "DataSource"
+            End Get
+        End Property
+
+    End Class
+End Namespace

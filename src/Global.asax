@@ -1,0 +1,1 @@
+<%@ Application Codebehind="Global.asax.vb" Inherits="BPAMS.Common.Global_asax" Language="vb" %>
