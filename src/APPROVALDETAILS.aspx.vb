@@ -40,7 +40,7 @@ Partial Class APPROVALDETAILS
                 Dim xmlDoc As New Xml.XmlDocument
                 Dim fs
                 ''Create XML
-                fs = Server.CreateObject("Scripting.FileSystemObject")
+                fs = CreateObject("Scripting.FileSystemObject")
                 xmlDoc.Load(sPath)
 
                 APPROVALDETAILSNODE = xmlDoc.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/APPROVALDETAILS")
@@ -93,7 +93,7 @@ Partial Class APPROVALDETAILS
             xmlDoc.Load(XMLFilePath)
             objcond = New ProposalConditions
             ''Create XML
-            fs = Server.CreateObject("Scripting.FileSystemObject")
+            fs = CreateObject("Scripting.FileSystemObject")
 
             ' The sub-category goes through CLng and throws if the config value is not numeric,
             ' while Val turns a bad category into 0. A throw means the file is not saved.

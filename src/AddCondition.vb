@@ -2,7 +2,7 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.ComponentModel
 Imports System.Xml
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports System.Data
 
 
@@ -39,15 +39,15 @@ Public Class AddCondition
             Dim BI As XmlElement = doc.CreateElement("B")
             B.AppendChild(BI)
 
-            Dim myProp As New SEPL.BPAMS.B_ProjectDetails
-            myProp.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProposalId, ProposalID, "TCDataSource")
+            Dim myProp As New RALNETEC.BPAMS.B_ProjectDetails
+            myProp.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProposalId, ProposalID, "TCDataSource")
             Dim myMsgDoc As New CSMsgFLow.VMsgDocument
             myMsgDoc.GetDocumentById(myProp.DocId, 0)
 
             Dim myFnCommon As New fnCommon
-            Dim myMstConditions As New SEPL.BPAMS.MSTConditions
+            Dim myMstConditions As New RALNETEC.BPAMS.MSTConditions
             Dim myListOfAppPropConditions As New DataTable
-            Dim myConditions As New SEPL.BPAMS.ProposalConditions
+            Dim myConditions As New RALNETEC.BPAMS.ProposalConditions
             Dim myListOfConditions As New DataTable
             Dim myListOfMstConditions As New DataTable
             Dim myListOfMstSubConditions As New DataTable

@@ -16,7 +16,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents header1 As Global.header
+    Protected WithEvents header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''lblerror control.
@@ -70,7 +70,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents SeTb1 As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents SeTb1 As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnSave control.
@@ -79,7 +79,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnSave As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnSave As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnBack control.
@@ -88,7 +88,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnBack As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnBack As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''RadMultiPage1 control.
@@ -484,7 +484,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents seTB2 As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents seTB2 As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''ButtonItem1 control.
@@ -493,7 +493,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem1 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem1 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''ButtonItem2 control.
@@ -502,7 +502,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem2 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem2 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''Footer1 control.
@@ -511,5 +511,5 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class

@@ -1,8 +1,8 @@
 Imports System.Data
 Imports System.IO
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports System.Security.Cryptography
-Imports SEPL.Notification
+Imports RALNETEC.Notification
 
 Public Class AddProposal
     Inherits System.Web.UI.Page
@@ -74,14 +74,14 @@ Public Class AddProposal
                 Dim objPropApp As ProposalAppendixA
                 Dim iProposalId As Integer
                 objCommon = New fnCommon
-                objPropApp = New SEPL.BPAMS.ProposalAppendixA
+                objPropApp = New RALNETEC.BPAMS.ProposalAppendixA
                 objPropApp.getTMCProposalAppendixA(2, MessageId)
                 If Not objPropApp Is Nothing Then
                     If objPropApp.ProposalID > 0 Then
                         iProposalId = objPropApp.ProposalID
                         'Get Proposal status
-                        Dim objBPStatus As SEPL.BPAMS.BP_Proposal_Status
-                        objBPStatus = New SEPL.BPAMS.BP_Proposal_Status
+                        Dim objBPStatus As RALNETEC.BPAMS.BP_Proposal_Status
+                        objBPStatus = New RALNETEC.BPAMS.BP_Proposal_Status
                         objBPStatus.GetByProcessID(iProposalId, "TCDataSource")
                         If Not objBPStatus Is Nothing Then
                             hidDwgStatus.Value = objBPStatus.DwgSubStatus
@@ -220,7 +220,7 @@ Public Class AddProposal
 
         Dim objCommon As New fnCommon()
         Dim objExpert As New HRMS.Expert
-        Dim objDirectory As Object = Server.CreateObject("Scripting.FileSystemObject") 'To Check which file to download depending on last file version or the file attached by the user.  
+        Dim objDirectory As Object = CreateObject("Scripting.FileSystemObject") 'To Check which file to download depending on last file version or the file attached by the user.  
         Dim objMsgAttach As New CSMsgFLow.VMsgDocument
         Dim arrlAttachment As New ArrayList
         objMsgAttach = objMsgAttach.GetDocumentById(Me.MessageId, 0)

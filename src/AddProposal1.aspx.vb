@@ -26,7 +26,7 @@ Public Class Addproposal1
     Inherits System.Web.UI.Page
 
     Protected WithEvents frmAddProposal As Global.System.Web.UI.HtmlControls.HtmlForm
-    Protected WithEvents header1 As Global.header
+    Protected WithEvents header1 As Global.BPAMS.Common.header
     Protected WithEvents lblerror As Global.System.Web.UI.WebControls.Label
     Protected WithEvents RadTabStrip1 As Global.Telerik.WebControls.RadTabStrip
     Protected WithEvents Tab3 As Global.Telerik.WebControls.Tab
@@ -56,7 +56,7 @@ Public Class Addproposal1
     Protected WithEvents DocumentChecklistAffi As Global.DocumentChecklist
     Protected WithEvents PageViewBuilding As Global.Telerik.WebControls.PageView
     Protected WithEvents IframeBuilding As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents buildingDet As Global.UC_Tg_BldgDet
+    Protected WithEvents buildingDet As Global.BPAMS.Common.UC_Tg_BldgDet
     Protected WithEvents PageViewDeneral As Global.Telerik.WebControls.PageView
     Protected WithEvents IframePlot As Global.System.Web.UI.HtmlControls.HtmlGenericControl
     Protected WithEvents PageViewAreaDetails As Global.Telerik.WebControls.PageView
@@ -120,7 +120,7 @@ Public Class Addproposal1
     Protected WithEvents ButtonItem1 As Global.ralnetecControls.ralnetecControls.ButtonItem
     Protected WithEvents ButtonItem2 As Global.ralnetecControls.ralnetecControls.ButtonItem
     Protected WithEvents trseTB22 As Global.System.Web.UI.HtmlControls.HtmlTableRow
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 
     Dim iDepartmentID As Integer
     Dim iDesignationID As Integer
@@ -761,7 +761,7 @@ Public Class Addproposal1
         Dim objExpert As HRMS.Expert = New HRMS.Expert
         Dim objfs
         Dim ServerPath As String
-        objfs = Server.CreateObject("Scripting.FileSystemObject")
+        objfs = CreateObject("Scripting.FileSystemObject")
         Dim vmsgdoc = New CSMsgFLow.VMsgDocument
         Dim objAlArrayList As System.Collections.ArrayList = New System.Collections.ArrayList()
         vmsgdoc = vmsgdoc.GetDocumentById(MessageId, 0)

@@ -144,7 +144,7 @@ Partial Class AddRemoveAttachments
         Physicalpath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath
         Attachfolder = "Doc\DocDepo"
         Try
-            FSO = Server.CreateObject("Scripting.FileSystemObject")
+            FSO = CreateObject("Scripting.FileSystemObject")
             filePath = Physicalpath + Attachfolder
             If Not FSO.FolderExists(filePath) Then
                 FSO.CreateFolder(filePath)
@@ -375,7 +375,7 @@ Partial Class AddRemoveAttachments
         Dim coll As Object
         Dim message As String
         If e.Argument = "Delete" Then
-            fsobj = Server.CreateObject("Scripting.FileSystemObject")
+            fsobj = CreateObject("Scripting.FileSystemObject")
             objVMsgDoc = New CSMsgFLow.VMsgDocument
             objMsg = New CSMsgFLow.Message
             objfncommon = New fnCommon

@@ -1,6 +1,6 @@
 Imports CSWorkFlow
 Imports CoServer.BpamsClient
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports CoServer
 Imports HRMS.Expert
 Imports System.Web.Services.WebService

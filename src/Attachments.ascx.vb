@@ -89,7 +89,7 @@ Partial Class Attachments
         Dim fscreatefile As Object
         Dim objcommon As New fnCommon
         Dim objExpert As New Expert
-        Dim dir As Object = Server.CreateObject("Scripting.FileSystemObject")
+        Dim dir As Object = CreateObject("Scripting.FileSystemObject")
         Dim vMsgDocument As New VMsgDocument
         Dim colAttachments As New ArrayList
         vMsgDocument = vMsgDocument.GetDocumentById(iMessageId, Config_Session.Msg_Attachments)

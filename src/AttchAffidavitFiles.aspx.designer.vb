@@ -37,7 +37,7 @@ Partial Public Class AttchAffidavitFiles
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents SeTb1 As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents SeTb1 As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnSave control.
@@ -46,7 +46,7 @@ Partial Public Class AttchAffidavitFiles
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnSave As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnSave As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''ButtonItem1 control.
@@ -55,7 +55,7 @@ Partial Public Class AttchAffidavitFiles
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem1 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem1 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''ButtonItem2 control.
@@ -64,7 +64,7 @@ Partial Public Class AttchAffidavitFiles
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem2 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem2 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''lblerror1 control.

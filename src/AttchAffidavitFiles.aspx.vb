@@ -3,22 +3,22 @@ Imports System.IO
 Imports CSWorkFlow
 Imports seCommon.fnCommon
 Imports seConfigBPAMS.Config_Session.enConfigKeys
-Imports seplControls.seplControls
-Imports SEPL.BPAMS.clsEnums
-Imports SEPL.BPAMS.WebUserControls
-Imports SEPL.BPAMS.clsEnums.enQuaterType
-Imports SEPL.BPAMS.clsEnums.enSortedColoumnIndex
-Imports SEPL.BPAMS.clsEnums.enAddProjectSteps
-Imports SEPL.BPAMS.clsEnums.enDisbursements
-Imports SEPL.BPAMS.clsEnums.enSchemeName
-Imports SEPL.BPAMS.clsEnums.enDisbursementLetterType
-Imports SEPL.BPAMS.clsEnums.enAffidavit
+Imports ralnetecControls.ralnetecControls
+Imports RALNETEC.BPAMS.clsEnums
+Imports RALNETEC.BPAMS.WebUserControls
+Imports RALNETEC.BPAMS.clsEnums.enQuaterType
+Imports RALNETEC.BPAMS.clsEnums.enSortedColoumnIndex
+Imports RALNETEC.BPAMS.clsEnums.enAddProjectSteps
+Imports RALNETEC.BPAMS.clsEnums.enDisbursements
+Imports RALNETEC.BPAMS.clsEnums.enSchemeName
+Imports RALNETEC.BPAMS.clsEnums.enDisbursementLetterType
+Imports RALNETEC.BPAMS.clsEnums.enAffidavit
 Imports HRMS
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports System.Data
 Imports System.Collections.Generic
 Imports FarPoint.Web.Spread
-Imports SEPL.Notification
+Imports RALNETEC.Notification
 Imports CSWorkFlow.Record_Attachments
 Partial Class AttchAffidavitFiles
  Inherits System.Web.UI.Page
@@ -122,7 +122,7 @@ Partial Class AttchAffidavitFiles
             fillNoteSheetAttachment()
 
             hidProposalid.Value = iProposalid
-            Dim Imple As New SEPL.BPAMS.ProposalAppendixA
+            Dim Imple As New RALNETEC.BPAMS.ProposalAppendixA
             Imple.getTMCProposalAppendixA(1, iProposalid)
 
             If (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer")) Then
@@ -817,11 +817,11 @@ Partial Class AttchAffidavitFiles
 
     Public Sub checkIssueWarning()
 
-        Dim Imple As New SEPL.BPAMS.ProposalAppendixA
+        Dim Imple As New RALNETEC.BPAMS.ProposalAppendixA
         Imple.getTMCProposalAppendixA(1, iProposalid)
 
         Dim dt As New DataTable
-        Dim objClsNoti As New SEPL.Notification.clsNotification()
+        Dim objClsNoti As New RALNETEC.Notification.clsNotification()
 
         If iCategory = enAffidavit.Architect Then
             dt = objClsNoti.GetAllNotification(clsNotification.enModeType.Architect, Imple.ArchitectID, True, 1, -1, iProposalid, "TCDataSource").Tables(0)

@@ -1,7 +1,7 @@
 Imports System
 Imports System.Collections
 Imports CSWorkFlow
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports seConfigBPAMS
 Imports CSMsgFLow
 Imports System.Web.HttpContext
@@ -756,9 +756,9 @@ Partial Public Class ViewProposalOccupancy
     End Function
 
     Private Sub fillPaymentDetails()
-        Dim objChallan As New SEPL.BPAMS.B_ProposalChallans
+        Dim objChallan As New RALNETEC.BPAMS.B_ProposalChallans
         Dim fnCommon As New fnCommon
-        Dim objChallanReceipt As SEPL.BPAMS.B_ProposalChallanReceipt
+        Dim objChallanReceipt As RALNETEC.BPAMS.B_ProposalChallanReceipt
         Dim objDs As New DataSet
         Dim sChallanType As String
         Dim iChallanTypeCode As Integer
@@ -789,7 +789,7 @@ Partial Public Class ViewProposalOccupancy
                     If iPaymentStatus <> 0 Then
                         sheet.Cells(i, 3).Text = "paid"
                         sheet.Cells(i, 5).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:ShowReceiptDetails(" & sheet.Rows(i).Tag & "," & hidProposalID.Text & ")", Config_Session.ImagePath() & "..\images\icons\print.gif", """_self""")
-                        objChallanReceipt = New SEPL.BPAMS.B_ProposalChallanReceipt
+                        objChallanReceipt = New RALNETEC.BPAMS.B_ProposalChallanReceipt
                         Dim ds As New DataSet
                         ds = objChallanReceipt.getReconcilationChallanByID(sheet.Rows(i).Tag)
                         If Not objChallanReceipt Is Nothing Then
@@ -945,7 +945,7 @@ Partial Public Class ViewProposalOccupancy
     End Sub
     Protected Sub btnSaveDwg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveDwg.Click
         Try
-            Dim objHistory As New SEPL.BPAMS.B_ProjectDetails
+            Dim objHistory As New RALNETEC.BPAMS.B_ProjectDetails
             Dim objMsgDoc As New CSMsgFLow.VMsgDocument
             Dim oMsgAttachList As New ArrayList
             Dim objAttachment As New CSMsgFLow.Attachment

@@ -43,7 +43,7 @@ Public Class Bstrp_NoteSheet
 
 
     Private Sub getRemarks()
-        Dim objSR As New SEPL.BPAMS.B_ScrutinyRemarks
+        Dim objSR As New RALNETEC.BPAMS.B_ScrutinyRemarks
 
         objSR.GetMyDetail(iNoteID)
 
@@ -64,7 +64,7 @@ Public Class Bstrp_NoteSheet
                     Dim arFlowDetailIDs As New ArrayList
                     Dim objAttach As New CSMsgFLow.Attachment
                     Dim iAttachType As Integer = 4
-                    Dim objScrutRemarks As New SEPL.BPAMS.B_ScrutinyRemarks
+                    Dim objScrutRemarks As New RALNETEC.BPAMS.B_ScrutinyRemarks
                     Dim strRemarks As String
                     If txtEdNoteSheet.Text.Length > 3990 Then
                         RadAjaxManager1.Alert("You are not allowed to enter more than 3990 Characters.")
@@ -90,7 +90,7 @@ Public Class Bstrp_NoteSheet
                         objScrutRemarks.Description = txtEdNoteSheet.Text
 
                         objScrutRemarks.RemarksDate = Now
-                        objScrutRemarks.NoType = SEPL.BPAMS.clsEnums.enRemarksType.Scrutiny
+                        objScrutRemarks.NoType = RALNETEC.BPAMS.clsEnums.enRemarksType.Scrutiny
                         objScrutRemarks.AuthorityId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.enDepartmentID)
                         If iCheck > 0 Then
                             objScrutRemarks.LanguageId = 1

@@ -1270,7 +1270,7 @@ Partial Public Class ChangeStatusCommon
     ' Function For ValidateFilPath
     Public Function ValidateFilPath(ByVal sPath As String) As Boolean
         Dim objFSO As Object
-        objFSO = Server.CreateObject("Scripting.FileSystemObject")
+        objFSO = CreateObject("Scripting.FileSystemObject")
         Dim iFile As String
         Dim strPath, sUploadFilePhyPath As String
         strPath = Replace(sPath, "\", "/")

@@ -20,7 +20,7 @@ Partial Public Class ChangeStatusbyAuthority
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CaptionBar1 As Global.seplControls.seplControls.CaptionBar
+    Protected WithEvents CaptionBar1 As Global.ralnetecControls.ralnetecControls.CaptionBar
 
     '''<summary>
     '''lblerror control.

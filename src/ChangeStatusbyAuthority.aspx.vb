@@ -79,7 +79,7 @@ Public Class ChangeStatusbyAuthority
 
         Try
 
-            Dim objProposalStatus As New SEPL.BPAMS.BP_Proposal_Status
+            Dim objProposalStatus As New RALNETEC.BPAMS.BP_Proposal_Status
 
             objProposalStatus.GetByProcessID(ProposalID, "TCDataSource")
             objProposalStatus.ProposalID = ProposalID
@@ -121,7 +121,7 @@ Public Class ChangeStatusbyAuthority
 
         Try
 
-            Dim objProposalStatus As New SEPL.BPAMS.BP_Proposal_Status
+            Dim objProposalStatus As New RALNETEC.BPAMS.BP_Proposal_Status
 
             ' The stored record is reloaded first, so any status left at -1 keeps its saved value.
             objProposalStatus.GetByProcessID(ProposalID, "TCDataSource")

@@ -1,4 +1,4 @@
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports CSWorkFlow
 Imports System.IO
 Imports seConfigBPAMS
@@ -134,7 +134,7 @@ Public Class CitizenSearch
         Dim objFS As Object, sPortal As String, FileSysPath As Object
         Dim cls_FileName As String
 
-        objFS = Server.CreateObject("Scripting.FileSystemObject")
+        objFS = CreateObject("Scripting.FileSystemObject")
         cls_FileName = Replace(sPath, "\", "/")
         sPortal = Server.HtmlEncode("http://" & Request.ServerVariables("Server_Name") & ":" & Request.ServerVariables("Server_Port") & "/UploadedFiles/")
         FileSysPath = Config_Session.UploadedFilePhysicalPath & sPath
@@ -159,7 +159,7 @@ Public Class CitizenSearch
         End If
     End Function
 
-    Private Sub DownloadDrawingPDF(ByVal objProposal As SEPL.BPAMS.B_ProjectDetails)
+    Private Sub DownloadDrawingPDF(ByVal objProposal As RALNETEC.BPAMS.B_ProjectDetails)
         Try
             Dim sProjectBaseDir As String
             If Not objProposal Is Nothing Then
@@ -212,7 +212,7 @@ Public Class CitizenSearch
         Try
             Select Case e.Argument
                 Case "DownloadDrawing"
-                    Dim objProposal As New SEPL.BPAMS.B_ProjectDetails
+                    Dim objProposal As New RALNETEC.BPAMS.B_ProjectDetails
                     objProposal.GetDetailById(objProposal.enGetByID.ID, CInt(Val(hidProposalID.Value)), "TCDataSource")
                     DownloadDrawingPDF(objProposal)
             End Select

@@ -34,7 +34,7 @@ Public Class CommonService
         Dim xmlI As XmlElement
 
         Dim ds As DataSet
-        Dim objChallan1 As SEPL.BPAMS.B_ProposalChallanHeads = New SEPL.BPAMS.B_ProposalChallanHeads
+        Dim objChallan1 As RALNETEC.BPAMS.B_ProposalChallanHeads = New RALNETEC.BPAMS.B_ProposalChallanHeads
 
         ds = objChallan1.GetAllChallanBudgetHeads(ChallanID, "Description", Windows.Forms.SortOrder.Ascending, "ALL", "All", False, "", "", -1)
 
@@ -45,7 +45,7 @@ Public Class CommonService
                 xmlI.SetAttribute("ID", CStr(ds.Tables(0).Rows(i)("ID")))
                 xmlI.SetAttribute("BudgetID", CStr(ds.Tables(0).Rows(i)("BudgetID")))
                 xmlI.SetAttribute("SNo", CStr(i + 1))
-                Dim objB As SEPL.BPAMS.B_MstBudgetHeads = New SEPL.BPAMS.B_MstBudgetHeads
+                Dim objB As RALNETEC.BPAMS.B_MstBudgetHeads = New RALNETEC.BPAMS.B_MstBudgetHeads
                 objB.GetBudgetMasterByID(ds.Tables(0).Rows(i)("BudgetID"))
 
                 xmlI.SetAttribute("Description", objB.Description)
@@ -67,11 +67,11 @@ Public Class CommonService
     Private Function GetRejectionType(ByVal iRejectionTypeValue As Integer)
         Dim sRejectionType As String
         Select Case iRejectionTypeValue
-            Case SEPL.BPAMS.clsEnums.enRejectionType.SiteVisitScrutiny
+            Case RALNETEC.BPAMS.clsEnums.enRejectionType.SiteVisitScrutiny
                 sRejectionType = "Technical Scrutiny"
-            Case SEPL.BPAMS.clsEnums.enRejectionType.penaltyForProjectNonCompletion
+            Case RALNETEC.BPAMS.clsEnums.enRejectionType.penaltyForProjectNonCompletion
                 sRejectionType = "Document Scrutiny"
-            Case SEPL.BPAMS.clsEnums.enRejectionType.Charsua
+            Case RALNETEC.BPAMS.clsEnums.enRejectionType.Charsua
                 sRejectionType = "Site Visit Scrutiny"
         End Select
         Return sRejectionType
@@ -81,7 +81,7 @@ Public Class CommonService
     Public Function LoadCitizenSearch()
         Try
             Dim xmlCitizenSearch As XmlDocument = New XmlDocument
-            Dim objCSF As New SEPL.BPAMS.CommonSqlFunctions
+            Dim objCSF As New RALNETEC.BPAMS.CommonSqlFunctions
             Dim sStatusCase As String = " Order By MsgCreateDt"
             Dim sDefault_DisplayData_If_Blank As String = "--"
 
@@ -142,9 +142,9 @@ Public Class CommonService
 
     Private Function IsAllowed2Show(ByVal iLandUse As Integer) As Boolean
         Select Case iLandUse
-            Case SEPL.BPAMS.clsOrgEnumConfig.enLandUse.Residential, SEPL.BPAMS.clsOrgEnumConfig.enLandUse.Industrial
+            Case RALNETEC.BPAMS.clsOrgEnumConfig.enLandUse.Residential, RALNETEC.BPAMS.clsOrgEnumConfig.enLandUse.Industrial
                 Return True
-            Case SEPL.BPAMS.clsOrgEnumConfig.enLandUse.Commercial, SEPL.BPAMS.clsOrgEnumConfig.enLandUse.Institutional
+            Case RALNETEC.BPAMS.clsOrgEnumConfig.enLandUse.Commercial, RALNETEC.BPAMS.clsOrgEnumConfig.enLandUse.Institutional
                 Return False
         End Select
     End Function
@@ -168,14 +168,14 @@ Public Class CommonService
     End Function
 
     Private Function GetCaseType(ByVal iCaseType As Integer) As String
-        Dim objOrgEnum As New SEPL.BPAMS.clsOrgEnumConfig
-        objOrgEnum.GetMyDetail(SEPL.BPAMS.clsOrgEnumConfig.enClasses.enCaseType, GetType(SEPL.BPAMS.clsEnums.enCaseType), iCaseType, "TCDataSource")
+        Dim objOrgEnum As New RALNETEC.BPAMS.clsOrgEnumConfig
+        objOrgEnum.GetMyDetail(RALNETEC.BPAMS.clsOrgEnumConfig.enClasses.enCaseType, GetType(RALNETEC.BPAMS.clsEnums.enCaseType), iCaseType, "TCDataSource")
         Return objOrgEnum.Description
     End Function
 
     Private Function getOCCFolderPath(ByVal iParentPropId As Integer)
         Dim sProp
-        Dim objPD As New SEPL.BPAMS.B_ProjectDetails
+        Dim objPD As New RALNETEC.BPAMS.B_ProjectDetails
         Return sProp
     End Function
 
@@ -232,8 +232,8 @@ Public Class CommonService
     Public Function LoadSiteVisitChecklist(ByVal sProposalID As String, ByVal iDevelopmentPermissionType As Integer, ByVal FlowType As String) As String
         Dim xmlSiteVisitList As XmlDocument = New XmlDocument
 
-        Dim objSVM As SEPL.BPAMS.BP_SiteVisitMaster = New SEPL.BPAMS.BP_SiteVisitMaster
-        Dim objSVD As SEPL.BPAMS.BP_SiteVisitDetails = New SEPL.BPAMS.BP_SiteVisitDetails
+        Dim objSVM As RALNETEC.BPAMS.BP_SiteVisitMaster = New RALNETEC.BPAMS.BP_SiteVisitMaster
+        Dim objSVD As RALNETEC.BPAMS.BP_SiteVisitDetails = New RALNETEC.BPAMS.BP_SiteVisitDetails
         Dim parentcount As Integer = 0
         Try
             Dim Grid As XmlElement
@@ -318,21 +318,21 @@ Public Class CommonService
         End If
         MyChildI.SetAttribute("T", CStr(drSiteVisitList("mstDataType")))
         Select Case drSiteVisitList("mstDataType")
-            Case SEPL.BPAMS.BP_Misc.enDataType.dtText
+            Case RALNETEC.BPAMS.BP_Misc.enDataType.dtText
                 MyChildI.SetAttribute("VType", "Text")
-            Case SEPL.BPAMS.BP_Misc.enDataType.dtRadio
+            Case RALNETEC.BPAMS.BP_Misc.enDataType.dtRadio
                 MyChildI.SetAttribute("VType", "Radio")
                 MyChildI.SetAttribute("VEnum", "|Yes|No")
                 MyChildI.SetAttribute("VEnumKeys", "|1|2")
-            Case SEPL.BPAMS.BP_Misc.enDataType.dtEnum
+            Case RALNETEC.BPAMS.BP_Misc.enDataType.dtEnum
                 MyChildI.SetAttribute("VType", "Enum")
                 MyChildI.SetAttribute("VEnum", CStr(drSiteVisitList("mstOptionValue")))
                 MyChildI.SetAttribute("VIconAlign", "Right")
-            Case SEPL.BPAMS.BP_Misc.enDataType.dtLandUse
-                Dim objBpms As SEPL.BPAMS.BP_Misc = New SEPL.BPAMS.BP_Misc
+            Case RALNETEC.BPAMS.BP_Misc.enDataType.dtLandUse
+                Dim objBpms As RALNETEC.BPAMS.BP_Misc = New RALNETEC.BPAMS.BP_Misc
                 Dim sEnum As String = "|Select"
                 Dim sEnumKeys As String = "|0"
-                Dim dtLandUse As DataTable = objBpms.GetLandUse(SEPL.BPAMS.BP_Misc.enUseType.LandUse, "", -1).Tables(0)
+                Dim dtLandUse As DataTable = objBpms.GetLandUse(RALNETEC.BPAMS.BP_Misc.enUseType.LandUse, "", -1).Tables(0)
                 For Each drLandUse As DataRow In dtLandUse.Rows
                     sEnum = sEnum + "|" & drLandUse("Description")
                     sEnumKeys = sEnumKeys + "|" & drLandUse("ID")
@@ -345,7 +345,7 @@ Public Class CommonService
         If IsFromMaster = True Then
             MyChildI.SetAttribute("C", CStr(drSiteVisitList("CheckListId")))
             'For Enums Set Deafult Values
-            If drSiteVisitList("mstDataType") = SEPL.BPAMS.BP_Misc.enDataType.dtEnum Or drSiteVisitList("mstDataType") = SEPL.BPAMS.BP_Misc.enDataType.dtLandUse Then
+            If drSiteVisitList("mstDataType") = RALNETEC.BPAMS.BP_Misc.enDataType.dtEnum Or drSiteVisitList("mstDataType") = RALNETEC.BPAMS.BP_Misc.enDataType.dtLandUse Then
                 MyChildI.SetAttribute("V", "0")
             End If
             If drSiteVisitList("Description") = "No. of trees on site" Then

@@ -275,7 +275,7 @@ Public Class CreateProposalCCExtension
         Dim objFnCommon As New fnCommon
 
         Dim objFile As New HRMS.Expert
-        Dim objFs As Object = Server.CreateObject("Scripting.FileSystemObject")
+        Dim objFs As Object = CreateObject("Scripting.FileSystemObject")
         Dim Source As String
         oProposal = New CSMsgFLow.VMsgDocument
         Dim arrMSg As New System.Collections.ArrayList

@@ -20,7 +20,7 @@ Partial Public Class CreateProposalOccupancy
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents header1 As Global.header
+    Protected WithEvents header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''lblerror control.
@@ -506,6 +506,6 @@ Partial Public Class CreateProposalOccupancy
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 
 End Class

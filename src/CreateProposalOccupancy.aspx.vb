@@ -328,7 +328,7 @@ Partial Public Class CreateProposalOccupancy
     Protected Sub DocAttached_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim objcommon As New fnCommon
         Dim objPerson As New HRMS.Expert
-        Dim FS As Object = Server.CreateObject("Scripting.FileSystemObject")
+        Dim FS As Object = CreateObject("Scripting.FileSystemObject")
         Dim objMsgDocument As New VMsgDocument
         Dim arlList As New ArrayList
 

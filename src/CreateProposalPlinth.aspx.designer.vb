@@ -61,7 +61,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents SeTb1 As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents SeTb1 As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnSave control.
@@ -70,7 +70,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnSave As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnSave As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnBack control.
@@ -79,7 +79,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnBack As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnBack As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''RadMultiPage1 control.
@@ -448,7 +448,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents seTB2 As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents seTB2 As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''ButtonItem1 control.
@@ -457,7 +457,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem1 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem1 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''ButtonItem2 control.
@@ -466,7 +466,7 @@ Partial Public Class CreateProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ButtonItem2 As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents ButtonItem2 As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''Footer1 control.

@@ -1,4 +1,4 @@
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports seConfigBPAMS
 
 Partial Public Class CreateProposalPlinth
@@ -149,9 +149,9 @@ Partial Public Class CreateProposalPlinth
     Protected Sub Attached_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim ObjBPAMSVMsgDocument As New CSMsgFLow.VMsgDocument
         Dim iFileNo As Integer
-        Dim objBProjectDetails As New SEPL.BPAMS.B_ProjectDetails
+        Dim objBProjectDetails As New RALNETEC.BPAMS.B_ProjectDetails
         Dim sFolderPath As String
-        objBProjectDetails.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProjectDetailsID, MessageId, "TCDataSource")
+        objBProjectDetails.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProjectDetailsID, MessageId, "TCDataSource")
         Dim dtSelectedDrawings As New DataTable
         If Not objBProjectDetails Is Nothing Then
             sFolderPath = "Proposal" & "\" & objBProjectDetails.FolderPath
@@ -219,7 +219,7 @@ Partial Public Class CreateProposalPlinth
         Dim objFile
         Dim objFiles As System.Collections.ArrayList
         Dim appname As String
-        objFile = Server.CreateObject("Scripting.FileSystemObject")
+        objFile = CreateObject("Scripting.FileSystemObject")
         Dim ObjBPAMSVMsgDocument As New CSMsgFLow.VMsgDocument
         objFiles = New System.Collections.ArrayList
         ObjBPAMSVMsgDocument = ObjBPAMSVMsgDocument.GetDocumentById(MessageId, 0)
@@ -296,8 +296,8 @@ Partial Public Class CreateProposalPlinth
         objDocumentChecklist.ProposalId = Val(hidProposalId.Value)
         objDocumentChecklist.DocAttachRowID = hidDocAttachRowID.Text
 
-        Dim ObjBProjectDetails As New SEPL.BPAMS.B_ProjectDetails
-        ObjBProjectDetails.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProjectDetailsID, MessageId, "TCDataSource")
+        Dim ObjBProjectDetails As New RALNETEC.BPAMS.B_ProjectDetails
+        ObjBProjectDetails.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProjectDetailsID, MessageId, "TCDataSource")
 
         DocumentChecklistMandatory.Casetype = iDocumentProcessID
         DocumentChecklistMandatory.DocAttachRowID = hidDocAttachRowID.Text

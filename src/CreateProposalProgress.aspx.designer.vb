@@ -16,7 +16,7 @@ Partial Public Class CreateProposalProgress
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents header1 As Global.header
+    Protected WithEvents header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''lblerror control.
@@ -421,5 +421,5 @@ Partial Public Class CreateProposalProgress
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class

@@ -288,7 +288,7 @@ Public Class CreateProposalProgress
         Dim seconfig As New fnCommon
         Dim lstrFullPathFileName As String
         Dim objval As New HRMS.Expert
-        Dim objFSO = Server.CreateObject("Scripting.FileSystemObject")
+        Dim objFSO = CreateObject("Scripting.FileSystemObject")
         Dim objMsg1 As New CSMsgFLow.VMsgDocument
         Dim iList As New ArrayList
 

@@ -20,7 +20,7 @@ Partial Public Class DCR_Person_Security_List
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Header1 As Global.header
+    Protected WithEvents Header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''Captionbar2 control.
@@ -74,5 +74,5 @@ Partial Public Class DCR_Person_Security_List
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class

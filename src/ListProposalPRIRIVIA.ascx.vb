@@ -1,7 +1,7 @@
 Imports System.Web.UI.WebControls
 Imports CSWorkFlow.Workflow
 Imports CSWorkFlow
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports seConfigBPAMS
 
 Partial Class ListProposalPRIRIVIA
@@ -488,7 +488,7 @@ Partial Class ListProposalPRIRIVIA
                 ' Every folder step swallows its own exceptions and carries on. If one level
                 ' fails, the deeper levels fail the same way and nothing is reported to the grid.
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strParentFolder
                     If Not objFso.FolderExists(strChildFolder) Then
@@ -520,7 +520,7 @@ Partial Class ListProposalPRIRIVIA
                 ' "Proposal\W1\AB_12".
                 strParentFolder = strParentFolder & "\" & Replace(strProjectId, "/", "_")
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strParentFolder
                     If Not objFso.FolderExists(strChildFolder) Then
@@ -533,7 +533,7 @@ Partial Class ListProposalPRIRIVIA
 
                 strParentFolder = strParentFolder & "\" & sCaseTypeShort
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strParentFolder
                     If Not objFso.FolderExists(strChildFolder) Then
@@ -556,7 +556,7 @@ Partial Class ListProposalPRIRIVIA
 
                 End Try
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strParentFolder
                     If objFso.FolderExists(strChildFolder) Then
@@ -596,7 +596,7 @@ Partial Class ListProposalPRIRIVIA
                 strNextChildFolder = strParentFolder & "\Images"
 
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strNextChildFolder
                     If Not objFso.FolderExists(strChildFolder) Then
@@ -613,8 +613,8 @@ Partial Class ListProposalPRIRIVIA
                 ' removed from an existing folder, it is not copied back.
                 strLogoFolder = strParentFolder & "\Report"
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
-                    Dim objLogoFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
+                    Dim objLogoFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strLogoFolder
                     If Not objLogoFso.FolderExists(strChildFolder) Then
@@ -628,7 +628,7 @@ Partial Class ListProposalPRIRIVIA
 
 
                 Try
-                    Dim objFso = Server.CreateObject("Scripting.FileSystemObject")
+                    Dim objFso = CreateObject("Scripting.FileSystemObject")
 
                     strChildFolder = strDest & strParentFolder & "\Drawings"
                     If Not objFso.FolderExists(strChildFolder) Then

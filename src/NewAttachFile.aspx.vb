@@ -6,7 +6,7 @@ Imports System.Web.UI.WebControls
 Imports System.Xml
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports CSWorkFlow
 Imports seConfigBPAMS.Config_Session
 Imports System.Web.HttpUtility

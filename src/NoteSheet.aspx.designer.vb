@@ -38,7 +38,7 @@ Partial Public Class NoteSheet
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents seTB As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents seTB As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnPrint control.
@@ -47,7 +47,7 @@ Partial Public Class NoteSheet
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnPrint As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnPrint As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnBack control.
@@ -56,7 +56,7 @@ Partial Public Class NoteSheet
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnBack As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnBack As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''RdoLangaugeCheck control.

@@ -58,7 +58,7 @@ Partial Class NoteSheet
 
     Private Sub getRemarks()
         hidFlowID.Value = iNoteID
-        Dim objSR As New SEPL.BPAMS.B_ScrutinyRemarks
+        Dim objSR As New RALNETEC.BPAMS.B_ScrutinyRemarks
         objSR.GetMyDetail(iNoteID)
 
         radEdNoteSheet.FontNames.Clear()
@@ -88,7 +88,7 @@ Partial Class NoteSheet
         Dim objAttach As New CSMsgFLow.Attachment
         Dim iAttachType As Integer = 4
 
-        Dim objScrutRemarks As New SEPL.BPAMS.B_ScrutinyRemarks
+        Dim objScrutRemarks As New RALNETEC.BPAMS.B_ScrutinyRemarks
         If Trim(radEdNoteSheet.Text) = "" Then
             RadAjaxManager1.Alert("Please Input Remark.")
             Exit Sub
@@ -137,7 +137,7 @@ Partial Class NoteSheet
 
 
             objScrutRemarks.RemarksDate = Now
-            objScrutRemarks.NoType = SEPL.BPAMS.clsEnums.enRemarksType.Scrutiny
+            objScrutRemarks.NoType = RALNETEC.BPAMS.clsEnums.enRemarksType.Scrutiny
             objScrutRemarks.AuthorityId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.enDepartmentID)
             If RdoLangaugeCheck.SelectedValue = "1" Then
                 objScrutRemarks.LanguageId = 0

@@ -115,7 +115,7 @@ Partial Public Class PaymentList
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CaptionBar1 As Global.seplControls.seplControls.CaptionBar
+    Protected WithEvents CaptionBar1 As Global.ralnetecControls.ralnetecControls.CaptionBar
 
     '''<summary>
     '''fplistMemo control.

@@ -9,8 +9,8 @@ Imports System.Web.HttpServerUtility
 Imports System.Web
 Imports seplControls.Page
 Imports CoServer
-Imports SEPL.BPAMS
-Imports SEPL.Notification
+Imports RALNETEC.BPAMS
+Imports RALNETEC.Notification
 
 Partial Public Class PaymentList
     Inherits System.Web.UI.Page
@@ -74,7 +74,7 @@ Partial Public Class PaymentList
 #Region "General Methods"
 
     Private Sub fillSpread()
-        Dim objChallan As New SEPL.BPAMS.B_ProposalChallans
+        Dim objChallan As New RALNETEC.BPAMS.B_ProposalChallans
         Dim dsChallan As New Data.DataSet
         Dim strChallanID As String = ""
         Dim todate As String
@@ -193,7 +193,7 @@ Partial Public Class PaymentList
     End Sub
 
     Protected Sub Go_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGO.Click
-        Dim objChallan As New SEPL.BPAMS.B_ProposalChallans
+        Dim objChallan As New RALNETEC.BPAMS.B_ProposalChallans
         Dim dsChallan As New Data.DataSet
         Dim iChallantype As Integer
         Dim RoleType As Integer = HttpContext.Current.Session.Item("RoleId")

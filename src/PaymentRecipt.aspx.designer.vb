@@ -16,7 +16,7 @@ Partial Public Class PaymentRecipt
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents SetB As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents SetB As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnSave control.
@@ -25,7 +25,7 @@ Partial Public Class PaymentRecipt
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnSave As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnSave As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnVerify control.
@@ -34,7 +34,7 @@ Partial Public Class PaymentRecipt
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnVerify As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnVerify As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnClose control.
@@ -43,7 +43,7 @@ Partial Public Class PaymentRecipt
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnClose As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnClose As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''CaptionBar1 control.
@@ -52,7 +52,7 @@ Partial Public Class PaymentRecipt
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CaptionBar1 As Global.seplControls.seplControls.CaptionBar
+    Protected WithEvents CaptionBar1 As Global.ralnetecControls.ralnetecControls.CaptionBar
 
     '''<summary>
     '''lblError control.

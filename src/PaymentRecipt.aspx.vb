@@ -1,6 +1,6 @@
 Imports System.Web.HttpUtility
 Imports BPAMS.Common.BPAMSCommon
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports seConfigBPAMS
 Imports seConfigBPAMS.Web
 Imports CoServer.Common

@@ -16,14 +16,14 @@ Partial Public Class SetFileUpload
             'Check If Drawing is already approved
             If Trim(seConfigBPAMS.Config_Session.GetConfigValue("CheckApproveStatus")) = "1" Then
                 If Trim(hidDataBaseUsed.Value).ToLower = "new" Then
-                    Dim objBPPRoject As New SEPL.BPAMS.B_ProjectDetails
-                    objBPPRoject.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
+                    Dim objBPPRoject As New RALNETEC.BPAMS.B_ProjectDetails
+                    objBPPRoject.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
                     If (Trim(objBPPRoject.GetMessageState(objBPPRoject.DocId) = "3")) Then
                         RadAjaxManager1.Alert("File is Already Approved")
                         Exit Sub
                     End If
                 Else
-                    Dim objPAp As New SEPL.BPAMS.ProposalAppendixA
+                    Dim objPAp As New RALNETEC.BPAMS.ProposalAppendixA
                     objPAp.getTMCProposalAppendixA(1, hidProposalId.Value)
                     If (Trim(objPAp.ProposalStatus) = "3") Then
                         RadAjaxManager1.Alert("File is Already Approved")
@@ -35,7 +35,7 @@ Partial Public Class SetFileUpload
             'Check if schrutiny is already done
 
             If Trim(seConfigBPAMS.Config_Session.GetConfigValue("CheckScrutinyDone")) = "1" Then
-                Dim objsub As New SEPL.BPAMS.BP_Proposal_Status
+                Dim objsub As New RALNETEC.BPAMS.BP_Proposal_Status
                 objsub.GetByProcessID(hidProposalId.Value, "TCDataSource")
                 If (Trim(objsub.DwgSubStatus) = "4") Then
                     RadAjaxManager1.Alert("Scrutiny is Already done")
@@ -63,11 +63,11 @@ Partial Public Class SetFileUpload
 
                         Dim strCopyDrawing As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & s1 & "\" & Path.GetFileName(strExten1(3).ToString)
                         File.Copy(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & hidReportFilePath.Value, strCopyDrawing, True)
-                        Dim objBPPRoject As New SEPL.BPAMS.B_ProjectDetails
+                        Dim objBPPRoject As New RALNETEC.BPAMS.B_ProjectDetails
                         Dim objMsgDocument As New CSMsgFLow.VMsgDocument
                         Dim arrMsgDocument As New ArrayList
                         Dim objAttachment As New CSMsgFLow.Attachment
-                        objBPPRoject.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
+                        objBPPRoject.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
                         objMsgDocument = objMsgDocument.GetDocumentById(objBPPRoject.DocId, 0)
                         SaveAttachment(objAttachment, objMsgDocument, arrMsgDocument, objBPPRoject.ApplicantId)
                         RadAjaxManager1.Alert("Drawing Uploaded Successfully")
@@ -80,7 +80,7 @@ Partial Public Class SetFileUpload
             hidReportFilePath.Value = ""
         Catch ex As Exception
             hidReportFilePath.Value = ""
-            SEPL.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "lnkbtnUpload_Click", ex.Message & " Trace : " & ex.StackTrace)
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "lnkbtnUpload_Click", ex.Message & " Trace : " & ex.StackTrace)
         End Try
     End Sub
     Private Sub SaveAttachment(ByVal objAttachment As CSMsgFLow.Attachment, ByVal objMsgDocument As CSMsgFLow.VMsgDocument, ByVal ArrMsgAttachList As ArrayList, ByVal iArchitect As String)
@@ -139,7 +139,7 @@ Partial Public Class SetFileUpload
             strPrevious = "data"
             Return strPrevious
         Catch ex As Exception
-            SEPL.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "CheckDrawingString", ex.Message & " Trace : " & ex.StackTrace)
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "CheckDrawingString", ex.Message & " Trace : " & ex.StackTrace)
         End Try
     End Function
 #End Region
@@ -235,7 +235,7 @@ Partial Public Class SetFileUpload
 
         End If
         If Trim(hidDataBaseUsed.Value).ToLower = "new" Then
-            Dim ObjPrjt As New SEPL.BPAMS.B_ProjectDetails
+            Dim ObjPrjt As New RALNETEC.BPAMS.B_ProjectDetails
             Dim strFileNo As String
             If Trim(iExecuteCheckDone) <> "1" Then
                 If Trim(txtFileno.Text) <> "" Or PropId <> "" Then
@@ -273,7 +273,7 @@ Partial Public Class SetFileUpload
                 End If
             End If
         Else
-            Dim objproposalAp As New SEPL.BPAMS.ProposalAppendixA
+            Dim objproposalAp As New RALNETEC.BPAMS.ProposalAppendixA
             Dim strFileNo As String
             If Trim(iExecuteCheckDone) <> "1" Then
                 If Trim(txtFileno.Text) <> "" Or PropId <> "" Then
@@ -351,8 +351,8 @@ Partial Public Class SetFileUpload
             Dim FApproved As Boolean = False
             If Trim(hidDataBaseUsed.Value).ToLower = "new" Then
                 'Check File is approved or not
-                Dim objBPPRoject As New SEPL.BPAMS.B_ProjectDetails
-                objBPPRoject.GetDetailById(SEPL.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
+                Dim objBPPRoject As New RALNETEC.BPAMS.B_ProjectDetails
+                objBPPRoject.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProjID, hidProposalId.Value, "TCDataSource")
                 If (Trim(objBPPRoject.GetMessageState(objBPPRoject.DocId) = "3")) Then
                     sFileNo = objBPPRoject.FileNo
                     FApproved = True
@@ -362,7 +362,7 @@ Partial Public Class SetFileUpload
                     Exit Sub
                 End If
             Else
-                Dim objputAppendixa As New SEPL.BPAMS.ProposalAppendixA
+                Dim objputAppendixa As New RALNETEC.BPAMS.ProposalAppendixA
                 objputAppendixa.getTMCProposalAppendixA(1, hidProposalId.Value)
 
                 If (Trim(objputAppendixa.ProposalStatus) = "3") Then
@@ -425,7 +425,7 @@ Partial Public Class SetFileUpload
             hidUploadPdfFilePath.Value = ""
 
         Catch ex As Exception
-            SEPL.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetFileUpload", "lnkbtnUploadPdf_Click", ex.Message & " Trace : " & ex.StackTrace)
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMSCommon", "SetFileUpload", "lnkbtnUploadPdf_Click", ex.Message & " Trace : " & ex.StackTrace)
 
         End Try
     End Sub

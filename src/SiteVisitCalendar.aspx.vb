@@ -11,18 +11,18 @@ Partial Class SiteVisitCalendar
         End Get
     End Property
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        BPAMS.seConfigBPAMS.Web.Config.IniPage(Me.Page)
+        seConfigBPAMS.Web.Config.IniPage(Me.Page)
         If Not Page.IsPostBack Then
             Dim vholi As New CoServer.VRecordHoliday
             ' This local shadows the ival property. It holds the number of years to list either
             ' side of the current one.
-            Dim ival As String = BPAMS.seConfigBPAMS.Config_Session.GetConfigAPPValue("YearsOfHoliday")
+            Dim ival As String = seConfigBPAMS.Config_Session.GetConfigAPPValue("YearsOfHoliday")
             getYears(ival)
             ' January is always built first, whatever month is then made active.
             GetCalendar(CalenderSheet, "1/1/" & cboYear.SelectedValue, "1/31/" & cboYear.SelectedValue)
             CalenderSheet.ActiveSheetViewIndex = Today.Month - 1
             'Fill holiday
-            vholi.GetHoliday(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , , , , , , , , , "HolidayDate", True)
+            vholi.GetHoliday(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , , , , , , , , , "HolidayDate", True)
             vholi = Nothing
             ' December is filled directly through the sheet-change handler.
             If CalenderSheet.ActiveSheetViewIndex = 11 Then
@@ -39,7 +39,7 @@ Partial Class SiteVisitCalendar
         Dim oCommon As New fnCommon
         Dim vHoliday As New CoServer.VRecordHoliday
         Dim tbHoliday As DataTable
-        tbHoliday = vHoliday.GetHoliday(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , , , , , , , , , "HolidayDate", True, "", cboYear.SelectedValue)
+        tbHoliday = vHoliday.GetHoliday(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , , , , , , , , , "HolidayDate", True, "", cboYear.SelectedValue)
         ' Only the active month's sheet is searched, for holidays of the selected year.
         For i As Integer = 0 To tbHoliday.Rows.Count - 1
             For r As Integer = 0 To CalenderSheet.ActiveSheetView.Rows.Count - 1
@@ -76,7 +76,7 @@ Partial Class SiteVisitCalendar
         holiday = New DataTable
         'Getting all holidays
         Try
-            holiday = vholiday.GetHoliday(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , StartDt.ToString, EndDt.ToString, , , , , , , "HolidayDate", True)
+            holiday = vholiday.GetHoliday(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , StartDt.ToString, EndDt.ToString, , , , , , , "HolidayDate", True)
             t = DateAdd(DateInterval.Day, -1, StartDt)
             Do While True
                 Dim oLink As New HyperLinkCellType
@@ -329,11 +329,11 @@ Partial Class SiteVisitCalendar
         cell.AllowWrap = True
         ' Values other than 1, 2 or 3 leave the table empty, so no links are added.
         If ival = 1 Then
-            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Deferred, , , CInt(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
+            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Deferred, , , CInt(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
         ElseIf ival = 2 Then
-            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Within_Due, , , CInt(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
+            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Within_Due, , , CInt(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
         ElseIf ival = 3 Then
-            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Overdue, , , CInt(BPAMS.seConfigBPAMS.Config_Session.SessionValue(BPAMS.seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
+            DueDate = CSMsgFLow.VMsgActionItem.B_GetMessageActionItem(CSMsgFLow.enmActionItemCategory.Span, CSMsgFLow.enmSpanActionItemType.Span_Site_Visit_Overdue, , , CInt(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.AZURE_USER_ID)), , , , , , , , , , , , , , , , 1)
         End If
         For i As Integer = 0 To DueDate.Rows.Count - 1
             For r As Integer = 0 To CalenderSheet.ActiveSheetView.Rows.Count - 1

@@ -1,5 +1,5 @@
 Imports System.Xml
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 ''' <summary>
 ''' Collects a proposal's TDR entries into five parallel lists and writes them as TDR children of
 ''' TDRDETAILS in the proposal's XML file. iAtrLength holds the number of collected entries.
@@ -98,7 +98,7 @@ Public Class TDRDetails_XML
     ''' comma fields. This format carries no owner.
     ''' </summary>
     Public Sub setTDRNodesValue(ByVal iProposalId As Integer)
-        Dim mytddetails As New SEPL.BPAMS.TMCPlotDetails
+        Dim mytddetails As New RALNETEC.BPAMS.TMCPlotDetails
         Dim loc_loc As New CoServer.VRecordLocation
 
         Dim iVal As Integer
@@ -149,7 +149,7 @@ Public Class TDRDetails_XML
 
 
     Public Sub setTDRNodesValueNew(ByVal iProposalId As Integer)
-        Dim mytddetails As New SEPL.BPAMS.BP_TDROwnerDetails
+        Dim mytddetails As New RALNETEC.BPAMS.BP_TDROwnerDetails
         Dim dt As New DataTable
         Dim loc_loc As New CoServer.VRecordLocation
         Dim iVal As Integer

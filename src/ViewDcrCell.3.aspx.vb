@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Windows.Forms
-Imports SEPL.BPAMS
-Imports SEPL.BPAMS.BusinessProcess
+Imports RALNETEC.BPAMS
+Imports RALNETEC.BPAMS.BusinessProcess
 Imports CoUtility
 Imports CSWorkFlow
 Imports CoServer

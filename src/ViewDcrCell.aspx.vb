@@ -9,7 +9,7 @@ Partial Public Class ViewDcrCell
     ''' BPAMS.Common cannot shadow them.
     ''' </summary>
     Protected WithEvents frmViewDcrCell As Global.System.Web.UI.HtmlControls.HtmlForm
-    Protected WithEvents Header1 As Global.header
+    Protected WithEvents Header1 As Global.BPAMS.Common.header
     Protected WithEvents Tr2 As Global.System.Web.UI.HtmlControls.HtmlTableRow
     Protected WithEvents row2 As Global.System.Web.UI.HtmlControls.HtmlTableRow
     Protected WithEvents seTB As Global.ralnetecControls.ralnetecControls.ToolBar
@@ -55,7 +55,7 @@ Partial Public Class ViewDcrCell
     Protected WithEvents hidProposalType As Global.System.Web.UI.WebControls.HiddenField
     Protected WithEvents lnkRunAutoDCR As Global.System.Web.UI.WebControls.LinkButton
     Protected WithEvents AjaxLP As Global.Telerik.WebControls.AjaxLoadingPanel
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
     Protected WithEvents frmAttachmentForDownload As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
 #Region "Global"

@@ -20,7 +20,7 @@ Partial Public Class ViewDcrCellOccupny
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Header1 As Global.BPAMS.BPCommon.header
+    Protected WithEvents Header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''Tr2 control.
@@ -731,5 +731,5 @@ Partial Public Class ViewDcrCellOccupny
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.BPAMS.BPCommon.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class

@@ -28,7 +28,7 @@ Partial Public Class ViewNoteSheet
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Header1 As Global.header
+    Protected WithEvents Header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''lblProposalHead control.
@@ -271,5 +271,5 @@ Partial Public Class ViewNoteSheet
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class

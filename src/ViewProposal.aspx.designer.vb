@@ -8,7 +8,7 @@ Partial Public Class ViewProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnReports As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnReports As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''btnBack control.
@@ -17,7 +17,7 @@ Partial Public Class ViewProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnBack As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnBack As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''seBtnAddDoc control.
@@ -26,7 +26,7 @@ Partial Public Class ViewProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents seBtnAddDoc As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents seBtnAddDoc As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''IfBasic control.

@@ -20,7 +20,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents header1 As Global.header
+    Protected WithEvents header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''tdblack control.
@@ -119,7 +119,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents seTbGeneral As Global.seplControls.seplControls.ToolBar
+    Protected WithEvents seTbGeneral As Global.ralnetecControls.ralnetecControls.ToolBar
 
     '''<summary>
     '''btnBack control.
@@ -128,7 +128,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnBack As Global.seplControls.seplControls.ButtonItem
+    Protected WithEvents btnBack As Global.ralnetecControls.ralnetecControls.ButtonItem
 
     '''<summary>
     '''IfBasic control.
@@ -749,7 +749,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 
     '''<summary>
     '''DocumentChecklistMandatory control.

@@ -1,4 +1,4 @@
-Imports SEPL.BPAMS
+Imports RALNETEC.BPAMS
 Imports SEPL.Verticals
 Imports seConfigBPAMS.Config_Session
 Imports seConfigBPAMS

@@ -85,7 +85,7 @@ Public Class WS_Affidavits
             xmlDoc = New Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
-            xmlRoot.AppendChild(BPAMS.Common.Functions.GetTGKey(xmlDoc))
+            xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))
             xmlBody = xmlDoc.CreateElement("Body")
             xmlRoot.AppendChild(xmlBody)
             xmlB = xmlDoc.CreateElement("B")
@@ -106,7 +106,7 @@ Public Class WS_Affidavits
 
             Return xmlDoc.InnerXml
         Catch ex As Exception
-            Return BPAMS.Common.Functions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGBlank()
         End Try
 
     End Function
@@ -560,7 +560,7 @@ Public Class WS_Affidavits
             xmlDoc = New Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
-            xmlRoot.AppendChild(BPAMS.Common.Functions.GetTGKey(xmlDoc))
+            xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))
             xmlSolid = xmlDoc.CreateElement("Solid")
             xmlRoot.AppendChild(xmlSolid)
             xmlBody = xmlDoc.CreateElement("Body")
@@ -584,7 +584,7 @@ Public Class WS_Affidavits
 
             Return xmlDoc.InnerXml
         Catch ex As Exception
-            Return BPAMS.Common.Functions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGBlank()
         End Try
 
     End Function
@@ -1174,7 +1174,7 @@ Public Class WS_Affidavits
             xmlDoc = New Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
-            xmlRoot.AppendChild(BPAMS.Common.Functions.GetTGKey(xmlDoc))
+            xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))
             xmlSolid = xmlDoc.CreateElement("Solid")
             xmlRoot.AppendChild(xmlSolid)
             xmlBody = xmlDoc.CreateElement("Body")
@@ -1193,7 +1193,7 @@ Public Class WS_Affidavits
 
             Return xmlDoc.InnerXml
         Catch ex As Exception
-            Return BPAMS.Common.Functions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGBlank()
         End Try
 
     End Function

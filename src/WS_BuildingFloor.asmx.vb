@@ -35,7 +35,7 @@ Public Class WS_BuildingFloor
             rDoc = New XmlDocument()
             rKey = rDoc.CreateElement("Grid")
             rDoc.AppendChild(rKey)
-            rKey.AppendChild(Functions.GetTGKey(rDoc))
+            rKey.AppendChild(ServiceCommonFunctions.GetTGKey(rDoc))
 
 
             B = rDoc.CreateElement("Body")
@@ -52,7 +52,7 @@ Public Class WS_BuildingFloor
             Return rDoc.InnerXml
 
         Catch ex As Exception
-            Return Functions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGBlank()
         End Try
 
     End Function

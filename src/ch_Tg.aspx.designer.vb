@@ -16,7 +16,7 @@ Partial Public Class Model
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Header1 As Global.header
+    Protected WithEvents Header1 As Global.BPAMS.Common.header
 
     '''<summary>
     '''IfBasic control.
@@ -79,5 +79,5 @@ Partial Public Class Model
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents Footer1 As Global.footer
+    Protected WithEvents Footer1 As Global.BPAMS.Common.footer
 End Class
