@@ -72,7 +72,7 @@ Partial Public Class BPAMSCommon
                 sFilePath = getFilePath(objAppendixA.ProposalID)
             End If
 
-            objFileManagment = pobjPage.CreateObject("Scripting.FileSystemObject")
+            objFileManagment = CreateObject("Scripting.FileSystemObject")
 
             sGetPath_NewRepo = sRepoPhysicalPath_Attachments + sFilePath
 
@@ -83,7 +83,7 @@ Partial Public Class BPAMSCommon
                 objFileManagment = Nothing
             End If
 
-            objDrawingsManagment = pobjPage.CreateObject("Scripting.FileSystemObject")
+            objDrawingsManagment = CreateObject("Scripting.FileSystemObject")
             strrootPath = sRepoPhysicalPath_Attachments + sFilePath + "\Drawings"
             If Not objDrawingsManagment.FolderExists(strrootPath) Then
                 objDrawingsManagment.CreateFolder(strrootPath)
@@ -91,7 +91,7 @@ Partial Public Class BPAMSCommon
             End If
             sFullPath = sRepoPhysicalPath_Attachments + sFilePath
 
-            objFileManagment = pobjPage.CreateObject("Scripting.FileSystemObject")
+            objFileManagment = CreateObject("Scripting.FileSystemObject")
 
             Dim fullPath As String
             Dim wholeName As String
@@ -112,7 +112,7 @@ Partial Public Class BPAMSCommon
 
                     wholeName = objfile.Name
                     oldFile = sGetPath_NewRepo & "\" & Replace(objfile.Name, fullPath, wholeName)
-                    objDrawingFile = pobjPage.CreateObject("Scripting.FileSystemObject")
+                    objDrawingFile = CreateObject("Scripting.FileSystemObject")
                     If Not objDrawingFile.FileExists(sFullPath & "\Drawings\" & wholeName) Then
 
                         objFileManagment.MoveFile(fullPath, sFullPath & "\Drawings\" & wholeName)
@@ -140,7 +140,7 @@ Partial Public Class BPAMSCommon
 
                     sDWGPath = appendixdt.Rows(0)("Attachment")
 
-                    objLatestFile = pobjPage.CreateObject("Scripting.FileSystemObject")
+                    objLatestFile = CreateObject("Scripting.FileSystemObject")
                     If Not objLatestFile.FileExists(sFullPath & "\" & sFileName) Then
                         ' A destination ending in "\" keeps the source file's name, so the
                         ' existence check by AttachedFileName only matches when that name equals
@@ -161,7 +161,7 @@ Partial Public Class BPAMSCommon
 
                         sDWGPath = appendixdt.Rows(AttachCount)("Attachment")
 
-                        objAttachFile = pobjPage.CreateObject("Scripting.FileSystemObject")
+                        objAttachFile = CreateObject("Scripting.FileSystemObject")
                         If Not objAttachFile.FileExists(sFullPath & "\" & sFileName) Then
                             objAttachFile.Copyfile((sRepoPhysicalPath_Attachments & sDWGPath), sFullPath & "\")
                         Else
