@@ -7,7 +7,7 @@ Namespace RALNETEC.DataAccess
     ''' The one SQLite database of the libraries. The connection names the pages pass ("DataSource",
     ''' "TCDataSource", ...) are connection strings in Web.config; |DataDirectory| stands for the
     ''' folder in BPAMS_DATA, else the site's App_Data. A missing file is made from App_Data's
-    ''' Schema.sql and Seed.sql.
+    ''' Schema*.sql files, then its Seed*.sql files, each in name order.
     ''' </summary>
     Friend Module Db
         Private ReadOnly oLock As New Object
@@ -29,8 +29,15 @@ Namespace RALNETEC.DataAccess
                     Directory.CreateDirectory(Path.GetDirectoryName(sFile))
                     Using oNew As New SqliteConnection(sConn)
                         oNew.Open()
-                        For Each sScript In {"Schema.sql", "Seed.sql"}
-                            Using oCmd As New SqliteCommand(File.ReadAllText(HostingEnvironment.MapPath("~/App_Data/" & sScript)), oNew)
+                        Dim sAppData As String = HostingEnvironment.MapPath("~/App_Data")
+                        Dim oScripts As New List(Of String)
+                        For Each sPattern In {"Schema*.sql", "Seed*.sql"}
+                            Dim sFiles() As String = Directory.GetFiles(sAppData, sPattern)
+                            Array.Sort(sFiles, StringComparer.Ordinal)
+                            oScripts.AddRange(sFiles)
+                        Next
+                        For Each sScript In oScripts
+                            Using oCmd As New SqliteCommand(File.ReadAllText(sScript), oNew)
                                 oCmd.ExecuteNonQuery()
                             End Using
                         Next
