@@ -22,6 +22,16 @@ Namespace CoServer
             Return dt
         End Function
 
+        ''' <summary>The roles (RoleID, RoleName), sorted by sOrderBy. Roles are the same for every organisation.</summary>
+        Public Function GetRoles(Optional ByVal OrgId As Object = Nothing, Optional ByVal RoleID As Object = Nothing, Optional ByVal RoleName As Object = Nothing,
+                                 Optional ByVal sOrderBy As String = "RoleName", Optional ByVal bAsc As Boolean = True) As DataTable
+            Dim oValues As New List(Of Object)
+            Dim sSql As String = "SELECT RoleID, RoleName FROM Role WHERE 1 = 1"
+            If Given(RoleID) Then AddFilter(sSql, oValues, "RoleID = @v", Num(RoleID))
+            If Given(RoleName) Then AddFilter(sSql, oValues, "RoleName = @v", Convert.ToString(RoleName))
+            Return Db.Table(sSql & OrderBy(sOrderBy, bAsc, "RoleName", "RoleID", "RoleName"), oValues.ToArray())
+        End Function
+
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class

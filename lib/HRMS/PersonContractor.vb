@@ -8,13 +8,12 @@ Namespace HRMS
         Public Property OfficeID As Integer
         Public Property OrgId As Integer
 
-        ''' <summary>The contractor of that ID, or Nothing.</summary>
+        ''' <summary>Loads the contractor of that ID into this object and returns it; Nothing when there is none.</summary>
         Public Function GetContractorByID(ByVal lContractorID As Long) As PersonContractor
             Dim dt As DataTable = Db.Table("SELECT * FROM PersonContractor WHERE ContractorID = @p0", lContractorID)
             If dt.Rows.Count = 0 Then Return Nothing
-            Dim oContractor As New PersonContractor
-            Db.Fill(oContractor, dt.Rows(0))
-            Return oContractor
+            Db.Fill(Me, dt.Rows(0))
+            Return Me
         End Function
     End Class
 End Namespace

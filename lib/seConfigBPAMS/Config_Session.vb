@@ -9,6 +9,7 @@ Namespace seConfigBPAMS
     ''' (ConfigParameters.xml in its config folder), the application settings and the site's paths.
     ''' </summary>
     Public Class Config_Session
+        Inherits Config_SessionBase
 
         Public Enum enAppType
             BPAMS = 1
@@ -148,7 +149,7 @@ Namespace seConfigBPAMS
             ADTPID = 100
             ApprovedDocumentID = 101
             AppTypeID = 102
-            AssignedID = 103
+            AssignedID = ConsoleID
             BPAMSID = 104
             BPMode = 105
             ConfigId = 106
@@ -157,20 +158,20 @@ Namespace seConfigBPAMS
             ddo = 109
             DesignationName = 110
             DYCEID = 111
-            ExpertOnSession = 112
-            GroupID = 113
+            ExpertOnSession = UserID
+            GroupID = ConsoleID
             HasEmpCode = 114
             iAuthenticateFlag = 115
             LicenceType = 116
             LOGIN_CURRENT_BCPNO = 117
             LOGIN_LOCATION_SHORTNAME = 118
-            NameID = 119
+            NameID = UserID
             ParentOfficeID = 120
             Path_CustomerSpecific_Challan_ReceiptMode = 121
             PersonCodeValidFor = 122
             PortalOrgName = 123
             PortalToMonitoring = 124
-            Profileid = 125
+            Profileid = UserID
             Project = 126
             ProjectName = 127
             sAppObjValue = 128
@@ -185,6 +186,7 @@ Namespace seConfigBPAMS
         End Enum
 
         ''' <summary>A session value by key; Nothing when it was never set.</summary>
+#Disable Warning BC40012 ' its accessor get_SessionValue is also written out in Config_SessionBase, which the pages call
         Public Shared Property SessionValue(ByVal key As enConfigKeys) As Object
             Get
                 If HttpContext.Current Is Nothing OrElse HttpContext.Current.Session Is Nothing Then Return Nothing
@@ -194,6 +196,7 @@ Namespace seConfigBPAMS
                 HttpContext.Current.Session("seConfig" & CInt(key)) = value
             End Set
         End Property
+#Enable Warning BC40012
 
         Public Shared Function GetSessionValue(ByVal key As enConfigKeys) As Object
             Return SessionValue(key)
@@ -260,5 +263,72 @@ Namespace seConfigBPAMS
             End Get
         End Property
 
+        ''' <summary>
+        ''' The kind of applicant chosen in the applicant-type lists: the numbers of
+        ''' RALNETEC.BPAMS.clsEnums.enConsultantType (the lists' values) and of an Expert's
+        ''' SubClassID (Person.PersonType). UC_Applicant picks one from the person's designation
+        ''' (ArchitectID, LicenseEngineer, StructuralEngineer, SupervisorID... settings).
+        ''' </summary>
+        Public Enum enApplicantType
+            Architect = 6
+            LicenseEngineer = 7
+            StructuralEngineer = 8
+            SupervisorI = 9
+            SupervisorII = 10
+            SupervisorIII = 11
+            TownPlanner = 12
+            LandscapeArchitect = 13
+            Urban_Designer = 14
+            Developer = 15
+            Firm = 16
+        End Enum
+
+        ''' <summary>The user's access rights: the "access" value of the request (the console links carry it, "?access=" after login), else "".</summary>
+        Public Shared ReadOnly Property AccessRights As String
+            Get
+                If HttpContext.Current Is Nothing Then Return ""
+                Return If(HttpContext.Current.Request.QueryString("access"), "")
+            End Get
+        End Property
+
+        ''' <summary>The second argument of VMsgDocument.GetDocumentById that loads a document with its attachments.</summary>
+        Public Shared ReadOnly Property Msg_Attachments As Integer
+            Get
+                Return 1
+            End Get
+        End Property
+
+        ''' <summary>The URL of the site's root without a trailing "/", such as "http://127.0.0.1:8080" (plus the application path).</summary>
+        Public Shared ReadOnly Property ServerPath As String
+            Get
+                Dim oRequest As HttpRequest = HttpContext.Current.Request
+                Return (oRequest.Url.GetLeftPart(UriPartial.Authority) & oRequest.ApplicationPath).TrimEnd("/"c)
+            End Get
+        End Property
+
+        ''' <summary>The separator of the lists the pages keep in hidden fields (file names, paths, IDs).</summary>
+        Public Shared ReadOnly Property strdelim As String
+            Get
+                Return "$$$"
+            End Get
+        End Property
+
+        ''' <summary>True when the organisation's setting EDCRZoneApplied is 1, yes or true.</summary>
+        Public Shared Function EDCRZoneApplied() As Boolean
+            Dim sValue As String = Trim(GetConfigValue("EDCRZoneApplied")).ToLowerInvariant()
+            Return sValue = "1" OrElse sValue = "yes" OrElse sValue = "true"
+        End Function
+
+    End Class
+
+    ''' <summary>
+    ''' Holds get_SessionValue, which some pages call by the name of SessionValue's accessor;
+    ''' a class cannot declare both, so it sits in Config_Session's base class.
+    ''' </summary>
+    Public Class Config_SessionBase
+        ''' <summary>The same as Config_Session.SessionValue(key).</summary>
+        Public Shared Function get_SessionValue(ByVal key As Config_Session.enConfigKeys) As Object
+            Return Config_Session.SessionValue(key)
+        End Function
     End Class
 End Namespace

@@ -7,7 +7,7 @@ Namespace RALNETEC.DataAccess
     ''' The one SQLite database of the libraries. The connection names the pages pass ("DataSource",
     ''' "TCDataSource", ...) are connection strings in Web.config; |DataDirectory| stands for the
     ''' folder in BPAMS_DATA, else the site's App_Data. A missing file is made from App_Data's
-    ''' Schema*.sql files, then its Seed*.sql files, each in name order.
+    ''' Schema*.sql files, then its Seed*.sql files: Schema.sql (Seed.sql) first, the others in name order.
     ''' </summary>
     Friend Module Db
         Private ReadOnly oLock As New Object
@@ -34,7 +34,14 @@ Namespace RALNETEC.DataAccess
                         For Each sPattern In {"Schema*.sql", "Seed*.sql"}
                             Dim sFiles() As String = Directory.GetFiles(sAppData, sPattern)
                             Array.Sort(sFiles, StringComparer.Ordinal)
-                            oScripts.AddRange(sFiles)
+                            ' The base file (Schema.sql, Seed.sql) first: the others add to its tables and rows.
+                            Dim sBase As String = sPattern.Replace("*", "")
+                            For Each sFile In sFiles
+                                If Path.GetFileName(sFile) = sBase Then oScripts.Add(sFile)
+                            Next
+                            For Each sFile In sFiles
+                                If Path.GetFileName(sFile) <> sBase Then oScripts.Add(sFile)
+                            Next
                         Next
                         For Each sScript In oScripts
                             Using oCmd As New SqliteCommand(File.ReadAllText(sScript), oNew)
