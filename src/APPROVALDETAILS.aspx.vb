@@ -37,7 +37,7 @@ Partial Class APPROVALDETAILS
                 oSanctionDetails = Nothing
 
                 Dim APPROVALDETAILSNODE As XmlNode
-                Dim xmlDoc As New Xml.XmlDocument
+                Dim xmlDoc As New System.Xml.XmlDocument
                 Dim fs
                 ''Create XML
                 fs = CreateObject("Scripting.FileSystemObject")
@@ -82,14 +82,14 @@ Partial Class APPROVALDETAILS
     ''' </summary>
     Public Sub setAreaNodesValueByNew(ByVal XMLFilePath As String, ByVal iProposalId As Integer)
         Dim xmlDoc As System.Xml.XmlDocument
-        Dim objctChild As Xml.XmlNode
+        Dim objctChild As System.Xml.XmlNode
         Dim dsAreaCategory As DataTable
         Dim objcond As New RALNETEC.BPAMS.ProposalConditions
         Dim iCnt As Integer
         Dim fs As Object
 
         Try
-            xmlDoc = New Xml.XmlDocument
+            xmlDoc = New System.Xml.XmlDocument
             xmlDoc.Load(XMLFilePath)
             objcond = New ProposalConditions
             ''Create XML
@@ -122,18 +122,18 @@ Partial Class APPROVALDETAILS
     ''' The parent is the first element with that tag anywhere in the document. If there is none,
     ''' AppendChild throws. The attribute is set only when its name is not blank.
     ''' </summary>
-    Public Function CreateNode(ByVal xmldoc As System.Xml.XmlDocument, ByVal ParentNode As String, ByVal NodeName As String, ByVal NodeValue As String, Optional ByVal AttributeName As String = "", Optional ByVal AttributeValue As String = "") As Xml.XmlNode
-        Dim rootNode As Xml.XmlNode
-        Dim parentNodee As Xml.XmlNode
-        Dim xmlelmnt As Xml.XmlElement
-        Dim xmlatt1 As Xml.XmlAttribute
+    Public Function CreateNode(ByVal xmldoc As System.Xml.XmlDocument, ByVal ParentNode As String, ByVal NodeName As String, ByVal NodeValue As String, Optional ByVal AttributeName As String = "", Optional ByVal AttributeValue As String = "") As System.Xml.XmlNode
+        Dim rootNode As System.Xml.XmlNode
+        Dim parentNodee As System.Xml.XmlNode
+        Dim xmlelmnt As System.Xml.XmlElement
+        Dim xmlatt1 As System.Xml.XmlAttribute
         parentNodee = xmldoc.GetElementsByTagName(ParentNode).Item(0)
         rootNode = xmldoc.CreateElement(NodeName)
         parentNodee.AppendChild(rootNode)
         rootNode.InnerText = NodeValue
         If Trim(AttributeName) <> "" Then
 
-            Dim objnodeSR1 As Xml.XmlElement
+            Dim objnodeSR1 As System.Xml.XmlElement
             objnodeSR1 = rootNode
             objnodeSR1.SetAttribute(AttributeName, AttributeValue)
 
@@ -145,10 +145,10 @@ Partial Class APPROVALDETAILS
     ''' A Load failure is outside the Try, so it reaches the caller.
     ''' </summary>
     Public Sub RemoveNode(ByVal XMLFilePath As String, ByVal ParentNode As String, ByVal NodeName As String)
-        Dim xmlDoc As New Xml.XmlDocument
-        Dim objNode As Xml.XmlNode
+        Dim xmlDoc As New System.Xml.XmlDocument
+        Dim objNode As System.Xml.XmlNode
         xmlDoc.Load(XMLFilePath)
-        Dim node As Xml.XmlNode
+        Dim node As System.Xml.XmlNode
         Try
             objNode = xmlDoc.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/" & ParentNode & "/" & NodeName)
             For Each node In xmlDoc.SelectNodes("/INWARDINFO/PROPOSAL_DETAILS/" & ParentNode & "/" & NodeName)

@@ -15,12 +15,12 @@ Public Class AddMasterConditions1
     <WebMethod(EnableSession:=True)> _
     Public Function LoadSavedMasterConditionsToGrid(iProposalID As String, iCategoryType As String, iVersionID As String, iObjectionType As String, iFlag As String) As String
         Try
-            Dim xmlDoc As New Xml.XmlDocument
+            Dim xmlDoc As New System.Xml.XmlDocument
             Dim objConditions As New MSTConditions
             Dim dataTblConditions As New DataTable
             Dim objProConditions As New ProposalConditions
             Dim bCheck As Boolean = False
-            Dim xmlGridelement, xmlBodyElem, xmlRowElem, xmlOutPutElem As Xml.XmlElement
+            Dim xmlGridelement, xmlBodyElem, xmlRowElem, xmlOutPutElem As System.Xml.XmlElement
             xmlGridelement = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlGridelement)
             xmlGridelement.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))

@@ -142,7 +142,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistMandatory As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistMandatory As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''DocumentChecklistOptional control.
@@ -151,7 +151,7 @@ Partial Public Class AddProposal
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistOptional As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistOptional As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''RadAjaxManager1 control.

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Collections.Generic
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
@@ -50,10 +51,10 @@ Public Class Addproposal1
     Protected WithEvents pnlDocControl As Global.System.Web.UI.WebControls.Panel
     Protected WithEvents btnGetFolder As Global.System.Web.UI.HtmlControls.HtmlAnchor
     Protected WithEvents lblDocumentLabel As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents DocumentChecklistMandatory As Global.DocumentChecklist
-    Protected WithEvents DocumentChecklistOptional As Global.DocumentChecklist
-    Protected WithEvents DocumentChecklistNoc As Global.DocumentChecklist
-    Protected WithEvents DocumentChecklistAffi As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistMandatory As Global.BPAMS.Common.DocumentChecklist
+    Protected WithEvents DocumentChecklistOptional As Global.BPAMS.Common.DocumentChecklist
+    Protected WithEvents DocumentChecklistNoc As Global.BPAMS.Common.DocumentChecklist
+    Protected WithEvents DocumentChecklistAffi As Global.BPAMS.Common.DocumentChecklist
     Protected WithEvents PageViewBuilding As Global.Telerik.WebControls.PageView
     Protected WithEvents IframeBuilding As Global.System.Web.UI.HtmlControls.HtmlGenericControl
     Protected WithEvents buildingDet As Global.BPAMS.Common.UC_Tg_BldgDet

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Data
 Imports System.Math
 Imports System.Drawing

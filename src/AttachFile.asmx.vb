@@ -1,3 +1,4 @@
+Imports BPAMS.Common.fnCommon
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.ComponentModel

@@ -1,3 +1,4 @@
+Imports seConfigBPAMS
 Imports seConfigBPAMS.Config_Session
 Imports System.IO
 Imports CSWorkFlow

@@ -94,7 +94,7 @@ Partial Public Class BPAMSCommon
             objDBXML.XMLFilePath = FilePath
             objDBXML.LoadXML()
             Dim oDoc As Object = New Object
-            oDoc = CreateObject("Microsoft.XMLDOM")
+            oDoc = Microsoft.VisualBasic.Interaction.CreateObject("Microsoft.XMLDOM")
 
             If Not (objDBXML Is Nothing) And System.IO.File.Exists(FilePath) = True Then
                 If objDBXML.chkNodeExists("REVISE_CASE_DETAILS_AUTODCR") = True Then

@@ -18,7 +18,7 @@ Partial Public Class BPAMSCommon
     ''' Prefixes both paths with the upload root. Every step swallows its own exceptions, so the
     ''' caller gets no sign of a failed move, copy or folder.
     ''' </summary>
-    Public Shared Sub CreateFolderPath(ByVal sFilePath As String, ByVal sTempFilePath As String, ByVal CreateCompleteDirectory As Boolean)
+    Public Shared Sub CreateFolderPath(ByVal sFilePath As String, ByVal sTempFilePath As String, Optional ByVal CreateCompleteDirectory As Boolean = True)
         Try
             Dim sExistingfilePath As String = Config_Session.UploadedFilePhysicalPath()
             sFilePath = sExistingfilePath & sFilePath

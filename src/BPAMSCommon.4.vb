@@ -1,3 +1,4 @@
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports RALNETEC.BPAMS.clsEnums
 
 Imports System.Data.SqlClient

@@ -496,7 +496,7 @@ Partial Public Class BPAMSCommon
 
         Dim nav As XPath.XPathNavigator = doc.CreateNavigator()
 
-        Dim nsmgr As New Xml.XmlNamespaceManager(nav.NameTable)
+        Dim nsmgr As New System.Xml.XmlNamespaceManager(nav.NameTable)
 
         Dim sFilePath As String = ""
 
@@ -695,7 +695,7 @@ Partial Public Class BPAMSCommon
 
         Try
             Dim nav As XPath.XPathNavigator = doc.CreateNavigator()
-            Dim nsmgr As New Xml.XmlNamespaceManager(nav.NameTable)
+            Dim nsmgr As New System.Xml.XmlNamespaceManager(nav.NameTable)
 
             ' Retrieve actual module path or procedures path based on flag
             Dim expr As XPath.XPathExpression

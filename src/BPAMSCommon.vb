@@ -298,4 +298,104 @@ Partial Public Class BPAMSCommon
 
     End Sub
 
+#Region "Members the pages call"
+
+    ''' <summary>The flag of a rejected proposal that is to be resubmitted.</summary>
+    Public Enum enResubmit
+        No = 0
+        Yes = 1
+    End Enum
+
+    ''' <summary>Client-path IDs of document kinds (see getClientPath).</summary>
+    Public Enum DocumentsType
+        SiteVisitReport = 31
+    End Enum
+
+    ''' <summary>
+    ''' The organisation's own URL for a page: the Url of the entry of ClientPath.xml (in the
+    ''' organisation's config folder) with that page name, path ID and index; "" when there is
+    ''' none, and the caller then takes its default page.
+    ''' </summary>
+    Public Shared Function getClientPath(ByVal sPageName As String, ByVal iPathID As Integer, Optional ByVal iIndex As Integer = 0) As String
+        Dim sFile As String = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "/" & seConfigBPAMS.Config_Session.GetConfigAPPValue("OrgShortName") & "/ClientPath.xml"
+        If Not File.Exists(sFile) Then Return ""
+        Dim oDoc As New XmlDocument
+        oDoc.Load(sFile)
+        For Each oPath As XmlElement In oDoc.SelectNodes("ClientPath/Path")
+            If oPath.GetAttribute("Page") = sPageName AndAlso oPath.GetAttribute("ID") = CStr(iPathID) AndAlso oPath.GetAttribute("Index") = CStr(iIndex) Then
+                Return oPath.GetAttribute("Url")
+            End If
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>A proposal's folder below the upload root: "\Proposal\" and its FolderPath.</summary>
+    Public Shared Function getFilePath(ByVal iProposalID As Integer) As String
+        Dim objProposal As New RALNETEC.BPAMS.B_ProjectDetails
+        objProposal = objProposal.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.ProposalId, iProposalID)
+        If objProposal Is Nothing Then Return ""
+        Return "\Proposal\" & objProposal.FolderPath
+    End Function
+
+    ''' <summary>A new proposal's folder tree (FolderPath.CreateFolderPath), with the organisation's report logo.</summary>
+    Public Shared Sub CreateFolderPath(ByVal iDocId As Long, ByVal sFolderName As String)
+        FolderPath.CreateFolderPath(iDocId, sFolderName, seConfigBPAMS.Config_Session.GetConfigValue("ReportLogoName"))
+    End Sub
+
+    ''' <summary>The next number of a document kind (file, challan, receipt, certificate...).</summary>
+    Public Shared Function GenerateNumber(ByVal eDocument As seConfigBPAMS.clsDocNumber.enDocumentList) As String
+        Return seConfigBPAMS.clsDocNumber.GetNextNumber(eDocument)
+    End Function
+
+    ''' <summary>
+    ''' Whether the AutoDCR scrutiny reports (checklist and failed list) are in the proposal's
+    ''' Report folder; bPlotAreaReport tells whether its plot-area report is there too.
+    ''' </summary>
+    Public Function CheckAutoDCRReports(ByRef bPlotAreaReport As Boolean, ByVal iProposalID As Integer) As Boolean
+        Dim sReportPath As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() & getFilePath(iProposalID) & "\Report\"
+        bPlotAreaReport = File.Exists(sReportPath & "plotarea.html")
+        Return File.Exists(sReportPath & "checklist.html") AndAlso File.Exists(sReportPath & "failedlist.html")
+    End Function
+
+    Public Function bCheckPreDCRInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Boolean
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Function
+
+    Public Function bCheckAutoDCRInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Integer
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Function
+
+    Public Function bCheckDateInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Boolean
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Function
+
+    Public Sub ReadAndSaveXMLDataLatest(ByVal iProposalID As Integer)
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Sub
+
+    Public Sub SaveAllSanctionData(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page)
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Sub
+
+    ''' <summary>Sends (or returns) a message along its flow to the post and person given as "post-person".</summary>
+    Public Shared Sub sendProposal(ByVal iSendProposal As enSendProposal, ByVal piMessageId As Integer, ByVal piFlowId As Integer,
+                                   ByVal psPostExpertId As String, ByVal piNxtPrvDesignation As Integer, ByVal pstxtRemarks As String,
+                                   Optional ByVal p7 As Integer = 1, Optional ByVal p8 As Integer = -1, Optional ByVal pbFlowGroupIncrement As Boolean = False,
+                                   Optional ByVal p10 As Integer = -1, Optional ByVal p11 As Integer = -1, Optional ByVal p12 As Integer = -1,
+                                   Optional ByVal p13 As Integer = -1, Optional ByVal p14 As Integer = -1, Optional ByVal p15 As Integer = -1,
+                                   Optional ByVal p16 As Integer = -1, Optional ByVal p17 As Integer = -1, Optional ByVal p18 As Integer = -1,
+                                   Optional ByVal p19 As Boolean = False)
+        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+    End Sub
+
+    Public Sub CreateText(ByVal sText As String)
+        Throw New NotImplementedException("Issue 13: AutoDCR and the DCR cell")
+    End Sub
+
+    Public Sub DeleteSanctionDetails(ByVal iProposalID As Integer)
+        Throw New NotImplementedException("Issue 13: AutoDCR and the DCR cell")
+    End Sub
+
+#End Region
+
 End Class

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.fnCommon
 Imports System.Data.SqlClient
 Imports RALNETEC.BPAMS
 Imports System.Data

@@ -116,12 +116,12 @@ Partial Public Class BuildingDetails2
                 .ProposalID = ProposalId
                 .NoOfBuldings = Val(txtNoofbuilding.Text)
             End With
-            Dim doc As New Xml.XmlDocument
+            Dim doc As New System.Xml.XmlDocument
             doc.XmlResolver = Nothing
             doc.LoadXml(System.Web.HttpUtility.HtmlDecode(hdnGridXML.Value))
             Dim mNodeList As XmlNodeList = doc.GetElementsByTagName("B")
             If mNodeList.Count > 0 Then
-                For Each node As Xml.XmlElement In mNodeList(0)
+                For Each node As System.Xml.XmlElement In mNodeList(0)
                     objBuildingDetail = New CALRERABuildingDetails
                     objBuildingDetail.BuildingName = node.GetAttribute("Name").ToString
                     objBuildingDetail.BuildingUse = node.GetAttribute("Use").ToString

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.ServiceCommonFunctions
 Imports System.Web.Services
 Imports System.ComponentModel
 Imports System.Web
@@ -18,7 +19,7 @@ Public Class Challan1
         Try
             Dim BPChallanHeads As New B_ProposalChallanHeads
             Dim Challans As New DataTable
-            Dim resourceXml As New Xml.XmlDocument
+            Dim resourceXml As New System.Xml.XmlDocument
             Dim Grid As XmlElement
             Dim Body, B As XmlElement
             Grid = resourceXml.CreateElement("Grid")
@@ -134,7 +135,7 @@ Public Class Challan1
                 End If
             End If
 
-            Dim ResourceXML As New Xml.XmlDocument
+            Dim ResourceXML As New System.Xml.XmlDocument
 
             Dim Grid As XmlElement
             Dim Body, B As XmlElement
@@ -279,7 +280,7 @@ Public Class Challan1
                 End If
             End If
 
-            Dim ResourceXML As New Xml.XmlDocument
+            Dim ResourceXML As New System.Xml.XmlDocument
 
             Dim Grid As XmlElement
             Dim Body, B As XmlElement

@@ -1,3 +1,4 @@
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports System.Data
 Imports RALNETEC.BPAMS
 Imports RALNETEC.BPAMS.clsEnums

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports RALNETEC.BPAMS
 Imports CSWorkFlow
 Imports System.IO

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Web.Mail
 Imports System.Drawing
 Imports System.IO

@@ -65,8 +65,8 @@ Public Class CreateProposalProgress
     End Property
 
 
-    Protected WithEvents DocumentChecklistMandatory As Global.DocumentChecklist
-    Protected WithEvents DocumentChecklistOptional As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistMandatory As Global.BPAMS.Common.DocumentChecklist
+    Protected WithEvents DocumentChecklistOptional As Global.BPAMS.Common.DocumentChecklist
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 

@@ -1,3 +1,4 @@
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports System
 Imports System.Data
 Imports System.Web

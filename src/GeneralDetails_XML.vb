@@ -1,3 +1,4 @@
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports System.Xml
 Imports CoServer
 Imports HRMS

@@ -1,3 +1,4 @@
+Imports seConfigBPAMS
 Imports System.Data.OleDb
 Imports System.Transactions
 Imports System.Web
@@ -105,7 +106,7 @@ Partial Public Class NewAttachFile
 
             Catch ex As UnauthorizedAccessException
 
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
 
             End Try
 

@@ -1,3 +1,4 @@
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports seConfigBPAMS

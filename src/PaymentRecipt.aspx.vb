@@ -317,11 +317,11 @@ Partial Class PaymentRecipt
 
             Dim spPaymentMode As String
             spPaymentMode = Config_Session.ORGConfigPhysicalPath() & "\" & Config_Session.SessionValue(Config_Session.enConfigKeys.Path_CustomerSpecific_Challan_ReceiptMode) & "\PaymentMode.xml"
-            Dim xpathdoc As New Xml.XPath.XPathDocument(spPaymentMode)
-            Dim xpathnav As Xml.XPath.XPathNavigator = xpathdoc.CreateNavigator()
-            Dim xNsmngr = New Xml.XmlNamespaceManager(xpathnav.NameTable)
-            Dim xDis As Xml.XPath.XPathExpression = xpathnav.Compile("PaymentMode/Mode")
-            Dim ms As Xml.XPath.XPathNodeIterator = xpathnav.Select(xDis)
+            Dim xpathdoc As New System.Xml.XPath.XPathDocument(spPaymentMode)
+            Dim xpathnav As System.Xml.XPath.XPathNavigator = xpathdoc.CreateNavigator()
+            Dim xNsmngr = New System.Xml.XmlNamespaceManager(xpathnav.NameTable)
+            Dim xDis As System.Xml.XPath.XPathExpression = xpathnav.Compile("PaymentMode/Mode")
+            Dim ms As System.Xml.XPath.XPathNodeIterator = xpathnav.Select(xDis)
             While ms.MoveNext()
                 If sDeptType = Trim(ms.Current.GetAttribute("ChallanDeptType", xNsmngr.DefaultNamespace).ToString()) Then
                     If ms.Current.GetAttribute("Cash", xNsmngr.DefaultNamespace).Contains("1") Then
@@ -904,13 +904,13 @@ Partial Class PaymentRecipt
 
                 End If
                 If hidchkPartialPayment.Value = "1" Then
-                    Dim xmlDOM As New Xml.XmlDocument
+                    Dim xmlDOM As New System.Xml.XmlDocument
                     xmlDOM.XmlResolver = Nothing
                     xmlDOM.LoadXml(HtmlDecode(hdnGridXML.Value))
-                    Dim BudgetList As Xml.XmlNodeList = xmlDOM.GetElementsByTagName("B")
+                    Dim BudgetList As System.Xml.XmlNodeList = xmlDOM.GetElementsByTagName("B")
 
                     If BudgetList.Count > 0 Then
-                        For Each BREl As Xml.XmlElement In BudgetList(0)
+                        For Each BREl As System.Xml.XmlElement In BudgetList(0)
                             Dim objChallanHead As New B_ProposalChallanHeads
                             objChallanHead.GetChallanBudgetHead(Val(BREl.GetAttribute("BudgetID")), Val(Me.hidChallanID.Value))
                             With objChallanHead

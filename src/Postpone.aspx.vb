@@ -114,7 +114,7 @@ Partial Class Postpone
         Dim objProjectSiteVisits As New B_ProjectSiteVisits
         objProjectSiteVisits.ActionId = objActionItem.LeafID
         If hidDate.Value.Trim() <> "" Then
-            If (fnCommon.convertdate(hidDate.Value).Year <> 1900) Then
+            If (CDate(fnCommon.convertdate(hidDate.Value)).Year <> 1900) Then
                 objProjectSiteVisits.DueDate = fnCommon.convertdate(hidDate.Value)
             End If
 

@@ -86,8 +86,8 @@ Public Class ProposalChecklist_XML
         Dim objXmlDoc As New System.Xml.XmlDocument
         objXmlDoc.XmlResolver = Nothing
         objXmlDoc.Load(XMLFilePath)
-        Dim xmlParentNode As Xml.XmlNode = objXmlDoc.GetElementsByTagName(ParentNode).Item(0)
-        Dim xmlChildNode As Xml.XmlNode = objXmlDoc.CreateElement(NodeName)
+        Dim xmlParentNode As System.Xml.XmlNode = objXmlDoc.GetElementsByTagName(ParentNode).Item(0)
+        Dim xmlChildNode As System.Xml.XmlNode = objXmlDoc.CreateElement(NodeName)
         ' Each call appends another child, even if one with this name already exists.
         xmlParentNode.AppendChild(xmlChildNode)
         ' InnerText escapes the value itself, so no manual replacement is needed.
@@ -96,13 +96,13 @@ Public Class ProposalChecklist_XML
     End Sub
 
     Public Sub CeateAttribute(ByVal XMLFilePath As String, ByVal ParentNode As String, ByVal AttributeName As String, ByVal AttributeValue As String)
-        Dim RootNodeList As Xml.XmlNodeList
-        Dim RootNode As Xml.XmlElement
-        Dim objXmlDoc As New Xml.XmlDocument
+        Dim RootNodeList As System.Xml.XmlNodeList
+        Dim RootNode As System.Xml.XmlElement
+        Dim objXmlDoc As New System.Xml.XmlDocument
         objXmlDoc.XmlResolver = Nothing
         objXmlDoc.Load(XMLFilePath)
         RootNodeList = objXmlDoc.GetElementsByTagName(ParentNode)
-        RootNode = CType(RootNodeList.Item(0), Xml.XmlElement)
+        RootNode = CType(RootNodeList.Item(0), System.Xml.XmlElement)
         ' Any existing attribute with this name is overwritten.
         RootNode.SetAttribute(AttributeName, AttributeValue)
         objXmlDoc.Save(XMLFilePath)

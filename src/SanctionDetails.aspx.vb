@@ -1,3 +1,5 @@
+Imports BPAMS.Common.fnCommon
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports System.Data
 Imports RALNETEC.BPAMS
 Imports RALNETEC.DataAccess

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports FarPoint.Web.Spread

@@ -163,6 +163,25 @@ Public Class ServiceCommonFunctions
     Public Shared Function GetConfigAPPValue(ByVal psKey As String) As String
         Return ConfigurationSettings.AppSettings(psKey)
     End Function
+    ''' <summary>
+    ''' The TreeGrid number format of a cell, e.g. (",", ".", "2", "0") gives "#,##0.00": group
+    ''' separator, decimal separator, number of decimals and the digits always shown before it.
+    ''' </summary>
+    Public Shared Function GetTGFormat(ByVal sGroupSeparator As String, ByVal sDecimalSeparator As String, ByVal sDecimals As String, ByVal sIntegerDigits As String) As String
+        Dim sFormat As String = "#" & sGroupSeparator & "##" & New String("0"c, Math.Max(1, Val(sIntegerDigits)))
+        If Val(sDecimals) > 0 Then sFormat &= sDecimalSeparator & New String("0"c, Val(sDecimals))
+        Return sFormat
+    End Function
+
+    ''' <summary>The TreeGrid Lang/Format element of the grid's separators and digit grouping.</summary>
+    Public Shared Function GetNumberFormat(ByVal xmlDoc As System.Xml.XmlDocument, ByVal sDecimalSeparator As String, ByVal sGroupSeparator As String, ByVal sGrouping As String) As System.Xml.XmlElement
+        Dim elmFormat As System.Xml.XmlElement = xmlDoc.CreateElement("Format")
+        elmFormat.SetAttribute("DecimalSeparator", sDecimalSeparator)
+        elmFormat.SetAttribute("GroupSeparator", sGroupSeparator)
+        elmFormat.SetAttribute("Grouping", sGrouping)
+        Return elmFormat
+    End Function
+
     Public Shared Function GetTGError(ByVal sErr As String) As String
         If sErr = String.Empty Then sErr = "Error occurred while fetching record(s).. Please contact to support team..!!"
         Return "<Grid><Cfg Code=""TREEGRID_LICENSE_CODE""/><IO Result=""0""/><Solid><CI id=""NoData"" Html=""&lt;span style='color:red;font-style:italic;'&gt;" & sErr & "&lt;/span&gt;""/></Solid><Body><B></B></Body></Grid>"

@@ -489,7 +489,7 @@ Partial Public Class SetFileUpload
 
             SaveAttachment(objAttachment, objProposalStatus, objMsgDocument, ArrList, iReportcount)
             objMsgDocument.Update()
-            objBPAMSCommon.setDWG(True, objMsgDocument.DocID, Me.Page, -1)
+            objBPAMSCommon.setDWG(objMsgDocument.DocID, Me.Page, -1)
 
         Catch ex As Exception
 

@@ -1,3 +1,4 @@
+Imports RALNETEC.DataAccess.clsFunctions
 Imports CSMsgFLow
 Imports CSWorkFlow
 Imports RALNETEC.BPAMS
@@ -432,7 +433,7 @@ Partial Class SetFileUpload
             Dim objFileInfo As FileInfo = New FileInfo(PhyParentPath)
             If objFileInfo.Exists Then
                 Response.Clear()
-                Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(Path.GetFileName(PhyParentPath), "$_$")(1).ToString)
+                Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(System.IO.Path.GetFileName(PhyParentPath), "$_$")(1).ToString)
                 Response.AddHeader("Content-Length", objFileInfo.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFileInfo.FullName)

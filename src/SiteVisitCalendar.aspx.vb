@@ -93,20 +93,20 @@ Partial Class SiteVisitCalendar
                 End If
                 ' Rows grow as weeks pass, so a month touching six weeks ends with six rows.
                 xp.RowCount = c + 1
-                If Weekday(t, FirstDayOfWeek.Sunday) <> 1 Then
-                    xp.Cells(c, (Weekday(t, FirstDayOfWeek.Sunday) - 1) * 2).Text = t.ToString("dd")
+                If Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) <> 1 Then
+                    xp.Cells(c, (Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - 1) * 2).Text = t.ToString("dd")
                 Else
-                    xp.Cells(c, (Weekday(t, FirstDayOfWeek.Sunday) - 1) * 2).Text = t.ToString("dd")
+                    xp.Cells(c, (Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - 1) * 2).Text = t.ToString("dd")
                 End If
                 ' FillHolidays and fillActionItem find days by matching this tag text exactly. Any
                 ' change of format here must be made there too.
-                xp.Cells(c, (Weekday(t, FirstDayOfWeek.Sunday) - 1) * 2 + 1).Tag = t.ToString("M/dd/yyyy")
+                xp.Cells(c, (Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - 1) * 2 + 1).Tag = t.ToString("M/dd/yyyy")
 
                 ' Blanks the columns before the first day. A month starting on Wednesday blanks
                 ' columns 0 to 5.
                 If c = 0 And t = StartDt Then
                     'Setting for empty cell without day
-                    For i = 1 To (Weekday(t, FirstDayOfWeek.Sunday) - 1) * 2
+                    For i = 1 To (Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - 1) * 2
                         oblank = New LabelCellType
                         xp.Cells(c, (i - 1)).CellType = oblank
                         xp.Cells(c, (i - 1)).Text = ""
@@ -117,7 +117,7 @@ Partial Class SiteVisitCalendar
                     Next
                 End If
                 ' Saturday closes the week, and Sunday starts on the next row.
-                If Weekday(t, FirstDayOfWeek.Sunday) = 7 Then
+                If Weekday(t, Microsoft.VisualBasic.FirstDayOfWeek.Sunday) = 7 Then
                     c += 1
                 End If
             Loop

@@ -1,3 +1,4 @@
+Imports TALVOVEX.Common
 Imports System.Data.SqlClient
 Imports FarPoint.Web.Spread
 Imports seConfigBPAMS

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.fnCommon
 Imports System.Web.UI.Page
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
@@ -148,12 +149,12 @@ Public Class SiteVisitDetails
 
     Protected Sub lnkBtnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkBtnSave.Click
 
-        Dim xmlDocTrans As New Xml.XmlDocument
+        Dim xmlDocTrans As New System.Xml.XmlDocument
         xmlDocTrans.XmlResolver = Nothing
         xmlDocTrans.LoadXml(System.Web.HttpUtility.HtmlDecode(hidGridXML.Value))
 
-        Dim xmlNodeList As Xml.XmlNodeList
-        Dim xmlNode As Xml.XmlElement
+        Dim xmlNodeList As System.Xml.XmlNodeList
+        Dim xmlNode As System.Xml.XmlElement
 
         xmlNodeList = xmlDocTrans.GetElementsByTagName("B")
         Dim loBSiteVisit As New BP_SiteVisitDetails

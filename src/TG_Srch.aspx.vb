@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports seConfigBPAMS
 Imports seConfigBPAMS.Web
 Imports seCommon.seCommon

@@ -825,7 +825,7 @@ Public Class UC_Applicant
             tr.XmlResolver = Nothing
             While tr.Read()
                 Select Case tr.NodeType
-                    Case Xml.XmlNodeType.Element
+                    Case System.Xml.XmlNodeType.Element
                         If tr.AttributeCount > 0 Then
                             tr.MoveToFirstAttribute()
                             For i As Integer = 0 To tr.AttributeCount - 1
@@ -857,7 +857,7 @@ Public Class UC_Applicant
                                 tr.MoveToNextAttribute()
                             Next
                         End If
-                    Case Xml.XmlNodeType.Text
+                    Case System.Xml.XmlNodeType.Text
                         strValue = tr.Value
                 End Select
             End While

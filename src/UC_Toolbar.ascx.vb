@@ -100,13 +100,13 @@ Public Class UC_Toolbar
     End Sub
     Private Sub BindToolbar()
         Try
-            Dim xmlDoc As New Xml.XmlDocument()
+            Dim xmlDoc As New System.Xml.XmlDocument()
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(sPath)
-            Dim Nodes As Xml.XmlNode = xmlDoc.SelectSingleNode("Buttons")
+            Dim Nodes As System.Xml.XmlNode = xmlDoc.SelectSingleNode("Buttons")
             If Not Nodes Is Nothing Then
                 For Each Node In Nodes.ChildNodes()
-                    Dim xNode As Xml.XmlNode = CType(Node, Xml.XmlNode)
+                    Dim xNode As System.Xml.XmlNode = CType(Node, System.Xml.XmlNode)
                     If Not xNode.Attributes Is Nothing Then
                         If Val(Config_Session.GetConfigValue("ChkProposalState")) > 0 Then
                             If iDesignationID = Config_Session.GetConfigValue("ArchitectID") Or iDesignationID = Config_Session.GetConfigValue("LicenseEngineer") Then

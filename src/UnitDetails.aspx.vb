@@ -1,3 +1,4 @@
+Imports BPAMS.Common.fnCommon
 Imports FarPoint.Web
 Imports FarPoint.Web.Spread
 Imports FarPoint.Web.Spread.FilterListItem
@@ -207,14 +208,14 @@ Partial Public Class UnitDetails
         Try
 
             Dim sPath As String = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ConfigId) & "\SanctionDetails.xml"
-            Dim tr As New Xml.XmlTextReader(sPath) 'reader object created
+            Dim tr As New System.Xml.XmlTextReader(sPath) 'reader object created
             tr.XmlResolver = Nothing
 
             Dim dbname, strTagValue, strIsValue, istovisible, isMandatory, sWidth, sHeight As String
             Dim iTagId As Double
             While tr.Read()
                 Select Case tr.NodeType
-                    Case Xml.XmlNodeType.Element
+                    Case System.Xml.XmlNodeType.Element
                         strTagValue = Xml.WriteState.Element
                         strTagValue = Xml.WriteState.Element
                         If tr.AttributeCount > 0 Then
@@ -236,8 +237,8 @@ Partial Public Class UnitDetails
                                 setLabelValue(dbname, istovisible, strIsValue, isMandatory, sWidth, sHeight)
                             End If
                         End If
-                    Case Xml.XmlNodeType.Text
-                    Case Xml.XmlNodeType.EndElement
+                    Case System.Xml.XmlNodeType.Text
+                    Case System.Xml.XmlNodeType.EndElement
 
                 End Select               'loop to next node in the xml   
             End While

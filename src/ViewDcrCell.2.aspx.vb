@@ -1,3 +1,5 @@
+Imports BPAMS.Common.XMLRead
+Imports BPAMS.Common.fnCommon
 Imports RALNETEC.BPAMS
 Imports System
 Imports System.Transactions

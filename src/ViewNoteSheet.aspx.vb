@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Data.SqlClient
 Imports System.Web.Services
 Imports System.Web.UI
@@ -124,7 +125,7 @@ Public Class ViewNoteSheet
                     .BorderColorRight = ColorTranslator.FromHtml("#b3c6cd")
                     .BorderColorBottom = Drawing.Color.Black
                     .BorderSize = 2
-                    .BorderStyle = BorderStyle.Solid
+                    .BorderStyle = System.Web.UI.WebControls.BorderStyle.Solid
                 End With
                 If iCheck > 0 Then .BackColor = ColorTranslator.FromHtml("#d8f7d7") Else .BackColor = ColorTranslator.FromHtml("#ffffcc")
                 .ForeColor = Drawing.Color.Black
@@ -144,7 +145,7 @@ Public Class ViewNoteSheet
                     .BorderColorRight = ColorTranslator.FromHtml("#b3c6cd")
                     .BorderColorBottom = Drawing.Color.Black
                     .BorderSize = 2
-                    .BorderStyle = BorderStyle.Solid
+                    .BorderStyle = System.Web.UI.WebControls.BorderStyle.Solid
                 End With
                 If iCheck > 0 Then .BackColor = ColorTranslator.FromHtml("#d8f7d7") Else .BackColor = ColorTranslator.FromHtml("#ffffcc")
                 .ForeColor = Drawing.Color.Black
@@ -307,7 +308,7 @@ Public Class ViewNoteSheet
                             pnlComment.Controls.Add(lblComment)
                         Else
                             Dim lblComment As RadEditor = New RadEditor
-                            lblComment.BorderStyle = BorderStyle.None
+                            lblComment.BorderStyle = System.Web.UI.WebControls.BorderStyle.None
                             lblComment.Width = Unit.Percentage(99)
                             lblComment.Html = dt.Rows(k).Item("Description")
                             lblComment.ShowSubmitCancelButtons = False

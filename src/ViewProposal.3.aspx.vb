@@ -43,14 +43,14 @@ Partial Public Class ViewProposal
                         Case 35
                             iDocDeptType = sConfigArrayDocDeptID(1)
                         Case Else
-                            iDocDeptType = seConfigBPAMS.Config_Session.SessionValue
+                            iDocDeptType = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.DepartmentID)
                     End Select
                 End If
             Else
-                iDocDeptType = seConfigBPAMS.Config_Session.SessionValue
+                iDocDeptType = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.DepartmentID)
             End If
         Else
-            iDocDeptType = seConfigBPAMS.Config_Session.SessionValue
+            iDocDeptType = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.DepartmentID)
         End If
     End Function
 
@@ -386,7 +386,7 @@ Partial Public Class ViewProposal
     Private Sub fillAttachmentDetails(ByVal iDWGStatus As Integer)
         Dim objMsgDoc As New VMsgDocument()
         Dim i, iUserId As Integer
-        Dim objExp As New Expert()
+        Dim objExp As New HRMS.Expert()
         Dim objCom As New fnCommon()
         Dim dtAtt As New DataTable()
         Dim iRecSrNo As Long

@@ -18,9 +18,6 @@ Partial Public Class ViewProposal
 
 
 #Region "Declarations"
-    Public iProposalID As Integer
-    Public ival As Integer
-    Public Scrutiny As Integer
 #End Region
 
 #Region "Page Load"
@@ -38,7 +35,7 @@ Partial Public Class ViewProposal
         If hidDesignationID.Value = Val(seConfigBPAMS.Config_Session.GetConfigValue("singlewin")) Then
             iChallanType = IIf(Val(seConfigBPAMS.Config_Session.GetConfigValue("InwardChallanType")) > 0, Val(seConfigBPAMS.Config_Session.GetConfigValue("InwardChallanType")), 3)  'if InwardChallanType not configured by default challan type will be Inward Challan.
         Else
-            iChallanType = seConfigBPAMS.clsEnums.enChallanType.Inward_Challan
+            iChallanType = RALNETEC.BPAMS.clsEnums.enChallanType.Inward_Challan
         End If
         dsInfo = objBPCC.GetChallanRecordByProposalId(hidProposalID.Text, -1, clsEnums.enChallanType.NotDefined, #1/1/1900#, #1/1/1900#, clsEnums.enChallanStatus.Active, "", System.Windows.Forms.SortOrder.Ascending, clsEnums.enPaymentStatus.NotDefined, "-1", "", "-1", "-1", False, "")
 

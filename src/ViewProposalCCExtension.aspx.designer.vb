@@ -758,7 +758,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistMandatory As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistMandatory As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''DocumentChecklistOptional control.
@@ -767,7 +767,7 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistOptional As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistOptional As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''DocumentChecklistAll control.
@@ -776,5 +776,5 @@ Partial Public Class ViewProposalCCExtension
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistAll As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistAll As Global.BPAMS.Common.DocumentChecklist
 End Class

@@ -1,3 +1,5 @@
+Imports BPAMS.Common.BPAMSCommon
+Imports clsEnums = RALNETEC.BPAMS.clsEnums
 Imports RALNETEC.BPAMS
 Imports SEPL.Verticals
 Imports seConfigBPAMS.Config_Session

@@ -740,7 +740,7 @@ Partial Public Class ViewProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistMandatory As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistMandatory As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''DocumentChecklistOptional control.
@@ -749,7 +749,7 @@ Partial Public Class ViewProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistOptional As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistOptional As Global.BPAMS.Common.DocumentChecklist
 
     '''<summary>
     '''DocumentChecklistAll control.
@@ -758,5 +758,5 @@ Partial Public Class ViewProposalPlinth
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DocumentChecklistAll As Global.DocumentChecklist
+    Protected WithEvents DocumentChecklistAll As Global.BPAMS.Common.DocumentChecklist
 End Class

@@ -3,7 +3,6 @@ Imports Telerik.WebControls
 Imports System.IO
 Imports CoUtility
 Imports System.Data
-Imports System.String
 Imports RALNETEC.BPAMS
 Imports RALNETEC.BPAMS.clsEnums
 Imports RALNETEC.BPAMS.BP_Proposal_Reg
@@ -555,7 +554,7 @@ Public Class ViewProposalPlinth
                                 Me.fpsUserRemarks.Cells(l, 1).Value = ":"
                                 Me.fpsUserRemarks.Cells(l, 2).Value = "(" & strDesignation & ")"
                                 Me.fpsUserRemarks.Cells(l, 3).Value = "-"
-                                Me.fpsUserRemarks.Cells(l, 4).Value = Format(.InwardDate, "dd/MM/yyyy")
+                                Me.fpsUserRemarks.Cells(l, 4).Value = Microsoft.VisualBasic.Format(.InwardDate, "dd/MM/yyyy")
                             End If
                             Me.fpsUserRemarks.Cells(l, 5).Value = .Remarks
 

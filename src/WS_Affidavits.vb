@@ -82,7 +82,7 @@ Public Class WS_Affidavits
                 End If
 
             End If
-            xmlDoc = New Xml.XmlDocument
+            xmlDoc = New System.Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
             xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))
@@ -557,7 +557,7 @@ Public Class WS_Affidavits
             Dim sYear As String
             sYear = Today.Year
             dtProposal = proposalAffidavits.GetAffedavitList(proposalid, "")
-            xmlDoc = New Xml.XmlDocument
+            xmlDoc = New System.Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
             xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))
@@ -1171,7 +1171,7 @@ Public Class WS_Affidavits
                 Dim objArchitectHistory As New RALNETEC.BPAMS.BP_ArchitectHistory
                 dtProposal = objArchitectHistory.GetList(proposalid, ArchitectID, 1, "")
             End If
-            xmlDoc = New Xml.XmlDocument
+            xmlDoc = New System.Xml.XmlDocument
             xmlRoot = xmlDoc.CreateElement("Grid")
             xmlDoc.AppendChild(xmlRoot)
             xmlRoot.AppendChild(ServiceCommonFunctions.GetTGKey(xmlDoc))

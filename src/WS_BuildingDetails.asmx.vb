@@ -27,13 +27,13 @@ Public Class WS_BuildingDetails
             Dim objProjDetails As New RALNETEC.BPAMS.B_ProjectDetails
             Dim ds As New DataSet
             ds = objBuildings.GetAllProjectBuildings(-1, iProposalId, "", "TCDataSource")
-            Dim resourceXml As New Xml.XmlDocument
+            Dim resourceXml As New System.Xml.XmlDocument
             Dim treeNode As XmlElement = resourceXml.CreateElement("Grid")
             resourceXml.AppendChild(treeNode)
             treeNode.AppendChild(ServiceCommonFunctions.GetTGKey(resourceXml))
             Dim oTreeI As XmlElement = resourceXml.CreateElement("Body")
             treeNode.AppendChild(oTreeI)
-            Dim treeInode As Xml.XmlElement = resourceXml.CreateElement("B")
+            Dim treeInode As System.Xml.XmlElement = resourceXml.CreateElement("B")
             ProposeID = iProposalId
             oTreeI.AppendChild(treeInode)
             Dim icount As Integer = 0
@@ -74,7 +74,7 @@ Public Class WS_BuildingDetails
     '#########################Get Rejection Remarks#######################
     <System.Web.Services.WebMethod(EnableSession:=True)> _
     Public Function GetRejectionRemarks(ByVal iProposalID As String, ByVal iMessageID As String) As String
-        Dim xmldoc As New Xml.XmlDocument
+        Dim xmldoc As New System.Xml.XmlDocument
         Dim objRemarks As New RALNETEC.BPAMS.B_ScrutinyRemarks
         Dim RemarksDataTable As New DataTable
         Dim sites As XmlElement
@@ -135,7 +135,7 @@ Public Class WS_BuildingDetails
         Return Enums + "^@^" + EnumKeys
 
     End Function
-    Private Function OtherCarop(ByVal ds As DataSet, ByVal resourceXml As Xml.XmlDocument, ByVal B As Xml.XmlElement, ByVal mode As Integer, ByVal ProposeID As Integer)
+    Private Function OtherCarop(ByVal ds As DataSet, ByVal resourceXml As System.Xml.XmlDocument, ByVal B As System.Xml.XmlElement, ByVal mode As Integer, ByVal ProposeID As Integer)
         Dim colknob As XmlElement
         Dim Enumss As String
         Dim EnumKeyss As String

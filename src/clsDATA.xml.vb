@@ -273,7 +273,7 @@ Partial Public Class clsDATAXML
     ''' remarks and one remark give four rows, the first three sharing one ID and NAME, and pvCount
     ''' = 4. A node with no DISCRETION children gives an empty table and 0.
     ''' </summary>
-    Public Function readDESCRETIONS(ByVal psNodeName As String, ByRef pvCount) As DataTable
+    Public Function readDESCRETIONS(ByVal psNodeName As String, ByRef pvCount As Object) As DataTable
         Dim loNodeList As MSXML2.IXMLDOMNode
         Dim loSubNodeList As MSXML2.IXMLDOMNode
         Dim loSubNode As MSXML2.IXMLDOMNode

@@ -11,7 +11,7 @@ Partial Public Class clsDATAXML
     ''' direct non-residential and industrial flats, "2" for shops, "3" for offices and "4" for
     ''' professional offices. The returned DataSet holds only the OCCUPATIONDETAILS table.
     ''' </summary>
-    Public Function readOccupationDetailsPMC(ByVal psNodeName As String, ByRef pvBldgCount) As DataSet
+    Public Function readOccupationDetailsPMC(ByVal psNodeName As String, ByRef pvBldgCount As Object) As DataSet
         Dim lsBuildingName, lsFloorName As String
         ' This runs before the walk. Every row below is made from rsOccupationDetails, which by
         ' then must have the columns NAME, FLOORNAME, NO, NETPROPAREA, CARPET_AREA, BUA,

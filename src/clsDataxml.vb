@@ -232,8 +232,8 @@ Partial Public Class clsDATAXML
             objXMLOriginal.Load(msXMLPath)
             objXMLNew = New System.Xml.XmlDocument
             objXMLNew.LoadXml(objXMLOriginal.InnerXml)
-            Dim nodeList As Xml.XmlNodeList = objXMLNew.GetElementsByTagName(RootName)
-            Dim objNodeElement As Xml.XmlElement
+            Dim nodeList As System.Xml.XmlNodeList = objXMLNew.GetElementsByTagName(RootName)
+            Dim objNodeElement As System.Xml.XmlElement
             objNodeElement = nodeList.Item(indexOfNode)
             objNodeElement.SetAttribute(AttributeName, AttributeValue)
             objXMLNew.Save(msXMLPath)

@@ -1,3 +1,4 @@
+Imports BPAMS.Common.BPAMSCommon
 Imports System.Collections.Generic
 Imports System.Web
 Imports RALNETEC.Utilities

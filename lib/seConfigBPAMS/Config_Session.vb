@@ -242,11 +242,12 @@ Namespace seConfigBPAMS
             Return HostingEnvironment.MapPath("~/images")
         End Function
 
-        ''' <summary>Root folder of the uploaded files (UploadedFiles under BPAMS_DATA, else the site's).</summary>
+        ''' <summary>
+        ''' Root folder of the uploaded files (UploadedFiles in the data folder), ending with a
+        ''' separator: the pages append both "Proposal\..." and "\Proposal\..." to it.
+        ''' </summary>
         Public Shared Function UploadedFilePhysicalPath() As String
-            Dim sDir As String = Environment.GetEnvironmentVariable("BPAMS_DATA")
-            If String.IsNullOrEmpty(sDir) Then Return HostingEnvironment.MapPath("~/UploadedFiles")
-            Return Path.Combine(sDir, "UploadedFiles")
+            Return Path.Combine(RALNETEC.DataAccess.Db.DataFolder(), "UploadedFiles") & "/"
         End Function
 
         ''' <summary>URL of the uploaded files' root.</summary>

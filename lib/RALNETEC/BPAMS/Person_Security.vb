@@ -1,0 +1,78 @@
+Imports RALNETEC.DataAccess
+
+Namespace RALNETEC.BPAMS
+    ''' <summary>
+    ''' A machine registered for a DCR-cell operator: the client reports each network adapter as
+    ''' Caption#MACAddress#Description, and a person may work only from a registered, active one.
+    ''' </summary>
+    Public Class Person_Security
+
+        ''' <summary>The kind of device a registration list is for (every registration is listed for each).</summary>
+        Public Enum enDeviceType
+            All = 0
+            Email = 1
+            Mobile = 2
+        End Enum
+
+        Public Property ID As Long
+        Public Property PersonID As Long
+        Public Property PersonName As String = ""
+        Public Property MobileNo As String = ""
+        Public Property MachineName As String = ""
+        Public Property Caption As String = ""
+        Public Property MACAddress As String = ""
+        Public Property Description As String = ""
+        Public Property IsActive As Integer
+
+        Private Const sColumns As String = "ID, PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive"
+
+        ''' <summary>The registrations of a person whose IsActive is in the list sIsActive ("0,1").</summary>
+        Public Function GetPerson_Security(ByVal lPersonID As Long, ByVal sIsActive As String, Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As DataSet
+            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE PersonID = @p0 AND IsActive IN (" &
+                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY ID", lPersonID))
+        End Function
+
+        ''' <summary>Every registration whose IsActive is in the list sIsActive ("0,1").</summary>
+        Public Function GetAllPerson_Security(ByVal sIsActive As String, Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As DataSet
+            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE IsActive IN (" &
+                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY PersonName, ID"))
+        End Function
+
+        ''' <summary>
+        ''' How many registrations of the person (lPersonID &gt; 0; any person otherwise) match the
+        ''' adapter (description, caption, MAC address) with IsActive in sIsActive ("1" when not given).
+        ''' </summary>
+        Public Function GetCount(ByVal lPersonID As Long, ByVal sDescription As String, ByVal sCaption As String, ByVal sMACAddress As String,
+                                 Optional ByVal sMachineName As String = "", Optional ByVal sMobileNo As String = "",
+                                 Optional ByVal sIsActive As String = "1", Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As Integer
+            Return CInt(Db.Scalar("SELECT COUNT(*) FROM Person_Security WHERE (@p0 <= 0 OR PersonID = @p0) AND Description = @p1 AND Caption = @p2 AND MACAddress = @p3 " &
+                                  "AND IsActive IN (" & clsDataAccessFunctions.IdList(sIsActive) & ")", lPersonID, Trim(sDescription), Trim(sCaption), Trim(sMACAddress)))
+        End Function
+
+        ''' <summary>The ID of the person's active registration of that adapter; 0 when none.</summary>
+        Public Function GetId(ByVal lPersonID As Long, ByVal sDescription As String, ByVal sCaption As String, ByVal sMACAddress As String) As Integer
+            Dim o As Object = Db.Scalar("SELECT ID FROM Person_Security WHERE PersonID = @p0 AND Description = @p1 AND Caption = @p2 AND MACAddress = @p3 AND IsActive = 1 ORDER BY ID",
+                                        lPersonID, Trim(sDescription), Trim(sCaption), Trim(sMACAddress))
+            If o Is Nothing OrElse IsDBNull(o) Then Return 0
+            Return CInt(o)
+        End Function
+
+        ''' <summary>Adds this registration; sets ID.</summary>
+        Public Sub Save()
+            ID = Db.Insert("INSERT INTO Person_Security (PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive) " &
+                           "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7)", PersonID, PersonName, MobileNo, MachineName, Trim(Caption), Trim(MACAddress), Trim(Description), IsActive)
+        End Sub
+
+        ''' <summary>Sets IsActive of registration lID.</summary>
+        Public Sub UpdateIsActive(ByVal lID As Long, ByVal iIsActive As Integer)
+            Db.Execute("UPDATE Person_Security SET IsActive = @p1 WHERE ID = @p0", lID, iIsActive)
+        End Sub
+
+        Private Shared Function AsDataSet(ByVal dt As DataTable) As DataSet
+            dt.TableName = "Person_Security"
+            Dim ds As New DataSet
+            ds.Tables.Add(dt)
+            Return ds
+        End Function
+    End Class
+End Namespace
