@@ -8,7 +8,8 @@ Imports System.Text.RegularExpressions
 Public Class Site
     Implements IDisposable
 
-    Public Const Port As Integer = 18080
+    ''' <summary>The site's port: BPAMS_TEST_PORT, else 18080.</summary>
+    Public Shared ReadOnly Port As Integer = CInt(If(Environment.GetEnvironmentVariable("BPAMS_TEST_PORT"), "18080"))
     Public ReadOnly Property BaseUrl As String = "http://127.0.0.1:" & Port & "/"
     Public ReadOnly Property DataFolder As String = Path.Combine(Path.GetTempPath(), "bpams-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly sScript As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../bpams.sh"))
@@ -75,6 +76,21 @@ Public Class Browser
 
     ''' <summary>Posts the last page's form back: its hidden and text fields, changed by oFields.</summary>
     Public Function PostBack(ByVal oFields As Dictionary(Of String, String)) As String
+        Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)
+    End Function
+
+    ''' <summary>Posts the last page's form back as multipart, with a file in the input named sFileField.</summary>
+    Public Function PostBackWithFile(ByVal oFields As Dictionary(Of String, String), ByVal sFileField As String, ByVal sFileName As String, ByVal bContent() As Byte) As String
+        Dim oForm As New MultipartFormDataContent
+        For Each kv In FormFields(oFields)
+            oForm.Add(New StringContent(kv.Value), kv.Key)
+        Next
+        oForm.Add(New ByteArrayContent(bContent), sFileField, sFileName)
+        Return Take(oClient.PostAsync(sBase & Url, oForm).Result)
+    End Function
+
+    ''' <summary>The last page's hidden, text and password inputs, changed by oFields.</summary>
+    Private Function FormFields(ByVal oFields As Dictionary(Of String, String)) As Dictionary(Of String, String)
         Dim oForm As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(Html, "<input[^>]*>")
             Dim sName = Attr(m.Value, "name")
@@ -86,7 +102,7 @@ Public Class Browser
         For Each kv In oFields
             oForm(kv.Key) = kv.Value
         Next
-        Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(oForm)).Result)
+        Return oForm
     End Function
 
     ''' <summary>The value of an element's attribute, found by the element's id.</summary>
