@@ -34,6 +34,7 @@ http {
         root $SRC;
         index Default.aspx;
         location /UploadedFiles/ { alias $data/UploadedFiles/; }
+        location /TreeGrid/ { alias $ROOT/stubs/TreeGrid/; }
         location / {
             fastcgi_pass 127.0.0.1:$fport;
             include /etc/nginx/fastcgi_params;
