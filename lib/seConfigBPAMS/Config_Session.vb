@@ -68,7 +68,7 @@ Namespace seConfigBPAMS
             LoggedInOrgId = OrgID
             SelectedOrgId = OrgID
             BPAMS_ORGANIZATION_ID = OrgID
-            LoggedInAuthorityId = OrgID
+            LoggedInAuthorityId = UserId
             OwnerOrgUnitID = OrgID
             COMPANY_ID = OrgID
             OrgShortName = 7
@@ -121,7 +121,7 @@ Namespace seConfigBPAMS
             Department = DepartmentId
             DEPARTMENTCODE = DepartmentId
             nUserDepartmentId = DepartmentId
-            enDepartmentID = DepartmentId
+            enDepartmentID = UserId
             OfficeName = 12
             SS_POSTDESGIN = OfficeName
             Url = 13
