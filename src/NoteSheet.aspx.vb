@@ -89,11 +89,12 @@ Partial Class NoteSheet
         Dim iAttachType As Integer = 4
 
         Dim objScrutRemarks As New RALNETEC.BPAMS.B_ScrutinyRemarks
-        If Trim(radEdNoteSheet.Text) = "" Then
+        ' The multi-language sheet takes its remark in txtRemarks, the other in the editor.
+        If Trim(If(isMultiLang = 1, txtRemarks.Text, radEdNoteSheet.Text)) = "" Then
             RadAjaxManager1.Alert("Please Input Remark.")
             Exit Sub
         End If
-        If radEdNoteSheet.Html.Length > 3990 Then
+        If If(isMultiLang = 1, txtRemarks.Text, radEdNoteSheet.Html).Length > 3990 Then
             RadAjaxManager1.Alert("You are not allowed to enter more than 3990 Characters.")
             Exit Sub
         End If

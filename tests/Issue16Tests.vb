@@ -89,4 +89,23 @@ Public Class Issue16Tests
         b.Get(View)
         Assert.DoesNotContain("स्वीकृत", b.Html)
     End Sub
+
+    <Fact>
+    Public Sub MultiLanguageSheetTakesPlainTextAndItsLanguage()
+        Dim b As New Browser(oSite)
+        b.Login("adtp")
+        b.Get("NoteSheet.aspx?iProposalId=1&iID=1&iCheck=0&isMultiLang=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "SavePrint"}, {"txtRemarks", "Zoning permits residential use."}})
+        Assert.Contains("window.close();", b.Html)
+        Dim sNoteID = oSite.Query("SELECT Id FROM B_ScrutinyRemarks WHERE Remarks = 'Zoning permits residential use.'")
+        ' Edited in Devanagari, the remark takes that language.
+        b.Get("NoteSheet.aspx?iProposalId=1&iID=1&iAttachID=" & sNoteID & "&ival=1&iCheck=0&isMultiLang=1")
+        Assert.Equal("Zoning permits residential use.", b.TextOf("txtRemarks").Trim())
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "SavePrint"}, {"txtRemarks", "आवासीय उपयोग अनुमत"}, {"RdoLangaugeCheck", "2"}})
+        Assert.Equal("आवासीय उपयोग अनुमत|1", oSite.Query("SELECT Remarks, LanguageId FROM B_ScrutinyRemarks WHERE Id = " & sNoteID))
+
+        b.Get("ViewNoteSheet.aspx?iProposalID=1&iID=1&iCheck=0&isMultiLang=1")
+        Assert.Contains("class=""textLangshreeDev"" style=""font-size:12pt;"">आवासीय उपयोग अनुमत<", b.Html)
+        Assert.Contains("Edit(" & sNoteID & ",0,1)", b.Html)
+    End Sub
 End Class
