@@ -12,8 +12,8 @@ function clkSave() { __doPostBack('<%= SavePrint.UniqueID %>', ''); }
 <form id="frmDiscretion" runat="server">
 <uc:header ID="Header1" runat="server" />
 <ralnetec:ToolBar ID="seTB" runat="server">
-<ralnetec:ButtonItem ID="btnPrint" runat="server" Text="Save" Icons="save.gif" OnClickCall="javascript:clkSave()" />
-<ralnetec:ButtonItem ID="btnBack" runat="server" Text="Back" Icons="back.gif" OnClickCall="javascript:clkBack()" />
+<ralnetec:ButtonItem ID="btnPrint" runat="server" Text="Save" OnClickCall="javascript:clkSave()" />
+<ralnetec:ButtonItem ID="btnBack" runat="server" Text="Back" OnClickCall="javascript:clkBack()" />
 </ralnetec:ToolBar>
 <table width="100%">
 <tr><td><asp:RadioButtonList ID="RdoLangaugeCheck" runat="server" AutoPostBack="True" RepeatDirection="Horizontal">

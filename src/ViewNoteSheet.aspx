@@ -34,8 +34,8 @@ function clkBack() { history.back(); }
 <tr id="tr1" runat="server"><td colspan="4"></td></tr>
 <tr id="trTB" runat="server"><td colspan="4">
 <ralnetec:ToolBar ID="seTB" runat="server">
-<ralnetec:ButtonItem ID="btnAdd" runat="server" Text="Add Note" Icons="add.gif" OnClickCall="javascript:clkAdd()" />
-<ralnetec:ButtonItem ID="btnBack" runat="server" Text="Back" Icons="back.gif" OnClickCall="javascript:clkBack()" />
+<ralnetec:ButtonItem ID="btnAdd" runat="server" Text="Add Note" OnClickCall="javascript:clkAdd()" />
+<ralnetec:ButtonItem ID="btnBack" runat="server" Text="Back" OnClickCall="javascript:clkBack()" />
 </ralnetec:ToolBar></td></tr>
 <tr id="tr2" runat="server"><td colspan="4"></td></tr>
 <tr><td colspan="4"><asp:Label ID="lblnote" runat="server" /></td></tr>
