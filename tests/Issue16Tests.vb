@@ -108,4 +108,15 @@ Public Class Issue16Tests
         Assert.Contains("class=""textLangshreeDev"" style=""font-size:12pt;"">आवासीय उपयोग अनुमत<", b.Html)
         Assert.Contains("Edit(" & sNoteID & ",0,1)", b.Html)
     End Sub
+
+    <Fact>
+    Public Sub ClosedFileOffersNoNewNote()
+        oSite.Query("INSERT INTO Message (MsgId, State) VALUES (901, 3)")
+        Dim b As New Browser(oSite)
+        b.Login("comm")
+        b.Get("ViewNoteSheet.aspx?iProposalID=1&iID=901&iCheck=0&isMultiLang=0")
+        Assert.Equal("There is no notesheet available !!!", b.TextOf("lblnote"))
+        Assert.DoesNotContain("id=""btnAdd""", b.Html)
+        Assert.Contains("id=""btnBack""", b.Html)
+    End Sub
 End Class
