@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="WS_BuildingDetails.asmx.vb" Class="BPAMS.Common.WS_BuildingDetails" %>
