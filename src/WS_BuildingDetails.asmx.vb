@@ -118,7 +118,7 @@ Public Class WS_BuildingDetails
     End Function
     <System.Web.Services.WebMethod(EnableSession:=True)> _
         <System.Web.Script.Services.ScriptMethod(UseHttpGet:=True)> _
-    Public Shared Function fillSubUse(ByVal parentId As Integer, ByVal isOne As Boolean) As String
+    Public Function fillSubUse(ByVal parentId As Integer, ByVal isOne As Boolean) As String
 
         If isOne Then
             parentId = 1
