@@ -78,6 +78,7 @@ Partial Public Class MainSanctionDetails
         objSanctionPLot.GetSanctionPlots(ProposalID, clsEnums.enPlotDetails.Sanction)
         If Not objSanctionPLot Is Nothing And objSanctionPLot.PlotID > 0 Then
             flgsanctiontoAuth = True
+            Session("plotid") = objSanctionPLot.PlotID
             rowData3.Visible = True
             tdrdbAuthority.Visible = False
         Else
@@ -91,6 +92,7 @@ Partial Public Class MainSanctionDetails
             objSanctionPLot.GetSanctionPlots(ProposalID, clsEnums.enPlotDetails.Authority)
             If Not objSanctionPLot Is Nothing And objSanctionPLot.PlotID > 0 Then
                 flgsanctiontoAuth = True
+                Session("plotid") = objSanctionPLot.PlotID
                 hiddata.Text = "1"
                 rowData3.Visible = False
                 tdrdbAuthority.Visible = True
@@ -113,6 +115,7 @@ Partial Public Class MainSanctionDetails
             tdrdbAuthority.Visible = True
 
             objSanctionsPlots.GetSanctionPlots(ProposalID, clsEnums.enPlotDetails.Authority)
+            Session("plotid") = objSanctionsPlots.PlotID
             If Trim(UCase(seConfigBPAMS.Config_Session.GetConfigValue("DataBaseUsed"))) = "NEW" Then
                 Dim objtcvalue As New B_Colony_Plots
                 objtcvalue.GetPlotDetails(0, ProposalID, "TCDataSource")
