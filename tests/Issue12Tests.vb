@@ -35,7 +35,7 @@ Public Class Issue12Tests
             {"iProposalId", "1"}, {"mode", "1"}, {"isAdding", "0"}, {"AddCount", "0"}})
     End Function
 
-    Private Shared Function Fields(ByVal b As Browser, ByVal ParamArray kv() As String) As Dictionary(Of String, String)
+    Friend Shared Function Fields(ByVal b As Browser, ByVal ParamArray kv() As String) As Dictionary(Of String, String)
         Dim o = Selects(b)
         For i As Integer = 0 To kv.Length - 1 Step 2
             o(kv(i)) = kv(i + 1)
