@@ -18,6 +18,7 @@ function <%= ClientID %>_delete(iBuildingId, sName) {
     document.getElementById('<%= hdnBuildingName.ClientID %>').value = sName;
     __doPostBack('<%= lnkBtnDelet.UniqueID %>', '');
 }
+if (!window.clkDelete) window.clkDelete = <%= ClientID %>_delete;
 </script>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
 <table>

@@ -153,10 +153,18 @@ Public Class Issue12Tests
             {"__EVENTTARGET", "save"}})
         Dim sId = Regex.Match(Buildings(), "Name=""Floor Block""[^>]*BID=""(\d+)""").Groups(1).Value
 
+        ' No floors saved yet: the floor grid offers a blank row per floor.
+        Assert.Matches("SrNo=""2""[^>]*BuildingId=""" & sId & """ FloorId=""0""", Service(oSite, "WS_BuildingFloor.asmx/GetBuildingFloor",
+            New Dictionary(Of String, String) From {{"BuildingID", sId}, {"Buildingfloor", "2"}}))
         Dim f As New Browser(oSite)
         f.Login("arch")
         f.Get("frmBuildingFloor.aspx?BuildingId=" & sId & "&iNoOfFloor=2")
         Assert.Contains("id=""ButtonItem1""", f.Html)
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get("frmBuildingFloor.aspx?BuildingId=" & sId & "&iNoOfFloor=2")
+        Assert.DoesNotContain("id=""ButtonItem1""", o.Html)
+        Assert.DoesNotContain("id=""btnDelete""", o.Html)
         Dim sRow = "BuildingId=""" & sId & """ FloorId=""0"" Use=""1"" FloorSubUse=""102"""
         For Each kv In New Dictionary(Of String, String) From {
                 {"FloorName="""" FloorHeight=""3"" SlabArea=""100""", "Please input floor name."},
