@@ -64,6 +64,10 @@ Public Class Issue12Tests
         Assert.Equal((n + 1).ToString, b.ValueOf("txtNoofbuilding"))
         Assert.Equal("Spread Tower", b.ValueOf("fpNoOfbuilding_r" & n & "c1"))
         Assert.Contains("javascript:clkFloorDetails(6,", b.Html)
+        ' Fewer rows than the saved buildings are refused.
+        b.PostBack(Fields(b, "txtNoofbuilding", "0", "__EVENTTARGET", "txtOnTextChanged"))
+        Assert.Equal("Please Enter no. of buildings more than " & (n + 1), b.TextOf("lblerror"))
+        Assert.Equal((n + 1).ToString, b.ValueOf("txtNoofbuilding"))
     End Sub
 
     <Fact>
