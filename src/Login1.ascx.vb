@@ -130,6 +130,7 @@ Partial Class Login1
                                 ' The ConsoleID key holds the designation ID; the session record
                                 ' below reads it back as DesignationId.
                                 Config_Session.SessionValue(Config_Session.enConfigKeys.ConsoleID) = usr.DesignationID
+                                Config_Session.SessionValue(Config_Session.enConfigKeys.PostID) = usr.PostID
                                 objExpertServiceDetails = New Exp_ServiceDetails
                                 objExpertServiceDetails = objExpertServiceDetails.GetExpertServiceDetailsById(usr.ExpertID, 0)
                                 If Not objExpertServiceDetails Is Nothing Then

@@ -120,10 +120,14 @@ Namespace CSMsgFLow
         End Function
 
         ''' <summary>
-        ''' The proposals' messages of an inbox or list (ListProposal, ListProposalPRIRIVIA): the
-        ''' message type and subtype, the person and post filters, the message states (a list such
-        ''' as "1,2,3"), the flow types, the order, the date ranges, BCP/temporary/CTS/plot numbers,
-        ''' the case track ("RT", "ALL", "OC"), the target post and the department.
+        ''' The proposals' messages of an inbox or list (ListProposal, ListProposalPRIRIVIA), by
+        ''' position: p4 the applicant; p7, p26 a person the message was sent to; p8 the message
+        ''' states ("1,2,3"); p10 the project types; p13 the order column; p17-p18 and p22-p23 the
+        ''' inward date range; p27, p29 parts of the file or temporary number; p28 the case track
+        ''' ("RT", "OC", "ALL") or, as a number, a person the message was sent to; p30, p32 a post
+        ''' it was sent to or, as text, the case track; p31 the file, temporary or CTS number;
+        ''' p33 the area code; p35-p38 plot, final plot, hissa and survey numbers. The message type,
+        ''' subtype and the other positions do not narrow the list. Columns: see ProposalMessageList.
         ''' </summary>
         Public Shared Function GetMessageDocument(ByVal iMsgType As Integer, Optional ByVal p2 As Object = Nothing, Optional ByVal p3 As Object = Nothing,
                 Optional ByVal p4 As Object = Nothing, Optional ByVal p5 As Object = Nothing, Optional ByVal p6 As Object = Nothing,
@@ -138,7 +142,32 @@ Namespace CSMsgFLow
                 Optional ByVal p31 As Object = Nothing, Optional ByVal p32 As Object = Nothing, Optional ByVal p33 As Object = Nothing,
                 Optional ByVal p34 As Object = Nothing, Optional ByVal p35 As Object = Nothing, Optional ByVal p36 As Object = Nothing,
                 Optional ByVal p37 As Object = Nothing, Optional ByVal p38 As Object = Nothing, Optional ByVal p39 As Object = Nothing) As DataTable
-            Throw New NotImplementedException("Issue 7: proposal listing and search")
+            Dim oList As New ProposalMessageList
+            oList.ApplicantId = FlowData.Num(p4)
+            oList.TargetPersonId = Math.Max(FlowData.Num(p7), FlowData.Num(p26))
+            oList.States = If(p8 Is Nothing, "", CStr(p8))
+            oList.ProjectTypes = If(p10 Is Nothing, "", CStr(p10))
+            oList.OrderBy = If(p13 Is Nothing, "", CStr(p13))
+            For Each oPair As Object() In {New Object() {p17, p18}, New Object() {p22, p23}}
+                If FlowData.DateOf(oPair(0)).Year > 1900 Then oList.DateFrom = FlowData.DateOf(oPair(0))
+                If FlowData.DateOf(oPair(1)).Year > 1900 Then oList.DateTo = FlowData.DateOf(oPair(1))
+            Next
+            oList.AddFileNo(p27)
+            oList.AddFileNo(p29)
+            If p28 IsNot Nothing AndAlso IsNumeric(p28) Then
+                If FlowData.Num(p28) > 0 Then oList.TargetPersonId = FlowData.Num(p28)
+            Else
+                oList.TakeTrackOrPost(p28)
+            End If
+            oList.TakeTrackOrPost(p30)
+            oList.TakeTrackOrPost(p32)
+            oList.CTSNo = If(p31 Is Nothing, "", CStr(p31))
+            oList.AreaCode = FlowData.Num(p33)
+            oList.PlotNo = If(p35 Is Nothing, "", CStr(p35))
+            oList.FinalPlotNo = If(p36 Is Nothing, "", CStr(p36))
+            oList.HissaNo = If(p37 Is Nothing, "", CStr(p37))
+            oList.SurveyNo = If(p38 Is Nothing, "", CStr(p38))
+            Return oList.Rows()
         End Function
     End Class
 End Namespace

@@ -148,7 +148,7 @@ Namespace seConfigBPAMS
             AppSessionID = SessionID
             ADTPID = 100
             ApprovedDocumentID = 101
-            AppTypeID = 102
+            AppTypeID = UserId
             AssignedID = ConsoleID
             BPAMSID = 104
             BPMode = 105

@@ -3,8 +3,9 @@
 // Data_Param_<name>="<value>"> element becomes a grid: the layout XML gives the columns
 // (<Cols><C Name=.. Type=.. Visible=../></Cols>, also LeftCols/RightCols) and the captions
 // (<Header <col>="caption"/>); the data (posted with the Data_Param_* values as form fields, raw
-// <Grid> XML or inside an ASMX <string> wrapper) gives the rows (<Body><B><I <col>=".."/></B></Body>,
-// nested I for children). Link and Html columns render as HTML; <col>Class sets a cell's class.
+// <Grid> XML or inside an ASMX <string>/<anyType> wrapper) gives the rows (<Body><B><I <col>=".."/></B></Body>,
+// nested I for children). Link and Html columns render as HTML; <col>Class sets a cell's class; a
+// column's OnClick (script with Row, the row's attributes, and Grid) runs when its cell is clicked.
 // An <IO Result<0 Message=..> or an empty body shows its message (Solid/CI id="NoData" Html).
 // The licence code the services write in <Cfg Code=..> is not read.
 (function () {
@@ -13,8 +14,8 @@
     function parseXml(s) {
         var d = new DOMParser().parseFromString(s, "text/xml");
         var r = d.documentElement;
-        // An ASMX service wraps its string result in <string>: the grid XML is its text.
-        if (r && r.nodeName == "string") d = new DOMParser().parseFromString(r.textContent, "text/xml");
+        // An ASMX service wraps its result in <string> (or <anyType>): the grid XML is its text.
+        if (r && r.nodeName != "Grid" && r.textContent.replace(/^\s+/, "").charAt(0) == "<") d = new DOMParser().parseFromString(r.textContent, "text/xml");
         return d;
     }
 
@@ -69,7 +70,7 @@
         return "No data";
     }
 
-    function cell(td, col, row) {
+    function cell(td, col, row, grid) {
         var name = col.Name, v = row[name];
         if (v == null) v = "";
         var type = (col.Type || "").toLowerCase();
@@ -88,6 +89,10 @@
             td.textContent = v;
         }
         if (row[name + "Class"]) td.className = row[name + "Class"];
+        if (col.OnClick) {
+            td.style.cursor = "pointer";
+            td.onclick = function () { new Function("Row", "Grid", col.OnClick)(row, grid); };
+        }
     }
 
     function addRows(grid, tbody, items, level) {
@@ -99,7 +104,7 @@
             tr.setAttribute("data-level", level);
             grid.Cols.forEach(function (c, n) {
                 var td = document.createElement("td");
-                cell(td, c, row);
+                cell(td, c, row, grid);
                 if (n == 0 && level > 0) td.style.paddingLeft = (level * 16) + "px";
                 tr.appendChild(td);
             });

@@ -133,7 +133,13 @@ Namespace RALNETEC.BPAMS
             Return ds
         End Function
 
-        ''' <summary>The proposal list of the listing pages (message/docket search).</summary>
+        ''' <summary>
+        ''' The proposal list of the listing pages (message/docket search): the proposal, the architect,
+        ''' the creating office, ProposalStatus values and message states ("1,2,3"), the case type, parts
+        ''' of the file and temporary numbers, the inward date range, the ward and the CTS number; 0,
+        ''' -1 or "" leave a filter unset (the message type, subtype and organisation do not narrow
+        ''' the list). Columns as VMsgDocument.GetMessageDocument.
+        ''' </summary>
         Public Function getProposalMessages(ByVal iMsgType As Integer, ByVal iMsgSubType As Integer, ByVal lProposalID As Long, ByVal iOrgUnitID As Object,
                                             ByVal iArchitectID As Long, ByVal iOfficeID As Long, ByVal sProposalStatus As String, ByVal sMsgStates As String,
                                             Optional ByVal sOrderBy As String = "", Optional ByVal bDescending As Boolean = False,
@@ -142,7 +148,24 @@ Namespace RALNETEC.BPAMS
                                             Optional ByVal iZone As Integer = -1, Optional ByVal sCTSNo As String = "", Optional ByVal o18 As Object = Nothing,
                                             Optional ByVal o19 As Object = Nothing, Optional ByVal o20 As Object = Nothing, Optional ByVal o21 As Object = Nothing,
                                             Optional ByVal o22 As Object = Nothing, Optional ByVal o23 As Object = Nothing, Optional ByVal o24 As Object = Nothing) As DataSet
-            Throw New NotImplementedException("Issue 7: proposal listing and search")
+            Dim oList As New CSMsgFLow.ProposalMessageList
+            oList.ProposalId = lProposalID
+            oList.ApplicantId = iArchitectID
+            oList.OfficeId = iOfficeID
+            oList.ProposalStatus = sProposalStatus
+            oList.States = sMsgStates
+            oList.OrderBy = sOrderBy
+            oList.Descending = bDescending
+            oList.CaseType = iCaseType
+            oList.AddFileNo(sFileNo)
+            If Trim(sTempNo) <> Trim(sFileNo) Then oList.AddFileNo(sTempNo)
+            oList.DateFrom = dtFrom
+            oList.DateTo = dtTo
+            oList.WardId = iZone
+            oList.CTSNo = sCTSNo
+            Dim ds As New DataSet
+            ds.Tables.Add(oList.Rows())
+            Return ds
         End Function
 
         ''' <summary>

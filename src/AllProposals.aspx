@@ -1,0 +1,35 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="AllProposals.aspx.vb" Inherits="BPAMS.Common.AllProposals" %>
+<html>
+<head runat="server"><title>Proposals</title>
+<script type="text/javascript">
+function clkStatusFlow(iMsgId, iProposalId) {
+    window.open(document.getElementById('hidProposalStatusFlow').value + '?iID=' + iMsgId + '&iProposalID=' + iProposalId, '_blank');
+}
+function ShowDetails(iChallanId, iProposalId) {
+    window.open(document.getElementById('hidReportDemandNoteForm').value + '?ChallanID=' + iChallanId + '&iProposalID=' + iProposalId, '_blank');
+}
+</script>
+</head>
+<body>
+<form id="frmAllProposals" runat="server">
+<table>
+<tr id="trStatus" runat="server"><td id="rdoStatusTool" runat="server">
+<input type="radio" id="radReady" name="radStatus" runat="server" /><asp:Label ID="lblReady" runat="server" Text="Ready" />
+</td></tr>
+<tr><td>
+<input type="radio" id="radPending" name="radStatus" runat="server" checked="true" /><asp:Label ID="lblPendingR" runat="server" Text="Pending" />
+<input type="radio" id="radRejected" name="radStatus" runat="server" /><asp:Label ID="lblRejectedR" runat="server" Text="Rejected" />
+<input type="radio" id="radApproved" name="radStatus" runat="server" /><asp:Label ID="lblApprovedR" runat="server" Text="Approved" />
+<asp:LinkButton ID="List" runat="server" Text="List" OnClick="List_Click" />
+</td></tr>
+</table>
+<asp:Label ID="lblerror" runat="server" ForeColor="Red" />
+Proposals <asp:Label ID="lblPending" runat="server" />
+<FarPoint:FpSpread ID="fpPendingProposals" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6"/></Sheets></FarPoint:FpSpread>
+<radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
+<asp:TextBox ID="hidImagePath" runat="server" style="display:none" />
+<asp:TextBox ID="hidProposalStatusFlow" runat="server" style="display:none" />
+<asp:TextBox ID="hidReportDemandNoteForm" runat="server" style="display:none" />
+</form>
+</body>
+</html>
