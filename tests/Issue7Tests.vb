@@ -1,0 +1,187 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>Proposal listing and search: ListProposal, AllProposals, the TreeGrid lists and the citizen search.</summary>
+<Collection("Site")>
+Public Class Issue7Tests
+    Private ReadOnly oSite As Site
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    ''' <summary>A proposal and its message (ProposalId = DocId), as the proposal pages leave them; optionally sent on to a person's post.</summary>
+    Private Sub AddProposal(ByVal iId As Integer, ByVal sFileNo As String, ByVal iApplicant As Integer, ByVal iState As Integer,
+                            Optional ByVal sDate As String = "2024-03-01", Optional ByVal iSentTo As Integer = 0)
+        oSite.Query("INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ProjectType, CaseType, OwnerName) " &
+            "VALUES (" & iId & ", " & iId & ", '" & sFileNo & "', 'TMP/" & iId & "', 'I7_" & iId & "', '" & sDate & " 10:00:00', " & iApplicant & ", 1, 1, 'Owner " & iId & "');" &
+            "INSERT INTO Message (MsgId, State, MsgSrcClsId, MsgSrcId) VALUES (" & iId & ", " & iState & ", 5, " & iApplicant & ");")
+        If iSentTo > 0 Then
+            oSite.Query("INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate) VALUES (" & iId & ", " & iId & ", 0, '" & sDate & "');" &
+                "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (" & iId & ", " & iSentTo & ", " & iSentTo & ");")
+        End If
+    End Sub
+
+    ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
+    Private Shared Function GridXml(ByVal sResponse As String) As String
+        Return WebUtility.HtmlDecode(Regex.Replace(sResponse, "<\?xml[^>]*>|<[^>]*xmlns[^>]*>|</\w+>\s*$", ""))
+    End Function
+
+    <Fact>
+    Public Sub ArchitectListsOwnProposalsWithLinksToTheView()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(7101, "I7/A/7101", 1, 0, "2024-03-05")
+        AddProposal(7102, "I7/A/7102", 2, 0)
+        AddProposal(7103, "I7/A/7103", 1, 2)
+        b.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("<a href=""ViewProposal.aspx?iID=7101&amp;mode=1&amp;DrawingState=&amp;FlowId=0", b.Html)
+        Assert.Contains("I7/A/7101</a>", b.Html)
+        Assert.Equal("Demo Architect", b.ValueOf("fplistProposal_r0c4"))
+        Assert.Contains("value=""5/3/2024""", b.Html)
+        Assert.DoesNotContain("I7/A/7102", b.Html)
+        Assert.DoesNotContain("I7/A/7103", b.Html)
+        ' Rejections (mode 4) list the architect's rejected proposals only.
+        b.Get("ListProposal.aspx?mode=4")
+        Assert.Contains("I7/A/7103</a>", b.Html)
+        Assert.DoesNotContain("I7/A/7101", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OfficerInboxGoFiltersByNumberAndDate()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(7111, "I7/GO/7111", 1, 1, "2024-04-01", 9)
+        AddProposal(7112, "I7/GO/7112", 1, 1, "2024-04-02", 9)
+        AddProposal(7113, "I7/GO/7113", 1, 1, "2024-04-01", 8)
+        b.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("I7/GO/7111</a>", b.Html)
+        Assert.Contains("I7/GO/7112</a>", b.Html)
+        Assert.DoesNotContain("I7/GO/7113", b.Html)
+        Dim sPage As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "1"}, {"txtBCPNO", "GO/7112"}})
+        Assert.Contains("I7/GO/7112</a>", b.Html)
+        Assert.DoesNotContain("I7/GO/7111</a>", b.Html)
+        Assert.Equal("1", b.TextOf("lblTotalPraposals"))
+        b.Html = sPage
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "1"}, {"txtDtFrom", "01/04/2024"}, {"hidDtFrom", "01/04/2024"}})
+        Assert.Contains("I7/GO/7111</a>", b.Html)
+        Assert.DoesNotContain("I7/GO/7112</a>", b.Html)
+        b.Html = sPage
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "1"}, {"txtBCPNO", "NO-SUCH-FILE"}})
+        Assert.Equal("Proposals not found", b.TextOf("lblerror"))
+        Assert.Equal("0", b.TextOf("lblTotalPraposals"))
+    End Sub
+
+    <Fact>
+    Public Sub DcrCellListLinksToScrutinyAndFiltersByConsultant()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(7141, "I7/DCR/7141", 1, 1)
+        AddProposal(7142, "I7/DCR/7142", 2, 1)
+        b.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("ViewDcrCell.aspx?iID=7141&amp;mode=1", b.Html)
+        Assert.Contains("I7/DCR/7142</a>", b.Html)
+        Assert.Equal("Drawing Rejected", b.TextOf("lblDrawingRej"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "cboApplicant"}, {"cboApplicant", "1"}})
+        Assert.Matches("<option value=""1"">[^<]*Demo Architect", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboApplicant", "1"}, {"cboArchitect", "1"}, {"cboStatus", "1"}})
+        Assert.Contains("I7/DCR/7141</a>", b.Html)
+        Assert.DoesNotContain("I7/DCR/7142</a>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub CommitteeListTakesTheProposalStatus()
+        Dim b As New Browser(oSite)
+        b.Login("adtp")
+        AddProposal(7151, "I7/ADTP/7151", 1, 1)
+        AddProposal(7152, "I7/ADTP/7152", 1, 1)
+        oSite.Query("INSERT INTO ProposalAppendixA (ProposalID, DocID, ProposalStatus) VALUES (7151, 7151, '3'), (7152, 7152, '1');")
+        b.Get("ListProposal.aspx?mode=3&ival=1")
+        Assert.Contains("ViewProposal.aspx?iProposalID=7151&amp;iID=7151&amp;mode=3&amp;FlowId=0&amp;ival=1", b.Html)
+        Assert.DoesNotContain("I7/ADTP/7152", b.Html)
+        Assert.Contains("<option value=""2"">Rejected</option>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectConsoleListsByPendingOrApproved()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(7161, "I7/CON/7161", 1, 1)
+        AddProposal(7162, "I7/CON/7162", 1, 3)
+        b.Get("AllProposals.aspx?ival=1&IscheckArchitectConsloe=1")
+        Assert.Contains("javascript:clkStatusFlow(7161,7161)", b.Html)
+        Assert.DoesNotContain("clkStatusFlow(7162,7162)", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "List"}, {"radStatus", "radApproved"}})
+        Assert.Contains("javascript:clkStatusFlow(7162,7162)", b.Html)
+        Assert.DoesNotContain("clkStatusFlow(7161,7161)", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub TreeGridListsLoadTheLayoutAndTheServiceRows()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(7171, "I7/TG/7171", 1, 3)
+        AddProposal(7172, "I7/TG/7172", 2, 3)
+        b.Get("TG_PLst.aspx?mode=3&iVal=1")
+        Assert.Equal("Approved", b.TextOf("lgnLabel"))
+        Assert.Contains("<script type=""text/javascript"" src=""/TreeGrid/GridE.js"">", b.Html)
+        Dim mBdo As Match = Regex.Match(b.Html, "<bdo Layout_Url=""([^""]*)"" Data_Url=""([^""]*)"" Data_Method=""Post""([^>]*)>")
+        Assert.True(mBdo.Success)
+        Dim oParams As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(mBdo.Groups(3).Value, "Data_Param_(\w+)=""([^""]*)""")
+            oParams(m.Groups(1).Value) = m.Groups(2).Value
+        Next
+        Assert.Equal("2", oParams("radChecked"))
+        Assert.Equal("1", oParams("PersonID"))
+        ' As the script does: the layout's columns and captions, then the rows the service posts back.
+        Dim sLayout As String = b.Get(mBdo.Groups(1).Value)
+        Assert.Contains("FileNo=""File No.""", sLayout)
+        Dim sGrid As String = GridXml(b.Post(mBdo.Groups(2).Value, oParams))
+        Assert.Contains("<Cfg Code=""TREEGRID_LICENSE_CODE"" />", sGrid)
+        Assert.Contains("ProposalID=""7171"" DwgSubStatus=""Approved"" FileNo=""I7/TG/7171""", sGrid)
+        Assert.DoesNotContain("I7/TG/7172", sGrid)
+        ' The search page takes the same layout and service.
+        b.Get("TG_Srch.aspx?mode=1")
+        Assert.Equal("Search", b.TextOf("lgnLabel"))
+        Assert.Contains("Data_Url=""DataServices/AllProposals1.asmx/GetAllProposalData""", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub CitizenSearchListsApprovedProposalsAndDownloadsTheirPdfs()
+        Dim b As New Browser(oSite)
+        b.Get("CitizenSearch.aspx")
+        AddProposal(7181, "I7/CIT/7181", 1, 3)
+        AddProposal(7182, "I7/CIT/7182", 1, 1)
+        AddProposal(7183, "I7/CIT/7183", 1, 3)
+        oSite.Query("INSERT INTO B_Colony_Plots (PlotID, ProposalId, ColonyID, PlotName, LandUse) VALUES (7181, 7181, 1, 'Plot 7181', 1);")
+        Dim sFolder As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I7_7181")
+        Directory.CreateDirectory(Path.Combine(sFolder, "Certificates"))
+        File.WriteAllText(Path.Combine(sFolder, "Certificates", "CC.pdf"), "certificate")
+        File.WriteAllText(Path.Combine(sFolder, "Certificates", "TMP_7181.PDF"), "sanction")
+        File.WriteAllText(Path.Combine(sFolder, "I7_CIT_7181.pdf"), "plan")
+        b.Get("CitizenSearch.aspx")
+        Assert.Contains("<bdo Layout_Url=""DataServices/CitizenSearch.xml"" Data_Url=""DataServices/Common.asmx/LoadCitizenSearch""", b.Html)
+        Dim sPage As String = b.Html
+        Dim sGrid As String = GridXml(b.Post("DataServices/Common.asmx/LoadCitizenSearch", New Dictionary(Of String, String)))
+        Assert.Contains("A=""7181"" B=""Approved"" C=""I7/CIT/7181"" D=""Owner 7181"" E=""Demo Architect""", sGrid)
+        Assert.Contains("H=""Plot 7181""", sGrid)
+        Assert.Contains("I=""CC.pdf"" IClass=""lnk8b"" N=""/UploadedFiles/Proposal/I7_7181/Certificates/CC.pdf""", sGrid)
+        Assert.Contains("J=""Plan.pdf"" JClass=""lnk8b"" O=""/UploadedFiles/Proposal/I7_7181/I7_CIT_7181.pdf""", sGrid)
+        Assert.Contains("C=""I7/CIT/7183""", sGrid)
+        Assert.DoesNotContain("I7/CIT/7182", sGrid)
+        Assert.Equal("plan", b.Get("UploadedFiles/Proposal/I7_7181/I7_CIT_7181.pdf"))
+        ' The file number's link posts Attached: the certificate's URL comes back to clkDownload.
+        b.Html = sPage
+        b.Url = "CitizenSearch.aspx"
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7181"}, {"hidType", "1"}})
+        Assert.Contains("clkDownload(1,'http://127.0.0.1:" & Site.Port & "/UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF')", b.Html)
+        Assert.Equal("", b.TextOf("lblErr"))
+        Assert.Equal("sanction", b.Get("UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF"))
+        b.Html = sPage
+        b.Url = "CitizenSearch.aspx"
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7183"}, {"hidType", "1"}})
+        Assert.Equal("File Does not Exist!", b.TextOf("lblErr"))
+    End Sub
+End Class
