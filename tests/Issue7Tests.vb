@@ -119,6 +119,25 @@ Public Class Issue7Tests
     End Sub
 
     <Fact>
+    Public Sub DemandNotesListTheApplicantsChallans()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(7191, "I7/DN/7191", 1, 1)
+        AddProposal(7192, "I7/DN/7192", 2, 1)
+        oSite.Query("INSERT INTO B_ProposalChallans (ChallanId, ProposalID, ChallanNo, ChallanType, ChallanStatus, Challandate, PaymentStatus, FileNo, TotalAmountByAuthority) " &
+            "VALUES (7191, 7191, 'CH/7191', 1, 1, '2024-03-10', 0, 'I7/DN/7191', 500), (7192, 7192, 'CH/7192', 1, 0, '2024-03-11', 0, 'I7/DN/7192', 300);")
+        b.Get("AllProposals.aspx?ival=4")
+        Assert.Contains("javascript:ShowDetails(7191,7191)", b.Html)
+        Assert.Contains("value=""Published""", b.Html)
+        Assert.DoesNotContain("CH/7192", b.Html)
+        ' The console's grid service gives the same demand notes.
+        Dim sGrid As String = GridXml(b.Post("DataServices/AllProposals1.asmx/GetAllProposalData", New Dictionary(Of String, String) From {
+            {"iValue", "4"}, {"radChecked", "0"}, {"DesignationID", "1"}, {"PersonID", "1"}, {"PersonPostID", "1"}}))
+        Assert.Contains("ChallanID=""7191"" ProposalDate=""10/3/2024"" DemandNote=""CH/7191"" FileNo=""I7/DN/7191"" Amount=""500"" Remark=""Published""", sGrid)
+        Assert.DoesNotContain("CH/7192", sGrid)
+    End Sub
+
+    <Fact>
     Public Sub TreeGridListsLoadTheLayoutAndTheServiceRows()
         Dim b As New Browser(oSite)
         b.Login("arch")
@@ -179,6 +198,12 @@ Public Class Issue7Tests
         Assert.Contains("clkDownload(1,'http://127.0.0.1:" & Site.Port & "/UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF')", b.Html)
         Assert.Equal("", b.TextOf("lblErr"))
         Assert.Equal("sanction", b.Get("UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF"))
+        ' The drawing link asks the manager for the approved drawing's PDF.
+        b.Html = sPage
+        b.Url = "CitizenSearch.aspx"
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "DownloadDrawing"}, {"hidProposalID", "7181"}})
+        Assert.Contains("javascript:clkDownload(1,'", b.Html)
+        Assert.Equal("", b.TextOf("lblErr"))
         b.Html = sPage
         b.Url = "CitizenSearch.aspx"
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7183"}, {"hidType", "1"}})
