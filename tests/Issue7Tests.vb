@@ -75,6 +75,25 @@ Public Class Issue7Tests
     End Sub
 
     <Fact>
+    Public Sub SearchModeGoFiltersByTheChosenStatus()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(7201, "I7/S8/7201", 1, 3)
+        AddProposal(7202, "I7/S8/7202", 1, 2)
+        b.Get("ListProposal.aspx?mode=8")
+        Assert.DoesNotContain("I7/S8/", b.Html)
+        Dim sPage As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "3"}, {"txtBCPNO", "I7/S8/"}})
+        Assert.Contains("I7/S8/7201</a>", b.Html)
+        Assert.DoesNotContain("I7/S8/7202</a>", b.Html)
+        b.Html = sPage
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "0"}, {"txtBCPNO", "I7/S8/"}})
+        Assert.Contains("I7/S8/7201</a>", b.Html)
+        Assert.Contains("I7/S8/7202</a>", b.Html)
+        Assert.Equal("2", b.TextOf("lblTotalPraposals"))
+    End Sub
+
+    <Fact>
     Public Sub DcrCellListLinksToScrutinyAndFiltersByConsultant()
         Dim b As New Browser(oSite)
         b.Login("dcr")
