@@ -2,7 +2,8 @@
 // services of src/ hand it. Each <bdo Layout_Url=".." Data_Url="<asmx>/<Method>" Data_Method="Post"
 // Data_Param_<name>="<value>"> element becomes a grid: the layout XML gives the columns
 // (<Cols><C Name=.. Type=.. Visible=../></Cols>, also LeftCols/RightCols) and the captions
-// (<Header <col>="caption"/>); the data (posted with the Data_Param_* values as form fields, raw
+// (<Header <col>="caption"/>); the data (the Data_Param_* values posted as form fields, or in the
+// query string when Data_Method is Get; raw
 // <Grid> XML or inside an ASMX <string>/<anyType> wrapper) gives the rows (<Body><B><I <col>=".."/></B></Body>,
 // nested I for children). Link and Html columns render as HTML; <col>Class sets a cell's class; a
 // column's OnClick (script with Row, the row's attributes, and Grid) runs when its cell is clicked.
@@ -21,12 +22,10 @@
 
     function request(url, method, params, done) {
         var x = new XMLHttpRequest();
-        var body = null;
-        if (method == "POST") {
-            var p = [];
-            for (var k in params) p.push(encodeURIComponent(k) + "=" + encodeURIComponent(params[k]));
-            body = p.join("&");
-        }
+        var body = null, p = [];
+        for (var k in params) p.push(encodeURIComponent(k) + "=" + encodeURIComponent(params[k]));
+        if (method == "POST") body = p.join("&");
+        else if (p.length) url += (url.indexOf("?") < 0 ? "?" : "&") + p.join("&");
         x.open(method, url, true);
         if (body != null) x.setRequestHeader("Content-Type", "application/x-www-form-urlencoded");
         x.onreadystatechange = function () {
