@@ -13,14 +13,12 @@ function ShowDetails(iChallanId, iProposalId) {
 <body>
 <form id="frmAllProposals" runat="server">
 <table>
-<tr id="trStatus" runat="server"><td id="rdoStatusTool" runat="server">
-<input type="radio" id="radReady" name="radStatus" runat="server" /><asp:Label ID="lblReady" runat="server" Text="Ready" />
-</td></tr>
-<tr><td>
+<tr id="trStatus" runat="server"><td>
 <input type="radio" id="radPending" name="radStatus" runat="server" checked="true" /><asp:Label ID="lblPendingR" runat="server" Text="Pending" />
 <input type="radio" id="radRejected" name="radStatus" runat="server" /><asp:Label ID="lblRejectedR" runat="server" Text="Rejected" />
 <input type="radio" id="radApproved" name="radStatus" runat="server" /><asp:Label ID="lblApprovedR" runat="server" Text="Approved" />
-<asp:LinkButton ID="List" runat="server" Text="List" OnClick="List_Click" />
+</td><td id="rdoStatusTool" runat="server">
+<input type="radio" id="radReady" name="radStatus" runat="server" /><asp:Label ID="lblReady" runat="server" Text="Ready" />
 </td></tr>
 </table>
 <asp:Label ID="lblerror" runat="server" ForeColor="Red" />
@@ -30,6 +28,7 @@ Proposals <asp:Label ID="lblPending" runat="server" />
 <asp:TextBox ID="hidImagePath" runat="server" style="display:none" />
 <asp:TextBox ID="hidProposalStatusFlow" runat="server" style="display:none" />
 <asp:TextBox ID="hidReportDemandNoteForm" runat="server" style="display:none" />
+<asp:LinkButton ID="List" runat="server" Text="List" OnClick="List_Click" />
 </form>
 </body>
 </html>

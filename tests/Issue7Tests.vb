@@ -124,17 +124,27 @@ Public Class Issue7Tests
     End Sub
 
     <Fact>
-    Public Sub ArchitectConsoleListsByPendingOrApproved()
+    Public Sub ArchitectConsoleListsInProcessAndFileStatusReadyOrPending()
         Dim b As New Browser(oSite)
         b.Login("arch")
         AddProposal(7161, "I7/CON/7161", 1, 1)
         AddProposal(7162, "I7/CON/7162", 1, 3)
+        AddProposal(7163, "I7/CON/7163", 1, 50)
+        AddProposal(7164, "I7/CON/7164", 1, 0)
+        AddProposal(7165, "I7/CON/7165", 2, 50)
         b.Get("AllProposals.aspx?ival=1&IscheckArchitectConsloe=1")
         Assert.Contains("javascript:clkStatusFlow(7161,7161)", b.Html)
         Assert.DoesNotContain("clkStatusFlow(7162,7162)", b.Html)
-        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "List"}, {"radStatus", "radApproved"}})
-        Assert.Contains("javascript:clkStatusFlow(7162,7162)", b.Html)
-        Assert.DoesNotContain("clkStatusFlow(7161,7161)", b.Html)
+        Assert.DoesNotContain("radStatus", b.Html)
+        ' The file status window shows the choice: files with the DCR cell, or (Ready) those not yet submitted.
+        b.Get("AllProposals.aspx?ival=5&IscheckArchitectConsloe=1")
+        Assert.Equal("Verified", b.TextOf("lblApprovedR"))
+        Assert.Contains("javascript:clkStatusFlow(7163,7163)", b.Html)
+        Assert.DoesNotContain("clkStatusFlow(7164,7164)", b.Html)
+        Assert.DoesNotContain("clkStatusFlow(7165,7165)", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "List"}, {"radStatus", "radReady"}})
+        Assert.Contains("javascript:clkStatusFlow(7164,7164)", b.Html)
+        Assert.DoesNotContain("clkStatusFlow(7163,7163)", b.Html)
     End Sub
 
     <Fact>
