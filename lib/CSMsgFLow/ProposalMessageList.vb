@@ -42,7 +42,7 @@ Namespace CSMsgFLow
             "CaseTrack", "ProposedProject", "ProposalInwardDate", "MsgCreateDt", "CreateOn", "RevNo", "Name", "ArchitectTypeName",
             "FlowID", "FlowStatus", "StartDate", "ResponderActive", "FolderPath"}
 
-        ''' <summary>Sets the number filter, the case track or the post from a value that callers pass in either form.</summary>
+        ''' <summary>Sets the case track (text) or the post (a number above 0) from a value that callers pass in either form.</summary>
         Public Sub TakeTrackOrPost(ByVal oValue As Object)
             Dim sValue As String = Trim(If(oValue Is Nothing OrElse IsDBNull(oValue), "", CStr(oValue)))
             If sValue = "" Then Exit Sub
