@@ -3,10 +3,10 @@
 <head runat="server"><title>Proposals</title>
 <script type="text/javascript">
 function clkStatusFlow(iMsgId, iProposalId) {
-    window.open(document.getElementById('hidProposalStatusFlow').value + '?iID=' + iMsgId + '&iProposalID=' + iProposalId, '_blank');
+    window.open(document.getElementById('hidProposalStatusFlow').value + '?MessageId=' + iMsgId, '_blank');
 }
 function ShowDetails(iChallanId, iProposalId) {
-    window.open(document.getElementById('hidReportDemandNoteForm').value + '?ChallanID=' + iChallanId + '&iProposalID=' + iProposalId, '_blank');
+    window.open(document.getElementById('hidReportDemandNoteForm').value + '?iChallanId=' + iChallanId + '&iID=' + iProposalId, '_blank');
 }
 </script>
 </head>

@@ -134,6 +134,7 @@ Public Class Issue7Tests
         AddProposal(7165, "I7/CON/7165", 2, 50)
         b.Get("AllProposals.aspx?ival=1&IscheckArchitectConsloe=1")
         Assert.Contains("javascript:clkStatusFlow(7161,7161)", b.Html)
+        Assert.Equal("flowPage.aspx", b.ValueOf("hidProposalStatusFlow"))
         Assert.DoesNotContain("clkStatusFlow(7162,7162)", b.Html)
         Assert.DoesNotContain("radStatus", b.Html)
         ' The file status window shows the choice: files with the DCR cell, or (Ready) those not yet submitted.
@@ -157,6 +158,7 @@ Public Class Issue7Tests
             "VALUES (7191, 7191, 'CH/7191', 1, 1, '2024-03-10', 0, 'I7/DN/7191', 500), (7192, 7192, 'CH/7192', 1, 0, '2024-03-11', 0, 'I7/DN/7192', 300);")
         b.Get("AllProposals.aspx?ival=4")
         Assert.Contains("javascript:ShowDetails(7191,7191)", b.Html)
+        Assert.Equal("challan_Finalization.aspx", b.ValueOf("hidReportDemandNoteForm"))
         Assert.Contains("value=""Published""", b.Html)
         Assert.DoesNotContain("CH/7192", b.Html)
         ' The console's grid service gives the same demand notes.
