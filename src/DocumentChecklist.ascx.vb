@@ -142,10 +142,10 @@ Partial Public Class DocumentChecklist
         End Set
     End Property
 
-    ''' <summary>Whether the proposal's own ticks and files are shown (else a blank checklist).</summary>
+    ''' <summary>Whether a blank checklist is shown (the pages pass False for the proposal's own ticks and files).</summary>
     Public Property IsPropsalChkRequired() As Boolean
         Get
-            Return GetValue("IsPropsalChkRequired", True)
+            Return GetValue("IsPropsalChkRequired", False)
         End Get
         Set(ByVal value As Boolean)
             ViewState("IsPropsalChkRequired") = value
@@ -194,7 +194,7 @@ Partial Public Class DocumentChecklist
     Private Function Documents() As DataTable
         If dtDocuments Is Nothing Then
             Dim iDept As Integer = If(PassAllparameter, CInt(Val(DeptID)), -1)
-            Dim iProposal As Integer = If(IsPropsalChkRequired, ProposalId, -1)
+            Dim iProposal As Integer = If(IsPropsalChkRequired, -1, ProposalId)
             dtDocuments = New NT_DocumentMaster().GetDocumentCheckList(Casetype, DocumentType, iProposal, oDeptID:=iDept).Tables(0)
             If RemoveOptionalDocuments = "Yes" Then
                 For Each dr As DataRow In dtDocuments.Select("AttachID = 0")

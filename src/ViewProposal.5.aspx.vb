@@ -360,6 +360,7 @@ Partial Public Class ViewProposal
                 For i = 0 To ArrAttachName.Length - 1
                     If ArrAttachName(i).ToString().Length > 2 And ArrAttachPath(i).ToString().Length > 2 Then
                         If arAttachId(i).ToString().Trim() = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = ArrAttachName(i)
                             objAttachment.Attachment = ArrAttachPath(i)
                             objAttachment.AttachedBy = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserID)

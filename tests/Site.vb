@@ -74,6 +74,14 @@ Public Class Browser
         Return Take(oClient.GetAsync(sBase & sPath).Result)
     End Function
 
+    ''' <summary>Calls a page or script method by GET as a client script does (JSON content type); returns the body.</summary>
+    Public Function GetJson(ByVal sPath As String) As String
+        Dim oRequest As New HttpRequestMessage(HttpMethod.Get, sBase & sPath)
+        oRequest.Headers.TryAddWithoutValidation("Content-Type", "application/json; charset=utf-8")
+        oRequest.Content = New StringContent("", Text.Encoding.UTF8, "application/json")
+        Return Take(oClient.SendAsync(oRequest).Result)
+    End Function
+
     ''' <summary>Posts the last page's form back: its hidden and text fields, changed by oFields.</summary>
     Public Function PostBack(ByVal oFields As Dictionary(Of String, String)) As String
         Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)
