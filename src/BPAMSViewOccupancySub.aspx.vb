@@ -983,6 +983,7 @@ Partial Public Class ViewProposalOccupancy
                 For i As Integer = 0 To sName.Length - 1
                     If sName(i).ToString.Length > 2 And sPath(i).ToString.Length > 2 Then
                         If sAttachId(i).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = sName(i)
                             objAttachment.Attachment = sPath(i)
                             objAttachment.AttachedBy = Config_Session.SessionValue(Config_Session.enConfigKeys.iUserId)

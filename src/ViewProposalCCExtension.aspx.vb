@@ -879,6 +879,7 @@ Partial Class ViewProposalCCExtension
                 For i = 0 To ArrFileName.Length - 1
                     If ArrFileName(i).ToString.Length > 2 And ArrFilePath(i).ToString.Length > 2 Then
                         If ArrFilenodoc(i).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = ArrFileName(i)
                             objAttachment.Attachment = ArrFilePath(i)
                             objAttachment.AttachedBy = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.VUserID)

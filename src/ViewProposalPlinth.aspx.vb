@@ -868,6 +868,7 @@ Public Class ViewProposalPlinth
                 For iFile = 0 To strAllName.Length - 1
                     If strAllName(iFile).ToString.Length > 2 And strAllpath(iFile).ToString.Length > 2 Then
                         If strIDs(iFile).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = strAllName(iFile)
                             objAttachment.Attachment = strAllpath(iFile)
                             objAttachment.AttachedBy = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.LoginId)

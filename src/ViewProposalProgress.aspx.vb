@@ -870,9 +870,10 @@ Public Class ViewProposalProgress
                 For i = 0 To strActualFileName.Length - 1
                     If strActualFileName(i).ToString.Length > 2 And strFilePath(i).ToString.Length > 2 Then
                         If strAttachId(i).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = strActualFileName(i)
                             objAttachment.Attachment = strFilePath(i)
-                            objAttachment.AttachedBy = CLng(Config_Session.SessionValue(Config_Session.enConfigKeys.UserName))
+                            objAttachment.AttachedBy = CLng(Config_Session.SessionValue(Config_Session.enConfigKeys.UserId))
                             objAttachment.AttachedOn = Now()
                             Dim objFile As New System.IO.FileInfo(strActualFileName(i))
                             objAttachment.Extension = objFile.Extension

@@ -151,4 +151,74 @@ Public Class Issue8Tests
         ' isOne asks for the sub-uses of use 1 whatever the parent.
         Assert.Contains("|Select|Single Family Dwelling", b.GetJson("ViewProposal.aspx/fillSubUse?parentId=2&isOne=true"))
     End Sub
+
+    <Theory>
+    <InlineData("ViewProposalCCExtension.aspx", 86)>
+    <InlineData("ViewProposalPlinth.aspx", 87)>
+    <InlineData("ViewProposalProgress.aspx", 88)>
+    <InlineData("ViewProposalOccupancy.aspx", 89)>
+    Public Sub FollowOnApplicationViewReceivesSavesReattachesAndDownloads(ByVal sPage As String, ByVal iId As Integer)
+        NewProposal(iId)
+        oSite.Query("UPDATE B_ProjectDetails SET ParentProposalId = 1 WHERE ProposalId = " & iId)
+        Dim sUrl = sPage & "?iID=" & iId & "&mode=1&FlowId=0"
+        WriteUpload("Doc/DocDepo/plan" & iId & ".dwg", "PLAN" & iId)
+        WriteUpload("Doc/DocDepo/elev" & iId & ".dwg", "ELEV" & iId)
+        WriteUpload("Proposal/DMC_TMP_" & iId & "/deed.pdf", "DEED" & iId)
+        oSite.Query("INSERT INTO NT_DocumentAttachment (DocumentId, ProposalID, AttachedFileName, AttachedOn, AttachmentPath, Extension) " &
+                    "VALUES (1, " & iId & ", 'deed.pdf', '2024-02-02', '\Proposal\DMC_TMP_" & iId & "\deed.pdf', '.pdf')")
+        Dim b As New Browser(oSite)
+        b.Login("sw")
+        b.Get(sUrl)
+        Assert.Equal("1", b.ValueOf("hidDocumentState"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Save"}})
+        Assert.EndsWith("Hard copies.", b.TextOf("lblerror"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnConfirm"}, {"hidDate", "05/03/2024"}})
+        Assert.Equal("5/3/2024", b.TextOf("lblDate"))
+        Assert.Equal("1", oSite.Query("SELECT DocSubStatus FROM BP_Proposal_Status WHERE ProposalID = " & iId))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Save"}})
+        Assert.Equal("Documents Updated!", b.TextOf("lblerror"))
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        a.Get(sUrl)
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnSaveDwg"},
+            {"hidAllName", "plan" & iId & ".dwg$$$elev" & iId & ".dwg"}, {"hidAllPath", "\Doc\DocDepo\plan" & iId & ".dwg$$$\Doc\DocDepo\elev" & iId & ".dwg"}, {"hidAttachId", "0$$$0"}})
+        Assert.Equal("", a.TextOf("lblerror"))
+        Assert.Equal("plan" & iId & ".dwg,1|elev" & iId & ".dwg,1", oSite.Query("SELECT group_concat(AttachedFileName || ',' || AttachedBy, '|') FROM (SELECT * FROM Attachment WHERE MsgId = " & iId & " ORDER BY AttachID)"))
+        Dim o As New Browser(oSite)
+        o.Login("bi")
+        o.Get(sUrl & "&VisibleToolBar=STATUS")
+        Assert.Equal("Demo Architect", o.ValueOf("fpAttachment_r0c4"))
+        o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidFileNo", "1"}})
+        Assert.Equal("PLAN" & iId, o.Html)
+        o.Get(sUrl & "&VisibleToolBar=STATUS")
+        o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "DocAttachedxyz"}, {"hidDocAttachRowID", oSite.Query("SELECT AttachID FROM NT_DocumentAttachment WHERE ProposalID = " & iId)}, {"hidFindDocIsMorO", "1"}})
+        Assert.Equal("DEED" & iId, o.Html)
+    End Sub
+
+    <Fact>
+    Public Sub CommonDetailsShowsRemarksHistoryAndOnRequestTheDcrRemarks()
+        NewProposal(80)
+        oSite.Query("INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (80, '2024-03-06 10:00:00', 5, 8, 'Setbacks checked');" &
+                    "INSERT INTO BP_Proposal_StatusHistory (ProposalID, RejectedBy, RejectionDate, DocSubStatus, DwgSubStatus, DocRemarks, DwgRemarks, OtherRemarks) " &
+                    "VALUES (80, 8, '2024-03-07', 0, 6, 'Deed not received', '', 'Resubmit');" &
+                    "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgRemark) VALUES (80, 80, 'Plot$#$Area$:$500$($FIR$)$<br>');")
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("CommonDetails.aspx?iID=80&ProposalID=80")
+        Assert.Equal("Demo Building Inspector", b.ValueOf("fpsUserRemarks_r0c0"))
+        Assert.Equal("Setbacks checked", b.ValueOf("fpsUserRemarks_r0c5"))
+        ' A heading row, then one row per rejection; a status without remarks shows "-".
+        Assert.Equal("Reject By", b.ValueOf("FpRejectionRemarks_r0c0"))
+        Assert.Equal("-", b.ValueOf("FpRejectionRemarks_r1c1"))
+        Assert.Equal("Document Not Recieve", b.ValueOf("FpRejectionRemarks_r1c3"))
+        Assert.Equal("Resubmit", b.ValueOf("FpRejectionRemarks_r1c7"))
+        Assert.Equal("flowPage.aspx?MessageId=80", b.ValueOf("ifrmFlow", "src"))
+        Assert.Null(b.ValueOf("fpDCRRemark_r0c6"))
+        b.Get("CommonDetails.aspx?iID=80&ProposalID=80&sShowScrutinyReportTab=yes&sHideShowTab=No")
+        Assert.Equal("FIR", b.ValueOf("fpDCRRemark_r0c6"))
+        Assert.Null(b.ValueOf("ifrmFlow", "src"))
+        b.Get("CommonDetails.aspx?iID=81&ProposalID=0")
+        Assert.Equal("No User Remarks", b.TextOf("lblRemarks"))
+        Assert.Equal("No Rejection Remarks", b.TextOf("lblRRemarks"))
+    End Sub
 End Class

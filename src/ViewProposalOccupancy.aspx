@@ -1,0 +1,144 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="BPAMSViewOccupancySub.aspx.vb" Inherits="BPAMS.Common.ViewProposalOccupancy" %>
+<%@ Register TagPrefix="uc" TagName="header" Src="header.ascx" %>
+<%@ Register TagPrefix="uc" TagName="footer" Src="footer.ascx" %>
+<%@ Register TagPrefix="uc" TagName="DocumentChecklist" Src="DocumentChecklist.ascx" %>
+<html>
+<head runat="server"><title>View Occupancy</title>
+<script type="text/javascript">
+function postTo(sTarget) { __doPostBack(sTarget, ''); return false; }
+function Download(iRow) { document.getElementById('hidFileNo').value = iRow; return postTo('<%= Attached.UniqueID %>'); }
+function DocDownload(iAttachId, el) {
+    var oLists = { DocumentChecklistMandatory: 1, DocumentChecklistOptional: 2, DocumentChecklistAll: 3 };
+    el = el || (window.event && window.event.srcElement);
+    while (el && !oLists[el.id]) el = el.parentNode;
+    document.getElementById('hidDocAttachRowID').value = iAttachId;
+    document.getElementById('hidFindDocIsMorO').value = el ? oLists[el.id] : 3;
+    return postTo('<%= DocAttachedxyz.UniqueID %>');
+}
+function DocAttach(iDocumentId) { window.open('AttachOtherFiles.aspx?iProposalID=' + document.getElementById('hidProposalID').value + '&iDocumentID=' + iDocumentId); return false; }
+function ConfirmFile() { document.getElementById('hidDate').value = document.getElementById('txtProposalRecDate').value; return postTo('<%= btnConfirm.UniqueID %>'); }
+function SaveDocuments() { return postTo('<%= Save.UniqueID %>'); }
+function SaveDrawings() { return postTo('<%= btnSaveDwg.UniqueID %>'); }
+function Reports(sFolder) { window.open('UploadedFiles/Proposal/' + document.getElementById('hidPath').value + '/Report/' + sFolder); }
+function ShowDetails(iChallanId, iProposalId) { window.open('Challan.aspx?iChallanID=' + iChallanId + '&iID=' + iProposalId); }
+function ShowReceiptDetails(iChallanId, iProposalId) { window.open('PaymentRecipt.aspx?ChallanID=' + iChallanId); }
+function clkClose() { window.close(); }
+</script>
+</head>
+<body>
+<form id="frmView" runat="server">
+<uc:header ID="header1" runat="server" />
+<radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
+<table width="100%">
+<tr><td id="tdblack" runat="server">
+  <ralnetec:ToolBar ID="seTbGeneral" runat="server">
+    <ralnetec:ButtonItem ID="btnBack" runat="server" Text="Close" Icons="Close.gif" OnClickCall="javascript:clkClose()" />
+  </ralnetec:ToolBar>
+</td></tr>
+<tr><td id="tdblack1" runat="server"><iframe id="IfrmToolBarClient" runat="server" width="100%" height="30" frameborder="0"></iframe></td></tr>
+<tr><td><asp:Label ID="lblerror" runat="server" ForeColor="Red" /></td></tr>
+<tr><td><iframe id="IfBasic" runat="server" width="100%" height="60" frameborder="0"></iframe></td></tr>
+<tr id="RdStrip1" runat="server"><td>
+  <radA:RadTabStrip ID="RadTabStrip1" runat="server" MultiPageID="RadMultiPage1"><Tabs>
+    <radA:Tab ID="Tab3" runat="server" Text="Proposal Details" PageViewID="PageViewMRTP" />
+    <radA:Tab runat="server" Text="Drawings" PageViewID="PageViewDrawings" />
+    <radA:Tab ID="Tab4" runat="server" Text="Documents" PageViewID="PageViewDocuments" />
+    <radA:Tab runat="server" Text="Plot Details" PageViewID="PageViewDeneral" />
+    <radA:Tab runat="server" Text="Extract" PageViewID="PageViewAreaDetails" />
+    <radA:Tab runat="server" Text="Building Details" PageViewID="PageViewBuilding" />
+    <radA:Tab runat="server" Text="NOC" PageViewID="PageViewNoc" />
+    <radA:Tab ID="Tab1" runat="server" Text="Proposal Flow" PageViewID="PageViewFlow" />
+    <radA:Tab ID="Tab5" runat="server" Text="Payment Details" PageViewID="PageViewPayment" />
+  </Tabs></radA:RadTabStrip>
+</td></tr>
+</table>
+<radA:RadMultiPage ID="RadMultiPage1" runat="server">
+  <radA:PageView ID="PageViewMRTP" runat="server">
+    <iframe id="IframeProposalInformation" runat="server" width="100%" height="500" frameborder="0"></iframe>
+  </radA:PageView>
+  <radA:PageView ID="PageViewDrawings" runat="server">
+    <input type="button" id="btnSaveAttachDwg" runat="server" value="Save Drawings" onclick="SaveDrawings()" />
+    <iframe id="ifrmAttachment" runat="server" width="100%" height="300" frameborder="0"></iframe>
+    <table id="tabAutoDcrFile" runat="server" width="100%"><tr><td>
+      <FarPoint:FpSpread ID="fpAttachment" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="10" /></Sheets></FarPoint:FpSpread>
+    </td></tr></table>
+  </radA:PageView>
+  <radA:PageView ID="PageViewDocuments" runat="server">
+    <table id="Table4" runat="server" width="100%">
+      <tr id="trHeader" runat="server"><td colspan="7">Documents</td></tr>
+      <tr>
+        <td id="trFileRecChkBox" runat="server"><asp:Label ID="lblHeadText" runat="server" Text="Documents received" /></td>
+        <td id="tdrblFileReceived" runat="server">
+          <asp:RadioButtonList ID="rblFileReceived" runat="server" RepeatDirection="Horizontal"><asp:ListItem Value="1">Yes</asp:ListItem><asp:ListItem Value="0" Selected="True">No</asp:ListItem></asp:RadioButtonList>
+          <asp:Label ID="lblDate" runat="server" />
+        </td>
+        <td id="tdReceivedOn" runat="server">Received on</td>
+        <td id="tdReceivedOn1" runat="server">:</td>
+        <td id="tdReceivedOn3" runat="server"><asp:TextBox ID="txtProposalRecDate" runat="server" /><img id="imgSelectDate" runat="server" alt="" src="images/icons/calendar.gif" /><img id="imgCancelDate" runat="server" alt="" src="images/icons/calender1.gif" /></td>
+        <td id="tdReceivedOn2" runat="server"><input type="button" id="btnConfirmFile" runat="server" value="Confirm" onclick="ConfirmFile()" /></td>
+      </tr>
+      <tr><td id="tdBtnSubmit" runat="server" colspan="7">
+        <img id="btnSave" runat="server" src="images/icons/save.gif" alt="Save" onclick="SaveDocuments()" />
+        <input type="button" id="btnSave1" runat="server" value="Save Documents" onclick="SaveDocuments()" />
+      </td></tr>
+    </table>
+    <asp:Panel ID="pnlManDoc" runat="server"><uc:DocumentChecklist ID="DocumentChecklistMandatory" runat="server" DocumentType="1" ListLabel="Mandatory Documents" /></asp:Panel>
+    <asp:Panel ID="pnlOptDoc" runat="server"><uc:DocumentChecklist ID="DocumentChecklistOptional" runat="server" DocumentType="2" ListLabel="Optional Documents" /></asp:Panel>
+    <asp:Panel ID="pnlAllDoc" runat="server" Visible="false"><uc:DocumentChecklist ID="DocumentChecklistAll" runat="server" DocumentType="0" ListLabel="All Documents" /></asp:Panel>
+  </radA:PageView>
+  <radA:PageView ID="PageViewFlow" runat="server">
+    <iframe id="ifrmFlow" runat="server" width="100%" height="300" frameborder="0"></iframe>
+    <table id="tabHRemarks" runat="server" width="100%"><tr><td id="cellHRemarks" runat="server">User Remarks</td></tr></table>
+    <table id="tabRemarks" runat="server" width="100%"><tr><td>User Remarks <asp:Label ID="lblRemarks" runat="server" /></td></tr><tr><td id="tdfpsUserRemarks" runat="server"><FarPoint:FpSpread ID="fpsUserRemarks" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="9" /></Sheets></FarPoint:FpSpread></td></tr></table>
+    <table width="100%"><tr id="tr_Head" runat="server"><td>
+    <table id="tabHRRemarks" runat="server" width="100%"><tr><td id="cellHRRemarks" runat="server">Rejection Remarks</td></tr></table>
+    <table width="100%"><tr><td>Rejection Remarks <asp:Label ID="lblRRemarks" runat="server" /></td></tr><tr><td id="tdFpRejectionRemarks" runat="server"><FarPoint:FpSpread ID="FpRejectionRemarks" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="8" /></Sheets></FarPoint:FpSpread></td></tr></table>
+    </td></tr><tr id="tr6" runat="server"><td></td></tr></table>
+  </radA:PageView>
+  <radA:PageView ID="PageViewPayment" runat="server">
+    <FarPoint:FpSpread ID="fpChallanInformation" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets></FarPoint:FpSpread>
+  </radA:PageView>
+  <radA:PageView ID="PageViewBuilding" runat="server">
+    <iframe id="IframeBuilding" runat="server" width="100%" height="400" frameborder="0"></iframe>
+  </radA:PageView>
+  <radA:PageView ID="PageViewDeneral" runat="server">
+    <iframe id="IframePlot" runat="server" width="100%" height="500" frameborder="0"></iframe>
+  </radA:PageView>
+  <radA:PageView ID="PageViewAreaDetails" runat="server">
+    <iframe id="IframeExtract" runat="server" width="100%" height="500" frameborder="0"></iframe>
+  </radA:PageView>
+  <radA:PageView ID="PageViewNoc" runat="server">
+    <iframe id="IframeNoc" runat="server" width="100%" height="500" frameborder="0"></iframe>
+  </radA:PageView>
+</radA:RadMultiPage>
+<div style="display:none">
+  <asp:HiddenField ID="hidFileNotReceived" runat="server" />
+  <asp:HiddenField ID="hidProposalDate" runat="server" />
+  <asp:HiddenField ID="hidTodaydate" runat="server" />
+  <asp:HiddenField ID="hidDate" runat="server" />
+  <asp:HiddenField ID="hidCaseType" runat="server" />
+  <asp:HiddenField ID="hidDocumentState" runat="server" />
+  <asp:TextBox ID="hidDocAttachRowID" runat="server" />
+  <asp:TextBox ID="hidProposalID" runat="server" />
+  <asp:TextBox ID="hidFindDocIsMorO" runat="server" />
+  <asp:LinkButton ID="DocAttachedxyz" runat="server" />
+  <asp:TextBox ID="hidPath" runat="server" />
+  <asp:TextBox ID="hidAttachedCnt" runat="server" />
+  <asp:TextBox ID="hidFileNo" runat="server" />
+  <asp:LinkButton ID="Attached" runat="server" />
+  <asp:LinkButton ID="btnConfirm" runat="server" />
+  <asp:LinkButton ID="Save" runat="server" />
+  <asp:LinkButton ID="btnSaveDwg" runat="server" />
+  <asp:TextBox ID="hidAllName" runat="server" />
+  <asp:TextBox ID="hidOrgShortName" runat="server" />
+  <asp:TextBox ID="hidAllPath" runat="server" />
+  <asp:HiddenField ID="hidAttachId" runat="server" />
+  <asp:HiddenField ID="hidColor" runat="server" />
+  <asp:HiddenField ID="hidLegal" runat="server" />
+  <asp:HiddenField ID="hidiMsgSubID" runat="server" />
+  <asp:HiddenField ID="hidDesignatinID" runat="server" />
+</div>
+<uc:footer ID="Footer1" runat="server" />
+</form>
+</body>
+</html>
