@@ -956,7 +956,7 @@ Partial Public Class ViewProposalOccupancy
             objMsgDoc.MessageManagementChanged = True
             objMsgDoc.Update()
             Dim objmsgs As New CSMsgFLow.Message
-            objmsgs.CurrentDesignationID = iDesignationID
+            objmsgs.CurrentDesignationID = Config_Session.SessionValue(Config_Session.enConfigKeys.iDesignationID)
             objmsgs.UpdateCurrentDesignationID(objHistory.DocId)
             objmsgs = Nothing
             objMsgDoc.MsgSrcClsId = VFlow.ClassCodes.MsgDocument

@@ -844,7 +844,7 @@ Partial Class ViewProposalCCExtension
             End With
 
             Dim iMessage As New Message
-            iMessage.CurrentDesignationID = iDesignationID
+            iMessage.CurrentDesignationID = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.Designation)
             iMessage.UpdateCurrentDesignationID(CLng(objProposal.DocId))
             iMessage = Nothing
 

@@ -833,7 +833,7 @@ Public Class ViewProposalPlinth
 
 
             With New Message
-                .CurrentDesignationID = Me.iDesignationID
+                .CurrentDesignationID = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.iLoginDesignationId)
                 .UpdateCurrentDesignationID(objProjectDetails.DocId)
             End With
             objMsgDocument.MsgSrcClsId = 5

@@ -841,7 +841,7 @@ Public Class ViewProposalProgress
                 .Update()
             End With
             Dim objMessage As New CSMsgFLow.Message
-            objMessage.CurrentDesignationID = iDesignationID
+            objMessage.CurrentDesignationID = CInt(Config_Session.SessionValue(Config_Session.enConfigKeys.DesignationID))
             objMessage.UpdateCurrentDesignationID(objBpamsProjecDetail.DocId)
             objMessage = Nothing
             objMsgDocument.MsgSrcClsId = CSWorkFlow.VMessage.MsgSrcCls.Role

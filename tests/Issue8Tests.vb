@@ -183,6 +183,8 @@ Public Class Issue8Tests
         a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnSaveDwg"},
             {"hidAllName", "plan" & iId & ".dwg$$$elev" & iId & ".dwg"}, {"hidAllPath", "\Doc\DocDepo\plan" & iId & ".dwg$$$\Doc\DocDepo\elev" & iId & ".dwg"}, {"hidAttachId", "0$$$0"}})
         Assert.Equal("", a.TextOf("lblerror"))
+        ' The message is now with the architect's designation.
+        Assert.Equal("1", oSite.Query("SELECT CurrentDesignationID FROM Message WHERE MsgId = " & iId))
         Assert.Equal("plan" & iId & ".dwg,1|elev" & iId & ".dwg,1", oSite.Query("SELECT group_concat(AttachedFileName || ',' || AttachedBy, '|') FROM (SELECT * FROM Attachment WHERE MsgId = " & iId & " ORDER BY AttachID)"))
         Dim o As New Browser(oSite)
         o.Login("bi")
