@@ -223,4 +223,28 @@ Public Class Issue8Tests
         Assert.Equal("No User Remarks", b.TextOf("lblRemarks"))
         Assert.Equal("No Rejection Remarks", b.TextOf("lblRRemarks"))
     End Sub
+
+    <Fact>
+    Public Sub OpeningTheFileClaimsItsFlowExceptInOutwardMode()
+        NewProposal(79)
+        oSite.Query("INSERT INTO VMsgFlow (FlowId, MsgId, InwardDate, FlowStatus) VALUES (7901, 79, '2024-03-06', 0);" &
+                    "INSERT INTO VMsgFlowTarget (FlowId, TargetId, ResponderActive) VALUES (7901, 9, 1);")
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        ' Mode 2 is the outward mode (OutwardMode unset): the flow is left as it is.
+        b.Get("ViewProposal.aspx?iID=79&mode=2&FlowId=7901")
+        Assert.Equal("0|1", oSite.Query("SELECT f.FlowStatus, t.ResponderActive FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.FlowId = 7901"))
+        b.Get("ViewProposal.aspx?iID=79&mode=1&FlowId=7901")
+        Assert.Equal("7|2", oSite.Query("SELECT f.FlowStatus, t.ResponderActive FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.FlowId = 7901"))
+    End Sub
+
+    <Fact>
+    Public Sub PlotDetailsRefreshReloadsThePlotFrame()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get(NewProposal(78))
+        Assert.Contains("iProposalId=78&amp;iVal=3&amp;iParentProposalId=0", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "PlotDetailsRefesh"}})
+        Assert.Contains("PlotDetails.aspx?iProposalId=78&iVal=0&iParentProposalId=0", b.ValueOf("IframePlot", "src"))
+    End Sub
 End Class
