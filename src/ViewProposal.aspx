@@ -17,7 +17,7 @@ function DocDownload(iAttachId, el) {
     document.getElementById('hidFindDocIsMorO').value = el ? oLists[el.id] : 3;
     return postTo('<%= DocAttachedxyz.UniqueID %>');
 }
-function DocAttach(iDocumentId) { window.open('AttachOtherFiles.aspx?iProposalID=' + document.getElementById('hidProposalID').value + '&iDocumentID=' + iDocumentId); return false; }
+function DocAttach(iDocumentId) { window.open('AttachOtherFiles.aspx?iProposalID=' + document.getElementById('hidProposalID').value + '&iMsgId=' + document.getElementById('hidMsgID').value + '&iDocumentID=' + iDocumentId); return false; }
 function ConfirmFile() { document.getElementById('hidDate').value = document.getElementById('txtProposalRecDate').value; return postTo('<%= btnConfirm.UniqueID %>'); }
 function SaveDocuments() { return postTo('<%= Save.UniqueID %>'); }
 function SaveDrawings() { return postTo('<%= btnSaveDwg.UniqueID %>'); }

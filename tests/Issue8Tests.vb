@@ -154,7 +154,7 @@ Public Class Issue8Tests
 
     <Theory>
     <InlineData("ViewProposalCCExtension.aspx", 86)>
-    <InlineData("ViewProposalPlinth.aspx", 87)>
+    <InlineData("ViewProposalCC.aspx", 87)>
     <InlineData("ViewProposalProgress.aspx", 88)>
     <InlineData("ViewProposalOccupancy.aspx", 89)>
     Public Sub FollowOnApplicationViewReceivesSavesReattachesAndDownloads(ByVal sPage As String, ByVal iId As Integer)
