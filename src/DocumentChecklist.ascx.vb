@@ -211,14 +211,14 @@ Partial Public Class DocumentChecklist
         dtDocuments = Nothing
     End Sub
 
-    ''' <summary>Saves the attached and verified ticks posted for each document of the list.</summary>
+    ''' <summary>Saves the attached and verified ticks posted for each document of the list (a hidden or disabled column keeps its stored ticks).</summary>
     Public Sub saveDocumentList()
         If ProposalId <= 0 Then Exit Sub
         Dim objMaster As New NT_DocumentMaster
         For Each dr As DataRow In Documents().Rows
             Dim sID As String = CStr(dr("DocumentID"))
-            Dim iAttached As Integer = If(IsColumnEnabled(0), If(Request.Form(InputName("a", sID)) Is Nothing, 0, 1), CInt(dr("AttachedFlag")))
-            Dim iVerified As Integer = If(IsColumnEnabled(4), If(Request.Form(InputName("v", sID)) Is Nothing, 0, 1), CInt(dr("VerifiedFlag")))
+            Dim iAttached As Integer = If(IsColumnEnabled(0) AndAlso IsColumnVisible(0), If(Request.Form(InputName("a", sID)) Is Nothing, 0, 1), CInt(dr("AttachedFlag")))
+            Dim iVerified As Integer = If(IsColumnEnabled(4) AndAlso IsColumnVisible(4), If(Request.Form(InputName("v", sID)) Is Nothing, 0, 1), CInt(dr("VerifiedFlag")))
             objMaster.SaveDocmentCheckList(ProposalId, dr("DocumentID"), iAttached, iVerified, dr("PageNo"), Casetype, dr("ValidateFlag"), Val(DeptID), dr("PageToNo"))
         Next
         ChangeDocument()

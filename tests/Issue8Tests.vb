@@ -47,7 +47,7 @@ Public Class Issue8Tests
     End Sub
 
     <Fact>
-    Public Sub ArchitectTicksTheChecklistAndTheClerkSeesTheTicks()
+    Public Sub ArchitectTicksTheChecklistThatTheClerkVerifies()
         Dim sUrl = NewProposal(82)
         Dim b As New Browser(oSite)
         b.Login("arch")
@@ -61,9 +61,18 @@ Public Class Issue8Tests
         o.Get(sUrl)
         Assert.Matches("name=""DocumentChecklistMandatory\$a1"" checked=""checked"" disabled=""disabled""", o.Html)
         Assert.Matches("name=""DocumentChecklistMandatory\$a2"" disabled=""disabled""", o.Html)
-        ' The clerk verifies documents.
+        ' The clerk verifies documents, once the hard copies are received, in the verified column he is shown.
         Assert.Equal("2", o.ValueOf("hidDocumentState"))
         Assert.Equal("Verify Documents", o.ValueOf("btnSave1"))
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus) VALUES (82, 82, 1)")
+        o.Get(sUrl & "&sDocVisibleColumn=0,1,2,4")
+        o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Save"}, {"DocumentChecklistMandatory$v1", "on"}})
+        Assert.Equal("Documents Updated!", o.TextOf("lblerror"))
+        Assert.Equal("1,1,1|2,0,0|3,0,0|4,1,0", oSite.Query("SELECT group_concat(DocumentID || ',' || AttachedFlag || ',' || VerifiedFlag, '|') FROM (SELECT * FROM NT_DocumentChecklist WHERE ProposalID = 82 ORDER BY DocumentID)"))
+        ' Saved without the verified column, the ticks stay.
+        o.Get(sUrl)
+        o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Save"}})
+        Assert.Equal("1,1,1|2,0,0|3,0,0|4,1,0", oSite.Query("SELECT group_concat(DocumentID || ',' || AttachedFlag || ',' || VerifiedFlag, '|') FROM (SELECT * FROM NT_DocumentChecklist WHERE ProposalID = 82 ORDER BY DocumentID)"))
     End Sub
 
     <Fact>
