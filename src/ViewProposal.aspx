@@ -22,9 +22,9 @@ function ConfirmFile() { document.getElementById('hidDate').value = document.get
 function SaveDocuments() { return postTo('<%= Save.UniqueID %>'); }
 function SaveDrawings() { return postTo('<%= btnSaveDwg.UniqueID %>'); }
 function Reports(sFolder) { window.open('UploadedFiles/Proposal/' + document.getElementById('hidPath').value + '/Report/' + sFolder); }
-function ShowDetails(iChallanId, iProposalId) { window.open(document.getElementById('hidDemandNotePath').value + '?iChallanID=' + iChallanId + '&iProposalID=' + iProposalId); }
+function ShowDetails(iChallanId, iProposalId) { var s = document.getElementById('hidDemandNotePath').value; window.open(s ? s + '?iChallanID=' + iChallanId + '&iProposalID=' + iProposalId : 'Challan.aspx?iChallanID=' + iChallanId + '&iID=' + iProposalId); }
 function ShowDetailsUsingFrx(iChallanId, iProposalId, iType) { window.open(document.getElementById('hidDemandNoteFrxPath').value + '?iChallanID=' + iChallanId + '&iProposalID=' + iProposalId + '&iChallanType=' + iType); }
-function ShowReceiptDetails(iChallanId, iProposalId) { window.open(document.getElementById('hidRecieptPath').value + '?iChallanID=' + iChallanId + '&iProposalID=' + iProposalId); }
+function ShowReceiptDetails(iChallanId, iProposalId) { var s = document.getElementById('hidRecieptPath').value; window.open(s ? s + '?iChallanID=' + iChallanId + '&iProposalID=' + iProposalId : 'PaymentRecipt.aspx?ChallanID=' + iChallanId + '&iID=' + iProposalId); }
 function SiteInspection() { window.open(document.getElementById('hidSiteReportPath').value); }
 function AddDocument() { window.open(document.getElementById('hidAddDocPath').value); }
 function clkBack() { history.back(); }

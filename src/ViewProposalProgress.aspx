@@ -21,7 +21,7 @@ function SaveDocuments() { return postTo('<%= Save.UniqueID %>'); }
 function SaveDrawings() { return postTo('<%= btnSaveDwg.UniqueID %>'); }
 function Reports(sFolder) { window.open('UploadedFiles/Proposal/' + document.getElementById('hidPath').value + '/Report/' + sFolder); }
 function ShowDetails(iChallanId, iProposalId) { window.open('Challan.aspx?iChallanID=' + iChallanId + '&iID=' + iProposalId); }
-function ShowReceiptDetails(iChallanId, iProposalId) { window.open('PaymentRecipt.aspx?ChallanID=' + iChallanId); }
+function ShowReceiptDetails(iChallanId, iProposalId) { window.open('PaymentRecipt.aspx?ChallanID=' + iChallanId + '&iID=' + iProposalId); }
 function clkClose() { window.close(); }
 </script>
 </head>
