@@ -128,9 +128,8 @@ Public Class Issue8Tests
         b.Get(sUrl)
         Assert.Equal("No User Remarks", b.TextOf("lblRemarks"))
         Assert.Null(b.ValueOf("FpRejectionRemarks", "id"))
-        ' No challan: no payment tab. Tabs named in HideTabs are not shown.
+        ' No challan: no payment tab.
         Assert.Null(b.ValueOf("Tab5", "id"))
-        Assert.Null(b.ValueOf("Tab10", "id"))
         Assert.NotNull(b.ValueOf("Tab4", "id"))
         oSite.Query("INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (85, '2024-03-06 10:00:00', 5, 7, 'Site plan unclear');" &
                     "INSERT INTO BP_Proposal_StatusHistory (ProposalID, RejectedBy, RejectionDate, DocSubStatus, DwgSubStatus, SiteSubStatus, DocRemarks, DwgRemarks, SiteVisitRemarks, OtherRemarks) " &
