@@ -841,7 +841,7 @@ Public Class ViewProposalProgress
                 .Update()
             End With
             Dim objMessage As New CSMsgFLow.Message
-            objMessage.CurrentDesignationID = iDesignationID
+            objMessage.CurrentDesignationID = CInt(Config_Session.SessionValue(Config_Session.enConfigKeys.DesignationID))
             objMessage.UpdateCurrentDesignationID(objBpamsProjecDetail.DocId)
             objMessage = Nothing
             objMsgDocument.MsgSrcClsId = CSWorkFlow.VMessage.MsgSrcCls.Role
@@ -870,9 +870,10 @@ Public Class ViewProposalProgress
                 For i = 0 To strActualFileName.Length - 1
                     If strActualFileName(i).ToString.Length > 2 And strFilePath(i).ToString.Length > 2 Then
                         If strAttachId(i).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = strActualFileName(i)
                             objAttachment.Attachment = strFilePath(i)
-                            objAttachment.AttachedBy = CLng(Config_Session.SessionValue(Config_Session.enConfigKeys.UserName))
+                            objAttachment.AttachedBy = CLng(Config_Session.SessionValue(Config_Session.enConfigKeys.UserId))
                             objAttachment.AttachedOn = Now()
                             Dim objFile As New System.IO.FileInfo(strActualFileName(i))
                             objAttachment.Extension = objFile.Extension
