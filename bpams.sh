@@ -17,6 +17,12 @@ start() {
     local run=$ROOT/.run/$port fport=$((port + 1000))
     mkdir -p "$data/UploadedFiles" "$run/tmp"
     data=$(cd "$data" && pwd)
+    # A missing database is made from App_Data's Schema.sql, the other Schema*.sql, Seed.sql and the
+    # other Seed*.sql, in that order (the order the libraries use when they make it themselves).
+    if [ ! -f "$data/bpams.db" ]; then
+        (cd "$SRC/App_Data" && cat Schema.sql $(ls Schema?*.sql | LC_ALL=C sort) Seed.sql $(ls Seed?*.sql | LC_ALL=C sort)) \
+            | sqlite3 "$data/bpams.db"
+    fi
     stop "$port" >/dev/null 2>&1 || true
     cat > "$run/nginx.conf" <<CONF
 worker_processes 1;
@@ -70,7 +76,7 @@ stop() {
 case "${1:-}" in
     install)
         apt-get update
-        DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light curl ;;
+        DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light curl sqlite3 ;;
     build) build ;;
     test) build && dotnet test "$ROOT/tests/BPAMS.Tests.vbproj" -nologo ;;
     start) shift; build && start "$@" ;;

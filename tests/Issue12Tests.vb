@@ -3,8 +3,8 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
 ''' <summary>Buildings and floors of a proposal (the demo proposal 1, whose plot is seeded).</summary>
-<Collection("Site")>
 Public Class Issue12Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

@@ -2,8 +2,8 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Sanction details of the demo proposal 1 (its scrutiny's plot, building Wing A, its use, floors and a flat are seeded).</summary>
-<Collection("Site")>
 Public Class Issue18Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

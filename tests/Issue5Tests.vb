@@ -1,8 +1,8 @@
 Imports System.IO
 
 ''' <summary>The logged-in shell: the inbox, the messages of an expert, the architect console, the date picker.</summary>
-<Collection("Site")>
 Public Class Issue5Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

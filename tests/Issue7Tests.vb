@@ -3,8 +3,8 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Proposal listing and search: ListProposal, AllProposals, the TreeGrid lists and the citizen search.</summary>
-<Collection("Site")>
 Public Class Issue7Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)
@@ -226,7 +226,7 @@ Public Class Issue7Tests
         b.Html = sPage
         b.Url = "CitizenSearch.aspx"
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7181"}, {"hidType", "1"}})
-        Assert.Contains("clkDownload(1,'http://127.0.0.1:" & Site.Port & "/UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF')", b.Html)
+        Assert.Contains("clkDownload(1,'http://127.0.0.1:" & oSite.Port & "/UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF')", b.Html)
         Assert.Equal("", b.TextOf("lblErr"))
         Assert.Equal("sanction", b.Get("UploadedFiles//Proposal/I7_7181/Certificates//TMP_7181.PDF"))
         ' The drawing link asks the manager for the approved drawing's PDF.

@@ -1,8 +1,8 @@
 Imports System.IO
 
 ''' <summary>Issue 8: viewing a proposal (ViewProposal and the views of the follow-on applications, CommonDetails).</summary>
-<Collection("Site")>
 Public Class Issue8Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

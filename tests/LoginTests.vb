@@ -1,5 +1,5 @@
-<Collection("Site")>
 Public Class LoginTests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

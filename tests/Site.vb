@@ -4,12 +4,15 @@ Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
-''' <summary>Starts the site once for all tests, on its own port with a fresh database and upload folder.</summary>
+''' <summary>Starts the site for a test class, on its own port with a fresh database and upload folder.</summary>
 Public Class Site
     Implements IDisposable
 
     ''' <summary>The site's port: BPAMS_TEST_PORT, else 18080.</summary>
-    Public Shared ReadOnly Port As Integer = CInt(If(Environment.GetEnvironmentVariable("BPAMS_TEST_PORT"), "18080"))
+    Public Shared ReadOnly FirstPort As Integer = CInt(If(Environment.GetEnvironmentVariable("BPAMS_TEST_PORT"), "18080"))
+    Private Shared iStarted As Integer
+    ''' <summary>This site's port: each test class starts its own site, one after another, from FirstPort on.</summary>
+    Public ReadOnly Property Port As Integer = FirstPort + Threading.Interlocked.Increment(iStarted) - 1
     Public ReadOnly Property BaseUrl As String = "http://127.0.0.1:" & Port & "/"
     Public ReadOnly Property DataFolder As String = Path.Combine(Path.GetTempPath(), "bpams-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly sScript As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../bpams.sh"))
