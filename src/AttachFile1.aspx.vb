@@ -77,7 +77,7 @@ Partial Public Class AttachFile1
 
 
             strOrgShortName = Config_Session.SessionValue(Config_Session.enConfigKeys.ORG_Short_Name)
-            hidAttachPagePath.Value = "../../BPAMS.Common/CommonPages/CommonAttachmentFiles.aspx?ival=" & iVal
+            hidAttachPagePath.Value = "CommonAttachmentFiles.aspx?ival=" & iVal
 
             lblShowtext.Visible = False
             If strOrgShortName = "ZALNEBEX" Then

@@ -103,7 +103,7 @@ Partial Class AttachFile_Grid
         seConfigBPAMS.Web.Config.IniPage(Me.Page, "")
         If Not IsPostBack Then
             strOrgShortName = seConfigBPAMS.Config_Session.SessionValue(Config_Session.enConfigKeys.OrgShortName)
-            hidAttachPagePath.Value = "../../BPAMS.Common/CommonPages/CommonAttachmentFiles.aspx?ival=" & Me.iVal
+            hidAttachPagePath.Value = "CommonAttachmentFiles.aspx?ival=" & Me.iVal
             hidMessageID.Value = MessageID
             hidResubmit.Value = iResubmit
             hidDisable.Value = bDisable

@@ -110,7 +110,7 @@ Partial Public Class AttachOtherFiles
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Config.IniPage(Page, "")
         If Not IsPostBack Then
-            hidAttachPagePath.Value = "../../BPAMS.Common/CommonPages/CommonAttachmentFiles.aspx?ival=" & iVal
+            hidAttachPagePath.Value = "CommonAttachmentFiles.aspx?ival=" & iVal
             HidPersonId.Value = Config_Session.SessionValue(Config_Session.enConfigKeys.LoggedInUserID)
             hidDocumentId.Value = iDocumentId
             hidIsRemovedRequired.Value = IsRemoveRequired

@@ -103,7 +103,7 @@ Partial Public Class TG_Athmt
         Dim msg = New CSMsgFLow.Message
         If Not IsPostBack Then
             strOrgShortName = CType(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.OrgShortName), String)
-            hidAttachPagePath.Value = "../../BPAMS.Common/CommonPages/CommonAttachmentFiles.aspx?ival=" + CType(iVal, String)
+            hidAttachPagePath.Value = "CommonAttachmentFiles.aspx?ival=" + CType(iVal, String)
             hidMessageID.Value = CType(MessageID, String)
             hidResubmit.Value = CType(iResubmit, String)
             hidDisable.Value = bDisable

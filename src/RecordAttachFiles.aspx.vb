@@ -229,7 +229,7 @@ Public Class RecordAttachFiles
 
         If Not IsPostBack Then
             'assign the attachment page path
-            hidAttachPagePath.Value = "../../BPAMS.Common/CommonPages/CommonAttachmentFiles.aspx?ival=" & iVal
+            hidAttachPagePath.Value = "CommonAttachmentFiles.aspx?ival=" & iVal
 
             'assign attachment flag value 
             hidDocCheckFlag.Value = sAttachedOrg

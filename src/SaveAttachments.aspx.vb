@@ -32,7 +32,7 @@ Public Class SaveAttachments
             If CDbl(AuthorityId) > 0 Then
                 If AuthorityId = Config_Session.SessionValue(Config_Session.enConfigKeys.UserId) Then
                     If sAttachGridUrl = "1" Then
-                        sAttachUrl = "../CommonPages/AttachFile_Grid.aspx?iVal=6&iMessageId=" & MessageId & _
+                        sAttachUrl = "AttachFile_Grid.aspx?iVal=6&iMessageId=" & MessageId & _
                         "&iAttachCount=1&sType=NoteSheet&sRecordType=5&sRecordSubType=" & iSubCategory & "&iCondID=" & iCondID & "&bDisable=false"
                     Else
                         sAttachUrl = "../CommonPages/AttachFile.aspx?iMessageId=" & MessageId & _
@@ -44,7 +44,7 @@ Public Class SaveAttachments
                     tr1.Visible = False
                     tr2.Visible = False
                     If sAttachGridUrl = "1" Then
-                        sAttachUrl = "../CommonPages/AttachFile_Grid.aspx?iVal=6&iMessageId=" & MessageId & _
+                        sAttachUrl = "AttachFile_Grid.aspx?iVal=6&iMessageId=" & MessageId & _
                         "&iAttachCount=1&sType=NoteSheet&sRecordType=5&sRecordSubType=" & iSubCategory & "&iCondID=" & iCondID & "&bDisable=true"
                     Else
                         sAttachUrl = "../CommonPages/AttachFile.aspx?iMessageId=" & MessageId & _

@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../AttachFile.asmx.vb" Class="BPAMS.Common.AttachFile" %>
