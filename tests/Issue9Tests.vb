@@ -1,0 +1,143 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports System.Text.RegularExpressions
+
+<Collection("Site")>
+Public Class Issue9Tests
+    Private ReadOnly oSite As Site
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    ''' <summary>Uploads a file through the upload popup (as opened by the attachment panels) and returns
+    ''' the name##path it hands to the opener's function.</summary>
+    Private Shared Function Upload(ByVal b As Browser, ByVal iVal As Integer, ByVal sName As String, ByVal sContent As String) As String
+        b.Get("CommonAttachmentFiles.aspx?ival=" & iVal & "&Modal=1&sBackFuntion=SetAttachment")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", sName, Encoding.ASCII.GetBytes(sContent))
+        Dim m = Regex.Match(b.Html, "'SetAttachment'\.split\('\.'\),'([^']*)'")
+        Assert.True(m.Success, b.Html)
+        Return m.Groups(1).Value.Replace("\\", "\")
+    End Function
+
+    Private Shared Function Unescape(ByVal sXml As String) As String
+        Return WebUtility.HtmlDecode(sXml)
+    End Function
+
+    <Fact>
+    Public Sub UploadPopupSavesUnderTheUploadFolderAndHandsNameAndPathBack()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("CommonAttachmentFiles.aspx?ival=6&Modal=1&sBackFuntion=SetAttachment")
+        Assert.Equal("Please Attach only .PDF files", b.TextOf("lblError"))
+        Dim sBack = Upload(b, 6, "plan.pdf", "%PDF-1.4 plan")
+        Dim sParts = sBack.Split({"##"}, StringSplitOptions.None)
+        Assert.Equal("plan.pdf", sParts(0))
+        Assert.StartsWith("\Doc\DocDepo\", sParts(1))
+        Dim sFile = Path.Combine(oSite.DataFolder, "UploadedFiles", sParts(1).TrimStart("\"c).Replace("\", "/"))
+        Assert.Equal("%PDF-1.4 plan", File.ReadAllText(sFile))
+    End Sub
+
+    <Fact>
+    Public Sub UploadPopupRefusesAnotherExtension()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("CommonAttachmentFiles.aspx?ival=6&Modal=1&sBackFuntion=SetAttachment")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "plan.dwg", Encoding.ASCII.GetBytes("dwg"))
+        Assert.Equal(302, CInt(b.Status))
+        b.Get(b.Location.TrimStart("/"c))
+        Assert.Equal("Please Attach only .PDF files", b.TextOf("lblError"))
+        Assert.DoesNotContain(".split(", b.Html)
+        Assert.False(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo", "plan.dwg")))
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectAttachesADrawingSavesItAndTheGridListsDownloadsAndRemovesIt()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("Drawings.aspx?iMessageID=1")
+        Assert.Contains("TG_Athmt.aspx?iMessageId=1&amp;iAttachCount=1&amp;iVal=0&amp;GroupName=Architectural Drawing", b.Html)
+        ' The frame's Attach link opens the popup; its answer goes into the grid and the Attachment request.
+        Dim sBack = Upload(b, 0, "elevation.dwg", "AC1018 elevation")
+        Dim sPath = sBack.Split({"##"}, StringSplitOptions.None)(1)
+        Const sFrame As String = "TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=0&GroupName=Architectural%20Drawing"
+        b.Get(sFrame)
+        Assert.Equal("CommonAttachmentFiles.aspx?ival=0", b.ValueOf("hidAttachPagePath"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""elevation.dwg"" Path=""" & sPath & """/></B></Body></Grid>"}})
+        Dim sNames = b.ValueOf("hidAllName"), sPaths = b.ValueOf("hidAllPath")
+        Assert.Equal("elevation.dwg$$$", sNames)
+        ' The host's Save takes the frame's lists.
+        b.Get("Drawings.aspx?iMessageID=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"hidAllName", sNames}, {"hidAllPath", sPaths}, {"hidAttachId", "0$$$0"}})
+        Assert.Equal("Drawing(s) uploaded successfully.", b.TextOf("lblerr"))
+        ' The grid's service reads it back, moved into the proposal's folder.
+        b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
+            {"iResubmit", "0"}, {"sDwgType", ""}, {"sRecordType", ""}, {"sRecordSubType", ""}, {"iCondID", ""}})
+        Dim m = Regex.Match(Unescape(b.Html), "<I AttachID=""(\d+)"" AttachedFileName=""elevation.dwg"" AON=""[^""]+"" Path=""([^""]+)""")
+        Assert.True(m.Success, b.Html)
+        Dim sSaved = m.Groups(2).Value
+        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\", sSaved)
+        ' Download and remove from the frame.
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Download"}, {"hisRemove", sSaved.Replace("\", "##")}})
+        Assert.Equal("AC1018 elevation", b.Html)
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Remove"}, {"hisRemove", sSaved.Replace("\", "##")},
+            {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Attachment WHERE AttachID = " & m.Groups(1).Value))
+        Assert.False(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", sSaved.TrimStart("\"c).Replace("\", "/"))))
+    End Sub
+
+    <Fact>
+    Public Sub DownloadOfAPathOutsideTheUploadFolderIsRefused()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Download"}, {"hisRemove", "..##bpams.db"}})
+        Assert.Equal("File Does not Exist!", b.TextOf("lblError"))
+        b.Get("TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Remove"}, {"hisRemove", "..##bpams.db"}, {"hidRemoveIndex", "1"}})
+        Assert.True(File.Exists(oSite.DatabaseFile))
+    End Sub
+
+    <Fact>
+    Public Sub AddRemoveAttachmentsUploadsRemovesADrawingAndKeepsTheLast()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        ' Upload through the page's own Telerik upload: the names go back to the opener.
+        b.Get("AddRemoveAttachments.aspx?iMsgID=1&ival=2")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"Button1", "Attach"}}, "Radupload1", "ground.dwg", Encoding.ASCII.GetBytes("AC1018 ground"))
+        Assert.Contains("clkClose()", b.Html)
+        Assert.Equal("ground.dwg", b.ValueOf("hideFileName"))
+        Dim sDepo = b.ValueOf("hidFilePath").Replace("\\", "\")
+        Dim sFirst = Path.GetFileName(sDepo.Replace("\", "/"))
+        Assert.True(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo", sFirst)))
+        ' The proposal's submission keeps the drawings in its folder (office HO, new case) and lists them on the message.
+        Dim sFolder = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "HO", "NEW")
+        Directory.CreateDirectory(Path.Combine(sFolder, "Drawings"))
+        File.Copy(Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo", sFirst), Path.Combine(sFolder, sFirst))
+        File.WriteAllText(Path.Combine(sFolder, "7-first$_$first.dwg"), "AC1018 first")
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1, 'first.dwg', '\Doc\DocDepo\7-first$_$first.dwg', 1, '2024-01-15', '.dwg', 1), " &
+            "(1, 'ground.dwg', '" & sDepo & "', 1, '2024-01-16', '.dwg', 2)")
+        ' The spread lists them; removing the row of the first moves its file to Drawings and takes it off the list.
+        b.Get("AddRemoveAttachments.aspx?iMsgID=1&ival=2")
+        Dim iRow = Regex.Match(b.Html, "value=""first.dwg"" name=""fpAttachment\$r(\d+)c1""").Groups(1).Value
+        Assert.NotEqual("", iRow)
+        Assert.Equal("Demo Architect", b.ValueOf("fpAttachment_r" & iRow & "c4"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Delete"}, {"fpAttachment", iRow & ",1"}})
+        Assert.Contains("alert('The Selected File has been Removed!')", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT AttachOrder FROM Attachment WHERE AttachedFileName = 'first.dwg'"))
+        Assert.True(File.Exists(Path.Combine(sFolder, "Drawings", "7-first$_$first.dwg")))
+        Assert.False(File.Exists(Path.Combine(sFolder, "7-first$_$first.dwg")))
+        ' The last drawing stays.
+        b.Get("AddRemoveAttachments.aspx?iMsgID=1&ival=2")
+        iRow = Regex.Match(b.Html, "value=""ground.dwg"" name=""fpAttachment\$r(\d+)c1""").Groups(1).Value
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Delete"}, {"fpAttachment", iRow & ",1"}})
+        Assert.Contains("You cannot Remove All the Drawing files!", b.Html)
+        Assert.Equal("2", oSite.Query("SELECT AttachOrder FROM Attachment WHERE AttachedFileName = 'ground.dwg'"))
+        Assert.True(File.Exists(Path.Combine(sFolder, sFirst)))
+    End Sub
+End Class
