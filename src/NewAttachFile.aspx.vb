@@ -94,7 +94,7 @@ Partial Public Class NewAttachFile
             Dim spath As String = strSourcePath
             Dim dPath As String = strDestiPath
             Try
-                My.Computer.FileSystem.CopyFile(spath, dPath, UIOption.AllDialogs, UICancelOption.DoNothing)
+                My.Computer.FileSystem.CopyFile(spath, dPath)
 
             Catch ex As ArgumentException
 

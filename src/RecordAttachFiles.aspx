@@ -1,0 +1,57 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="RecordAttachFiles.aspx.vb" Inherits="BPAMS.Common.RecordAttachFiles" %>
+<html>
+<head runat="server"><title>Attachments</title>
+<script type="text/javascript">
+function fld(s) { return document.getElementById(s); }
+function clkAttach() {
+    window.open(fld('<%= hidAttachPagePath.ClientID %>').value + '&Modal=1&sBackFuntion=SetAttachment', 'Attach', 'width=500,height=250');
+}
+function SetAttachment(sValue) {
+    var a = sValue.split('##');
+    fld('<%= hidFileName.ClientID %>').value = a[0];
+    fld('<%= hidFilePath.ClientID %>').value = a[1].replace(/\\\\/g, '\\');
+    window['<%= RadAjaxManagerOther.ClientID %>'].AjaxRequest('Attachment');
+}
+function clkDownload(sPath, sVirtualPath) {
+    fld('<%= hisRemove.ClientID %>').value = sPath;
+    fld('<%= hidVirtualPath.ClientID %>').value = sVirtualPath;
+    __doPostBack('<%= Attached12.UniqueID %>', '');
+}
+function clkRemove(sPath, iRow, sVirtualPath) {
+    fld('<%= hisRemove.ClientID %>').value = sPath;
+    fld('<%= hidVirtualPath.ClientID %>').value = sVirtualPath;
+    fld('<%= hidRemoveIndex.ClientID %>').value = iRow;
+    window['<%= RadAjaxManagerOther.ClientID %>'].AjaxRequest('Remove');
+}
+</script>
+</head>
+<body>
+<form id="frmOtherAttachment" runat="server">
+<radA:RadAjaxManager ID="RadAjaxManagerOther" runat="server" />
+<table id="Table4" runat="server" class="tblBorder" width="100%">
+<tr><td><asp:Label ID="lblGroupName" runat="server" /></td></tr>
+<tr><td><asp:Label ID="lblMsg" runat="server" /><asp:Label ID="lblError" runat="server" ForeColor="Red" /></td></tr>
+<tr><td><FarPoint:FpSpread ID="fpOtherAttachmentFile" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" /></Sheets></FarPoint:FpSpread></td></tr>
+<tr id="trBtmAttach" runat="server"><td><a href="javascript:clkAttach();"><asp:Label ID="lblAttach" runat="server" Text="Attach" /></a></td></tr>
+</table>
+<asp:HiddenField ID="hidCount" runat="server" />
+<asp:HiddenField ID="hisRemove" runat="server" />
+<asp:HiddenField ID="hidRemoveIndex" runat="server" />
+<asp:HiddenField ID="hidAttachPagePath" runat="server" />
+<asp:HiddenField ID="hidAllName" runat="server" />
+<asp:HiddenField ID="hidAllPath" runat="server" />
+<asp:HiddenField ID="hidAttachId" runat="server" />
+<asp:HiddenField ID="hidAttachCount" runat="server" />
+<asp:HiddenField ID="hidAttachFPCount" runat="server" />
+<asp:HiddenField ID="hidFileName" runat="server" />
+<asp:HiddenField ID="hidFilePath" runat="server" />
+<asp:HiddenField ID="hidReferenceId" runat="server" />
+<asp:HiddenField ID="hidVirtualPath" runat="server" />
+<asp:HiddenField ID="hidCheckOnLoad" runat="server" />
+<asp:HiddenField ID="hidDocCheckFlag" runat="server" />
+<div style="display:none">
+<asp:LinkButton ID="Attached12" runat="server" Text="Download" />
+</div>
+</form>
+</body>
+</html>
