@@ -11,7 +11,9 @@ function clkSave(sGridXml) {
 </head>
 <body>
 <form id="form1" runat="server">
-<bdo Layout_Url="DataServices/NewAttachFile.xml"></bdo>
+<bdo Layout_Url="../DataServices/NewAttachFile.xml" Data_Url="../DataServices/Common.asmx/LoadAttachedFiles" Data_Method="Post"
+ Data_Param_sMessageID="<%= hidMessageID.Value %>" Data_Param_sRecordType="<%= hidRecordType.Value %>" Data_Param_sRecordSubType="<%= hidRecordSubType.Value %>"
+ Data_Param_sNotesheetRemarkID="<%= hidNotesheetRemarkID.Value %>"></bdo>
 <asp:HiddenField ID="hidTreeGridXML" runat="server" />
 <input type="hidden" id="hidMessageID" runat="server" />
 <input type="hidden" id="hidNotesheetRemarkID" runat="server" />

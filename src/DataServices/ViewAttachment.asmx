@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../ViewAttachment.asmx.vb" Class="BPAMS.Common.ViewAttachment" %>
