@@ -140,4 +140,130 @@ Public Class Issue9Tests
         Assert.Equal("2", oSite.Query("SELECT AttachOrder FROM Attachment WHERE AttachedFileName = 'ground.dwg'"))
         Assert.True(File.Exists(Path.Combine(sFolder, sFirst)))
     End Sub
+    <Fact>
+    Public Sub ArchitectAttachesAChecklistDocumentClerkReceivesAndRemarksOfficerVerifiesAndTheViewListsIt()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim sPath = Upload(b, 8, "deed.pdf", "%PDF-1.4 deed").Split({"##"}, StringSplitOptions.None)(1)
+        Const sAttach As String = "AttachOtherFiles.aspx?iProposalId=1&iDocumentId=1&iDocumentType=1&iVal=8"
+        b.Get(sAttach)
+        Assert.Equal("GetNTFile", b.ValueOf("hidCallFun"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""deed.pdf"" Path=""" & sPath & """/></B></Body></Grid>"}})
+        Assert.Equal("Attachment(s) Saved!!", b.TextOf("lblError"))
+        Assert.Equal("1", oSite.Query("SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = 1 AND DocumentID = 1"))
+        b.Post("DataServices/AttachFile.asmx/GetNTFile", New Dictionary(Of String, String) From {{"ProposalID", "1"}, {"DocumentId", "1"}, {"DocumentType", "1"}})
+        Dim sSaved = Regex.Match(Unescape(b.Html), "AttachedFileName=""deed.pdf"" Path=""([^""]+)""").Groups(1).Value
+        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\Documents\", sSaved)
+        ' The single-window clerk confirms the receipt date, receives the document and remarks on it.
+        Dim c As New Browser(oSite)
+        c.Login("sw")
+        Const sList As String = "DocChklst.aspx?iProposalID=1&iCaseType=1&mode=1"
+        c.Get(sList)
+        Assert.Equal("rcver", c.ValueOf("hidDesignation"))
+        Assert.Contains("<input id='ChkRcv1' type='checkbox' />", c.Html)
+        c.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Confirm"}, {"txtProposalRecDate", "16/01/2024"}})
+        Assert.Equal("Documents Received!", c.TextOf("lblerror"))
+        Assert.Equal("1|2024-01-16 00:00:00", oSite.Query("SELECT DocSubStatus, DocReceiveDate FROM BP_Proposal_Status WHERE ProposalID = 1"))
+        c.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"HidSaveDocData", "1,1,1,0,0"}})
+        Assert.Contains("radalert('Document(s) Recieved!'", c.Html)
+        Assert.Contains("<input id='ChkRcv1' type='checkbox' checked='checked' />", c.Html)
+        c.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "SaveRemark"},
+            {"hidDocumentId", "1"}, {"hidRemarks", "Sale deed copy is legible"}})
+        Assert.Contains("Sale deed copy is legible</li>", c.Html)
+        Assert.Contains("<i>Demo Single Window Clerk:", c.Html)
+        ' The building inspector verifies it and downloads the file.
+        Dim v As New Browser(oSite)
+        v.Login("bi")
+        v.Get(sList)
+        Assert.Equal("vrfy", v.ValueOf("hidDesignation"))
+        Assert.Equal("16/1/2024", v.TextOf("lblDate"))
+        v.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"HidSaveDocData", "1,1,1,1,0"}})
+        Assert.Contains("<input id='chkVerify1' type='checkbox' checked='checked' />", v.Html)
+        Assert.Equal("1|1|1", oSite.Query("SELECT AttachedFlag, ValidateFlag, VerifiedFlag FROM NT_DocumentChecklist WHERE ProposalID = 1 AND DocumentID = 1"))
+        v.Get(sList)
+        v.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "DocAttachedxyz"}, {"hidDocFilePath", sSaved}, {"hidDocFileName", "deed.pdf"}})
+        Assert.Equal("%PDF-1.4 deed", v.Html)
+        ' The read-only view lists the document with its file.
+        v.Get("ViewDocumentAttachedFiles.aspx?iProposalId=1&sCaseType=1&iDepartmentID=0&isDocs=1")
+        Assert.Equal("1", v.ValueOf("hidisDoc"))
+        v.Post("DataServices/ViewAttachment.asmx/GetAttachmentsList", New Dictionary(Of String, String) From {{"iProposalID", "1"}, {"ListType", "1"},
+            {"iReferenceId", "0"}, {"sCaseType", "1"}, {"iDocumentType", "1"}, {"iDepartmentID", "0"}, {"iRecType", ""}, {"iRecSubType", ""},
+            {"iVersionId", ""}, {"iObjectionType", ""}, {"iConditionID", ""}, {"iCategoryType", ""}})
+        Assert.Contains("<I Path=""" & sSaved & """ FileName=""Ownership document (sale deed / property card)""", Unescape(v.Html))
+    End Sub
+
+    <Fact>
+    Public Sub RecordAttachFilesSavesAPhotoWithGeoTagAndRemarksAndTheViewListsIt()
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        Dim sPath = Upload(b, 10, "north.jpg", "JPEG north").Split({"##"}, StringSplitOptions.None)(1)
+        Const sPage As String = "RecordAttachFiles.aspx?iReferenceId=41&iProposalId=1&iRecordType=4&iRecordSubType=1&iFlowId=2&sLatitude=18.52&sLongitude=73.85&sRemarks=North%20side&iVal=10"
+        b.Get(sPage)
+        Assert.Equal("No Attachment(s) found!!", b.TextOf("lblError"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hidFileName", "north.jpg"}, {"hidFilePath", sPath}})
+        Assert.Equal("north.jpg$$$", b.ValueOf("hidAllName"))
+        Assert.Equal("4|1|2|1|18.52|73.85|North side|.jpg", oSite.Query("SELECT RecordType, RecordSubType, FlowId, ProposalId, Latitude, Longitude, Remarks, Extension FROM Record_Attachments WHERE ReferenceId = 41"))
+        b.Get(sPage)
+        Assert.Equal("north.jpg", b.ValueOf("fpOtherAttachmentFile_r0c3"))
+        b.Post("DataServices/ViewAttachment.asmx/GetAttachmentsList", New Dictionary(Of String, String) From {{"iProposalID", "1"}, {"ListType", "0"},
+            {"iReferenceId", "41"}, {"sCaseType", ""}, {"iDocumentType", "0"}, {"iDepartmentID", "0"}, {"iRecType", "4"}, {"iRecSubType", "1"},
+            {"iVersionId", ""}, {"iObjectionType", ""}, {"iConditionID", ""}, {"iCategoryType", ""}})
+        Assert.Contains("<I Path=""" & sPath & """ FileName=""north.jpg""", Unescape(b.Html))
+        ' Remove takes the file and the record away.
+        b.Get(sPage)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Remove"},
+            {"hisRemove", sPath.Replace("\", "##")}, {"hidRemoveIndex", "0"}})
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE ReferenceId = 41"))
+        Assert.False(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", sPath.TrimStart("\"c).Replace("\", "/"))))
+    End Sub
+
+    <Fact>
+    Public Sub NoteSheetRemarkFilesAreCopiedRecordedAndListed()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sPath = Upload(b, 8, "note.pdf", "%PDF-1.4 note").Split({"##"}, StringSplitOptions.None)(1)
+        Dim sFolder = Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo")
+        b.Get("NewAttachFile.aspx?iMessageID=1&iNotesheetRemarkID=77&iRecordType=5&iRecordSubType=2")
+        Assert.Equal("77", b.ValueOf("hidNotesheetRemarkID"))
+        Dim sName = Path.GetFileName(sPath.Replace("\", "/"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"},
+            {"hidTreeGridXML", "<Grid><Body><B><I F=""" & sName & """ P=""" & sFolder & """/></B></Body></Grid>"}})
+        Dim sSaved = oSite.Query("SELECT Attachment FROM Record_Attachments WHERE FlowId = 77 AND RecordType = 5")
+        Assert.StartsWith("Doc\DocDepo\", sSaved)
+        Assert.Equal("%PDF-1.4 note", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", sSaved.Replace("\", "/"))))
+        b.Post("DataServices/Common.asmx/LoadAttachedFiles", New Dictionary(Of String, String) From {{"sMessageID", "1"}, {"sRecordType", "5"},
+            {"sRecordSubType", "2"}, {"sNotesheetRemarkID", "77"}})
+        Assert.Contains("<I P=""" & sSaved & """ F=""" & sName & """ D=""Download"" R=""Remove"" />", Unescape(b.Html))
+    End Sub
+
+    <Fact>
+    Public Sub ConditionAttachmentsSaveForTheAuthorityAndAreReadOnlyForOthers()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sUserId = oSite.Query("SELECT UserId FROM UserSessionInfo ORDER BY ID DESC LIMIT 1")
+        Dim sPath = Upload(b, 6, "condition.pdf", "%PDF-1.4 condition").Split({"##"}, StringSplitOptions.None)(1)
+        Dim sHost = "SaveAttachments.aspx?iMessageId=1&iSubCategory=1&iCondID=33&AuthorityId=" & sUserId
+        b.Get(sHost)
+        Dim sFrame = WebUtility.HtmlDecode(b.ValueOf("ifrmAttachment", "src"))
+        Assert.Equal("AttachFile_Grid.aspx?iVal=6&iMessageId=1&iAttachCount=1&sType=NoteSheet&sRecordType=5&sRecordSubType=1&iCondID=33&bDisable=false", sFrame)
+        b.Get(sFrame)
+        Assert.Equal("CommonAttachmentFiles.aspx?ival=6", b.ValueOf("hidAttachPagePath"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""condition.pdf"" Path=""" & sPath & """/></B></Body></Grid>"}})
+        Dim sNames = b.ValueOf("hidAllName"), sPaths = b.ValueOf("hidAllPath")
+        b.Get(sHost)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"hidAllName", sNames}, {"hidAllPath", sPaths}, {"hidAttachId", "0$$$0"}})
+        Assert.Contains("window.close();", b.Html)
+        b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
+            {"iResubmit", "0"}, {"sDwgType", "notesheet"}, {"sRecordType", "5"}, {"sRecordSubType", "1"}, {"iCondID", "33"}})
+        Assert.Contains("AttachedFileName=""condition.pdf""", Unescape(b.Html))
+        ' Another user sees the frame read-only and no Save.
+        Dim o As New Browser(oSite)
+        o.Login("bi")
+        o.Get(sHost)
+        Assert.Contains("&amp;iCondID=33&amp;bDisable=true", o.Html)
+        Assert.Null(o.ValueOf("btnSave", "id"))
+    End Sub
 End Class
