@@ -35,7 +35,8 @@ Partial Class Attachments
 
     ''' <summary>
     ''' Writes one spread row per attachment. Columns 0 to 7 hold the icon, file name link, "Added
-    ''' By", name, "Date" and date. With no attachments, the row count is left as it was.
+    ''' By", name, "Date" and date; column 8 the stored path, which lnkDownload_Click reads. With no
+    ''' attachments, the row count is left as it was.
     ''' </summary>
     Public Sub fillAttachmentDetails(ByVal piMessageId As Integer, ByVal iProposalID As Integer)
         iMessageId = piMessageId
@@ -74,6 +75,7 @@ Partial Class Attachments
                         fpAttachment.ActiveSheetView.Cells(iCounter, 5).Value = "Date"
                         fpAttachment.ActiveSheetView.Cells(iCounter, 6).Value = " :"
                         fpAttachment.ActiveSheetView.Cells(iCounter, 7).Value = objcommon.convertdate(colAttachments(iCounter).AttachedOn)
+                        fpAttachment.ActiveSheetView.Cells(iCounter, 8).Value = colAttachments(iCounter).Attachment
                     Next
                 End If
             End With

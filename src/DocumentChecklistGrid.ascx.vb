@@ -33,7 +33,7 @@ Public Class DocumentChecklistGrid
         Dim strAutoDCRRunKey As String
 
         Dim clsProposalAppendixA As New RALNETEC.BPAMS.ProposalAppendixA
-        clsProposalAppendixA.getCALRERAProposalAppendixA(1, 559)
+        clsProposalAppendixA.getCALRERAProposalAppendixA(1, Val(ProposalID))
         Dim caseid, CaseName, strFolderPath, Revision, FolderName As String
         If Not clsProposalAppendixA Is Nothing Then
             With clsProposalAppendixA

@@ -1,0 +1,1 @@
+<%@ Control Language="vb" AutoEventWireup="false" CodeBehind="UC_DocumentChecklist.ascx.vb" Inherits="BPAMS.Common.UC_DocumentChecklist" %>
