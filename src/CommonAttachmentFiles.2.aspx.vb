@@ -115,8 +115,7 @@ Partial Public Class CommonAttachmentFiles
             strSize = seConfigBPAMS.Config_Session.GetConfigValue("CheckMP3Size")
             If strSize <> "" And strSize IsNot Nothing Then
                 If Val(strSize) > 0 Then
-                    strSize = strSize * 1024 * 1024
-                    If (dContentLength > Val(strSize)) Then
+                    If (dContentLength > Val(strSize) * 1024 * 1024) Then
                         strMsg = "Please Attach only .MP4 or .AVI files less than " & strSize & " MB"
                         Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=" & iVal)
                     Else

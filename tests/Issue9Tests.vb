@@ -40,7 +40,7 @@ Public Class Issue9Tests
     End Sub
 
     <Fact>
-    Public Sub UploadPopupRefusesAnotherExtension()
+    Public Sub UploadPopupRefusesAnotherExtensionAndAnOversizedVideo()
         Dim b As New Browser(oSite)
         b.Login("arch")
         b.Get("CommonAttachmentFiles.aspx?ival=6&Modal=1&sBackFuntion=SetAttachment")
@@ -50,6 +50,13 @@ Public Class Issue9Tests
         Assert.Equal("Please Attach only .PDF files", b.TextOf("lblError"))
         Assert.DoesNotContain(".split(", b.Html)
         Assert.False(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo", "plan.dwg")))
+        ' A video over the size setting (1 MB) is refused; a smaller one is taken.
+        b.Get("CommonAttachmentFiles.aspx?ival=16&Modal=1&sBackFuntion=SetAttachment")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "site.mp4", New Byte(1024 * 1024 + 10) {})
+        Assert.Equal(302, CInt(b.Status))
+        b.Get(b.Location.TrimStart("/"c))
+        Assert.Equal("Please Attach only .MP4 or .AVI files less than 1 MB", b.TextOf("lblError"))
+        Assert.StartsWith("site.mp4##", Upload(b, 16, "site.mp4", "small video"))
     End Sub
 
     <Fact>
@@ -265,5 +272,38 @@ Public Class Issue9Tests
         o.Get(sHost)
         Assert.Contains("&amp;iCondID=33&amp;bDisable=true", o.Html)
         Assert.Null(o.ValueOf("btnSave", "id"))
+    End Sub
+    <Fact>
+    Public Sub OlderPopupAndSpreadPanelAttachListDownloadAndRemoveADrawing()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("AttachmentFiles.aspx?ival=0")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"Button1", "Attach"}}, "Radupload1", "section.dwg", Encoding.ASCII.GetBytes("AC1018 section"))
+        Dim m = Regex.Match(b.Html, "window.returnValue='section.dwg##([^']*)';")
+        Assert.True(m.Success, b.Html)
+        Dim sPath = m.Groups(1).Value.Replace("\\", "\")
+        Const sPanel As String = "AttachFile1.aspx?iMessageID=1&iAttachCount=9&iVal=0"
+        b.Get(sPanel)
+        Assert.Equal("CommonAttachmentFiles.aspx?ival=0", b.ValueOf("hidAttachPagePath"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hidFileName", "section.dwg"}, {"hidFilePath", sPath}})
+        Assert.StartsWith("section.dwg$$$", b.ValueOf("hidAllName"))
+        Dim sNames = b.ValueOf("hidAllName"), sPaths = b.ValueOf("hidAllPath"), sIds = b.ValueOf("hidAttachId")
+        ' The host saves what the panel lists; the panel reads the saved drawing back.
+        b.Get("Drawings.aspx?iMessageID=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"hidAllName", sNames}, {"hidAllPath", sPaths}, {"hidAttachId", sIds}})
+        Assert.Equal("Drawing(s) uploaded successfully.", b.TextOf("lblerr"))
+        b.Get(sPanel)
+        Dim iRow = Regex.Match(b.Html, "value=""section.dwg"" name=""fpAttachmentFile\$r(\d+)c3""").Groups(1).Value
+        Assert.NotEqual("", iRow)
+        Dim sSaved = b.ValueOf("fpAttachmentFile_r" & iRow & "c4")
+        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\", sSaved)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached12"}, {"hisRemove", sSaved.Replace("\", "##")}})
+        Assert.Equal("AC1018 section", b.Html)
+        b.Get(sPanel)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Remove"},
+            {"hisRemove", sSaved.Replace("\", "##")}, {"hidRemoveIndex", iRow}})
+        Assert.DoesNotContain("value=""section.dwg""", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Attachment WHERE AttachedFileName = 'section.dwg'"))
     End Sub
 End Class
