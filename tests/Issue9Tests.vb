@@ -75,10 +75,21 @@ Public Class Issue9Tests
             {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""elevation.dwg"" Path=""" & sPath & """/></B></Body></Grid>"}})
         Dim sNames = b.ValueOf("hidAllName"), sPaths = b.ValueOf("hidAllPath")
         Assert.Equal("elevation.dwg$$$", sNames)
-        ' The host's Save takes the frame's lists.
+        ' The structural frame collects its drawing the same way.
+        Dim sStructural = Upload(b, 0, "beams.dwg", "AC1018 beams").Split({"##"}, StringSplitOptions.None)(1)
+        b.Get("TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=0&GroupName=Structural%20Drawing&sType=structural&sRecordType=6&sRecordSubType=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""beams.dwg"" Path=""" & sStructural & """/></B></Body></Grid>"}})
+        Dim sSNames = b.ValueOf("hidAllName"), sSPaths = b.ValueOf("hidAllPath")
+        ' The host's Save takes the frames' lists.
         b.Get("Drawings.aspx?iMessageID=1")
-        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"hidAllName", sNames}, {"hidAllPath", sPaths}, {"hidAttachId", "0$$$0"}})
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"hidAllName", sNames}, {"hidAllPath", sPaths}, {"hidAttachId", "0$$$0"},
+            {"hidSAllName", sSNames}, {"hidAllSPath", sSPaths}, {"hidSAttachId", "0$$$0"}})
         Assert.Equal("Drawing(s) uploaded successfully.", b.TextOf("lblerr"))
+        b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
+            {"iResubmit", "0"}, {"sDwgType", "structural"}, {"sRecordType", "6"}, {"sRecordSubType", "1"}, {"iCondID", ""}})
+        Assert.Contains("AttachedFileName=""beams.dwg"" AON=""", Unescape(b.Html))
+        Assert.Contains("Path=""\Proposal\DMC_TMP_2024_0001\StructuralDrawing\", Unescape(b.Html))
         ' The grid's service reads it back, moved into the proposal's folder.
         b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
             {"iResubmit", "0"}, {"sDwgType", ""}, {"sRecordType", ""}, {"sRecordSubType", ""}, {"iCondID", ""}})
