@@ -317,4 +317,25 @@ Public Class Issue9Tests
         Assert.DoesNotContain("value=""section.dwg""", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Attachment WHERE AttachedFileName = 'section.dwg'"))
     End Sub
+    <Fact>
+    Public Sub AttachOtherFilesSavesSitePhotosOnARecordAndRemovesThem()
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        Dim sPath = Upload(b, 10, "east.jpg", "JPEG east").Split({"##"}, StringSplitOptions.None)(1)
+        Const sPage As String = "AttachOtherFiles.aspx?iProposalId=1&iDocumentId=52&iRecordType=4&iRecordSubType=3&UsedFor=recordattachment&iVal=10"
+        b.Get(sPage)
+        Assert.Equal("GetRecordAttachment", b.ValueOf("hidCallFun"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Submit"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""east.jpg"" Path=""" & sPath & """/></B></Body></Grid>"}})
+        Assert.Equal("Attachment(s) Saved!!", b.TextOf("lblError"))
+        b.Post("DataServices/AttachFile.asmx/GetRecordAttachment", New Dictionary(Of String, String) From {{"ProposalID", "1"}, {"DocumentId", "52"},
+            {"iRecordType", "4"}, {"iRecordSubType", "3"}, {"lsForBRAVELIN", "0"}})
+        Dim m = Regex.Match(Unescape(b.Html), "<I AttachID=""(\d+)"" AttachedFileName=""east.jpg"" Path=""([^""]+)""")
+        Assert.True(m.Success, b.Html)
+        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\SitePhoto\", m.Groups(2).Value)
+        b.Get(sPage)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Remove"},
+            {"hisRemove", m.Groups(2).Value.Replace("\", "##")}, {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE ReferenceId = 52"))
+    End Sub
 End Class
