@@ -338,4 +338,39 @@ Public Class Issue9Tests
             {"hisRemove", m.Groups(2).Value.Replace("\", "##")}, {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE ReferenceId = 52"))
     End Sub
+    <Fact>
+    Public Sub DrawingPdfMustCarryTheFileNumberAndIsCopiedIntoTheProposalFolder()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim sPath = Upload(b, 6, "drawing.pdf", "%PDF-1.4 drawing").Split({"##"}, StringSplitOptions.None)(1)
+        Const sPanel As String = "AttachFile_Grid.aspx?iMessageId=1&iProposalId=1&iReferenceId=1&sType=DWGPDF&sRecordType=7&sRecordSubType=1&CheckName=TMP_2024_0001.pdf&iVal=6"
+        For Each sName In {"drawing.pdf", "TMP_2024_0001.pdf"}
+            b.Get(sPanel)
+            Assert.Equal("Drawing PDF Attachment", b.TextOf("lblGroupName"))
+            b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+                {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""" & sName & """ Path=""" & sPath & """/></B></Body></Grid>"}})
+        Next
+        ' The first name is refused; the second is recorded and copied under the proposal's file number.
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE RecordType = 7 AND ReferenceId = 1"))
+        Assert.Equal("TMP_2024_0001.pdf", oSite.Query("SELECT AttachedFileName FROM Record_Attachments WHERE RecordType = 7 AND ReferenceId = 1"))
+        Assert.Equal("%PDF-1.4 drawing", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2024_0001", "TMP_2024_0001.pdf")))
+        b.Get(sPanel)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+            {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""drawing.pdf"" Path=""" & sPath & """/></B></Body></Grid>"}})
+        Assert.Equal("Your File Name should be : TMP_2024_0001.pdf Only.", b.TextOf("lblError"))
+    End Sub
+
+    <Fact>
+    Public Sub DrawingsAreReadOnlyForAnOfficer()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("Drawings.aspx?iMessageID=1")
+        Assert.Null(b.ValueOf("btnSave", "id"))
+        Assert.Contains("TG_Athmt.aspx?iMessageId=1&amp;iAttachCount=1&amp;iVal=0&amp;bDisable=true&amp;GroupName=Architectural Drawing", b.Html)
+        b.Get("Drawings.aspx?iMessageID=1&iVal=3")
+        Assert.Contains("TG_Athmt.aspx?iMessageId=1&amp;iAttachCount=1&amp;iVal=3&amp;bDisable=true&amp;GroupName=Architectural Drawing", b.Html)
+        b.Get("TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=3&bDisable=true&GroupName=Architectural%20Drawing")
+        Assert.Equal("You cannot Attach and Remove.", b.TextOf("lblError"))
+        Assert.Null(b.ValueOf("trBtmAttach", "id"))
+    End Sub
 End Class
