@@ -19,6 +19,8 @@ function clkDownload(sPath) {
     window['<%= RadAjaxManager12.ClientID %>'].AjaxRequest('Download');
 }
 function clkRemove(iAttachID, sPath) {
+    var x = fld('<%= hdnGridXML.ClientID %>');
+    if (x.value == '') x.value = '<Grid><Body><B></B></Body></Grid>';
     fld('<%= hidRemoveIndex.ClientID %>').value = iAttachID;
     fld('<%= hisRemove.ClientID %>').value = sPath.replace(/\\/g, '##');
     window['<%= RadAjaxManager12.ClientID %>'].AjaxRequest('Remove');

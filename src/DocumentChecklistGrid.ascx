@@ -5,6 +5,7 @@ function clkDocDownload(sFileName, sPath) {
     document.getElementById('<%= hidDocAttachFilePath.ClientID %>').value = sPath;
     __doPostBack('<%= DocAttachedM.UniqueID %>', '');
 }
+function clkOpen(sPath, sFileName) { clkDocDownload(sFileName, sPath); }
 </script>
 <bdo Layout_Url="../DataServices/ViewAttachment.xml" Data_Url="../DataServices/ViewAttachment.asmx/GetAttachmentsList" Data_Method="Post"
  Data_Param_iProposalID="<%= ProposalID %>" Data_Param_ListType="1" Data_Param_iReferenceId="0" Data_Param_sCaseType="" Data_Param_iDocumentType="1"
