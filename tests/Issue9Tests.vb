@@ -118,6 +118,13 @@ Public Class Issue9Tests
         b.Get("TG_Athmt.aspx?iMessageId=1&iAttachCount=1&iVal=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Remove"}, {"hisRemove", "..##bpams.db"}, {"hidRemoveIndex", "1"}})
         Assert.True(File.Exists(oSite.DatabaseFile))
+        ' The same refusal in the document panel and the checklist.
+        b.Get("AttachOtherFiles.aspx?iProposalId=1&iDocumentId=1&iDocumentType=1&iVal=8")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Download"}, {"hisRemove", "..##bpams.db"}})
+        Assert.Equal("File Does not Exist!", b.TextOf("lblError"))
+        b.Get("DocChklst.aspx?iProposalID=1&iCaseType=1&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "DocAttachedxyz"}, {"hidDocFilePath", "\..\bpams.db"}, {"hidDocFileName", "bpams.db"}})
+        Assert.Contains("radalert('File Does not Exist!'", b.Html)
     End Sub
 
     <Fact>
@@ -173,10 +180,17 @@ Public Class Issue9Tests
         b.Post("DataServices/AttachFile.asmx/GetNTFile", New Dictionary(Of String, String) From {{"ProposalID", "1"}, {"DocumentId", "1"}, {"DocumentType", "1"}})
         Dim sSaved = Regex.Match(Unescape(b.Html), "AttachedFileName=""deed.pdf"" Path=""([^""]+)""").Groups(1).Value
         Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\Documents\", sSaved)
+        ' The architect's checklist shows it attached and submits it.
+        Const sList As String = "DocChklst.aspx?iProposalID=1&iCaseType=1&mode=1"
+        b.Get(sList)
+        Assert.Equal("Submit Mandatory Documents", b.TextOf("btnSave1"))
+        Assert.Contains("<input id='Checkbox1' type='checkbox' checked='checked'/>", b.Html)
+        Assert.Contains("clkAddAttachment(1);'", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"HidSaveDocData", "1,1,0,0,0"}})
+        Assert.Contains("radalert('Document(s) Saved Successfully!'", b.Html)
         ' The single-window clerk confirms the receipt date, receives the document and remarks on it.
         Dim c As New Browser(oSite)
         c.Login("sw")
-        Const sList As String = "DocChklst.aspx?iProposalID=1&iCaseType=1&mode=1"
         c.Get(sList)
         Assert.Equal("rcver", c.ValueOf("hidDesignation"))
         Assert.Contains("<input id='ChkRcv1' type='checkbox' />", c.Html)
