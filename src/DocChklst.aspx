@@ -66,11 +66,11 @@ function setConditionalDocument(sPrefix, sList) {
 </table>
 <button id="btnSave1" runat="server" type="button" onclick="clkSave(0);">Save</button>
 <radA:RadTabStrip ID="RadTabStrip1" runat="server" MultiPageID="RadMultiPage1"><Tabs>
-<radA:Tab ID="Tab1" runat="server" Text="Mandatory Documents" Value="1" Dept="0" PageViewID="PageViewDoc" />
-<radA:Tab ID="Tab2" runat="server" Text="Optional Documents" Value="2" Dept="0" PageViewID="PageViewDoc" />
-<radA:Tab ID="Tab3" runat="server" Text="Additional Documents" Value="3" Dept="0" PageViewID="PageViewDoc" />
-<radA:Tab ID="Tab4" runat="server" Text="NOC Documents" Value="4" Dept="0" PageViewID="PageViewDoc" />
-<radA:Tab ID="Tab5" runat="server" Text="Affidavits" Value="5" Dept="0" PageViewID="PageViewDoc" />
+<radA:Tab ID="Tab1" runat="server" Text="Mandatory Documents" Value="1" Dept="1" PageViewID="PageViewDoc" />
+<radA:Tab ID="Tab2" runat="server" Text="Optional Documents" Value="2" Dept="1" PageViewID="PageViewDoc" />
+<radA:Tab ID="Tab3" runat="server" Text="Additional Documents" Value="3" Dept="1" PageViewID="PageViewDoc" />
+<radA:Tab ID="Tab4" runat="server" Text="NOC Documents" Value="4" Dept="1" PageViewID="PageViewDoc" />
+<radA:Tab ID="Tab5" runat="server" Text="Affidavits" Value="5" Dept="1" PageViewID="PageViewDoc" />
 </Tabs></radA:RadTabStrip>
 <radA:RadMultiPage ID="RadMultiPage1" runat="server"><radA:PageView ID="PageViewDoc" runat="server"><asp:Literal ID="litMenus" runat="server" /></radA:PageView></radA:RadMultiPage>
 <asp:HiddenField ID="hidResubmitcount" runat="server" />
