@@ -290,7 +290,17 @@ Public Class Issue9Tests
         Assert.Contains("window.close();", b.Html)
         b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
             {"iResubmit", "0"}, {"sDwgType", "notesheet"}, {"sRecordType", "5"}, {"sRecordSubType", "1"}, {"iCondID", "33"}})
-        Assert.Contains("AttachedFileName=""condition.pdf""", Unescape(b.Html))
+        Dim m = Regex.Match(Unescape(b.Html), "<I AttachID=""(\d+)"" AttachedFileName=""condition.pdf"" AON=""[^""]+"" Path=""([^""]+)""")
+        Assert.True(m.Success, b.Html)
+        ' The authority downloads and removes it from the frame.
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Download"}, {"hisRemove", m.Groups(2).Value.Replace("\", "##")}})
+        Assert.Equal("%PDF-1.4 condition", b.Html)
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Remove"}, {"hisRemove", m.Groups(2).Value.Replace("\", "##")},
+            {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B></B></Body></Grid>"}})
+        Assert.Contains("clkReloadGrid()", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE FlowId = 33"))
         ' Another user sees the frame read-only and no Save.
         Dim o As New Browser(oSite)
         o.Login("bi")
