@@ -3,8 +3,8 @@ Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
 
-<Collection("Site")>
 Public Class Issue9Tests
+    Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
     Public Sub New(ByVal site As Site)

@@ -95,12 +95,6 @@ Public Class Browser
         Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)
     End Function
 
-    ''' <summary>Posts form fields to a path (a service method), as a page's script does.</summary>
-    Public Function Post(ByVal sPath As String, ByVal oFields As Dictionary(Of String, String)) As String
-        Url = sPath
-        Return Take(oClient.PostAsync(sBase & sPath, New FormUrlEncodedContent(oFields)).Result)
-    End Function
-
     ''' <summary>Posts the last page's form back as multipart, with a file in the input named sFileField.</summary>
     Public Function PostBackWithFile(ByVal oFields As Dictionary(Of String, String), ByVal sFileField As String, ByVal sFileName As String, ByVal bContent() As Byte) As String
         Dim oForm As New MultipartFormDataContent
