@@ -396,6 +396,7 @@ Public Class BudgetHeads
             lChallanId = CLng(Session("challanid"))
         End If
         objProposalChallanHeads.RemoveBudgetHeadsFromChallan(lChallanId, plBudgetHeadid)
+        cboSelectedBudgetHeads.Items.Remove(cboSelectedBudgetHeads.Items.FindByValue(CStr(plBudgetHeadid)))
         objProposalChallanHeads = Nothing
         Call FillAllBudgetHeads()
     End Sub

@@ -66,7 +66,7 @@ Public Class clsChallanLogic
                     If challanprocesstype = "1" Then
                         ' The return value is not used; the calculated amount is read from
                         ' ChallanAmount on the following lines.
-                        GetAmountByBudgetId(drTot.Rows(iIterator)("BudgetID"))
+                        GetAmountByBudgetId(drTot.Rows(iIterator)("BudgetID"), Proposalid)
                         If drTot.Rows(iIterator)("iscalculated") = True Then
                             If Not (csstoapply = "smallfont") Then
                                 ' This changes the font of the whole column 1, affecting every

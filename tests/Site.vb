@@ -74,6 +74,12 @@ Public Class Browser
         Return Take(oClient.GetAsync(sBase & sPath).Result)
     End Function
 
+    ''' <summary>Posts only these form fields to a URL (a service method), as a page's script does.</summary>
+    Public Function Post(ByVal sPath As String, ByVal oFields As Dictionary(Of String, String)) As String
+        Url = sPath
+        Return Take(oClient.PostAsync(sBase & sPath, New FormUrlEncodedContent(oFields)).Result)
+    End Function
+
     ''' <summary>Posts the last page's form back: its hidden and text fields, changed by oFields.</summary>
     Public Function PostBack(ByVal oFields As Dictionary(Of String, String)) As String
         Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)

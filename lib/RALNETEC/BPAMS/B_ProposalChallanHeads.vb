@@ -19,8 +19,8 @@ Namespace RALNETEC.BPAMS
         Public Property ChallanFormula As String = ""
         Public Property Remarks As String = ""
 
-        ''' <summary>The heads with their master's Description, formula, rate and flags.</summary>
-        Private Const sSelect As String = "SELECT h.*, m.Description, m.BudgetCode, m.BudgetHeadFormula, m.Rate, m.iscalculated, m.SortID, m.ParentId, m.AltText " &
+        ''' <summary>The heads with their master's Description, code (also as BudgetHead), formula, rate and flags.</summary>
+        Private Const sSelect As String = "SELECT h.*, m.Description, m.BudgetCode, m.BudgetCode AS BudgetHead, m.BudgetHeadFormula, m.Rate, m.iscalculated, m.SortID, m.ParentId, m.AltText " &
             "FROM B_ProposalChallanHeads h LEFT JOIN B_MstBudgetHeads m ON m.ID = h.BudgetID "
 
         ''' <summary>The heads of a challan (sBudgetId a head's ID, or "All"), ordered by sOrderBy.</summary>

@@ -93,7 +93,7 @@ Namespace RALNETEC.BPAMS
             End If
             Dim sPayments As String = PaymentList(oPaymentStatus)
             If sPayments IsNot Nothing Then sWhere &= " AND COALESCE(c.PaymentStatus, 0) IN (" & sPayments & ")"
-            If Trim(If(sChallanNo, "")) <> "" AndAlso Trim(sChallanNo) <> "-1" Then
+            If Trim(If(sChallanNo, "")) <> "" AndAlso Trim(sChallanNo) <> "-1" AndAlso UCase(Trim(sChallanNo)) <> "ALL" Then
                 sWhere &= " AND c.ChallanNo LIKE @p" & oValues.Count
                 oValues.Add("%" & Trim(sChallanNo) & "%")
             End If
@@ -115,12 +115,12 @@ Namespace RALNETEC.BPAMS
         ''' The challans of a proposal (0 or -1: of every proposal) by type, date range, challan status
         ''' (0 draft, 1 published; below 0 any), payment status (a number or a list) and challan number.
         ''' </summary>
-        Public Function GetChallanRecordByProposalId(ByVal oProposalId As Object, Optional ByVal iChallanId As Integer = -1, Optional ByVal iChallanType As Integer = -1,
+        Public Function GetChallanRecordByProposalId(ByVal oProposalId As Object, Optional ByVal iChallanId As Integer = -1, Optional ByVal oChallanType As Object = -1,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal iChallanStatus As Integer = -1,
                 Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0, Optional ByVal oPaymentStatus As Object = -1,
                 Optional ByVal s10 As String = "-1", Optional ByVal sChallanNo As String = "", Optional ByVal s12 As String = "-1",
                 Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal sChallanIds As String = "") As DataSet
-            Dim ds As DataSet = List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(iChallanType), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus)
+            Dim ds As DataSet = List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus)
             Return KeepChallans(ds, sChallanIds)
         End Function
 
@@ -150,13 +150,13 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The challans of the proposals of an applicant (architect) by type, date range and payment status.</summary>
         Public Function GetChallanByApplicantId(ByVal iListType As Integer, ByVal oApplicantId As Object, Optional ByVal iProposalId As Integer = -1,
-                Optional ByVal iChallanType As Integer = -1, Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#,
+                Optional ByVal oChallanType As Object = -1, Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#,
                 Optional ByVal iChallanStatus As Integer = -1, Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0,
                 Optional ByVal oPaymentStatus As Object = -1, Optional ByVal s11 As String = "-1", Optional ByVal sChallanNo As String = "",
                 Optional ByVal i13 As Integer = -1, Optional ByVal i14 As Integer = -1) As DataSet
             Dim lApplicantId As Long = CLng(Val(If(oApplicantId, 0)))
             If lApplicantId <= 0 Then Return B_Rows.AsDataSet(Db.Table(sSelect & "WHERE 0 = 1"))
-            Return List(iProposalId, -1, CStr(iChallanType), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, lApplicantId, sChallanNo, iChallanStatus)
+            Return List(iProposalId, -1, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, lApplicantId, sChallanNo, iChallanStatus)
         End Function
 
         ''' <summary>A challan of this proposal as a DataSet, also loaded into this object.</summary>

@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../Challan1.asmx.vb" Class="BPAMS.Common.Challan1" %>
