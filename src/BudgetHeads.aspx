@@ -39,7 +39,7 @@ function ProcessChallan() {
 }
 function ShowSavedChallan() {
     var id = el('hidChallanId').value;
-    if (id != '' && id != '0' && window.parent != window && window.parent.ShowChallan) window.parent.ShowChallan(id);
+    if (id != '' && id != '0' && window.parent != window && window.parent.ShowChallan) window.parent.ShowChallan(id, el('txtBudgetHeads').value);
 }
 </script>
 </head>

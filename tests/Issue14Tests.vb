@@ -153,8 +153,13 @@ Public Class Issue14Tests
         b.Login("ee")
         b.Get("ch_Tg.aspx?iID=1&iMsgID=1&iChallanID=0&iVal=0&challantype=")
         Assert.Equal("Ch_Tg.aspx", b.ValueOf("hidChallanPath"))
+        ' Once the heads are saved, the host shows the challan's grid over the data service.
+        Dim sId = CreateChallan(b, "1,2")
+        b.Get("ch_Tg.aspx?iID=1&iMsgID=1&iChallanID=" & sId & "&iVal=1&challantype=&sBudgetIds=1%2C2")
+        Assert.Contains("Data_Url=""DataServices/Challan.asmx/GetChallanData""", b.Html)
+        Assert.Contains("Data_Param_iChallanId=""" & sId & """ Data_Param_sBudgetIds=""1,2""", Regex.Replace(b.Html, "\s+", " "))
         Dim sXml As String
-        Dim oForm As New Dictionary(Of String, String) From {{"Proposalid", "1"}, {"iChallanId", "0"}, {"sBudgetIds", "1,2"}, {"Flag", "1"}, {"PublishFlag", "1"}}
+        Dim oForm As New Dictionary(Of String, String) From {{"Proposalid", "1"}, {"iChallanId", sId}, {"sBudgetIds", "1,2"}, {"Flag", "1"}, {"PublishFlag", "1"}}
         sXml = WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetChallanData", oForm))
         Assert.Contains("ID=""1"" Desc=""Scrutiny Fee"" DescClass=""ToolBar"" Area=""450""", sXml)
         Assert.Contains("AmountBySystem=""25000""", sXml)
@@ -211,12 +216,34 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
+    Public Sub SheetCountWithoutTheNewTablesUsesTheOlderChallan()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("AddSheetNo.aspx?iProposalId=1")
+        Assert.Equal("", b.TextOf("lblError"))
+        ' 3 sheets: 450 + 55.62 tax, each head and the challan rounded; the number is the CC serial.
+        b.PostBack(New Dictionary(Of String, String) From {{"txtSheet", "3"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        Assert.Equal("Demand Note Generated Successfully.", b.TextOf("lblError"))
+        Dim sRow = oSite.Query("SELECT ChallanId || '|' || ChallanNo || '|' || TotalChallanAmount || '|' || ChallanType || '|' || FileNo FROM CALRERAChallan WHERE ProposalID = 1 ORDER BY ChallanId DESC LIMIT 1")
+        Dim sParts = sRow.Split("|"c)
+        Assert.Matches("^\d+$", sParts(1))
+        Assert.Equal("506.0|DCR|TMP/2024/0001", sParts(2) & "|" & sParts(3) & "|" & sParts(4))
+        Assert.Equal("6:450.0:3,7:56.0:3", oSite.Query("SELECT group_concat(BudgetID || ':' || Amount || ':' || Remarks) FROM (SELECT * FROM CALRERABudgetChallanDetails WHERE ChallanID = " & sParts(0) & " ORDER BY BudgetID)"))
+        b.Get("AddSheetNo.aspx?iProposalId=1")
+        Assert.Equal("3", b.ValueOf("txtSheet"))
+    End Sub
+
+    <Fact>
     Public Sub PaymentListsShowTheChallanUntilPaidThenTheReceiptIsVerified()
         Dim b As New Browser(oSite)
         b.Login("ee")
         Dim sId = PublishedChallan(b, 700, 0)
         Dim oPayNow As New Dictionary(Of String, String) From {{"ChallanType", "-1"}, {"Flag", "4"}, {"isPReditect", "0"}}
         Assert.Contains("ChallanID=""" & sId & """ ChallanType=""3"" ChallanStatus=""Pay Now""", WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetPaymentList", oPayNow)))
+        ' The architect of the proposal sees it among his challans to pay.
+        Dim bArch As New Browser(oSite)
+        bArch.Login("arch")
+        Assert.Contains("ChallanID=""" & sId & """", WebUtility.HtmlDecode(bArch.Post("DataServices/Challan.asmx/GetPaymentList", oPayNow)))
         b.Get("PayLst_Tg.aspx?ival=4&ChallanType=-1")
         Assert.Contains("Data_Url=""../DataServices/Challan.asmx/GetPaymentList""", b.Html)
         Assert.Equal("Pending Demand Note", b.TextOf("lblFrom"))

@@ -167,7 +167,12 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The next serial number of a CC document ("serial/year").</summary>
         Public Function getCCDocumentSerialNo(ByVal iDocType As Integer, ByVal lProposalID As Long, ByVal sPrefix As String, ByVal sDept As String, ByVal iOfficeID As Integer) As String
-            Throw New NotImplementedException("Issue 14: challans and payments")
+            ' One running number per document type and department, starting again at 1 each year.
+            Dim sKey As String = iDocType & "|" & Trim(If(sDept, ""))
+            Dim iYear As Integer = Today.Year
+            Db.Execute("INSERT OR IGNORE INTO CCDocumentSerialNo (DocKey, NumberYear, LastNumber) VALUES (@p0, @p1, 0)", sKey, iYear)
+            Db.Execute("UPDATE CCDocumentSerialNo SET LastNumber = CASE WHEN NumberYear = @p1 THEN LastNumber + 1 ELSE 1 END, NumberYear = @p1 WHERE DocKey = @p0", sKey, iYear)
+            Return Trim(If(sPrefix, "")) & CStr(Db.Scalar("SELECT LastNumber FROM CCDocumentSerialNo WHERE DocKey = @p0", sKey)) & "/" & iYear
         End Function
 
         ''' <summary>Moves the proposal to the post and designation of the flow step after iCurrentSequence.</summary>
