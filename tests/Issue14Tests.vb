@@ -128,11 +128,18 @@ Public Class Issue14Tests
         Assert.Equal("1500", b.TextOf("lblTotalAmount"))
         Assert.Equal("TMP/2024/0001", b.TextOf("lblVPNo"))
         ' 600 by cheque (the page's script puts the amount typed into hidPaymentAmount).
-        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "1"}, {"txtPayOrderNo", "445566"}, {"txtChequeBank", "Demo Bank"}, {"txtChequeBranch", "Main"},
-                   {"hidPaymentAmount", "600"}, {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        Dim oCheque As New Dictionary(Of String, String) From {{"rdoModeofpayment", "1"}, {"txtPayOrderNo", "445566"}, {"cboBankName", "4"}, {"txtChequeBranch", "Main"},
+                   {"hidPaymentAmount", "600"}, {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}}
+        b.PostBack(oCheque)
         Assert.Equal("Payment Done", b.TextOf("lblError"))
         Assert.Equal("2", oSite.Query("SELECT PaymentStatus FROM B_ProposalChallans WHERE ChallanId = " & sId))
-        Assert.Matches("^DMC/RCPT/\d{4}/\d+\|600\.0\|2\|Demo Bank\|445566$", oSite.Query("SELECT ReceiptNo, PaymentAmount, PaymentMode, BankName, PayOrderNo FROM B_ProposalChallanReceipt WHERE ChallanId = " & sId))
+        Assert.Matches("^DMC/RCPT/\d{4}/\d+\|600\.0\|2\|HDFC Bank\|4\|445566$", oSite.Query("SELECT ReceiptNo, PaymentAmount, PaymentMode, BankName, BankID, PayOrderNo FROM B_ProposalChallanReceipt WHERE ChallanId = " & sId))
+        ' The same cheque of the same bank is refused.
+        b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=0")
+        oCheque("hidtxtDate") = b.ValueOf("txtDate")
+        b.PostBack(oCheque)
+        Assert.Contains("Cheque number is already exist.", b.Html)
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM B_ProposalChallanReceipt WHERE ChallanId = " & sId))
         ' Reopened: 600 paid, 900 payable; the rest in cash pays the challan.
         b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=0")
         Assert.Equal("600", b.TextOf("lblPaidAmt"))
@@ -249,7 +256,7 @@ Public Class Issue14Tests
         Assert.Equal("Pending Demand Note", b.TextOf("lblFrom"))
         ' Paid in full by demand draft: off the pending list, on the paid list of the grid page's service.
         b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=0")
-        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "2"}, {"txtPayOrderNo", "DD-" & sId}, {"txtChequeBank", "State Bank"}, {"txtChequeBranch", "Fort"},
+        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "2"}, {"txtPayOrderNo", "DD-" & sId}, {"cboBankName", "1"}, {"txtChequeBranch", "Fort"},
                    {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
         Assert.Equal("1|4", oSite.Query("SELECT PaymentStatus, (SELECT PaymentMode FROM B_ProposalChallanReceipt WHERE ChallanId = " & sId & ") FROM B_ProposalChallans WHERE ChallanId = " & sId))
         Assert.DoesNotContain("ChallanID=""" & sId & """", WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetPaymentList", oPayNow)))
@@ -260,7 +267,7 @@ Public Class Issue14Tests
         ' The receipt page in verify mode shows the draft and verifies the payment.
         b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=5")
         Assert.Equal("DD-" & sId, b.ValueOf("txtPayOrderNo"))
-        Assert.Equal("State Bank", b.ValueOf("txtChequeBank"))
+        Assert.Equal("State Bank of India", b.ValueOf("txtChequeBank"))
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Verify"}})
         Assert.Contains("Payment verified.", b.Html)
         Assert.Equal("3", oSite.Query("SELECT PaymentStatus FROM B_ProposalChallans WHERE ChallanId = " & sId))
