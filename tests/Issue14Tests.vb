@@ -247,6 +247,12 @@ Public Class Issue14Tests
         Dim sId = PublishedChallan(b, 700, 0)
         Dim oPayNow As New Dictionary(Of String, String) From {{"ChallanType", "-1"}, {"Flag", "4"}, {"isPReditect", "0"}}
         Assert.Contains("ChallanID=""" & sId & """ ChallanType=""3"" ChallanStatus=""Pay Now""", WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetPaymentList", oPayNow)))
+        ' The pay-now list finds it by its number.
+        Dim sNo = oSite.Query("SELECT ChallanNo FROM B_ProposalChallans WHERE ChallanId = " & sId)
+        b.Get("PaymentList.aspx?ival=4")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", sNo}, {"__EVENTTARGET", "btnGO"}, {"__EVENTARGUMENT", ""}})
+        Assert.Equal("1", b.TextOf("lblTotalPraposals"))
+        Assert.Contains("javascript:ShowPaymentDetails(" & sId & ",1 )", b.Html)
         ' The architect of the proposal sees it among his challans to pay.
         Dim bArch As New Browser(oSite)
         bArch.Login("arch")
@@ -264,6 +270,9 @@ Public Class Issue14Tests
         Dim oPaid As New Dictionary(Of String, String) From {{"ChallanType", b.ValueOf("hidChallanType")}, {"Flag", "3"}, {"isPReditect", "0"},
             {"isToDate", b.ValueOf("hidDtTo")}, {"isFromDate", b.ValueOf("hidDtFrom")}, {"isBCPNO", ""}}
         Assert.Contains("ChallanID=""" & sId & """", WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetPaymentGridList", oPaid)))
+        b.Get("PaymentList.aspx?ival=3")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", sNo}, {"__EVENTTARGET", "btnGO"}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("javascript:ShowPaymentReciept(" & sId & ",1 )", b.Html)
         ' The receipt page in verify mode shows the draft and verifies the payment.
         b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=5")
         Assert.Equal("DD-" & sId, b.ValueOf("txtPayOrderNo"))
