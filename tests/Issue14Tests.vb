@@ -127,7 +127,7 @@ Public Class Issue14Tests
         b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=0")
         Assert.Equal("1500", b.TextOf("lblTotalAmount"))
         Assert.Equal("TMP/2024/0001", b.TextOf("lblVPNo"))
-        ' 600 by cheque (the page's script puts the amount typed into hidPaymentAmount).
+        ' 600 by cheque (where partial payments are allowed, the page's script puts the amount typed into hidPaymentAmount).
         Dim oCheque As New Dictionary(Of String, String) From {{"rdoModeofpayment", "1"}, {"txtPayOrderNo", "445566"}, {"cboBankName", "4"}, {"txtChequeBranch", "Main"},
                    {"hidPaymentAmount", "600"}, {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}}
         b.PostBack(oCheque)
