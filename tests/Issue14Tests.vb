@@ -286,6 +286,22 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
+    Public Sub PaidListVerifiesThePayment()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sId = PublishedChallan(b, 120, 0)
+        b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sId & "&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "0"}, {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        Dim oPaid As New Dictionary(Of String, String) From {{"ChallanType", ""}, {"Flag", "3"}, {"isPReditect", "0"}}
+        Assert.Contains("ChallanID=""" & sId & """ ChallanType=""3"" ChallanStatus=""Receipt""", WebUtility.HtmlDecode(b.Post("DataServices/Challan.asmx/GetPaymentList", oPaid)))
+        b.Get("PayLst_Tg.aspx?ival=3")
+        Assert.Equal("Paid Demand Note", b.TextOf("lblFrom"))
+        b.PostBack(New Dictionary(Of String, String) From {{"hidChallanId", sId}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Verify"}})
+        Assert.Contains("Payment verified.", b.Html)
+        Assert.Equal("5", oSite.Query("SELECT PaymentStatus FROM B_ProposalChallans WHERE ChallanId = " & sId))
+    End Sub
+
+    <Fact>
     Public Sub PaidChallanIsReconciledAgainstTheBankReceipt()
         Dim b As New Browser(oSite)
         b.Login("ee")
