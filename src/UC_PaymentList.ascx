@@ -1,4 +1,11 @@
 <%@ Control Language="vb" AutoEventWireup="false" CodeBehind="UC_PaymentList.ascx.vb" Inherits="BPAMS.Common.UC_PaymentList" %>
+<script type="text/javascript" src="/TreeGrid/GridE.js"></script>
+<script type="text/javascript">
+function OpenChallan(Row) { window.open('PaymentRecipt.aspx?iID=' + Row.ProposalID + '&ChallanID=' + Row.ChallanID + '&iVal=0', 'Payment'); }
+function ChallanAction(Row) { OpenChallan(Row); }
+</script>
+<bdo Layout_Url="<%= HidLPageXMLPath.Value %>" Data_Url="<%= HidLPageWSPath.Value %>/GetPaymentList" Data_Method="Post"
+ Data_Param_Proposalid="<%= hidProposalid.Value %>" Data_Param_isEditChallanRequired="<%= isEditChallanRequired.Value %>"></bdo>
 <asp:HiddenField ID="HidLPageXMLPath" runat="server" />
 <asp:HiddenField ID="HidLPageWSPath" runat="server" />
 <asp:HiddenField ID="hidProposalid" runat="server" />
