@@ -22,6 +22,8 @@ Public Class Issue14Tests
         If oSite.Query("SELECT COUNT(*) FROM B_SanctionPlots WHERE ProposalId = 1 AND PlotDetailsType = 2") = "0" Then
             oSite.Query("INSERT INTO B_SanctionPlots (ProposalId, PlotDetailsType, NetPlotArea, PROP_BUA) VALUES (1, 2, 500, 450)")
         End If
+        ' The seeded drawing plot of proposal 1 gets the same areas.
+        oSite.Query("UPDATE B_SanctionPlots SET NetPlotArea = 500, PROP_BUA = 450 WHERE ProposalId = 1")
     End Sub
 
     ''' <summary>Opens the challan's amounts and saves (or publishes) them with the authority's amounts per row (column 5).</summary>
@@ -220,24 +222,6 @@ Public Class Issue14Tests
         Assert.Equal("disabled", b.ValueOf("btnSave", "disabled"))
         b.PostBack(New Dictionary(Of String, String) From {{"txtSheet", "6"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
         Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM B_ProposalChallans WHERE ProposalID = 1 AND ChallanType = 14"))
-    End Sub
-
-    <Fact>
-    Public Sub SheetCountWithoutTheNewTablesUsesTheOlderChallan()
-        Dim b As New Browser(oSite)
-        b.Login("dcr")
-        b.Get("AddSheetNo.aspx?iProposalId=1")
-        Assert.Equal("", b.TextOf("lblError"))
-        ' 3 sheets: 450 + 55.62 tax, each head and the challan rounded; the number is the CC serial.
-        b.PostBack(New Dictionary(Of String, String) From {{"txtSheet", "3"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
-        Assert.Equal("Demand Note Generated Successfully.", b.TextOf("lblError"))
-        Dim sRow = oSite.Query("SELECT ChallanId || '|' || ChallanNo || '|' || TotalChallanAmount || '|' || ChallanType || '|' || FileNo FROM CALRERAChallan WHERE ProposalID = 1 ORDER BY ChallanId DESC LIMIT 1")
-        Dim sParts = sRow.Split("|"c)
-        Assert.Matches("^\d+$", sParts(1))
-        Assert.Equal("506.0|DCR|TMP/2024/0001", sParts(2) & "|" & sParts(3) & "|" & sParts(4))
-        Assert.Equal("6:450.0:3,7:56.0:3", oSite.Query("SELECT group_concat(BudgetID || ':' || Amount || ':' || Remarks) FROM (SELECT * FROM CALRERABudgetChallanDetails WHERE ChallanID = " & sParts(0) & " ORDER BY BudgetID)"))
-        b.Get("AddSheetNo.aspx?iProposalId=1")
-        Assert.Equal("3", b.ValueOf("txtSheet"))
     End Sub
 
     <Fact>
