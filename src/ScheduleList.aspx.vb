@@ -80,7 +80,7 @@ Partial Public Class ScheduleList
                         If Val(dtList.Rows(i).Item("ActionStatus")) = 3 Then
                             .Cells(i, 4).Value = "Site Visit Done"
                         Else
-                            .Cells(i, 4).CellType = New HyperLinkCellType("javascript:PostPoneSiteVisit('" & .Rows(i).Tag & "')", seConfigBPAMS.Config_Session.ImagePath & "\icons\edit.gif", """_self""")
+                            .Cells(i, 4).CellType = New HyperLinkCellType("javascript:PostPoneSiteVisit('" & .Rows(i).Tag & "','" & dtList.Rows(i).Item("FlowId") & "')", seConfigBPAMS.Config_Session.ImagePath & "\icons\edit.gif", """_self""")
                             .Cells(i, 4).Value = "Postpone"
                         End If
                     Next

@@ -24,8 +24,8 @@ Partial Class SiteVisitCalendar
             'Fill holiday
             vholi.GetHoliday(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.COMPANY_ID), , , , , , , , , , "HolidayDate", True)
             vholi = Nothing
-            ' December is filled directly through the sheet-change handler.
-            If CalenderSheet.ActiveSheetViewIndex = 11 Then
+            ' Any other month is built through the sheet-change handler.
+            If CalenderSheet.ActiveSheetViewIndex > 0 Then
                 CalenderSheet_ActiveSheetChanged(sender, e)
             End If
         End If

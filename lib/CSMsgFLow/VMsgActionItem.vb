@@ -49,7 +49,10 @@ Namespace CSMsgFLow
                 MsgSrcClsId, MsgSrcId, ActionStatus)
             If MessageFlows Is Nothing Then Exit Sub
             For Each oFlow As Object In MessageFlows
-                If TypeOf oFlow Is VMsgFlow Then CType(oFlow, VMsgFlow).Create()
+                If TypeOf oFlow Is VMsgFlow Then
+                    CType(oFlow, VMsgFlow).LeafID = LeafID
+                    CType(oFlow, VMsgFlow).Create()
+                End If
             Next
         End Sub
 
@@ -75,9 +78,9 @@ Namespace CSMsgFLow
         ''' 0 deferred (postponed), 1 due today or later (done ones included), 2 overdue (still
         ''' pending, due before today); the last two arguments, when later than 1900, limit the due
         ''' date (from, to). One row per item, with its latest visit: ActionId, Details, ActionStatus,
-        ''' ProposalId, DueDate, OwnerName and the architect's Name, by due date. The other arguments
-        ''' (the officer, other dates and filters) are accepted for the callers; every officer's
-        ''' items are listed.
+        ''' ProposalId, DueDate, OwnerName, the architect's Name and FlowId (the item's first flow, 0
+        ''' for none), by due date. The other arguments (the officer, other dates and filters) are
+        ''' accepted for the callers; every officer's items are listed.
         ''' </summary>
         Public Shared Function B_GetMessageActionItem(ByVal iActionType As Integer, ByVal iSpanType As Integer,
                 Optional ByVal p3 As Object = Nothing, Optional ByVal p4 As Object = Nothing, Optional ByVal lUserId As Long = -1,
@@ -89,7 +92,8 @@ Namespace CSMsgFLow
                 Optional ByVal p21 As Object = Nothing, Optional ByVal p22 As Object = Nothing, Optional ByVal p23 As Object = Nothing,
                 Optional ByVal oDueFrom As Object = Nothing, Optional ByVal oDueTo As Object = Nothing) As DataTable
             Dim sSql As String = "SELECT a.LeafID AS ActionId, a.Details, a.ActionStatus, v.ProposalID AS ProposalId, v.DueDate, " &
-                "IFNULL(p.OwnerName, '') AS OwnerName, IFNULL(e.Name, '') AS Name FROM VMsgActionItem a " &
+                "IFNULL(p.OwnerName, '') AS OwnerName, IFNULL(e.Name, '') AS Name, " &
+                "IFNULL((SELECT MIN(f.FlowId) FROM VMsgFlow f WHERE f.LeafID = a.LeafID), 0) AS FlowId FROM VMsgActionItem a " &
                 "JOIN B_ProjectSiteVisits v ON v.ID = (SELECT MAX(x.ID) FROM B_ProjectSiteVisits x WHERE x.ActionId = a.LeafID) " &
                 "LEFT JOIN B_ProjectDetails p ON p.ProposalId = v.ProposalID LEFT JOIN Expert e ON e.ExpertID = p.ApplicantId " &
                 "WHERE a.ActionType = @p0"

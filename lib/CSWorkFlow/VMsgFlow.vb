@@ -32,6 +32,8 @@ Namespace CSWorkFlow
         Public Property NextPostId As Long
         Public Property Remarks As String = " "
         Public Property TargetDesignationID As Integer
+        ''' <summary>The action item (CSMsgFLow.VMsgActionItem) the flow was created with, 0 for none.</summary>
+        Public Property LeafID As Long
         ''' <summary>Targets (VMsgFlowTarget) saved with the flow by VMsgActionItem.CreateActionByType.</summary>
         Public Property Targets As New ArrayList
 
@@ -60,10 +62,10 @@ Namespace CSWorkFlow
         Friend Sub Create()
             If InwardDate.Year <= 1900 Then InwardDate = Now
             FlowId = Db.Insert("INSERT INTO VMsgFlow (MsgId, ActionType, FlowGroup, FlowStatus, FlowType, InwardDate, OutwardDate, InwardNo, " &
-                "LanguageType, MsgFlowSrcClsId, MsgFlowSrcId, MsgFlowSrcPostId, NextPostId, Remarks, TargetDesignationID) " &
-                "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14)",
+                "LanguageType, MsgFlowSrcClsId, MsgFlowSrcId, MsgFlowSrcPostId, NextPostId, Remarks, TargetDesignationID, LeafID) " &
+                "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15)",
                 MsgId, ActionType, FlowGroup, FlowStatus, FlowType, InwardDate, OutwardDate, If(InwardNo, ""), LanguageType,
-                MsgFlowSrcClsId, MsgFlowSrcId, MsgFlowSrcPostId, NextPostId, If(Remarks, " "), TargetDesignationID)
+                MsgFlowSrcClsId, MsgFlowSrcId, MsgFlowSrcPostId, NextPostId, If(Remarks, " "), TargetDesignationID, LeafID)
             If Targets Is Nothing Then Exit Sub
             For Each oTarget As Object In Targets
                 If TypeOf oTarget Is VMsgFlowTarget Then

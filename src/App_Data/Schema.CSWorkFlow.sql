@@ -4,12 +4,13 @@
 -- One step of a message's flow: sender (MsgFlowSrcClsId, MsgFlowSrcId an ExpertID, MsgFlowSrcPostId),
 -- received (InwardDate) and sent on (OutwardDate, 1900-01-01 until then), FlowStatus: VFlow.Flow_Status
 -- (0 new, 1 under review, 2 on hold, 3 approved, 4 rejected, 5 pending, 11 returned ...),
--- FlowGroup: the submission, FlowType: 0 normal, 1 DCR cell; LanguageType: 1 English, 2 Hindi, 3 both.
+-- FlowGroup: the submission, FlowType: 0 normal, 1 DCR cell; LanguageType: 1 English, 2 Hindi, 3 both;
+-- LeafID: the action item (VMsgActionItem) the flow was created with, 0 for none.
 CREATE TABLE VMsgFlow (FlowId INTEGER PRIMARY KEY, MsgId INTEGER, ActionType INTEGER DEFAULT 0, FlowGroup INTEGER DEFAULT 1,
     FlowStatus INTEGER DEFAULT 0, FlowType INTEGER DEFAULT 0, InwardDate DATETIME,
     OutwardDate DATETIME DEFAULT '1900-01-01 00:00:00', InwardNo TEXT DEFAULT '', LanguageType INTEGER DEFAULT 1,
     MsgFlowSrcClsId INTEGER DEFAULT 0, MsgFlowSrcId INTEGER DEFAULT 0, MsgFlowSrcPostId INTEGER DEFAULT 0,
-    NextPostId INTEGER DEFAULT 0, Remarks TEXT DEFAULT ' ', TargetDesignationID INTEGER DEFAULT 0);
+    NextPostId INTEGER DEFAULT 0, Remarks TEXT DEFAULT ' ', TargetDesignationID INTEGER DEFAULT 0, LeafID INTEGER DEFAULT 0);
 CREATE INDEX VMsgFlow_MsgId ON VMsgFlow (MsgId);
 
 -- A target of a message's flow step: TargetId an ExpertID, TargetPostId its post, TargetType 1 approval / 2 copy,

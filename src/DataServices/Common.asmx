@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../Common.asmx.vb" Class="BPAMS.Common.CommonService" %>
