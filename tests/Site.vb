@@ -74,6 +74,11 @@ Public Class Browser
         Return Take(oClient.GetAsync(sBase & sPath).Result)
     End Function
 
+    ''' <summary>Posts form fields to a URL, as a page's script posts to a service.</summary>
+    Public Function Post(ByVal sPath As String, ByVal oFields As Dictionary(Of String, String)) As String
+        Return Take(oClient.PostAsync(sBase & sPath, New FormUrlEncodedContent(oFields)).Result)
+    End Function
+
     ''' <summary>Posts the last page's form back: its hidden and text fields, changed by oFields.</summary>
     Public Function PostBack(ByVal oFields As Dictionary(Of String, String)) As String
         Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)
