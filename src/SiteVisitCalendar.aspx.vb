@@ -18,7 +18,7 @@ Partial Class SiteVisitCalendar
             ' side of the current one.
             Dim ival As String = seConfigBPAMS.Config_Session.GetConfigAPPValue("YearsOfHoliday")
             getYears(ival)
-            ' January is always built first, whatever month is then made active.
+            ' January is built first; another active month is built below.
             GetCalendar(CalenderSheet, "1/1/" & cboYear.SelectedValue, "1/31/" & cboYear.SelectedValue)
             CalenderSheet.ActiveSheetViewIndex = Today.Month - 1
             'Fill holiday
@@ -171,6 +171,10 @@ Partial Class SiteVisitCalendar
         Dim Fromdate As String
         Dim iDay As Integer
         Select Case CalenderSheet.ActiveSheetViewIndex
+            Case 0
+                Fromdate = "1/1/" & cboYear.SelectedValue
+                Todate = "1/31/" & cboYear.SelectedValue
+                GetCalendar(CalenderSheet, Fromdate, Todate)
             Case 1
 
                 Fromdate = "2/1/" & cboYear.SelectedValue

@@ -62,7 +62,7 @@ Public Class Issue17Tests
         Dim b As New Browser(oSite)
         b.Login("bi")
         ScheduleVisit(New Date(iYear, 8, 17))
-        oSite.Query("INSERT INTO VRecordHoliday (OrgID, HolidayDate, Description) VALUES (1, '" & iYear & "-08-16', 'Calendar Test Holiday')")
+        oSite.Query("INSERT INTO VRecordHoliday (OrgID, HolidayDate, Description) VALUES (1, '" & iYear & "-08-16', 'Calendar Test Holiday'), (1, '" & iYear & "-01-05', 'January Test Holiday')")
         b.Get("SiteVisitCalendar.aspx?ival=2")
         Assert.Contains("<option value=""" & iYear & """>", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "cboYear"}, {"cboYear", CStr(iYear)}})
@@ -70,6 +70,9 @@ Public Class Issue17Tests
         Assert.Contains("font-weight:bold;border:1px solid #999999;"">August</td>", b.Html)
         Assert.Contains("href=""ScheduleList.aspx?sDate=8/17/" & iYear & "&amp;ival=2""", b.Html)
         Assert.Contains("Calendar Test Holiday", b.Html)
+        ' January, built on the first visit for the current year, is built again for the chosen one.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "CalenderSheet"}, {"__EVENTARGUMENT", "Tab$0"}, {"cboYear", CStr(iYear)}})
+        Assert.Contains("January Test Holiday", b.Html)
 
         ' The deferred visits' calendar has no link on that day: the visit is not postponed.
         Dim d As New Browser(oSite)
