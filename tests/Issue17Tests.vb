@@ -181,8 +181,7 @@ Public Class Issue17Tests
         Assert.Matches("Q=""Is the plot boundary demarcated on site\?""[^>]* V=""1"" C=""\d+"" R=""Pillars at corners"" L=""1""", sSaved)
         Assert.Matches("<I S="""" Q=""No. of trees on site"" T=""1"" VType=""Text"" V=""3"" C=""\d+"" R="""" L=""0"" />", sSaved)
 
-        ' The site status, the visit with its photo, the notices to the applicant and the owner.
-        Assert.Equal("2|Plot vacant; boundary marked.", oSite.Query("SELECT SiteSubStatus || '|' || SiteVisitRemark FROM BP_Proposal_Status WHERE ProposalID = 1"))
+        ' The visit with its photo, the notices to the applicant and the owner.
         Dim sVisit = oSite.Query("SELECT ID FROM B_ProjectSiteVisits WHERE ProposalID = 1 AND Status = 3")
         Assert.True(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2024_0001", "SitePhoto", "site1.jpg")))
         Dim s As New Browser(oSite)
@@ -192,6 +191,15 @@ Public Class Issue17Tests
         Assert.Equal("demo.architect@example.org" & vbLf & "owner@example.com",
                      oSite.Query("SELECT Target FROM clsNotification WHERE Mode = 2 AND Body = 'The site of file TMP/2024/0001 was visited on " & dtVisited.ToString("dd/MM/yyyy") & ".' ORDER BY ID"))
         Assert.Equal("2", oSite.Query("SELECT COUNT(*) FROM clsNotification WHERE Mode = 1 AND Body = 'Site visit of file TMP/2024/0001 was done on " & dtVisited.ToString("dd/MM/yyyy") & ".'"))
+
+        ' A second report changes the answers and the visit on file instead of adding another.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"txtSiteVisitRemarks", "Boundary re-checked."},
+            {"hidGridXML", GridXml(sSaved, New Dictionary(Of String, String()) From {{"Width of the access road (m)", {"9", "", "1"}}})}})
+        Assert.Equal("Site Visit Details Saved.", b.TextOf("lblerr"))
+        Assert.Contains("V=""9"" C=", Checklist("1", "1", ""))
+        Assert.Equal("1|Boundary re-checked.", oSite.Query("SELECT COUNT(*) || '|' || MAX(Remarks) FROM B_ProjectSiteVisits WHERE ProposalID = 1 AND Status = 3"))
+        ' The proposal's site status: visited, with the report's remark.
+        Assert.Equal("2|Boundary re-checked.", oSite.Query("SELECT SiteSubStatus || '|' || SiteVisitRemark FROM BP_Proposal_Status WHERE ProposalID = 1"))
 
         ' The visit is on file: today's schedule shows it done.
         b.Get("ScheduleList.aspx?sDate=" & Mdy(Today) & "&ival=2")
