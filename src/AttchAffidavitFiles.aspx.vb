@@ -111,7 +111,7 @@ Partial Class AttchAffidavitFiles
             hidAttachPagePath.Value = "../CommonPages/CommonAttachmentFiles.aspx?ival=" & iVal
             Call checkAllAttachment(0)
             If Val(iViewOnly) > 0 Then
-                If (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer")) Then
+                If (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer")) Then
                     If hidecheckAllAttachment.Value = "True" Then
                         HidView.Value = 1
                         SeTb1.Items(0).Visible = False
@@ -126,7 +126,7 @@ Partial Class AttchAffidavitFiles
             Dim Imple As New RALNETEC.BPAMS.ProposalAppendixA
             Imple.getTMCProposalAppendixA(1, iProposalid)
 
-            If (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer")) Then
+            If (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer")) Then
                 tblOfficerVerification.Visible = False
                 SeTb1.Items(0).Visible = True
                 SeTb1.Items(1).Visible = False
@@ -216,7 +216,7 @@ Partial Class AttchAffidavitFiles
 
                 SeTb1.Items(0).Visible = True
             ElseIf iFlowStatus = 5 Then
-                If Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID") Or Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer") Or Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer") Then
+                If Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID") Or Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer") Or Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer") Then
                     SeTb1.Items(0).Visible = True
                 Else
                     SeTb1.Items(0).Visible = False
@@ -226,7 +226,7 @@ Partial Class AttchAffidavitFiles
                 SeTb1.Items(0).Visible = False
                 HidView.Value = 1
             ElseIf iFlowStatus = 6 Then
-                If Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID") Or Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer") Or Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer") Then
+                If Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID") Or Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer") Or Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer") Then
                     If iStatus = 4 Then
 
                         SeTb1.Items(0).Visible = False
@@ -290,7 +290,7 @@ Partial Class AttchAffidavitFiles
                         End If
                         If iViewOnly = 1 Then
 
-                            If (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.UserType) = GetConfigValue("LicenseEngineer")) Then
+                            If (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer")) Then
                                 If hidecheckAllAttachment.Value = "True" Then
                                     .Cells(i, 2).Text = " "
                                 End If
@@ -575,8 +575,8 @@ Partial Class AttchAffidavitFiles
     Private Function IsInUploadFolder(ByVal physicalfileName As String) As Boolean
         Try
             Dim baseFolder As String = Path.GetFullPath(Config_Session.UploadedFilePhysicalPath & "\")
-            If Not baseFolder.EndsWith("\") Then
-                baseFolder = baseFolder & "\"
+            If Not baseFolder.EndsWith(Path.DirectorySeparatorChar) Then
+                baseFolder = baseFolder & Path.DirectorySeparatorChar
             End If
             Dim fullName As String = Path.GetFullPath(physicalfileName)
             Return fullName.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase)

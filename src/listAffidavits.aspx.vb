@@ -30,7 +30,7 @@ Public Class listAffidavits
         If Config_Session.SessionValue(Config_Session.enConfigKeys.Designation) = Config_Session.GetConfigValue("ArchitectID") Or Config_Session.SessionValue(Config_Session.enConfigKeys.Designation) = Config_Session.GetConfigValue("StructuralEngineer") Or Config_Session.SessionValue(Config_Session.enConfigKeys.Designation) = Config_Session.GetConfigValue("LicenseEngineer") Then
             hidiDesignationID.Value = 0
             Tab4.Visible = False
-            hidSessionId.Value = Config_Session.SessionValue(Config_Session.enConfigKeys.sAppObjValue)
+            hidSessionId.Value = Config_Session.SessionValue(Config_Session.enConfigKeys.UserId)
         Else
             hidiDesignationID.Value = 1
             Tab1.Text = "Verified List"

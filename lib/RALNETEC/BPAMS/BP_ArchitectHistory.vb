@@ -37,19 +37,22 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>
         ''' The blocked consultants (history type iHistoryType, status sStatus when a number), with the
-        ''' proposal (ProposalID, CaseType), the consultant's Name and his sub-class (PersonSubClsID, the
+        ''' proposal (ProposalID, CaseType, InwardDate), the consultant's Name and his sub-class (PersonSubClsID, the
         ''' designation); of that proposal and consultant when above 0.
         ''' </summary>
         Public Function GetBlockedArchitectList(ByVal oProposalID As Object, ByVal oArchitectID As Object, ByVal iHistoryType As Integer,
                 Optional ByVal i4 As Integer = 0, Optional ByVal sStatus As String = "") As DataTable
-            Dim sCase As String = "NULL", sName As String = "NULL", sClass As String = "NULL"
-            If BP_Rows.HasColumns("B_ProjectDetails", "ProposalId", "CaseType") Then sCase = "(SELECT p.CaseType FROM B_ProjectDetails p WHERE p.ProposalId = h.ProposalID)"
+            Dim sCase As String = "NULL", sDate As String = "NULL", sName As String = "NULL", sClass As String = "NULL"
+            If BP_Rows.HasColumns("B_ProjectDetails", "ProposalId", "CaseType") Then
+                sCase = "(SELECT p.CaseType FROM B_ProjectDetails p WHERE p.ProposalId = h.ProposalID)"
+                sDate = "(SELECT p.ProposalDate FROM B_ProjectDetails p WHERE p.ProposalId = h.ProposalID)"
+            End If
             If BP_Rows.HasColumns("Expert", "ExpertID", "Name", "DesignationID") Then
                 sName = "(SELECT e.Name FROM Expert e WHERE e.ExpertID = h.ArchitectID)"
                 sClass = "(SELECT e.DesignationID FROM Expert e WHERE e.ExpertID = h.ArchitectID)"
             End If
             sStatus = Trim(If(sStatus, ""))
-            Return Db.Table("SELECT h.*, " & sCase & " AS CaseType, " & sName & " AS Name, " & sClass & " AS PersonSubClsID FROM BP_ArchitectHistory h" &
+            Return Db.Table("SELECT h.*, " & sCase & " AS CaseType, " & sDate & " AS InwardDate, " & sName & " AS Name, " & sClass & " AS PersonSubClsID FROM BP_ArchitectHistory h" &
                 " WHERE h.HistoryType = @p2 AND (@p0 <= 0 OR h.ProposalID = @p0) AND (@p1 <= 0 OR h.ArchitectID = @p1)" &
                 " AND (@p3 = '' OR h.Status = CAST(@p3 AS INTEGER)) ORDER BY h.ID DESC",
                 CLng(Val(oProposalID)), CLng(Val(oArchitectID)), iHistoryType, If(IsNumeric(sStatus), sStatus, ""))

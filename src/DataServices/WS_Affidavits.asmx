@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../WS_Affidavits.vb" Class="BPAMS.Common.WS_Affidavits" %>

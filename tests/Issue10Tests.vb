@@ -1,0 +1,186 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>Issue 10: the quarterly affidavits of a sanctioned proposal and the architect discipline.</summary>
+<Collection("Site")>
+Public Class Issue10Tests
+    Private ReadOnly oSite As Site
+    ' The sanctioned demo proposal of the Demo Architect (Seed.Issue10.sql)
+    Private Const ProposalId As String = "10"
+    Private ReadOnly iYear As Integer = Today.Year
+    Private ReadOnly iQuarter As Integer = (Today.Month - 1) \ 3 + 1
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectAttachesTheQuarterlyAffidavitAndTheOfficerVerifiesIt()
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        a.Get("listAffidavits.aspx")
+        Assert.Equal("1", a.ValueOf("hidSessionId"))
+        Assert.Contains("WS_Affidavits.asmx/GetListAffidavits", a.Html)
+        Dim oPending = Rows(a.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "1"}, {"sStatus", "1"}}))
+        Assert.Contains(oPending, Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("Applicant") = "Demo Developers Pvt Ltd")
+
+        ' The header of the sanctioned proposal, with its commencement certificate
+        a.Get("AddAffidavits.aspx?iProposalID=" & ProposalId & "&iStatus=1")
+        Assert.Equal("BP/2025/0010", a.TextOf("txtVPNo"))
+        Assert.Equal("Approved", a.TextOf("lblProposalStatus"))
+        Assert.Equal("Demo Developers Pvt Ltd", a.TextOf("lblDeveloperName"))
+        Assert.Equal("Zone 1 Office", a.TextOf("cboSector"))
+        Assert.Contains("CC/2025/0010", a.Html)
+
+        Dim sFile = AttachAndSave(a, 1, "architect.pdf")
+        Assert.Equal(" View | Download ", QuarterRow(a)("Architect"))
+
+        ' The officer sees the file and verifies it
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get(AttachUrl(1, QuarterRow(a)("iAffidavit")))
+        Assert.Contains(sFile, o.Html)
+        Assert.Contains("rdoaffidavitname", o.Html)
+        o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
+        Assert.Contains("alert('Save successfully! ')", o.Html)
+        Assert.Contains("ValidateandFound.png", QuarterRow(a)("ArchImg"))
+    End Sub
+
+    <Fact>
+    Public Sub OfficerMustGiveAVerdictAndARejectionGoesToTheRejectedList()
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        AttachAndSave(a, 3, "site.jpg")
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get(AttachUrl(3, QuarterRow(a)("iAffidavit")))
+        o.PostBack(New Dictionary(Of String, String) From {{"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
+        Assert.Contains("alert('Please select Is this attach architect affidavit! ')", o.Html)
+        Assert.Equal(" View | Download ", QuarterRow(a)("site"))
+
+        o.Get(AttachUrl(3, QuarterRow(a)("iAffidavit")))
+        o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "5"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
+        Assert.Contains("notValidateandFound.png", QuarterRow(a)("SiteImg"))
+        Dim oRejected = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "2"}}))
+        Assert.Contains(oRejected, Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("AttachmentStatus") = "Failed")
+        Dim oVerified = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "4"}}))
+        Assert.DoesNotContain(oVerified, Function(r) r("BCPNO") = "BP/2025/0010")
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectDownloadsAndRemovesAnAttachedFile()
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        Dim sFile = AttachAndSave(a, 2, "developer.pdf")
+        Assert.Equal(" View | Download ", QuarterRow(a)("Developer"))
+        Dim sPath = "Proposal\DMC_TMP_2025_0010\" & sFile
+
+        a.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
+        Assert.Contains("clkRemove(", a.Html)
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached12"}, {"__EVENTARGUMENT", ""}, {"hisRemove", sPath.Replace("\", "##")}})
+        Assert.Equal("developer affidavit", a.Html)
+
+        a.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Remove"},
+                                                            {"hisRemove", sPath.Replace("\", "##")}, {"hidRemoveIndex", "0"}})
+        Assert.False(File.Exists(UploadPath(sFile)))
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE AttachedFileName = '" & sFile & "'"))
+        Assert.Equal(" Attach | Remove ", QuarterRow(a)("Developer"))
+    End Sub
+
+    <Fact>
+    Public Sub BlockNeedsRemarksThenBlocksTheArchitectAndRevokeActivatesHim()
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get("BlockUser.aspx?iProposalID=" & ProposalId & "&ival=1&iCategory=10&isubCategory=" & iQuarter)
+        Assert.Equal("Demo Architect", o.TextOf("lblArchitectName1"))
+        Assert.Equal("BP/2025/0010", o.TextOf("lblVPNo1"))
+        Dim sBefore = oSite.Query("SELECT COUNT(*) FROM BP_ArchitectHistory")
+        o.PostBack(New Dictionary(Of String, String) From {{"txtRemarks", " "}, {"Button1", "Block"}})
+        Assert.Contains("alert('Please enter Remarks!')", o.Html)
+        Assert.Equal(sBefore, oSite.Query("SELECT COUNT(*) FROM BP_ArchitectHistory"))
+
+        o.PostBack(New Dictionary(Of String, String) From {{"txtRemarks", "Quarter affidavits not submitted"}, {"Button1", "Block"}})
+        Assert.Contains("alert('Blocked successfully')", o.Html)
+        Assert.Equal("4", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
+        Assert.Equal("Demo Architect Architect or Developer login blocked", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.architect@example.org' ORDER BY ID DESC LIMIT 1"))
+        Assert.Contains("blocked by CALRERA", oSite.Query("SELECT Body FROM clsNotification WHERE Mode = 1 AND Target = '9000000001' ORDER BY ID DESC LIMIT 1"))
+        Dim oBlocked = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "3"}}))
+        Assert.Contains(oBlocked, Function(r) r("ARC") = "Demo Architect" AndAlso r("BCPNO") = "BP/2025/0010")
+        ' The officer's affidavit page no longer offers block and warning
+        o.Get(AttachUrl(1, "0"))
+        Assert.Equal("This architect is blocked", o.TextOf("lblerror1"))
+
+        o.Get("BlockUser.aspx?iProposalID=" & ProposalId & "&ival=3&iCategory=10&isubCategory=" & iQuarter)
+        Assert.Equal("Revoke", o.ValueOf("Button1"))
+        o.PostBack(New Dictionary(Of String, String) From {{"txtRemarks", "Affidavits received"}, {"Button1", "Revoke"}})
+        Assert.Contains("alert('Revoke successfully')", o.Html)
+        Assert.Equal("2", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
+        Dim oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "1"}, {"ival", "1"}, {"iCategory", "10"}}))
+        Assert.Equal("Revoked ", oHistory(0)("Status"))
+        Assert.Equal("Affidavits received", oHistory(0)("Remarks"))
+        Assert.Contains(oHistory, Function(r) r("Status") = "Blocked " AndAlso r("Remarks") = "Quarter affidavits not submitted")
+    End Sub
+
+    <Fact>
+    Public Sub WarningNeedsAQuarterThenWarnsTheDeveloper()
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get("BlockUser.aspx?iProposalID=" & ProposalId & "&ival=2&iCategory=11&isubCategory=" & iQuarter)
+        Assert.Equal("Demo Developers Pvt Ltd", o.TextOf("lblArchitectWarningName1"))
+        o.PostBack(New Dictionary(Of String, String) From {{"btnIssueWarning", "Issue Warning"}})
+        Assert.Contains("alert('Please select Quarter(s)')", o.Html)
+
+        o.PostBack(New Dictionary(Of String, String) From {{"CheckBoxList1$1", "on"}, {"btnIssueWarning", "Issue Warning"}})
+        Assert.Contains("alert('Issue Warning sent successfully')", o.Html)
+        Assert.Contains("Q2", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.developer@example.org' ORDER BY ID DESC LIMIT 1"))
+        Dim oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        Assert.Equal("Issue Warning", oHistory(0)("Status"))
+        Assert.Contains("Q2", oHistory(0)("Remarks"))
+    End Sub
+
+    ''' <summary>The architect attaches a file of the current quarter (part 1 architect, 2 developer, 3 site photo) and saves; returns its stored name.</summary>
+    Private Function AttachAndSave(ByVal b As Browser, ByVal iCategory As Integer, ByVal sName As String) As String
+        Dim sFile = Guid.NewGuid().ToString("N") & "$_$" & sName
+        Directory.CreateDirectory(Path.GetDirectoryName(UploadPath(sFile)))
+        File.WriteAllText(UploadPath(sFile), If(iCategory = 2, "developer affidavit", "affidavit"))
+        b.Get(AttachUrl(iCategory, QuarterRow(b)("iAffidavit")))
+        ' The upload popup hands the stored file back to the page, which adds it to the grid
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+                                                            {"hidFileName", sName}, {"hidFilePath", "Proposal\DMC_TMP_2025_0010\" & sFile}})
+        Assert.Contains(sFile, b.ValueOf("hidAllPath"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("window.opener.location.href = 'AddAffidavits.aspx?iProposalid=" & ProposalId, b.Html)
+        Return sFile
+    End Function
+
+    Private Function AttachUrl(ByVal iCategory As Integer, ByVal sAffidavit As String) As String
+        Return "AttchAffidavitFiles.aspx?iProposalid=" & ProposalId & "&iAffidavit=" & sAffidavit & "&iCategory=" & iCategory &
+            "&isubCategory=" & iQuarter & "&Years=" & iYear & "&iStatus=1&ival=1"
+    End Function
+
+    Private Function UploadPath(ByVal sFile As String) As String
+        Return Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2025_0010", sFile)
+    End Function
+
+    ''' <summary>The current quarter's row of the proposal's affidavit grid (GetAffidavit), as AddAffidavits' grid loads it.</summary>
+    Private Function QuarterRow(ByVal b As Browser) As Dictionary(Of String, String)
+        Dim oRows = Rows(b.PostForm("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
+        Return oRows.Last(Function(r) r("QuarterType") = CStr(iQuarter) AndAlso r("AffYear") = CStr(iYear))
+    End Function
+
+    ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
+    Private Shared Function Rows(ByVal sAnswer As String) As List(Of Dictionary(Of String, String))
+        Dim sGrid = WebUtility.HtmlDecode(Regex.Match(sAnswer, "<anyType[^>]*>(.*)</anyType>", RegexOptions.Singleline).Groups(1).Value)
+        Dim oRows As New List(Of Dictionary(Of String, String))
+        For Each m As Match In Regex.Matches(sGrid, "<I\s([^>]*)/>")
+            Dim oRow As New Dictionary(Of String, String)
+            For Each a As Match In Regex.Matches(m.Groups(1).Value, "(\w+)=""([^""]*)""")
+                oRow(a.Groups(1).Value) = WebUtility.HtmlDecode(a.Groups(2).Value)
+            Next
+            oRows.Add(oRow)
+        Next
+        Return oRows
+    End Function
+End Class
