@@ -337,6 +337,8 @@ Public Class AddResources
         objMessage.State = 3
         objMessage.MessageManagementChanged = True
         objMessage.Update()
+        ' The approved proposal's Data.xml takes the approval number and the drawing conditions.
+        Call New APPROVALDETAILS().RunExe(ProposalID)
     End Sub
     Private Sub AddConditions()
         Dim dsConditionsSearch As DataTable

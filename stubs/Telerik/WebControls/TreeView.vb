@@ -418,6 +418,8 @@ Namespace Telerik.WebControls
         Private Sub RenderNode(ByVal writer As HtmlTextWriter, ByVal n As RadTreeNode)
             Dim path As String = PathOf(n, _nodes)
             Dim childId As String = ClientID & "_n" & path
+            ' The node's value, as the client-side node object holds it.
+            writer.AddAttribute("data-value", n.Value)
             writer.RenderBeginTag(HtmlTextWriterTag.Li)
 
             ' The expander: a postback for a server-side node not yet expanded, else a toggle.

@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="AddMasterConditions1.asmx.vb" Class="BPAMS.Common.AddMasterConditions1" %>

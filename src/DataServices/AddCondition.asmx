@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../AddCondition.vb" Class="BPAMS.Common.AddCondition" %>

@@ -1,0 +1,154 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports System.Xml
+
+''' <summary>Issue 11: the sanction conditions of a proposal (category 1, building permission).</summary>
+<Collection("Site")>
+Public Class Issue11Tests
+    Private ReadOnly oSite As Site
+    ' The sanctioned demo proposal and its message (Seed.Issue10.sql)
+    Private Const Query As String = "iproposalId=10&iID=10&ival=1"
+    Private Const Construction As String = "The construction shall be carried out strictly as per the approved plans."
+    Private Const Occupation As String = "The building shall not be occupied before the occupancy certificate is obtained."
+    Private Const RainWater As String = "Rain water harvesting shall be provided as per the building rules."
+    Private Const Clearance As String = "Environmental clearance shall be obtained before the work starts."
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    <Fact>
+    Public Sub ConditionsPickedFromTheTreeAreAttachedAndReadBack()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("AddExistingCondition.aspx?" & Query)
+        Assert.Contains("AddCondition.asmx/AddConditionsInGrid", b.Html)
+        Assert.Contains("<li data-value=""2"">", b.Html)
+        Assert.DoesNotContain(Clearance, b.Html)
+        ' Opening the heading "Environmental Clearance" lists its conditions
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RTView"}, {"__EVENTARGUMENT", "expand:1"}})
+        Assert.Contains(Clearance, b.Html)
+        SaveExisting(b, {"2", Construction, "1"}, {"6", Clearance, "2"})
+
+        Dim oRows = GridRows(b.PostForm("DataServices/AddCondition.asmx/AddConditionsInGrid", New Dictionary(Of String, String) From {
+            {"iCategoryType", "1"}, {"ProposalID", "10"}, {"CommonConditionCategory", "1"}, {"CommonConditionSubCategory", "1"},
+            {"CommonConditionSubCategory_DefaultAttachment", ""}}))
+        Assert.Equal({"2", "6"}, oRows.Where(Function(r) r.ContainsKey("ConditionID")).Select(Function(r) r("ConditionID")).ToArray())
+        Assert.Equal(Clearance, oRows.First(Function(r) r.ContainsKey("ConditionID") AndAlso r("ConditionID") = "6")("ChildConditions"))
+        ' The conditions page of the officer reads them back under their headings
+        b.Get("AddResources.aspx?" & Query)
+        Assert.Equal("General Conditions", b.ValueOf("fpSelectedResources_r0c1"))
+        Assert.Equal(Construction, b.ValueOf("fpSelectedResources_r1c1"))
+        Assert.Equal("Environmental Clearance", b.ValueOf("fpSelectedResources_r2c1"))
+        Assert.Equal(Clearance, b.ValueOf("fpSelectedResources_r3c1"))
+    End Sub
+
+    <Fact>
+    Public Sub ConditionsMovedIntoTheSpreadAreEditedAndSaved()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("AddExistingCondition.aspx?" & Query)
+        SaveExisting(b, {"2", Construction, "1"})
+        b.Get("AddResources.aspx?" & Query)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RTView"}, {"__EVENTARGUMENT", "expand:0"}})
+        ' Tick "Rain water harvesting" (condition 4) and move it under its heading
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "AddResources"}, {"txthidSelResID", "$4$"}})
+        Assert.Equal(RainWater, b.ValueOf("fpSelectedResources_r1c1"))
+        Assert.Equal(Construction, b.ValueOf("fpSelectedResources_r2c1"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "save1"},
+                                                          {"fpSelectedResources$r1c1", "Rain water harvesting pits shall be kept clean."}})
+        Assert.Contains("alert('Saved Successfully!')", b.Html)
+
+        b.Get("AddResources.aspx?" & Query)
+        Assert.Equal(Construction, b.ValueOf("fpSelectedResources_r1c1"))
+        Assert.Equal("Rain water harvesting pits shall be kept clean.", b.ValueOf("fpSelectedResources_r2c1"))
+        Dim oRows = SavedRows(b)
+        Assert.Equal({"2", "4"}, oRows.Where(Function(r) r("ConditionID") <> "0" AndAlso r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AnAdditionalConditionGoesIntoTheMasterAndOntoTheProposal()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sText = "A tree shall be planted for every 100 sq m of plot area (" & Guid.NewGuid().ToString("N").Substring(0, 6) & ")."
+        b.Get("AdditionalCondition.aspx?" & Query)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"txtCondition", sText}})
+        Assert.Equal("Saved !!", b.TextOf("lblError"))
+        Assert.Contains("window.opener.location.reload();", b.Html)
+
+        ' The new master condition sits under the heading "Additional/Other" of the tree
+        b.Get("AddMasterConditions.aspx?iProposalID=10&iMessageID=10&iCategoryType=1")
+        Assert.Contains(sText, b.Html)
+        Dim oRows = SavedRows(b)
+        Dim oRow = oRows.Single(Function(r) r("ChildConditions") = sText)
+        Assert.Equal("5", oRow("SubCategoryType"))
+        Assert.Equal("Additional/Other", oSite.Query("SELECT CategoryName FROM ProposalConditions WHERE ConditionId = " & oRow("ConditionID")))
+    End Sub
+
+    <Fact>
+    Public Sub MasterConditionsSaveOnlyRowsWithText()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("AddMasterConditions.aspx?iProposalID=10&iMessageID=10&iCategoryType=1")
+        Assert.Contains(RainWater, b.Html)
+        Dim sXml = "<Grid><Body><B><I ConditionID=""3"" ChildConditions=""" & Occupation & """/><I ConditionID=""4"" ChildConditions=""""/></B></Body></Grid>"
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "LinkBtnSave"}, {"__EVENTARGUMENT", ""}, {"hdnGridXML", WebUtility.HtmlEncode(sXml)}})
+        Assert.Contains("alert('Saved Successfully!')", b.Html)
+        Dim oRows = SavedRows(b)
+        Assert.Equal({"3"}, oRows.Where(Function(r) r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
+        Assert.Equal(Occupation, oRows.Single(Function(r) r.ContainsKey("Delete"))("ChildConditions"))
+    End Sub
+
+    <Fact>
+    Public Sub ApprovingTheIodWritesTheApprovalNumberAndConditionsIntoDataXml()
+        ' The proposal template Data.xml of the upload folder, which a new proposal's folder starts from
+        Dim sTemplate = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "Data.XML")
+        Directory.CreateDirectory(Path.GetDirectoryName(sTemplate))
+        If Not File.Exists(sTemplate) Then File.WriteAllText(sTemplate, "<?xml version=""1.0"" encoding=""utf-8""?><INWARDINFO><PROPOSAL_DETAILS></PROPOSAL_DETAILS></INWARDINFO>")
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("AddExistingCondition.aspx?" & Query)
+        SaveExisting(b, {"3", Occupation, "1"}, {"6", Clearance, "2"})
+        b.Get("AddResources.aspx?" & Query)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "ApprovedIOD"}})
+        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal("3", oSite.Query("SELECT State FROM Message WHERE MsgId = 10"))
+
+        Dim oDoc As New XmlDocument
+        oDoc.Load(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2025_0010", "Data.xml"))
+        Assert.Equal("CC/2025/0010", oDoc.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/APPROVALDETAILS/APPROVAL_NO").InnerText)
+        ' Only the drawing conditions (sub-category General) go into the drawing
+        Dim oConditions = oDoc.SelectNodes("/INWARDINFO/PROPOSAL_DETAILS/APPROVALDETAILS/CONDITIONS/CONDITION")
+        Assert.Equal(1, oConditions.Count)
+        Assert.Equal(Occupation, oConditions(0).InnerText)
+    End Sub
+
+    ''' <summary>Saves the condition grid of AddExistingCondition (rows: ConditionID, text, serial number), as its Save button does.</summary>
+    Private Sub SaveExisting(ByVal b As Browser, ByVal ParamArray oRows()() As String)
+        Dim sXml = "<Grid><Body><B>" & String.Join("", oRows.Select(Function(r) "<I ConditionID=""" & r(0) & """ ChildConditions=""" & r(1) &
+                                                                     """ ConditionSRNo=""" & r(2) & """ AttachmentValue=""0""/>")) & "</B></Body></Grid>"
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "save1"}, {"hdnGridXML", WebUtility.HtmlEncode(sXml)}})
+        Assert.Contains("alert('Saved Successfully!')", b.Html)
+    End Sub
+
+    ''' <summary>The grid of the conditions saved for the proposal (AddMasterConditions1.asmx), as AddMasterConditions loads it.</summary>
+    Private Function SavedRows(ByVal b As Browser) As List(Of Dictionary(Of String, String))
+        Return GridRows(b.PostForm("AddMasterConditions1.asmx/LoadSavedMasterConditionsToGrid", New Dictionary(Of String, String) From {
+            {"iProposalID", "10"}, {"iCategoryType", "1"}, {"iVersionID", "-1"}, {"iObjectionType", "0"}, {"iFlag", "1"}}))
+    End Function
+
+    ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
+    Private Shared Function GridRows(ByVal sAnswer As String) As List(Of Dictionary(Of String, String))
+        Dim sGrid = WebUtility.HtmlDecode(Regex.Match(sAnswer, "<string[^>]*>(.*)</string>", RegexOptions.Singleline).Groups(1).Value)
+        Dim oRows As New List(Of Dictionary(Of String, String))
+        For Each m As Match In Regex.Matches(sGrid, "<I\s([^>]*)/>")
+            Dim oRow As New Dictionary(Of String, String)
+            For Each a As Match In Regex.Matches(m.Groups(1).Value, "(\w+)=""([^""]*)""")
+                oRow(a.Groups(1).Value) = WebUtility.HtmlDecode(a.Groups(2).Value)
+            Next
+            oRows.Add(oRow)
+        Next
+        Return oRows
+    End Function
+End Class
