@@ -22,8 +22,7 @@ Public Class Issue10Tests
         a.Get("listAffidavits.aspx")
         Assert.Equal("1", a.ValueOf("hidSessionId"))
         Assert.Contains("WS_Affidavits.asmx/GetListAffidavits", a.Html)
-        Dim oPending = Rows(a.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "1"}, {"sStatus", "1"}}))
-        Assert.Contains(oPending, Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("Applicant") = "Demo Developers Pvt Ltd")
+        Assert.Contains("Data_Param_SessionId=""1"" Data_Param_sStatus=""1""", a.Html)
 
         ' The header of the sanctioned proposal, with its commencement certificate
         a.Get("AddAffidavits.aspx?iProposalID=" & ProposalId & "&iStatus=1")
@@ -45,6 +44,33 @@ Public Class Issue10Tests
         o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
         Assert.Contains("alert('Save successfully! ')", o.Html)
         Assert.Contains("ValidateandFound.png", QuarterRow(a)("ArchImg"))
+    End Sub
+
+    <Fact>
+    Public Sub AQuarterWithAllThreePartsVerifiedMovesToTheVerifiedList()
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        For iPart As Integer = 1 To 3
+            AttachAndSave(a, iPart, "part" & iPart & ".pdf")
+        Next
+        Dim o As New Browser(oSite)
+        o.Login("ee")
+        o.Get("listAffidavits.aspx")
+        Assert.Equal("1", o.ValueOf("hidiDesignationID"))
+        Assert.Contains("Verified List", o.Html)
+        Assert.Contains(ListRows(o, "9", "1"), Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("Applicant") = "Demo Developers Pvt Ltd")
+        ' The officer does not see the architect's attach grid of the header page
+        o.Get("AddAffidavits.aspx?iProposalID=" & ProposalId & "&iStatus=4")
+        Assert.Equal("BP/2025/0010", o.TextOf("txtVPNo"))
+        Assert.DoesNotContain("GetAffidavit", o.Html)
+        For iPart As Integer = 1 To 3
+            o.Get(AttachUrl(iPart, QuarterRow(a)("iAffidavit")))
+            o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
+        Next
+        Assert.Contains(ListRows(o, "9", "4"), Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("AttachmentStatus") = "Validated")
+        Assert.DoesNotContain(ListRows(o, "9", "1"), Function(r) r("BCPNO") = "BP/2025/0010")
+        Assert.Contains(ListRows(a, "1", "4"), Function(r) r("BCPNO") = "BP/2025/0010")
+        Assert.DoesNotContain(ListRows(a, "1", "1"), Function(r) r("BCPNO") = "BP/2025/0010")
     End Sub
 
     <Fact>
@@ -168,6 +194,11 @@ Public Class Issue10Tests
     Private Function QuarterRow(ByVal b As Browser) As Dictionary(Of String, String)
         Dim oRows = Rows(b.PostForm("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
         Return oRows.Last(Function(r) r("QuarterType") = CStr(iQuarter) AndAlso r("AffYear") = CStr(iYear))
+    End Function
+
+    ''' <summary>The rows of a work list of listAffidavits (GetListAffidavits).</summary>
+    Private Function ListRows(ByVal b As Browser, ByVal sSessionId As String, ByVal sStatus As String) As List(Of Dictionary(Of String, String))
+        Return Rows(b.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", sSessionId}, {"sStatus", sStatus}}))
     End Function
 
     ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
