@@ -150,7 +150,7 @@ Public Class Issue10Tests
     End Sub
 
     <Fact>
-    Public Sub WarningNeedsAQuarterThenWarnsTheDeveloper()
+    Public Sub WarningNeedsAQuarterAndIsWithdrawnWhenTheAffidavitIsVerified()
         Dim o As New Browser(oSite)
         o.Login("ee")
         o.Get("BlockUser.aspx?iProposalID=" & ProposalId & "&ival=2&iCategory=11&isubCategory=" & iQuarter)
@@ -164,6 +164,16 @@ Public Class Issue10Tests
         Dim oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
         Assert.Equal("Issue Warning", oHistory(0)("Status"))
         Assert.Contains("Q2", oHistory(0)("Remarks"))
+
+        ' Once the officer verifies the developer's affidavit, the warning is withdrawn
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        AttachAndSave(a, 2, "developer.pdf")
+        o.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
+        o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
+        oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        Assert.Equal("Withdraw Warning ", oHistory(0)("Status"))
+        Assert.Equal(Today.ToString("d/M/yyyy"), oHistory(0)("Date"))
     End Sub
 
     ''' <summary>The architect attaches a file of the current quarter (part 1 architect, 2 developer, 3 site photo) and saves; returns its stored name.</summary>

@@ -351,8 +351,9 @@ Namespace RALNETEC.BPAMS
             Rejected = 2
         End Enum
 
+        ''' <summary>A warning withdrawn (WS_Affidavits lists status 2 as "Withdraw Warning").</summary>
         Public Enum enNotifiCationStatusTYpe
-            InActive = 0
+            InActive = 2
         End Enum
 
         ''' <summary>Kind of rejection of a status-history row.</summary>

@@ -33,7 +33,7 @@ Namespace RALNETEC.Notification
         Public Property MailFrom As String
         Public Property AttachPath As String
         Public Property Code As String
-        ''' <summary>1 active, 0 queued / inactive (the callers' enNotifiCationStatusTYpe).</summary>
+        ''' <summary>1 active, 0 queued / inactive, 2 a withdrawn warning (the callers' enNotifiCationStatusTYpe).</summary>
         Public Property Status As Integer
         Public Property ProposalId As Long
         Public Property CreatedOn As DateTime
