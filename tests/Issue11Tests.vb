@@ -45,7 +45,7 @@ Public Class Issue11Tests
     End Sub
 
     <Fact>
-    Public Sub ConditionsMovedIntoTheSpreadAreEditedAndSaved()
+    Public Sub ConditionsMovedIntoTheSpreadAreEditedDeletedAndSaved()
         Dim b As New Browser(oSite)
         b.Login("ee")
         b.Get("AddExistingCondition.aspx?" & Query)
@@ -56,15 +56,18 @@ Public Class Issue11Tests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "AddResources"}, {"txthidSelResID", "$4$"}})
         Assert.Equal(RainWater, b.ValueOf("fpSelectedResources_r1c1"))
         Assert.Equal(Construction, b.ValueOf("fpSelectedResources_r2c1"))
+        ' Mark the construction condition and delete it from the spread
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "fpSelectedResources"}, {"__EVENTARGUMENT", "Delete"}, {"fpSelectedResources$r2c0", "1"}})
+        Assert.Equal("Environmental Clearance", b.ValueOf("fpSelectedResources_r2c1"))
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "save1"},
                                                           {"fpSelectedResources$r1c1", "Rain water harvesting pits shall be kept clean."}})
         Assert.Contains("alert('Saved Successfully!')", b.Html)
 
         b.Get("AddResources.aspx?" & Query)
-        Assert.Equal(Construction, b.ValueOf("fpSelectedResources_r1c1"))
-        Assert.Equal("Rain water harvesting pits shall be kept clean.", b.ValueOf("fpSelectedResources_r2c1"))
+        Assert.Equal("Rain water harvesting pits shall be kept clean.", b.ValueOf("fpSelectedResources_r1c1"))
+        Assert.Equal("Environmental Clearance", b.ValueOf("fpSelectedResources_r2c1"))
         Dim oRows = SavedRows(b)
-        Assert.Equal({"2", "4"}, oRows.Where(Function(r) r("ConditionID") <> "0" AndAlso r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
+        Assert.Equal({"4"}, oRows.Where(Function(r) r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
     End Sub
 
     <Fact>

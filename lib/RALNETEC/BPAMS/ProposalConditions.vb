@@ -47,7 +47,7 @@ Namespace RALNETEC.BPAMS
                                                    Optional ByVal i12 As Integer = -1, Optional ByVal i13 As Integer = -1,
                                                    Optional ByVal s14 As String = "") As DataTable
             Dim iSub As Integer = CInt(Val(If(oSubCategoryType Is Nothing OrElse IsDBNull(oSubCategoryType), "", oSubCategoryType.ToString)))
-            Dim iObjection As Integer = CInt(Val(If(iObjectionType Is Nothing OrElse IsDBNull(iObjectionType), "", iObjectionType.ToString)))
+            Dim iObjection As Integer = If(TypeOf iObjectionType Is [Enum], CInt(iObjectionType), CInt(Val(If(iObjectionType Is Nothing OrElse IsDBNull(iObjectionType), "", iObjectionType.ToString))))
             Dim sWhere As String = ""
             If lConditionID > 0 Then sWhere &= " AND BP.ConditionId = @p1"
             If iSub <> 0 Then sWhere &= " AND M.CategorySubType = @p2"
