@@ -16,6 +16,8 @@ start() {
     local port=${1:-8080} data=${2:-$SRC/App_Data}
     local run=$ROOT/.run/$port fport=$((port + 1000))
     mkdir -p "$data/UploadedFiles" "$run/tmp"
+    mkdir -p "$data/UploadedFiles/Proposal"
+    [ -f "$data/UploadedFiles/Proposal/Data.XML" ] || cp "$SRC/App_Data/Proposal/Data.XML" "$data/UploadedFiles/Proposal/Data.XML"
     data=$(cd "$data" && pwd)
     stop "$port" >/dev/null 2>&1 || true
     cat > "$run/nginx.conf" <<CONF

@@ -105,10 +105,6 @@ Public Class Issue11Tests
 
     <Fact>
     Public Sub ApprovingTheIodWritesTheApprovalNumberAndConditionsIntoDataXml()
-        ' The proposal template Data.xml of the upload folder, which a new proposal's folder starts from
-        Dim sTemplate = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "Data.XML")
-        Directory.CreateDirectory(Path.GetDirectoryName(sTemplate))
-        If Not File.Exists(sTemplate) Then File.WriteAllText(sTemplate, "<?xml version=""1.0"" encoding=""utf-8""?><INWARDINFO><PROPOSAL_DETAILS></PROPOSAL_DETAILS></INWARDINFO>")
         Dim b As New Browser(oSite)
         b.Login("ee")
         b.Get("AddExistingCondition.aspx?" & Query)
