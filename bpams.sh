@@ -17,6 +17,8 @@ start() {
     local run=$ROOT/.run/$port fport=$((port + 1000))
     mkdir -p "$data/UploadedFiles" "$run/tmp"
     mkdir -p "$data/UploadedFiles/DownLoad"   # the users' download copies (Attachments.ascx)
+    mkdir -p "$data/UploadedFiles/Proposal"
+    [ -f "$data/UploadedFiles/Proposal/Data.XML" ] || cp "$SRC/App_Data/Proposal/Data.XML" "$data/UploadedFiles/Proposal/Data.XML"
     data=$(cd "$data" && pwd)
     # A missing database is made from App_Data's Schema.sql, the other Schema*.sql, Seed.sql and the
     # other Seed*.sql, in that order (the order the libraries use when they make it themselves).
