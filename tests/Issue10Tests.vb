@@ -88,9 +88,9 @@ Public Class Issue10Tests
         o.Get(AttachUrl(3, QuarterRow(a)("iAffidavit")))
         o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "5"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
         Assert.Contains("notValidateandFound.png", QuarterRow(a)("SiteImg"))
-        Dim oRejected = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "2"}}))
+        Dim oRejected = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "2"}}))
         Assert.Contains(oRejected, Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("AttachmentStatus") = "Failed")
-        Dim oVerified = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "4"}}))
+        Dim oVerified = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "4"}}))
         Assert.DoesNotContain(oVerified, Function(r) r("BCPNO") = "BP/2025/0010")
     End Sub
 
@@ -132,7 +132,7 @@ Public Class Issue10Tests
         Assert.Equal("4", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
         Assert.Equal("Demo Architect Architect or Developer login blocked", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.architect@example.org' ORDER BY ID DESC LIMIT 1"))
         Assert.Contains("blocked by CALRERA", oSite.Query("SELECT Body FROM clsNotification WHERE Mode = 1 AND Target = '9000000001' ORDER BY ID DESC LIMIT 1"))
-        Dim oBlocked = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "3"}}))
+        Dim oBlocked = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "3"}}))
         Assert.Contains(oBlocked, Function(r) r("ARC") = "Demo Architect" AndAlso r("BCPNO") = "BP/2025/0010")
         ' The officer's affidavit page no longer offers block and warning
         o.Get(AttachUrl(1, "0"))
@@ -143,7 +143,7 @@ Public Class Issue10Tests
         o.PostBack(New Dictionary(Of String, String) From {{"txtRemarks", "Affidavits received"}, {"Button1", "Revoke"}})
         Assert.Contains("alert('Revoke successfully')", o.Html)
         Assert.Equal("2", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
-        Dim oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "1"}, {"ival", "1"}, {"iCategory", "10"}}))
+        Dim oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "1"}, {"ival", "1"}, {"iCategory", "10"}}))
         Assert.Equal("Revoked ", oHistory(0)("Status"))
         Assert.Equal("Affidavits received", oHistory(0)("Remarks"))
         Assert.Contains(oHistory, Function(r) r("Status") = "Blocked " AndAlso r("Remarks") = "Quarter affidavits not submitted")
@@ -161,7 +161,7 @@ Public Class Issue10Tests
         o.PostBack(New Dictionary(Of String, String) From {{"CheckBoxList1$1", "on"}, {"btnIssueWarning", "Issue Warning"}})
         Assert.Contains("alert('Issue Warning sent successfully')", o.Html)
         Assert.Contains("Q2", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.developer@example.org' ORDER BY ID DESC LIMIT 1"))
-        Dim oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        Dim oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
         Assert.Equal("Issue Warning", oHistory(0)("Status"))
         Assert.Contains("Q2", oHistory(0)("Remarks"))
 
@@ -171,7 +171,7 @@ Public Class Issue10Tests
         AttachAndSave(a, 2, "developer.pdf")
         o.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
         o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
-        oHistory = Rows(o.PostForm("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
         Assert.Equal("Withdraw Warning ", oHistory(0)("Status"))
         Assert.Equal(Today.ToString("d/M/yyyy"), oHistory(0)("Date"))
     End Sub
@@ -202,13 +202,13 @@ Public Class Issue10Tests
 
     ''' <summary>The current quarter's row of the proposal's affidavit grid (GetAffidavit), as AddAffidavits' grid loads it.</summary>
     Private Function QuarterRow(ByVal b As Browser) As Dictionary(Of String, String)
-        Dim oRows = Rows(b.PostForm("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
+        Dim oRows = Rows(b.Post("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
         Return oRows.Last(Function(r) r("QuarterType") = CStr(iQuarter) AndAlso r("AffYear") = CStr(iYear))
     End Function
 
     ''' <summary>The rows of a work list of listAffidavits (GetListAffidavits).</summary>
     Private Function ListRows(ByVal b As Browser, ByVal sSessionId As String, ByVal sStatus As String) As List(Of Dictionary(Of String, String))
-        Return Rows(b.PostForm("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", sSessionId}, {"sStatus", sStatus}}))
+        Return Rows(b.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", sSessionId}, {"sStatus", sStatus}}))
     End Function
 
     ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>

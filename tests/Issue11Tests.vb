@@ -31,7 +31,7 @@ Public Class Issue11Tests
         Assert.Contains(Clearance, b.Html)
         SaveExisting(b, {"2", Construction, "1"}, {"6", Clearance, "2"})
 
-        Dim oRows = GridRows(b.PostForm("DataServices/AddCondition.asmx/AddConditionsInGrid", New Dictionary(Of String, String) From {
+        Dim oRows = GridRows(b.Post("DataServices/AddCondition.asmx/AddConditionsInGrid", New Dictionary(Of String, String) From {
             {"iCategoryType", "1"}, {"ProposalID", "10"}, {"CommonConditionCategory", "1"}, {"CommonConditionSubCategory", "1"},
             {"CommonConditionSubCategory_DefaultAttachment", ""}}))
         Assert.Equal({"2", "6"}, oRows.Where(Function(r) r.ContainsKey("ConditionID")).Select(Function(r) r("ConditionID")).ToArray())
@@ -133,7 +133,7 @@ Public Class Issue11Tests
 
     ''' <summary>The grid of the conditions saved for the proposal (AddMasterConditions1.asmx), as AddMasterConditions loads it.</summary>
     Private Function SavedRows(ByVal b As Browser) As List(Of Dictionary(Of String, String))
-        Return GridRows(b.PostForm("AddMasterConditions1.asmx/LoadSavedMasterConditionsToGrid", New Dictionary(Of String, String) From {
+        Return GridRows(b.Post("AddMasterConditions1.asmx/LoadSavedMasterConditionsToGrid", New Dictionary(Of String, String) From {
             {"iProposalID", "10"}, {"iCategoryType", "1"}, {"iVersionID", "-1"}, {"iObjectionType", "0"}, {"iFlag", "1"}}))
     End Function
 

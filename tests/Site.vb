@@ -95,11 +95,6 @@ Public Class Browser
         Return Take(oClient.PostAsync(sBase & Url, New FormUrlEncodedContent(FormFields(oFields))).Result)
     End Function
 
-    ''' <summary>Posts form fields to a URL (a service method such as X.asmx/Method), as a script of the page does.</summary>
-    Public Function PostForm(ByVal sPath As String, ByVal oFields As Dictionary(Of String, String)) As String
-        Return Take(oClient.PostAsync(sBase & sPath, New FormUrlEncodedContent(oFields)).Result)
-    End Function
-
     ''' <summary>Posts the last page's form back as multipart, with a file in the input named sFileField.</summary>
     Public Function PostBackWithFile(ByVal oFields As Dictionary(Of String, String), ByVal sFileField As String, ByVal sFileName As String, ByVal bContent() As Byte) As String
         Dim oForm As New MultipartFormDataContent
