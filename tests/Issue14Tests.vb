@@ -151,8 +151,7 @@ Public Class Issue14Tests
                    {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
         Assert.Equal("1|2", oSite.Query("SELECT PaymentStatus, (SELECT COUNT(*) FROM B_ProposalChallanReceipt WHERE ChallanId = " & sId & ") FROM B_ProposalChallans WHERE ChallanId = " & sId))
         ' The architect's SMS is queued for each payment.
-        Dim sNo = oSite.Query("SELECT ChallanNo FROM B_ProposalChallans WHERE ChallanId = " & sId)
-        Assert.Equal("2", oSite.Query("SELECT COUNT(*) FROM clsNotification WHERE Mode = 1 AND Target = '9000000001' AND Body LIKE 'Thank you for making payment of challan: " & sNo & " Amount: 1500%'"))
+        Assert.Equal("2", oSite.Query("SELECT COUNT(*) FROM clsNotification WHERE Mode = 1 AND Target = '9000000001' AND Body LIKE 'Thank you for making payment of 1500 for file TMP/2024/0001 on %'"))
     End Sub
 
     <Fact>
