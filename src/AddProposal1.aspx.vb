@@ -975,6 +975,19 @@ Public Class Addproposal1
 
 
         objProjectDetails.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.Proposal_Temp_No, hidProposalId.Value, "TCDataSource")
+        If iVal = 1 And objProjectDetails.ProposalId = 0 Then
+            'A new proposal of the applicant: its row, its message (DocId = ProposalId), its temporary number and folder
+            objProjectDetails.ApplicantId = iSessionID
+            objProjectDetails.CaseType = Val(txtCaseType.Value)
+            objProjectDetails.ProposalDate = Now
+            objProjectDetails.CreatedOfficeId = Val(config_session.SessionValue(config_session.enConfigKeys.OfficeID))
+            objProjectDetails.Save()
+            objProjectDetails.DocId = objProjectDetails.ProposalId
+            objProjectDetails.TempNo = "TMP/" & Now.Year & "/" & objProjectDetails.ProposalId.ToString("0000")
+            objProjectDetails.FolderPath = New BPAMSCommon().getFolderName(objProjectDetails.CaseType, objProjectDetails.RevisionNo, objProjectDetails.TempNo)
+            objProjectDetails.Update()
+            hidProposalId.Value = objProjectDetails.ProposalId
+        End If
         objMsgDocument = objMsgDocument.GetDocumentById(objProjectDetails.DocId, False)
         objMsgDocument.MsgSrcClsId = CSWorkFlow.Record_Attachments.RecordType.DevloperRegistration
         objMsgDocument.MsgSrcId = objProjectDetails.ApplicantId 'Applicant Id

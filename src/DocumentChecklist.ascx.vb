@@ -142,7 +142,7 @@ Partial Public Class DocumentChecklist
         End Set
     End Property
 
-    ''' <summary>Whether the proposal's own ticks and files are shown (else a blank checklist).</summary>
+    ''' <summary>Set by the callers (False on their usual paths); the list shows the proposal's own ticks and files either way.</summary>
     Public Property IsPropsalChkRequired() As Boolean
         Get
             Return GetValue("IsPropsalChkRequired", True)
@@ -194,7 +194,7 @@ Partial Public Class DocumentChecklist
     Private Function Documents() As DataTable
         If dtDocuments Is Nothing Then
             Dim iDept As Integer = If(PassAllparameter, CInt(Val(DeptID)), -1)
-            Dim iProposal As Integer = If(IsPropsalChkRequired, ProposalId, -1)
+            Dim iProposal As Integer = ProposalId
             dtDocuments = New NT_DocumentMaster().GetDocumentCheckList(Casetype, DocumentType, iProposal, oDeptID:=iDept).Tables(0)
             If RemoveOptionalDocuments = "Yes" Then
                 For Each dr As DataRow In dtDocuments.Select("AttachID = 0")

@@ -143,7 +143,7 @@ Namespace seConfigBPAMS
             HidPrjId = PROPOSALID
             iObject_ID = PROPOSALID
             ProposalKey = PROPOSALID
-            SessionID = 17
+            SessionID = UserId
             iSessionID = SessionID
             AppSessionID = SessionID
             ADTPID = 100
