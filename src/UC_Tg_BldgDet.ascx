@@ -1,15 +1,36 @@
 <%@ Control Language="vb" AutoEventWireup="false" CodeBehind="UC_Tg_BldgDet.ascx.vb" Inherits="BPAMS.Common.UC_Tg_BldgDet" %>
+<script type="text/javascript">
+function <%= ClientID %>_gridXml() {
+    var s = '<Grid><Body><B>';
+    var g = document.getElementById('<%= ClientID %>_grid');
+    var rows = (window.Grids) ? Grids.filter(function (x) { return x.Source == g; }) : [];
+    rows = rows.length ? rows[0].Rows : [];
+    for (var i = 0; i < rows.length; i++) {
+        s += '<I';
+        for (var k in rows[i]) if (typeof rows[i][k] != 'object') s += ' ' + k + '="' + String(rows[i][k]).replace(/&/g, '&amp;').replace(/"/g, '&quot;').replace(/</g, '&lt;') + '"';
+        s += '/>';
+    }
+    return s + '</B></Body></Grid>';
+}
+function <%= ClientID %>_save() { document.getElementById('<%= hidProcessGridXML.ClientID %>').value = <%= ClientID %>_gridXml(); __doPostBack('<%= btnSave.UniqueID %>', ''); }
+function <%= ClientID %>_delete(iBuildingId, sName) {
+    document.getElementById('<%= hdnBuildingId.ClientID %>').value = iBuildingId;
+    document.getElementById('<%= hdnBuildingName.ClientID %>').value = sName;
+    __doPostBack('<%= lnkBtnDelet.UniqueID %>', '');
+}
+</script>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
-<table width="100%">
-<tr id="trHeader" runat="server"><td>Building Details</td></tr>
-<tr><td><asp:Label ID="lblerror" runat="server" ForeColor="Red" /></td></tr>
-<tr><td>No. of Buildings <asp:TextBox ID="txtNoofbuilding" runat="server" />
-<input type="button" id="btnAdd" runat="server" value="Add" />
-<asp:LinkButton ID="lnkAddB" runat="server" Text="Add Building" />
-<asp:Button ID="btnSave" runat="server" Text="Save" />
-<button id="btnSaveNew" runat="server" visible="false">Save</button>
-<asp:LinkButton ID="lnkBtnDelet" runat="server" Text="Delete" /></td></tr>
+<table>
+<tr id="trHeader" runat="server"><td>No. of Buildings</td><td>:</td><td><asp:TextBox ID="txtNoofbuilding" runat="server" /></td>
+<td><input type="button" id="btnAdd" runat="server" value="Add" /><asp:LinkButton ID="lnkAddB" runat="server" /></td></tr>
 </table>
+<script type="text/javascript" src="/TreeGrid/GridE.js"></script>
+<bdo id="<%= ClientID %>_grid" Layout_Url="BuildingDetailsLayout.xml" Data_Url="WS_BuildingDetails.asmx/GetBuildingDetails" Data_Method="Post"
+    Data_Param_iProposalId="<%= hidProposalId.Value %>" Data_Param_mode="<%= hidIval.Value %>" Data_Param_isAdding="0" Data_Param_AddCount="0"></bdo>
+<asp:Label ID="lblerror" runat="server" />
+<asp:Button ID="btnSave" runat="server" Text="Save" />
+<button id="btnSaveNew" runat="server" type="button" visible="false">Save</button>
+<asp:LinkButton ID="lnkBtnDelet" runat="server" />
 <asp:HiddenField ID="hidProposalId" runat="server" />
 <asp:HiddenField ID="hdnUseEnums" runat="server" />
 <asp:HiddenField ID="hdnUseEnumKeys" runat="server" />

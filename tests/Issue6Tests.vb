@@ -63,4 +63,75 @@ Public Class Issue6Tests
             oSite.Query("UPDATE Exp_ServiceDetails SET RelievingDate = '2099-12-31' WHERE ExpertID = 4")
         End Try
     End Sub
+    <Fact>
+    Public Sub ArchitectSavesTheOwnerDetailsAndTheApplicationFormReadsTheProposalBack()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim iId = CreateProposal(b)
+        b.Get("ApplicantInfo.aspx?iProposalID=" & iId)
+        Assert.Contains("id=""dvArcView""", b.Html)
+        ' Status "Others" asks for the dependent's name.
+        Assert.DoesNotContain("ApplicantControl$txtDependentName", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ApplicantControl$ddlStatusOption"}, {"__EVENTARGUMENT", ""}, {"ApplicantControl$ddlStatusOption", "Others"}})
+        Assert.Contains("ApplicantControl$txtDependentName", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkBtnSave"}, {"__EVENTARGUMENT", ""},
+            {"ApplicantControl$txtOwnerName", "Ravi Kumar"}, {"ApplicantControl$txtOwnerAddress", "5 Lake Road"},
+            {"ApplicantControl$txtOwnerEmail", "ravi@example.com"}, {"ApplicantControl$txtOwnerPhoneNO", "9876543210"},
+            {"ApplicantControl$ddlStatusOption", "Others"}, {"ApplicantControl$txtDependentName", "Mohan"},
+            {"ApplicantControl$txtCorrespondanceAddress", "PO Box 9"}})
+        Assert.Equal("Applicant information updated successfully.", b.TextOf("lblerr"))
+        b.Get("ApplicantInfo.aspx?iProposalID=" & iId)
+        Assert.Equal("Ravi Kumar", b.ValueOf("ApplicantControl_txtOwnerName"))
+        Assert.Equal("ravi@example.com", b.ValueOf("ApplicantControl_txtOwnerEmail"))
+        Assert.Equal("Mohan", b.ValueOf("ApplicantControl_txtDependentName"))
+        Assert.Contains("5 Lake Road", b.TextOf("ApplicantControl_txtOwnerAddress"))
+        Assert.Matches("selected=""selected"" value=""Others""", b.Html)
+        ' The applicant is the architect who made the proposal, shown locked.
+        Assert.Matches("<option value=""1"" selected=""selected"">Demo Architect</option>", b.Html)
+
+        ' The application form shows the proposal's number and applicant, and frames the applicant page;
+        ' the applicant gets the certification text instead of the time limit.
+        b.Get("ApplicationFrm.aspx?iProposalID=" & iId & "&iID=" & iId & "&mode=1&FlowId=0")
+        Assert.Equal("TMP/" & Now.Year & "/" & iId.ToString("0000"), b.TextOf("lblFileNo"))
+        Assert.Equal("Demo Architect(REG/1/2020)", b.TextOf("lblApplicant"))
+        Assert.Contains("src=""ApplicantInfo.aspx?iProposalID=" & iId & "&amp;mode=1", b.Html)
+        Assert.StartsWith("I hereby certify", b.TextOf("lblApprovalTimeLimit"))
+        Assert.DoesNotContain("id=""liProposalFlow""", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OwnerDetailsCannotBeSavedByAnOfficerOrInAPlinthFlow()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("ApplicantInfo.aspx?iProposalID=1")
+        Assert.Equal("Demo Owner", b.ValueOf("ApplicantControl_txtOwnerName"))
+        Assert.DoesNotContain("id=""dvArcView""", b.Html)
+        b.Login("arch")
+        b.Get("ApplicantInfo.aspx?iProposalID=1&FlowType=Plinth")
+        Assert.DoesNotContain("id=""dvArcView""", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OfficerSeesTheWorkingDaysLeftFromTheInwardDateLessHolidays()
+        ' The proposal reached the officer 10 days ago (a flow step of its message); one holiday since.
+        oSite.Query("INSERT INTO VMsgFlow (FlowId, MsgId, InwardDate) VALUES (9001, 1, date('now', '-10 days'));" &
+            "INSERT INTO VMsgFlow (FlowId, MsgId, InwardDate) VALUES (9002, 1, date('now', '-20 days'));" &
+            "INSERT INTO VRecordHoliday (OrgID, HolidayDate, Description) VALUES (1, date('now', '-3 days'), 'Festival')")
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("ApplicationFrm.aspx?iProposalID=1&iID=1&mode=1&FlowId=9001")
+        Assert.Equal("Please forward or return the proposal within 6 working days.", b.TextOf("lblApprovalTimeLimit"))
+        b.Get("ApplicationFrm.aspx?iProposalID=1&iID=1&mode=1&FlowId=9002")
+        Assert.Equal("Your time limit has been overdue for this proposal.", b.TextOf("lblApprovalTimeLimit"))
+        ' No time limit is set for the building inspector: the warning is hidden.
+        b.Login("bi")
+        b.Get("ApplicationFrm.aspx?iProposalID=1&iID=1&mode=1&FlowId=9001")
+        Assert.DoesNotContain("id=""dvApprovalTimeLimit""", b.Html)
+        ' The page method lists the sub-uses of a use.
+        Using oClient As New Net.Http.HttpClient
+            Dim oRequest As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, oSite.BaseUrl & "ApplicationFrm.aspx/fillSubUse?parentId=1&isOne=false")
+            oRequest.Content = New Net.Http.StringContent("", Text.Encoding.UTF8, "application/json")
+            Assert.Contains("^@^|0|101|102|103", oClient.SendAsync(oRequest).Result.Content.ReadAsStringAsync().Result)
+        End Using
+    End Sub
 End Class

@@ -92,7 +92,7 @@ Namespace seConfigBPAMS
             Organization = ORGFullNm
             UserName = 9
             SS_USERNAME = UserName
-            ApplicantUserName = UserName
+            ApplicantUserName = RoleID
             ConsoleID = 10
             SS_DESIGNATIONID = ConsoleID
             DesignationId = ConsoleID
