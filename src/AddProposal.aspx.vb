@@ -89,6 +89,7 @@ Public Class AddProposal
                     End If
                 End If
                 hidePropopsalID.Text = iProposalId
+                hidProposalId.Value = iProposalId
                 fillAttachmentDetails()
                 fillDocumentCheck(iProposalId, 1)
                 SetToolbarOptionsAccToDesig()
@@ -371,7 +372,7 @@ Public Class AddProposal
         Else
             strMessage = "Proposal Updated."
             Dim strRedirect As String
-            strRedirect = BPAMSCommon.getClientPath("AddProposal.aspx", 5, 2)
+            strRedirect = hidCleintPath.Text
             Response.Redirect(strRedirect & 1 & "&sError=" & strMessage & "&iID=" & objPAAFile.DocID & "&FlowId=" & FlowId)
         End If
 

@@ -134,4 +134,59 @@ Public Class Issue6Tests
             Assert.Contains("^@^|0|101|102|103", oClient.SendAsync(oRequest).Result.Content.ReadAsStringAsync().Result)
         End Using
     End Sub
+    <Theory>
+    <InlineData("CreateProposalOccupancy", "200", "/ViewProposalOccupancy.aspx")>
+    <InlineData("CreateProposalPlinth", "300", "/ViewProposalPlinth.aspx")>
+    <InlineData("CreateProposalProgress", "100", "/ViewProposalProgress.aspx")>
+    <InlineData("CreateProposalCCExtension", "400", "/ViewProposalCCExtension.aspx")>
+    Public Sub ArchitectFilesAndEditsAFollowOnApplication(ByVal sPage As String, ByVal sProcess As String, ByVal sView As String)
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim iId = CreateProposal(b)
+        b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
+        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal("ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/" & Now.Year & "/" & iId.ToString("0000") & " is Created.", b.Location)
+        ' The checklist is kept as the application's (its document process), the message is the architect's.
+        Assert.Equal("1|" & sProcess, oSite.Query("SELECT AttachedFlag, CaseType FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 2"))
+        Assert.Equal("5|1", oSite.Query("SELECT MsgSrcClsId, MsgSrcId FROM Message WHERE MsgId = " & iId))
+
+        ' Editing shows the ticks and returns to the application's view.
+        b.Get(sPage & ".aspx?iVal=2&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        Assert.Matches("name=""DocumentChecklistMandatory\$a2"" checked", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a1", "on"}})
+        Assert.StartsWith(sView & "?mode=1&iID=" & iId & "&FlowId=0&", b.Location)
+        Assert.EndsWith("&sError=Proposal Updated.", b.Location)
+        Assert.Equal("1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2) ORDER BY DocumentID)"))
+    End Sub
+    <Fact>
+    Public Sub OlderFormSavesTheChecklistAndBothFormsSendTheAttachedDrawing()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim iId = CreateProposal(b)
+        ' The drawing the attachment panel listed is saved with the edit; its file lies in the proposal's Drawings folder.
+        b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""},
+            {"hidAllName", "plan.dwg$$$"}, {"hidAllPath", "\Doc\DocDepo\17_plan.dwg$$$"}, {"hidAttachId", "0$$$"}})
+        Assert.Equal("plan.dwg|.dwg|1|1", oSite.Query("SELECT AttachedFileName, Extension, AttachOrder, AttachedBy FROM Attachment WHERE MsgId = " & iId))
+        Dim sFolder = oSite.Query("SELECT FolderPath FROM B_ProjectDetails WHERE ProposalId = " & iId).Replace("\", "/")
+        IO.File.WriteAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles/Proposal", sFolder, "Drawings/17_plan.dwg"), "DWG-CONTENT")
+        b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"__EVENTARGUMENT", ""}, {"hidFileNo", "0"}})
+        Assert.StartsWith("DWG-CONTENT", b.Html)
+
+        ' The older form: the same proposal's checklist, saved and read back; the drawing download; the redirects.
+        b.Get("AddProposal.aspx?caseTrack=2&iId=" & iId & "&mode=1&FlowId=0&CaseType=1")
+        Assert.Contains("src=""AttachFile.aspx?iMessageId=" & iId & "&amp;iAttachCount=1", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"__EVENTARGUMENT", ""}, {"hidFileNo", "0"}})
+        Assert.StartsWith("DWG-CONTENT", b.Html)
+        b.Get("AddProposal.aspx?caseTrack=2&iId=" & iId & "&mode=1&FlowId=0&CaseType=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a3", "on"}})
+        Assert.Equal("Proposals/ViewProposal.aspx?ManDoc=Yes&OptDoc=Yes&AllDoc=No&mode=1&sError=Proposal Updated.&iID=" & iId & "&FlowId=0", b.Location.TrimStart("/"c))
+        b.Get("AddProposal.aspx?caseTrack=1&iId=" & iId & "&mode=1&FlowId=0")
+        Assert.Matches("name=""DocumentChecklistMandatory\$a3"" checked", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}})
+        Assert.StartsWith("ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/", b.Location)
+        Assert.Equal("0", oSite.Query("SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 3"))
+    End Sub
 End Class
