@@ -189,4 +189,28 @@ Public Class Issue6Tests
         Assert.StartsWith("ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/", b.Location)
         Assert.Equal("0", oSite.Query("SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 3"))
     End Sub
+    <Fact>
+    Public Sub ChecklistFollowsTheCaseTypeAndSendsAnAttachedDocument()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("AddProposal1.aspx?iVal=1")
+        Assert.DoesNotContain("DocumentChecklistMandatory$a601", b.Html)
+        ' Picking case type 2 (the page's script) re-reads the four lists: the revised proposal's document appears.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "ChangeDocument"}, {"txtCaseType", "2"}})
+        Assert.Contains("DocumentChecklistMandatory$a601", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a601", "on"}})
+        Dim iId = CInt(Regex.Match(b.Location, "iProposalId=(\d+)").Groups(1).Value)
+        Assert.Equal("2", oSite.Query("SELECT CaseType FROM B_ProjectDetails WHERE ProposalId = " & iId))
+        Assert.Equal("1|2", oSite.Query("SELECT AttachedFlag, CaseType FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 601"))
+
+        ' A file attached to the document (by the attachment page) is listed and sent by the checklist.
+        Dim sFolder = oSite.Query("SELECT FolderPath FROM B_ProjectDetails WHERE ProposalId = " & iId)
+        IO.File.WriteAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles/Proposal", sFolder.Replace("\", "/"), "plan601.pdf"), "PDF-CONTENT")
+        Dim sAttachId = oSite.Query("INSERT INTO NT_DocumentAttachment (DocumentId, ProposalID, AttachedFileName, AttachmentPath, Extension) VALUES " &
+            "(601, " & iId & ", 'plan601.pdf', 'Proposal\" & sFolder & "\plan601.pdf', '.pdf') RETURNING AttachID")
+        b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
+        Assert.Contains("return DocDownload(" & sAttachId & ");"">plan601.pdf</a>", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "DocAttachedxyz"}, {"__EVENTARGUMENT", ""}, {"hidFindDocIsMorO", "1"}, {"hidDocAttachRowID", sAttachId}})
+        Assert.Equal("PDF-CONTENT", b.Html)
+    End Sub
 End Class
