@@ -97,6 +97,11 @@ Public Class Issue6Tests
         Assert.Contains("src=""ApplicantInfo.aspx?iProposalID=" & iId & "&amp;mode=1", b.Html)
         Assert.StartsWith("I hereby certify", b.TextOf("lblApprovalTimeLimit"))
         Assert.DoesNotContain("id=""liProposalFlow""", b.Html)
+        ' Without a proposal the form has no file header or toolbar, and its tabs are disabled.
+        b.Get("ApplicationFrm.aspx?mode=1")
+        Assert.DoesNotContain("id=""dvFileInfo""", b.Html)
+        Assert.DoesNotContain("id=""dvToolbar""", b.Html)
+        Assert.Equal("disabled", b.ValueOf("liApplicantInfo", "disabled"))
     End Sub
 
     <Fact>
