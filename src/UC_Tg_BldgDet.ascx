@@ -18,6 +18,8 @@ function <%= ClientID %>_delete(iBuildingId, sName) {
     document.getElementById('<%= hdnBuildingName.ClientID %>').value = sName;
     __doPostBack('<%= lnkBtnDelet.UniqueID %>', '');
 }
+if (!window.clkDelete) window.clkDelete = <%= ClientID %>_delete;
+function buildingDetSave(el) { <%= ClientID %>_save(); }
 </script>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
 <table>
@@ -29,7 +31,10 @@ function <%= ClientID %>_delete(iBuildingId, sName) {
     Data_Param_iProposalId="<%= hidProposalId.Value %>" Data_Param_mode="<%= hidIval.Value %>" Data_Param_isAdding="0" Data_Param_AddCount="0"></bdo>
 <asp:Label ID="lblerror" runat="server" />
 <asp:Button ID="btnSave" runat="server" Text="Save" />
-<button id="btnSaveNew" runat="server" type="button" visible="false">Save</button>
+<script type="text/javascript">
+(function () { var b = document.getElementById('<%= btnSave.ClientID %>'); if (b) b.onclick = function () { document.getElementById('<%= hidProcessGridXML.ClientID %>').value = <%= ClientID %>_gridXml(); return true; }; })();
+</script>
+<button id="btnSaveNew" runat="server" type="button" visible="false" onclick="buildingDetSave(this);">Save</button>
 <asp:LinkButton ID="lnkBtnDelet" runat="server" />
 <asp:HiddenField ID="hidProposalId" runat="server" />
 <asp:HiddenField ID="hdnUseEnums" runat="server" />
