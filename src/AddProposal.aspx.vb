@@ -239,7 +239,7 @@ Public Class AddProposal
         Dim physicalPath As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath
         Dim strFilePath As String
         Dim strRemList As String
-        Dim filename As String
+        Dim filename As String = hidDocAttachFilePath.Text
         Dim desiredDir As String
         Dim objFileItem As Object
         Dim dFileSize As Double

@@ -770,7 +770,7 @@ Public Class Addproposal1
         Dim NewPath As String
         Dim FilePath As String = "Doc\DocDepo"
         Dim FileSize As Double
-        Dim NewFilepath As String
+        Dim NewFilepath As String = hidDocAttachFilePath.Value
         Dim UserName As String = Replace(objExpert.Name, "$", "")
 
         Dim strApplicationPath As String
