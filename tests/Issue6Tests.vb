@@ -48,6 +48,11 @@ Public Class Issue6Tests
         Assert.StartsWith("/ViewProposal.aspx?mode=1&iID=" & iId & "&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
         Assert.Equal("0|1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2, 6) ORDER BY DocumentID)"))
+        ' A developer's proposal (case type 6) is announced by a script that goes to the same list.
+        b.Get("AddProposal1.aspx?iVal=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", "6"}})
+        Assert.Equal(200, CInt(b.Status))
+        Assert.StartsWith("<script language='javascript'> {  location.href = 'ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/", b.Html)
     End Sub
 
     <Fact>
