@@ -145,11 +145,11 @@ Public Class Issue6Tests
         End Using
     End Sub
     <Theory>
-    <InlineData("CreateProposalOccupancy", "200", "/ViewProposalOccupancy.aspx")>
-    <InlineData("CreateProposalPlinth", "300", "/ViewProposalPlinth.aspx")>
-    <InlineData("CreateProposalProgress", "100", "/ViewProposalProgress.aspx")>
-    <InlineData("CreateProposalCCExtension", "400", "/ViewProposalCCExtension.aspx")>
-    Public Sub ArchitectFilesAndEditsAFollowOnApplication(ByVal sPage As String, ByVal sProcess As String, ByVal sView As String)
+    <InlineData("CreateProposalOccupancy", "200", "/ViewProposalOccupancy.aspx", "8")>
+    <InlineData("CreateProposalPlinth", "300", "/ViewProposalPlinth.aspx", "9")>
+    <InlineData("CreateProposalProgress", "100", "/ViewProposalProgress.aspx", "10")>
+    <InlineData("CreateProposalCCExtension", "400", "/ViewProposalCCExtension.aspx", "7")>
+    Public Sub ArchitectFilesAndEditsAFollowOnApplication(ByVal sPage As String, ByVal sProcess As String, ByVal sView As String, ByVal sConfirmCase As String)
         Dim b As New Browser(oSite)
         b.Login("arch")
         Dim iId = CreateProposal(b)
@@ -168,6 +168,12 @@ Public Class Issue6Tests
         Assert.StartsWith(sView & "?mode=1&iID=" & iId & "&FlowId=0&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
         Assert.Equal("1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2) ORDER BY DocumentID)"))
+
+        ' For the page's own case type the creation message is shown by script instead.
+        b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", sConfirmCase}})
+        Assert.Equal(200, CInt(b.Status))
+        Assert.Contains("ConfirmMsg('Proposal with File Number: TMP/" & Now.Year & "/" & iId.ToString("0000") & " is Created.'", b.Html)
     End Sub
     <Fact>
     Public Sub OlderFormSavesTheChecklistAndBothFormsSendTheAttachedDrawing()
