@@ -114,7 +114,7 @@ Partial Public Class CreateProposalPlinth
 
                 SetToolbarOptionsAccToDesig()
                 getIframeSrc()
-                hidCleintPath.Text = "ViewProposalPlinth.aspx?mode=" & Mode & "&iID=" & MessageId & "&FlowId=" & FlowId & "&DrawingState=" & hidDwgStatus.Value & "&iBack=0" & "&ManDoc=Yes&OptDoc=Yes&AllDoc=No"
+                hidCleintPath.Text = "ViewProposalCC.aspx?mode=" & Mode & "&iID=" & MessageId & "&FlowId=" & FlowId & "&DrawingState=" & hidDwgStatus.Value & "&iBack=0" & "&ManDoc=Yes&OptDoc=Yes&AllDoc=No"
                 Config_Session.SessionValue(Config_Session.enConfigKeys.PROPOSALID) = ""
             End If
         Catch ex As Exception

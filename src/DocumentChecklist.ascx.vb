@@ -142,10 +142,10 @@ Partial Public Class DocumentChecklist
         End Set
     End Property
 
-    ''' <summary>Set by the callers (False on their usual paths); the list shows the proposal's own ticks and files either way.</summary>
+    ''' <summary>Whether a blank checklist is shown (the pages pass False for the proposal's own ticks and files).</summary>
     Public Property IsPropsalChkRequired() As Boolean
         Get
-            Return GetValue("IsPropsalChkRequired", True)
+            Return GetValue("IsPropsalChkRequired", False)
         End Get
         Set(ByVal value As Boolean)
             ViewState("IsPropsalChkRequired") = value
@@ -194,7 +194,7 @@ Partial Public Class DocumentChecklist
     Private Function Documents() As DataTable
         If dtDocuments Is Nothing Then
             Dim iDept As Integer = If(PassAllparameter, CInt(Val(DeptID)), -1)
-            Dim iProposal As Integer = ProposalId
+            Dim iProposal As Integer = If(IsPropsalChkRequired, -1, ProposalId)
             dtDocuments = New NT_DocumentMaster().GetDocumentCheckList(Casetype, DocumentType, iProposal, oDeptID:=iDept).Tables(0)
             If RemoveOptionalDocuments = "Yes" Then
                 For Each dr As DataRow In dtDocuments.Select("AttachID = 0")
@@ -211,14 +211,14 @@ Partial Public Class DocumentChecklist
         dtDocuments = Nothing
     End Sub
 
-    ''' <summary>Saves the attached and verified ticks posted for each document of the list.</summary>
+    ''' <summary>Saves the attached and verified ticks posted for each document of the list (a hidden or disabled column keeps its stored ticks).</summary>
     Public Sub saveDocumentList()
         If ProposalId <= 0 Then Exit Sub
         Dim objMaster As New NT_DocumentMaster
         For Each dr As DataRow In Documents().Rows
             Dim sID As String = CStr(dr("DocumentID"))
-            Dim iAttached As Integer = If(IsColumnEnabled(0), If(Request.Form(InputName("a", sID)) Is Nothing, 0, 1), CInt(dr("AttachedFlag")))
-            Dim iVerified As Integer = If(IsColumnEnabled(4), If(Request.Form(InputName("v", sID)) Is Nothing, 0, 1), CInt(dr("VerifiedFlag")))
+            Dim iAttached As Integer = If(IsColumnEnabled(0) AndAlso IsColumnVisible(0), If(Request.Form(InputName("a", sID)) Is Nothing, 0, 1), CInt(dr("AttachedFlag")))
+            Dim iVerified As Integer = If(IsColumnEnabled(4) AndAlso IsColumnVisible(4), If(Request.Form(InputName("v", sID)) Is Nothing, 0, 1), CInt(dr("VerifiedFlag")))
             objMaster.SaveDocmentCheckList(ProposalId, dr("DocumentID"), iAttached, iVerified, dr("PageNo"), Casetype, dr("ValidateFlag"), Val(DeptID), dr("PageToNo"))
         Next
         ChangeDocument()

@@ -25,11 +25,12 @@ Public Class Issue6Tests
         Dim b As New Browser(oSite)
         b.Login("arch")
         b.Get("AddProposal1.aspx?iVal=1")
-        ' The four checklists of the new proposal: mandatory, optional, NOC and affidavit.
-        For Each sName In {"DocumentChecklistMandatory$a1", "DocumentChecklistOptional$a4", "DocumentChecklistNoc$a6", "DocumentChecklistAffi$a7"}
-            Assert.Contains("name=""" & sName & """", b.Html)
-        Next
-        Dim iId = CreateProposal(b, "DocumentChecklistMandatory$a1", "DocumentChecklistNoc$a6")
+        ' The checklists of the new proposal: mandatory and optional (the NOC and affidavit lists are off in the settings).
+        Assert.Contains("name=""DocumentChecklistMandatory$a1""", b.Html)
+        Assert.Contains("name=""DocumentChecklistOptional$a4""", b.Html)
+        Assert.DoesNotContain("DocumentChecklistNoc$a6", b.Html)
+        Assert.DoesNotContain("DocumentChecklistAffi$a7", b.Html)
+        Dim iId = CreateProposal(b, "DocumentChecklistMandatory$a1", "DocumentChecklistOptional$a4")
         Dim sTempNo = "TMP/" & Now.Year & "/" & iId.ToString("0000")
         Assert.StartsWith("ListProposal.aspx?mode=1&error=Proposal with File Number: " & sTempNo & " is Created.", b.Location)
         ' The proposal is the architect's, its message (DocId = ProposalId) is with the architect, its folder is made.
@@ -41,13 +42,13 @@ Public Class Issue6Tests
         ' The edit wizard reads the ticks back; a save changes them and returns to the proposal's view.
         b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
         Assert.Matches("name=""DocumentChecklistMandatory\$a1"" checked", b.Html)
-        Assert.Matches("name=""DocumentChecklistNoc\$a6"" checked", b.Html)
+        Assert.Matches("name=""DocumentChecklistOptional\$a4"" checked", b.Html)
         Assert.DoesNotMatch("name=""DocumentChecklistMandatory\$a2"" checked", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
         Assert.Equal(302, CInt(b.Status))
         Assert.StartsWith("/ViewProposal.aspx?mode=1&iID=" & iId & "&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
-        Assert.Equal("0|1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2, 6) ORDER BY DocumentID)"))
+        Assert.Equal("0|1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2, 4) ORDER BY DocumentID)"))
         ' A developer's proposal (case type 6) is announced by a script that goes to the same list.
         b.Get("AddProposal1.aspx?iVal=1")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", "6"}})
@@ -146,7 +147,7 @@ Public Class Issue6Tests
     End Sub
     <Theory>
     <InlineData("CreateProposalOccupancy", "200", "/ViewProposalOccupancy.aspx", "8")>
-    <InlineData("CreateProposalPlinth", "300", "/ViewProposalPlinth.aspx", "9")>
+    <InlineData("CreateProposalPlinth", "300", "/ViewProposalCC.aspx", "9")>
     <InlineData("CreateProposalProgress", "100", "/ViewProposalProgress.aspx", "10")>
     <InlineData("CreateProposalCCExtension", "400", "/ViewProposalCCExtension.aspx", "7")>
     Public Sub ArchitectFilesAndEditsAFollowOnApplication(ByVal sPage As String, ByVal sProcess As String, ByVal sView As String, ByVal sConfirmCase As String)

@@ -68,7 +68,7 @@ Namespace seConfigBPAMS
             LoggedInOrgId = OrgID
             SelectedOrgId = OrgID
             BPAMS_ORGANIZATION_ID = OrgID
-            LoggedInAuthorityId = OrgID
+            LoggedInAuthorityId = UserId ' the author of a note-sheet remark (ViewNoteSheet), an ExpertID
             OwnerOrgUnitID = OrgID
             COMPANY_ID = OrgID
             OrgShortName = 7
@@ -121,7 +121,7 @@ Namespace seConfigBPAMS
             Department = DepartmentId
             DEPARTMENTCODE = DepartmentId
             nUserDepartmentId = DepartmentId
-            enDepartmentID = DepartmentId
+            enDepartmentID = UserId ' the author the note-sheet editors save (B_ScrutinyRemarks.AuthorityId)
             OfficeName = 12
             SS_POSTDESGIN = OfficeName
             Url = 13
@@ -148,7 +148,7 @@ Namespace seConfigBPAMS
             AppSessionID = SessionID
             ADTPID = 100
             ApprovedDocumentID = 101
-            AppTypeID = 102
+            AppTypeID = UserId
             AssignedID = ConsoleID
             BPAMSID = 104
             BPMode = 105
