@@ -15,7 +15,8 @@ build() { dotnet build "$SRC/BPAMSCommon.vbproj" -nologo -v q; }
 start() {
     local port=${1:-8080} data=${2:-$SRC/App_Data}
     local run=$ROOT/.run/$port fport=$((port + 1000))
-    mkdir -p "$data/UploadedFiles/DownLoad" "$run/tmp"
+    mkdir -p "$data/UploadedFiles" "$run/tmp"
+    mkdir -p "$data/UploadedFiles/DownLoad"   # the users' download copies (Attachments.ascx)
     data=$(cd "$data" && pwd)
     stop "$port" >/dev/null 2>&1 || true
     cat > "$run/nginx.conf" <<CONF
