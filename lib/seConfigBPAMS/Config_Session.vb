@@ -92,7 +92,7 @@ Namespace seConfigBPAMS
             Organization = ORGFullNm
             UserName = 9
             SS_USERNAME = UserName
-            ApplicantUserName = UserName
+            ApplicantUserName = RoleID
             ConsoleID = 10
             SS_DESIGNATIONID = ConsoleID
             DesignationId = ConsoleID
@@ -143,7 +143,7 @@ Namespace seConfigBPAMS
             HidPrjId = PROPOSALID
             iObject_ID = PROPOSALID
             ProposalKey = PROPOSALID
-            SessionID = 17
+            SessionID = UserId
             iSessionID = SessionID
             AppSessionID = SessionID
             ADTPID = 100
