@@ -385,7 +385,78 @@ Partial Public Class BPAMSCommon
                                    Optional ByVal p13 As Integer = -1, Optional ByVal p14 As Integer = -1, Optional ByVal p15 As Integer = -1,
                                    Optional ByVal p16 As Integer = -1, Optional ByVal p17 As Integer = -1, Optional ByVal p18 As Integer = -1,
                                    Optional ByVal p19 As Boolean = False)
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        ' The steps of sendReturnDCRCellFlow over the message flow: close the current flow and its
+        ' latest target, create the next flow with one target, move the message to its next (or
+        ' previous) step. Errors are swallowed as there.
+        Dim tempArr() As String
+        Try
+            Dim mPostId, mUserId, mFlowGroup As Integer
+            Dim mCurFlow As New CSWorkFlow.VMsgFlow(piFlowId)
+            mFlowGroup = mCurFlow.FlowGroup
+            If mCurFlow.FlowId > 0 Then
+                mCurFlow.OutwardDate = Now
+                If mCurFlow.FlowStatus <> CSWorkFlow.VFlow.Flow_Status.Rejected And mCurFlow.FlowStatus <> CSWorkFlow.VFlow.Flow_Status.RejoinderSent Then
+                    mCurFlow.FlowStatus = CSWorkFlow.VFlow.Flow_Status.Pending
+                End If
+                mCurFlow.Update()
+                Dim mOldTarget As New CSWorkFlow.VMsgFlowTarget(piFlowId)
+                If mOldTarget.ID > 0 Then
+                    mOldTarget.ResponderActive = CSWorkFlow.VMsgFlowTarget.ResponderStatus.Closed
+                    mOldTarget.Update()
+                End If
+            End If
+
+            tempArr = Split(psPostExpertId, "-")
+            mPostId = CInt(tempArr(0))
+            mUserId = CInt(tempArr(1))
+
+            Dim mTarget As New CSWorkFlow.VMsgFlowTarget()
+            With mTarget
+                .TargetClsId = seConfigBPAMS.VFlowTarget.enTargetClass.Eoffice
+                .TargetId = mUserId
+                .TargetPostId = mPostId
+                .TargetType = 1
+                .ResponderActive = CSWorkFlow.VMsgFlowTarget.ResponderStatus.Active
+            End With
+            Dim vMsgFlow As New CSWorkFlow.VMsgFlow()
+            With vMsgFlow
+                .MsgId = piMessageId
+                If pbFlowGroupIncrement Then
+                    .FlowGroup = mFlowGroup + 1
+                Else
+                    .FlowGroup = mFlowGroup
+                End If
+                .Remarks = pstxtRemarks.Trim()
+                .InwardDate = Now
+                .MsgFlowSrcClsId = CSWorkFlow.VFlow.enFlowByClass.Euthority
+                .MsgFlowSrcId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserId)
+                .MsgFlowSrcPostId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.CurrentPostID)
+                If iSendProposal = enSendProposal.iReturn Then
+                    .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Return
+                Else
+                    .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Open
+                End If
+                .TargetDesignationID = piNxtPrvDesignation
+                .NextPostId = mPostId
+                .FlowType = CSWorkFlow.VFlow.enFlowType.Normal
+                .Targets = New ArrayList From {mTarget}
+                .Create()
+            End With
+
+            Dim objDoc As New CSMsgFLow.VMsgDocument()
+            objDoc.GetDocumentById(piMessageId)
+            If iSendProposal = enSendProposal.iReturn Then
+                objDoc.CurrentSequence = objDoc.CurrentSequence - 1
+            Else
+                objDoc.CurrentSequence = objDoc.CurrentSequence + 1
+            End If
+            If objDoc.State = CSMsgFLow.clsMsgCommon.MsgState.Created Then objDoc.State = CSMsgFLow.clsMsgCommon.MsgState.Submitted
+            objDoc.Update()
+            objDoc.CurrentDesignationID = piNxtPrvDesignation
+            objDoc.UpdateCurrentDesignationID(piMessageId)
+        Catch ex As Exception
+
+        End Try
     End Sub
 
     Public Sub CreateText(ByVal sText As String)

@@ -55,7 +55,7 @@ Namespace CSMsgFLow
         Public Overrides Sub Update()
             MyBase.Update()
             If MsgId <= 0 Then Exit Sub
-            Db.Execute("UPDATE Message SET LastAttachOrder = @p1 WHERE MsgId = @p0", MsgId, LastAttachOrder)
+            Db.Execute("UPDATE Message SET LastAttachOrder = @p1, CurrentSequence = @p2 WHERE MsgId = @p0", MsgId, LastAttachOrder, CurrentSequence)
             If Attachments Is Nothing Then Exit Sub
             Dim oSaved As New ArrayList
             For Each oItem As Object In Attachments

@@ -57,7 +57,7 @@ Namespace CSWorkFlow
         End Sub
 
         ''' <summary>Adds the flow (FlowId is set to its new ID), then its Targets.</summary>
-        Friend Sub Create()
+        Public Sub Create()
             If InwardDate.Year <= 1900 Then InwardDate = Now
             FlowId = Db.Insert("INSERT INTO VMsgFlow (MsgId, ActionType, FlowGroup, FlowStatus, FlowType, InwardDate, OutwardDate, InwardNo, " &
                 "LanguageType, MsgFlowSrcClsId, MsgFlowSrcId, MsgFlowSrcPostId, NextPostId, Remarks, TargetDesignationID) " &

@@ -49,7 +49,7 @@ Namespace CSWorkFlow
         End Sub
 
         ''' <summary>Adds the target to its flow (FlowId); ID is set to its new ID.</summary>
-        Friend Sub Create()
+        Public Sub Create()
             ID = Db.Insert("INSERT INTO VMsgFlowTarget (FlowId, TargetClsId, TargetId, TargetPostId, TargetType, ResponderActive) " &
                 "VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", FlowId, TargetClsId, TargetId, TargetPostId, TargetType, ResponderActive)
         End Sub

@@ -51,7 +51,8 @@ Namespace RALNETEC.DataAccess
                     End Using
                 End If
             End SyncLock
-            Dim oConn As New SqliteConnection(sConn)
+            ' Not enlisted in a TransactionScope: each call closes its connection before the scope commits.
+            Dim oConn As New SqliteConnection(sConn & ";Enlist=N")
             oConn.Open()
             Return oConn
         End Function

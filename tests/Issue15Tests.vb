@@ -1,0 +1,56 @@
+Imports System.Net
+
+''' <summary>Workflow (issue 15): the proposal toolbar's send, the flow pages, remarks and status changes.</summary>
+<Collection("Site")>
+Public Class Issue15Tests
+    Private ReadOnly oSite As Site
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    ''' <summary>An architect's proposal ready to send (plot, owner, land area, building, optionally the drawing), as the proposal pages leave it.</summary>
+    Private Sub AddProposal(ByVal iId As Integer, Optional ByVal bDrawing As Boolean = True)
+        oSite.Query("INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ProjectType, CaseType, CreatedOfficeId, OwnerName) " &
+            "VALUES (" & iId & ", " & iId & ", '', 'TMP/" & iId & "', 'I15_" & iId & "', '2024-05-01 10:00:00', 1, 1, 1, 1, 'Owner " & iId & "');" &
+            "INSERT INTO Message (MsgId, State, MsgSrcClsId, MsgSrcId) VALUES (" & iId & ", 0, 5, 1);" &
+            "INSERT INTO B_Colony_Plots (ProposalId, PlotName, PlotArea) VALUES (" & iId & ", 'Plot " & iId & "', 400);" &
+            "INSERT INTO CALRERAAreaDetails (ProposalID, ExtractArea_7_12) VALUES (" & iId & ", 400);" &
+            "INSERT INTO B_ProjectBuildings (ProposalId, BuildingName) VALUES (" & iId & ", 'Block A');")
+        If bDrawing Then
+            oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) " &
+                "VALUES (" & iId & ", 'plan.dwg', 'Proposal\I15_" & iId & "\Drawings\plan.dwg', 1, '2024-05-01 10:00:00', '.dwg', 1);")
+        End If
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectSendsProposalToTheFirstOfficerOfTheFlow()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(1501)
+        b.Get("ToolbarHost.aspx?iID=1501&mode=1")
+        Assert.Equal("Send", b.ValueOf("btnSend"))
+        Assert.Equal("clkSend();", b.ValueOf("btnSend", "onclick"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
+        Assert.Contains("clkSendFromArc('../../Bpams.common/CommonPages/TG_PLst.aspx?error=This Proposal is Sent to Corporation. Please refer the file no. TMP/1501", b.Html)
+        Assert.Equal("1|1|6", oSite.Query("SELECT State || '|' || CurrentSequence || '|' || CurrentDesignationID FROM Message WHERE MsgId = 1501").Trim())
+        Assert.Equal("6|6|1|File Submitted", oSite.Query("SELECT t.TargetId || '|' || t.TargetPostId || '|' || t.ResponderActive || '|' || f.Remarks FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1501").Trim())
+        ' The single window clerk finds it in the inbox.
+        Dim c As New Browser(oSite)
+        c.Login("sw")
+        c.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("TMP/1501", c.Html)
+    End Sub
+
+    <Fact>
+    Public Sub ArchitectSendIsRefusedWithoutTheDrawing()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(1502, False)
+        b.Get("ToolbarHost.aspx?iID=1502&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
+        Assert.Contains("alert('Please Attach AutoCAD File.');", b.Html)
+        Assert.Contains("showAllToolBar();", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1502").Trim())
+    End Sub
+End Class
