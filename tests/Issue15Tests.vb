@@ -40,6 +40,25 @@ Public Class Issue15Tests
         c.Login("sw")
         c.Get("ListProposal.aspx?mode=1")
         Assert.Contains("TMP/1501", c.Html)
+        ' The flow page shows the step.
+        c.Get("flowPage.aspx?MessageId=1501")
+        Assert.Contains("Submission1", c.Html)
+        Assert.Contains("title='Send from Demo Architect (Architect) to Demo Single Window Clerk (Single Window Clerk)'", c.Html)
+    End Sub
+
+    <Fact>
+    Public Sub EditFlowMakesTheClosedLastStepActiveAgain()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(1503)
+        oSite.Query("INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId) VALUES (1503, 1503, 0, '2024-05-02 10:00:00', 1);" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId, ResponderActive) VALUES (1503, 9, 9, 4);")
+        b.Get("EditFlow.aspx?iID=1503")
+        Assert.Equal("TMP/1503", b.TextOf("txtVPNo"))
+        Assert.Contains("id='btnMakeActive'", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "MakeActive"}})
+        Assert.Equal("Flow Updated!!!", b.TextOf("lblError"))
+        Assert.Equal("1", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = 1503"))
     End Sub
 
     <Fact>
