@@ -1,4 +1,5 @@
 Imports System.Net
+Imports System.Text.RegularExpressions
 
 ''' <summary>Workflow (issue 15): the proposal toolbar's send, the flow pages, remarks and status changes.</summary>
 <Collection("Site")>
@@ -71,5 +72,54 @@ Public Class Issue15Tests
         Assert.Contains("alert('Please Attach AutoCAD File.');", b.Html)
         Assert.Contains("showAllToolBar();", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1502").Trim())
+    End Sub
+    ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
+    Private Shared Function GridXml(ByVal sResponse As String) As String
+        Return WebUtility.HtmlDecode(Regex.Replace(sResponse, "<\?xml[^>]*>|<[^>]*xmlns[^>]*>|</\w+>\s*$", ""))
+    End Function
+
+    <Fact>
+    Public Sub RejectionRemarksListTheHistoryRemarksOfItsOwnSubmissions()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1504)
+        oSite.Query("INSERT INTO BP_Proposal_StatusHistory (ProposalID, RejectedBy, RejectionDate, DwgRemarks, DocRemarks, GroupId, EventType, OtherRemarks) VALUES " &
+            "(1504, 16, '2024-05-03 11:30:00', 'Side margin short', '', 1, 1, 'Revise the plan'), (1504, 1, '2024-05-04 09:00:00', 'Old remark', 'Old doc', 0, 2, '');")
+        b.Get("RejectionRemarks.aspx?iPID=1504&isPageHeader=0")
+        Assert.Equal("1504", b.ValueOf("hidProposalID"))
+        Assert.Equal("0", b.ValueOf("hidPageHeader"))
+        Assert.Contains("Data_Url=""DataServices/RejectionRemark.asmx/GetRejectionRemarkDetails""", b.Html)
+        Dim sXml As String = GridXml(b.Post("DataServices/RejectionRemark.asmx/GetRejectionRemarkDetails", New Dictionary(Of String, String) From {{"sProposalID", "1504"}}))
+        Assert.Contains("RejectResubmitBy=""Demo DCR Cell"" DrawingRejectionRemarks=""Side margin short"" EventExecuted=""Rejected"" EventDate=""03/05/2024 11:30 AM"" DocumentRejectionRemarkse=""-""", sXml)
+        ' Remarks of group 0 are not shown; a resubmission is named as such.
+        Assert.Contains("RejectResubmitBy=""Demo Architect"" DrawingRejectionRemarks=""-"" EventExecuted=""Resubmitted""", sXml)
+        Assert.DoesNotContain("Old remark", sXml)
+    End Sub
+
+    <Fact>
+    Public Sub UserRemarksFilterOfficersFromSystemRemarks()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(1505)
+        oSite.Query("INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, ActionType, Remarks) VALUES " &
+            "(1505, '2024-05-05 10:00:00', 9, 9, 0, 'Site seen, forward'), (1505, '2024-05-05 12:00:00', 16, 16, 4, 'Passed in rules'), (1505, '2024-05-06 10:00:00', 8, 8, 0, ' ');")
+        b.Get("UserRemarks.aspx?iMessageID=1505&iProposalID=1505&ShowUserRemarkFilter=1")
+        Assert.Equal("1", b.ValueOf("hidRdoUR"))
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "rdoUserRemarks$1"}, {"rdoUserRemarks", "2"}})
+        Assert.Contains("Data_Param_rdoSelection=""2""", b.Html)
+        Dim sAll As String = GridXml(b.Post("DataServices/UserRemark.asmx/GetUserRemarkDetails", New Dictionary(Of String, String) From {{"MessageID", "1505"}, {"rdoSelection", "0"}}))
+        Assert.Contains("EngineerName=""Demo DCR Cell"" Designation=""(DCR Cell)"" C="":"" H1=""-"" InwardDate=""05/05/2024 12:00 PM"" Remark=""Passed in rules""", sAll)
+        Assert.True(sAll.IndexOf("Passed in rules") < sAll.IndexOf("Site seen, forward"))
+        Assert.Equal(2, Regex.Matches(sAll, "<I ").Count)
+        Dim sOfficers As String = GridXml(b.Post("DataServices/UserRemark.asmx/GetUserRemarkDetails", New Dictionary(Of String, String) From {{"MessageID", "1505"}, {"rdoSelection", "2"}}))
+        Assert.Contains("Remark=""Site seen, forward""", sOfficers)
+        Assert.DoesNotContain("Passed in rules", sOfficers)
+        Dim sSystem As String = GridXml(b.Post("DataServices/UserRemark.asmx/GetUserRemarkDetails", New Dictionary(Of String, String) From {{"MessageID", "1505"}, {"rdoSelection", "3"}}))
+        Assert.Contains("Remark=""Passed in rules""", sSystem)
+        Assert.DoesNotContain("Site seen", sSystem)
+        ' The file's own remarks frame (ApplicationFrm) lists them all.
+        b.Get("UsersRemark.aspx?iProposalID=1505&iMessageID=1505")
+        Assert.Equal("1505", b.ValueOf("hidMessageID"))
+        Assert.Contains("Data_Param_rdoSelection=""0""", b.Html)
     End Sub
 End Class

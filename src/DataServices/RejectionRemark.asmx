@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../RejectionRemark.asmx.vb" Class="BPAMS.Common.RejectionRemark" %>

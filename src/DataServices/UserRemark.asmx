@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../UserRemark.asmx.vb" Class="BPAMS.Common.UserRemark" %>
