@@ -122,4 +122,22 @@ Public Class Issue15Tests
         Assert.Equal("1505", b.ValueOf("hidMessageID"))
         Assert.Contains("Data_Param_rdoSelection=""0""", b.Html)
     End Sub
+    <Fact>
+    Public Sub SingleWindowFileNumberIsRefusedUntilHardCopiesAndDocumentsAreReceived()
+        Dim b As New Browser(oSite)
+        b.Login("sw")
+        AddProposal(1506)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus) VALUES (1506, 1506, 0);")
+        b.Get("ToolbarHost.aspx?iID=1506&mode=2")
+        Assert.Equal("Generate File No.", b.ValueOf("btnGenerateNo"))
+        Dim sPage As String = b.Html
+        Dim oGenerate As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "GenerateNo"}}
+        b.PostBack(oGenerate)
+        Assert.Contains("alert('Hard copies Not received.');", b.Html)
+        oSite.Query("UPDATE BP_Proposal_Status SET DocSubStatus = 1 WHERE ProposalID = 1506;")
+        b.Html = sPage
+        b.PostBack(oGenerate)
+        Assert.Contains("alert('All attached documents are not received.');", b.Html)
+        Assert.Equal("", oSite.Query("SELECT FileNo FROM B_ProjectDetails WHERE ProposalId = 1506"))
+    End Sub
 End Class
