@@ -140,4 +140,27 @@ Public Class Issue15Tests
         Assert.Contains("alert('All attached documents are not received.');", b.Html)
         Assert.Equal("", oSite.Query("SELECT FileNo FROM B_ProjectDetails WHERE ProposalId = 1506"))
     End Sub
+    <Fact>
+    Public Sub OnlyTheAuthorityOverridesTheStatuses()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(1507)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus, DwgVerifyState, SiteSubStatus, Remark) VALUES (1507, 1507, 2, 0, 1, 'Pending');")
+        Dim oChange As New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboDocument", "3"}, {"cboTechnical", "1"}, {"cboSite", "-1"}, {"txtRemarks", "Cleared by the commissioner"}}
+        b.Get("ChangeStatusbyAuthority.aspx?iProposalId=1507&iDocCheck=1&iTechCheck=1&iSiteCheck=1")
+        Assert.Contains("<option selected=""selected"" value=""2"">Which has mistake</option>", b.Html)
+        b.PostBack(oChange)
+        Assert.Equal("You can not change status.", b.TextOf("lblerror"))
+        Assert.Equal("2|0|1|Pending", oSite.Query("SELECT DocSubStatus || '|' || DwgVerifyState || '|' || SiteSubStatus || '|' || Remark FROM BP_Proposal_Status WHERE ProposalID = 1507"))
+        Dim c As New Browser(oSite)
+        c.Login("comm")
+        c.Get("ChangeStatusbyAuthority.aspx?iProposalId=1507&iDocCheck=1&iTechCheck=1&iSiteCheck=1")
+        c.PostBack(oChange)
+        Assert.Equal("Status Changed.", c.TextOf("lblerror"))
+        Assert.Contains("window.opener.location.reload();", c.Html)
+        ' A status left unselected keeps its value.
+        Assert.Equal("3|1|1|Cleared by the commissioner", oSite.Query("SELECT DocSubStatus || '|' || DwgVerifyState || '|' || SiteSubStatus || '|' || Remark FROM BP_Proposal_Status WHERE ProposalID = 1507"))
+        c.Get("ChangeStatusbyAuthority.aspx?iProposalId=1507&iDocCheck=1&iTechCheck=1&iSiteCheck=1")
+        Assert.Contains("<option selected=""selected"" value=""1"">Verified</option>", c.Html)
+    End Sub
 End Class
