@@ -163,4 +163,29 @@ Public Class Issue15Tests
         c.Get("ChangeStatusbyAuthority.aspx?iProposalId=1507&iDocCheck=1&iTechCheck=1&iSiteCheck=1")
         Assert.Contains("<option selected=""selected"" value=""1"">Verified</option>", c.Html)
     End Sub
+    <Fact>
+    Public Sub AdminMovesAnApprovedProposalBackToInProcess()
+        Dim b As New Browser(oSite)
+        b.Login("comm")
+        AddProposal(1508)
+        AddProposal(1509)
+        oSite.Query("UPDATE B_ProjectDetails SET FileNo = 'BP/' || ProposalId WHERE ProposalId IN (1508, 1509); UPDATE Message SET State = 3 WHERE MsgId = 1508;" &
+            "INSERT INTO ProposalAppendixA (ProposalID, DocID, VPNo, ProposalStatus, ArchitectID, CaseType) VALUES (1508, 1508, 'BP/1508', '3', 1, '1'), (1509, 1509, 'BP/1509', '4', 1, '1');" &
+            "INSERT INTO CALRERAChallan (ProposalID, ChallanNo, ChallanType, TotalChallanAmount, ChallanStatus) VALUES (1508, 'DN/1508', '1', 5000, 0);")
+        b.Get("ChangeProposalStage.aspx")
+        Assert.Equal("Enter File No.", b.TextOf("lblFileNotext"))
+        Dim sPage As String = b.Html
+        ' A proposal not yet approved is refused.
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", "BP/1509"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "get"}})
+        Assert.Equal("This proposal is not yet approved, you can not change it's stage to inprocess", b.TextOf("lblError"))
+        Assert.Equal("disabled", b.ValueOf("btnChangeStage", "disabled"))
+        b.Html = sPage
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", "BP/1508"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "get"}})
+        Assert.Equal("BP/1508", b.TextOf("lblFileno"))
+        Assert.Equal("Approved", b.TextOf("lblProposalstatus"))
+        Assert.Contains("DN/1508", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", "BP/1508"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "change"}})
+        Assert.Equal("Proposal moved to In Process/ Complied by Architect list.", b.TextOf("lblError"))
+        Assert.Equal("4|1|0", oSite.Query("SELECT a.ProposalStatus || '|' || m.State || '|' || (SELECT COUNT(*) FROM CALRERAChallan WHERE ProposalID = 1508) FROM ProposalAppendixA a JOIN Message m ON m.MsgId = a.DocID WHERE a.ProposalID = 1508"))
+    End Sub
 End Class

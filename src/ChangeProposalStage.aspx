@@ -1,0 +1,34 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="ChangeProposalStage.aspx.vb" Inherits="BPAMS.Common.ChangeProposalStage" %>
+<%@ Register TagPrefix="uc" TagName="header" Src="header.ascx" %>
+<%@ Register TagPrefix="uc" TagName="footer" Src="footer.ascx" %>
+<html>
+<head runat="server"><title>Change Proposal Stage</title>
+<script type="text/javascript">
+function clkGet() { RadAjaxManager1.AjaxRequest('get'); }
+function clkChange() { if (confirm('Move this proposal back to In Process?')) RadAjaxManager1.AjaxRequest('change'); }
+</script>
+</head>
+<body>
+<form id="frmChangeProposalStage" runat="server">
+<uc:header ID="Header1" runat="server" />
+<radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
+<asp:Label ID="lblHeading1" runat="server" Text="Change Proposal Stage" Font-Bold="True" />
+<div><asp:Label ID="lblError" runat="server" ForeColor="Red" /></div>
+<table>
+<tr><td><asp:Label ID="lblFileNotext" runat="server" /></td><td><asp:TextBox ID="txtFileNo" runat="server" /></td>
+<td><input type="button" id="btnGet" value="Get Details" onclick="clkGet();" /> <input type="button" id="btnChangeStage" runat="server" value="Change Stage" onclick="clkChange();" /></td></tr>
+</table>
+<table>
+<tr><td><asp:Label ID="lblPELNETIXNoHead" runat="server" /></td><td><asp:Label ID="lblFileno" runat="server" /></td><td>Date</td><td><asp:Label ID="lblDate" runat="server" /></td></tr>
+<tr><td>Status</td><td><asp:Label ID="lblProposalstatus" runat="server" /> <asp:Label ID="lblProposalStage" runat="server" /></td><td>Unique ID</td><td><asp:Label ID="lblPinNo" runat="server" /></td></tr>
+<tr><td>Case Type</td><td><asp:Label ID="lblCasetype" runat="server" /></td><td>Proposal Type</td><td><asp:Label ID="lblProposaltype" runat="server" /></td></tr>
+<tr><td>Permission Type</td><td><asp:Label ID="lblPermissiontype" runat="server" /></td><td>Proposed Project</td><td><asp:Label ID="lblProposedProject" runat="server" /></td></tr>
+<tr><td>Tenancy</td><td><asp:Label ID="lblTenancy" runat="server" /></td><td></td><td></td></tr>
+</table>
+<FarPoint:FpSpread ID="fpChallanInfo" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4"/></Sheets></FarPoint:FpSpread>
+<asp:HiddenField ID="hiddenChallanStatus" runat="server" />
+<asp:HiddenField ID="hiddenProposalStage" runat="server" />
+<uc:footer ID="Footer1" runat="server" />
+</form>
+</body>
+</html>
