@@ -188,4 +188,22 @@ Public Class Issue15Tests
         Assert.Equal("Proposal moved to In Process/ Complied by Architect list.", b.TextOf("lblError"))
         Assert.Equal("4|1|0", oSite.Query("SELECT a.ProposalStatus || '|' || m.State || '|' || (SELECT COUNT(*) FROM CALRERAChallan WHERE ProposalID = 1508) FROM ProposalAppendixA a JOIN Message m ON m.MsgId = a.DocID WHERE a.ProposalID = 1508"))
     End Sub
+    <Fact>
+    Public Sub ArchitectResubmitsOnlyWhatWasFaulted()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(1510)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus, SiteSubStatus, DwgSubStatus) VALUES (1510, 1510, 1, 0, 0);")
+        b.Get("ToolbarHost.aspx?iID=1510&mode=1")
+        Dim sPage As String = b.Html
+        Dim oResubmit As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Resubmit"}}
+        b.PostBack(oResubmit)
+        Assert.Contains("alert('You cannot Resubmit now.');", b.Html)
+        ' Documents found with a mistake: the resubmission opens for the documents only.
+        oSite.Query("UPDATE BP_Proposal_Status SET DocSubStatus = 2 WHERE ProposalID = 1510;")
+        b.Html = sPage
+        b.PostBack(oResubmit)
+        Assert.Contains("sDocStatus=1&sSiteStatus=0&sDwgStatus=0&iID=1510');", b.Html)
+        Assert.DoesNotContain("You cannot Resubmit now.", b.Html)
+    End Sub
 End Class
