@@ -206,4 +206,29 @@ Public Class Issue15Tests
         Assert.Contains("sDocStatus=1&sSiteStatus=0&sDwgStatus=0&iID=1510');", b.Html)
         Assert.DoesNotContain("You cannot Resubmit now.", b.Html)
     End Sub
+    <Fact>
+    Public Sub DcrCellRejectsTheScrutinyAndTheFileGoesBackToTheArchitect()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1511)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1511, 1511, 6);" &
+            "INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, Remarks) VALUES (1511, 1511, 0, '2024-05-07 10:00:00', 1, 1, 'File Submitted');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (1511, 16, 16);")
+        ' A file not in the allowed drawing state is refused.
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1511&iMsgID=1511&DrawingState=1")
+        Assert.Equal("The work is in process on this file, kindly try after some time.", b.TextOf("lblerror"))
+        Assert.Contains("window.close();", b.Html)
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1511&iMsgID=1511&DrawingState=6")
+        Assert.Contains("<option value=""3"">Scrutiny Can Not Be Done</option>", b.Html)
+        Assert.DoesNotContain("Scrutiny Done</option>", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "3"}, {"txtRemarks", "Plot boundary missing"}})
+        Assert.Equal("Status has been changed.", b.TextOf("lblerror"))
+        Assert.Equal("3|Plot boundary missing", oSite.Query("SELECT DwgSubStatus || '|' || Remark FROM BP_Proposal_Status WHERE ProposalID = 1511"))
+        ' The file is back with the architect, with the rejection among its remarks.
+        Assert.Equal("1|1|Scrutiny Rejected|2", oSite.Query("SELECT t.TargetId || '|' || t.ResponderActive || '|' || f.Remarks || '|' || f.FlowGroup FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1511 ORDER BY f.FlowId DESC LIMIT 1"))
+        Assert.Equal("4", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = 1511"))
+        Dim sXml As String = GridXml(b.Post("DataServices/RejectionRemark.asmx/GetRejectionRemarkDetails", New Dictionary(Of String, String) From {{"sProposalID", "1511"}}))
+        Assert.Contains("RejectResubmitBy=""Demo DCR Cell""", sXml)
+        Assert.Contains("OtherRemarks=""Plot boundary missing""", sXml)
+    End Sub
 End Class
