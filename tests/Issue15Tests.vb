@@ -231,4 +231,19 @@ Public Class Issue15Tests
         Assert.Contains("RejectResubmitBy=""Demo DCR Cell""", sXml)
         Assert.Contains("OtherRemarks=""Plot boundary missing""", sXml)
     End Sub
+    <Fact>
+    Public Sub ToolbarCopiesTheRecordsReportsIntoTheProposalFolder()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        AddProposal(1512)
+        Dim sNotes As String = IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Notes", "1512")
+        IO.Directory.CreateDirectory(sNotes)
+        IO.File.WriteAllText(IO.Path.Combine(sNotes, "checklist.html"), "<html>checklist</html>")
+        oSite.Query("INSERT INTO Record_Attachments (ReferenceId, RecordType, RecordSubType, AttachedFileName, Attachment) VALUES (1512, 2, 1, 'checklist.html', 'Notes\1512\checklist.html');")
+        b.Get("ToolbarHost.aspx?iID=1512&mode=2")
+        b.PostBack(New Dictionary(Of String, String) From {{"ToolbarControl$hidReferenceId", "1512"}, {"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "AttachMultipleFiles"}})
+        Assert.Contains("window.location.reload();", b.Html)
+        Assert.Equal("<html>checklist</html>", IO.File.ReadAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I15_1512", "checklist.html")))
+        Assert.Equal("Proposal\I15_1512\checklist.html", oSite.Query("SELECT VirtualPath FROM Record_Attachments WHERE ReferenceId = 1512"))
+    End Sub
 End Class
