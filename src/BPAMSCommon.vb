@@ -437,7 +437,6 @@ Partial Public Class BPAMSCommon
                     .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Open
                 End If
                 .TargetDesignationID = piNxtPrvDesignation
-                .NextPostId = mPostId
                 .FlowType = CSWorkFlow.VFlow.enFlowType.Normal
                 .Targets = New ArrayList From {mTarget}
                 .Create()

@@ -246,4 +246,24 @@ Public Class Issue15Tests
         Assert.Equal("<html>checklist</html>", IO.File.ReadAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I15_1512", "checklist.html")))
         Assert.Equal("Proposal\I15_1512\checklist.html", oSite.Query("SELECT VirtualPath FROM Record_Attachments WHERE ReferenceId = 1512"))
     End Sub
+    <Fact>
+    Public Sub DcrCellVerifiesThePrintAndTheFileReturnsToTheOfficer()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1513)
+        oSite.Query("UPDATE Message SET State = 1 WHERE MsgId = 1513;" &
+            "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1513, 1513, 8);" &
+            "INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, TargetDesignationID, Remarks) VALUES (1513, 1513, 0, '2024-05-08 10:00:00', 9, 9, 16, 'For printing');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (1513, 16, 16);")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1513&iMsgID=1513&DrawingState=8")
+        Assert.Contains("<option value=""14"">Printing Verify</option>", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "14"}, {"txtRemarks", "Print verified"}})
+        Assert.Equal(" Automatic sent to officer.", b.TextOf("lblerror"))
+        Assert.Equal("9|9|1|Proposal sent automatic from DCRCell.", oSite.Query("SELECT t.TargetId || '|' || t.TargetPostId || '|' || t.ResponderActive || '|' || f.Remarks FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1513 ORDER BY f.FlowId DESC LIMIT 1"))
+        ' The executive engineer has it in the inbox again.
+        Dim c As New Browser(oSite)
+        c.Login("ee")
+        c.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("TMP/1513", c.Html)
+    End Sub
 End Class
