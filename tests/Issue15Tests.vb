@@ -266,4 +266,27 @@ Public Class Issue15Tests
         c.Get("ListProposal.aspx?mode=1")
         Assert.Contains("TMP/1513", c.Html)
     End Sub
+    <Fact>
+    Public Sub ScrutinyDoneNeedsTheAutoDcrReportsAndSchedulesTheSiteVisit()
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        AddProposal(1514)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus, DwgSubStatus) VALUES (1514, 1514, 1, 0);")
+        b.Get("ToolbarHost.aspx?iID=1514&mode=2")
+        Assert.Equal("Scrutiny Done", b.ValueOf("btnSrutinyDone"))
+        Dim sPage As String = b.Html
+        Dim oDone As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "SrutinyDone"}}
+        b.PostBack(oDone)
+        Assert.Contains("alert('Please Run AutoDCR.');", b.Html)
+        Dim sReport As String = IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I15_1514", "Report")
+        IO.Directory.CreateDirectory(sReport)
+        IO.File.WriteAllText(IO.Path.Combine(sReport, "checklist.html"), "<html>checklist</html>")
+        IO.File.WriteAllText(IO.Path.Combine(sReport, "failedlist.html"), "<html>failed</html>")
+        b.Html = sPage
+        b.PostBack(oDone)
+        Assert.Contains("alert('Scrutiny Done.');", b.Html)
+        Assert.Contains("UpdateStatusLabel('Scrutiny Done');", b.Html)
+        Assert.Equal("1", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1514"))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM B_ProjectSiteVisits WHERE ProposalID = 1514"))
+    End Sub
 End Class
