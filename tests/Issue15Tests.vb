@@ -63,7 +63,7 @@ Public Class Issue15Tests
     End Sub
 
     <Fact>
-    Public Sub ArchitectSendIsRefusedWithoutTheDrawing()
+    Public Sub ArchitectSendIsRefusedWithoutTheDrawingOrANextLevel()
         Dim b As New Browser(oSite)
         b.Login("arch")
         AddProposal(1502, False)
@@ -72,6 +72,13 @@ Public Class Issue15Tests
         Assert.Contains("alert('Please Attach AutoCAD File.');", b.Html)
         Assert.Contains("showAllToolBar();", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1502").Trim())
+        ' A file past the last level of the office's flow has nobody to go to.
+        AddProposal(1515)
+        oSite.Query("UPDATE Message SET CurrentSequence = 5 WHERE MsgId = 1515;")
+        b.Get("ToolbarHost.aspx?iID=1515&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
+        Assert.Contains("alert('Please Add Work Flow.');", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1515"))
     End Sub
     ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
     Private Shared Function GridXml(ByVal sResponse As String) As String
