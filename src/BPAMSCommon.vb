@@ -453,6 +453,7 @@ Partial Public Class BPAMSCommon
             objDoc.Update()
             objDoc.CurrentDesignationID = piNxtPrvDesignation
             objDoc.UpdateCurrentDesignationID(piMessageId)
+            objDoc.UpdateCurrentSequence(piMessageId)
         Catch ex As Exception
 
         End Try

@@ -55,7 +55,7 @@ Namespace CSMsgFLow
         Public Overrides Sub Update()
             MyBase.Update()
             If MsgId <= 0 Then Exit Sub
-            Db.Execute("UPDATE Message SET LastAttachOrder = @p1, CurrentSequence = @p2 WHERE MsgId = @p0", MsgId, LastAttachOrder, CurrentSequence)
+            Db.Execute("UPDATE Message SET LastAttachOrder = @p1 WHERE MsgId = @p0", MsgId, LastAttachOrder)
             If Attachments Is Nothing Then Exit Sub
             Dim oSaved As New ArrayList
             For Each oItem As Object In Attachments
@@ -68,6 +68,11 @@ Namespace CSMsgFLow
                 End If
             Next
             Attachments = oSaved
+        End Sub
+
+        ''' <summary>Records CurrentSequence as the step of the message of that ID in its approval sequence.</summary>
+        Public Sub UpdateCurrentSequence(ByVal oMsgId As Object)
+            Db.Execute("UPDATE Message SET CurrentSequence = @p1 WHERE MsgId = @p0", FlowData.Num(oMsgId), CurrentSequence)
         End Sub
 
         ''' <summary>Sets the order of one attachment (0 takes it off the list of drawings).</summary>
