@@ -1,8 +1,25 @@
 <%@ Control Language="vb" AutoEventWireup="false" CodeBehind="UC_Toolbar.ascx.vb" Inherits="BPAMS.Common.UC_Toolbar" %>
+<script type="text/javascript">
+function toolbarRequest(sArg) { <%= RadAjaxManager1.ClientID %>.AjaxRequest(sArg); }
+function clkSend() { toolbarRequest('Send'); }
+function clkGenerateNo() { toolbarRequest('GenerateNo'); }
+function clkSrutinyDone() { toolbarRequest('SrutinyDone'); }
+function clkResubmit() { toolbarRequest('Resubmit'); }
+function clkCreateSrutnityFee() { toolbarRequest('CreateSrutnityFee'); }
+function clkChkVerifyDocument() { toolbarRequest('ChkVerifyDocument'); }
+function clkApproveCond() { toolbarRequest('ApproveCond'); }
+function clkAttachMultipleFiles(iReferenceId) { document.getElementById('<%= hidReferenceId.ClientID %>').value = iReferenceId; toolbarRequest('AttachMultipleFiles'); }
+function UpdateLabel(sFileNo) { var o = document.getElementById('lblFileNo'); if (o) o.innerHTML = sFileNo; document.getElementById('<%= hidFileNo.ClientID %>').value = sFileNo; }
+function UpdateStatusLabel(sStatus) { var o = document.getElementById('lblStatus'); if (o) o.innerHTML = sStatus; }
+function clkSendFromArc(sUrl) { window.location.href = sUrl; }
+function redirect(sUrl) { window.location.href = sUrl; }
+function ClkSendProposal() { if (typeof OpenSendProposal == 'function') OpenSendProposal(); }
+function showAllToolBar() { var o = document.getElementById('<%= ClientID %>_buttons'); if (o) o.style.display = ''; }
+</script>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
-<asp:Repeater ID="Repeater1" runat="server">
-<ItemTemplate><a href="#" onclick="<%# XPath("@OnClick") %>;return false;"><%# XPath("@Text") %></a> </ItemTemplate>
-</asp:Repeater>
+<div id="<%= ClientID %>_buttons">
+<asp:Repeater ID="Repeater1" runat="server"><ItemTemplate><input type="button" id="<%# GetID(Container.DataItem.Attributes) %>" value="<%# GetColValue(Container.DataItem.Attributes) %>" class="<%# GetClass(Container.DataItem.Attributes) %>" onclick="<%# GetClickEvent(Container.DataItem.Attributes) %>" /> </ItemTemplate></asp:Repeater>
+</div>
 <asp:HiddenField ID="hidFileNo" runat="server" />
 <asp:HiddenField ID="hidAutoDCRRun" runat="server" />
 <asp:HiddenField ID="hidPath" runat="server" />

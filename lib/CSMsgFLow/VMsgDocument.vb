@@ -70,6 +70,11 @@ Namespace CSMsgFLow
             Attachments = oSaved
         End Sub
 
+        ''' <summary>Records CurrentSequence as the step of the message of that ID in its approval sequence.</summary>
+        Public Sub UpdateCurrentSequence(ByVal oMsgId As Object)
+            Db.Execute("UPDATE Message SET CurrentSequence = @p1 WHERE MsgId = @p0", FlowData.Num(oMsgId), CurrentSequence)
+        End Sub
+
         ''' <summary>Sets the order of one attachment (0 takes it off the list of drawings).</summary>
         Public Sub UpdateAttachOrderById(ByVal oAttachID As Object, ByVal iAttachOrder As Integer)
             Db.Execute("UPDATE Attachment SET AttachOrder = @p1 WHERE AttachID = @p0", FlowData.Num(oAttachID), iAttachOrder)
