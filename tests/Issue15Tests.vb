@@ -29,7 +29,7 @@ Public Class Issue15Tests
         Dim b As New Browser(oSite)
         b.Login("arch")
         AddProposal(1501)
-        b.Get("ToolbarHost.aspx?iID=1501&mode=1")
+        b.Get("ApplicationFrm.aspx?iProposalID=1501&iID=1501&mode=1&FlowId=0")
         Assert.Equal("Send", b.ValueOf("btnSend"))
         Assert.Equal("clkSend();", b.ValueOf("btnSend", "onclick"))
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
@@ -67,7 +67,7 @@ Public Class Issue15Tests
         Dim b As New Browser(oSite)
         b.Login("arch")
         AddProposal(1502, False)
-        b.Get("ToolbarHost.aspx?iID=1502&mode=1")
+        b.Get("ApplicationFrm.aspx?iProposalID=1502&iID=1502&mode=1&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
         Assert.Contains("alert('Please Attach AutoCAD File.');", b.Html)
         Assert.Contains("showAllToolBar();", b.Html)
@@ -75,7 +75,7 @@ Public Class Issue15Tests
         ' A file past the last level of the office's flow has nobody to go to.
         AddProposal(1515)
         oSite.Query("UPDATE Message SET CurrentSequence = 5 WHERE MsgId = 1515;")
-        b.Get("ToolbarHost.aspx?iID=1515&mode=1")
+        b.Get("ApplicationFrm.aspx?iProposalID=1515&iID=1515&mode=1&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Send"}})
         Assert.Contains("alert('Please Add Work Flow.');", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1515"))
@@ -135,7 +135,7 @@ Public Class Issue15Tests
         b.Login("sw")
         AddProposal(1506)
         oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus) VALUES (1506, 1506, 0);")
-        b.Get("ToolbarHost.aspx?iID=1506&mode=2")
+        b.Get("ApplicationFrm.aspx?iProposalID=1506&iID=1506&mode=2&FlowId=0")
         Assert.Equal("Generate File No.", b.ValueOf("btnGenerateNo"))
         Dim sPage As String = b.Html
         Dim oGenerate As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "GenerateNo"}}
@@ -201,7 +201,7 @@ Public Class Issue15Tests
         b.Login("arch")
         AddProposal(1510)
         oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus, SiteSubStatus, DwgSubStatus) VALUES (1510, 1510, 1, 0, 0);")
-        b.Get("ToolbarHost.aspx?iID=1510&mode=1")
+        b.Get("ApplicationFrm.aspx?iProposalID=1510&iID=1510&mode=1&FlowId=0")
         Dim sPage As String = b.Html
         Dim oResubmit As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "Resubmit"}}
         b.PostBack(oResubmit)
@@ -247,7 +247,7 @@ Public Class Issue15Tests
         IO.Directory.CreateDirectory(sNotes)
         IO.File.WriteAllText(IO.Path.Combine(sNotes, "checklist.html"), "<html>checklist</html>")
         oSite.Query("INSERT INTO Record_Attachments (ReferenceId, RecordType, RecordSubType, AttachedFileName, Attachment) VALUES (1512, 2, 1, 'checklist.html', 'Notes\1512\checklist.html');")
-        b.Get("ToolbarHost.aspx?iID=1512&mode=2")
+        b.Get("ApplicationFrm.aspx?iProposalID=1512&iID=1512&mode=2&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"ToolbarControl$hidReferenceId", "1512"}, {"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "AttachMultipleFiles"}})
         Assert.Contains("window.location.reload();", b.Html)
         Assert.Equal("<html>checklist</html>", IO.File.ReadAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I15_1512", "checklist.html")))
@@ -279,7 +279,7 @@ Public Class Issue15Tests
         b.Login("bi")
         AddProposal(1514)
         oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus, DwgSubStatus) VALUES (1514, 1514, 1, 0);")
-        b.Get("ToolbarHost.aspx?iID=1514&mode=2")
+        b.Get("ApplicationFrm.aspx?iProposalID=1514&iID=1514&mode=2&FlowId=0")
         Assert.Equal("Scrutiny Done", b.ValueOf("btnSrutinyDone"))
         Dim sPage As String = b.Html
         Dim oDone As New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "SrutinyDone"}}
