@@ -52,8 +52,8 @@ Public Class Issue15Tests
         Dim b As New Browser(oSite)
         b.Login("ee")
         AddProposal(1503)
-        oSite.Query("INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId) VALUES (1503, 1503, 0, '2024-05-02 10:00:00', 1);" &
-            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId, ResponderActive) VALUES (1503, 9, 9, 4);")
+        oSite.Query("INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId) VALUES (1503, 0, '2024-05-02 10:00:00', 1);" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId, ResponderActive) VALUES (last_insert_rowid(), 9, 9, 4);")
         b.Get("EditFlow.aspx?iID=1503")
         Assert.Equal("TMP/1503", b.TextOf("txtVPNo"))
         Assert.Contains("id='btnMakeActive'", b.Html)
@@ -219,8 +219,8 @@ Public Class Issue15Tests
         b.Login("dcr")
         AddProposal(1511)
         oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1511, 1511, 6);" &
-            "INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, Remarks) VALUES (1511, 1511, 0, '2024-05-07 10:00:00', 1, 1, 'File Submitted');" &
-            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (1511, 16, 16);")
+            "INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, Remarks) VALUES (1511, 0, '2024-05-07 10:00:00', 1, 1, 'File Submitted');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (last_insert_rowid(), 16, 16);")
         ' A file not in the allowed drawing state is refused.
         b.Get("ChangeStatusCommon.aspx?iProposalId=1511&iMsgID=1511&DrawingState=1")
         Assert.Equal("The work is in process on this file, kindly try after some time.", b.TextOf("lblerror"))
@@ -260,8 +260,8 @@ Public Class Issue15Tests
         AddProposal(1513)
         oSite.Query("UPDATE Message SET State = 1 WHERE MsgId = 1513;" &
             "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1513, 1513, 8);" &
-            "INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, TargetDesignationID, Remarks) VALUES (1513, 1513, 0, '2024-05-08 10:00:00', 9, 9, 16, 'For printing');" &
-            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (1513, 16, 16);")
+            "INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, TargetDesignationID, Remarks) VALUES (1513, 0, '2024-05-08 10:00:00', 9, 9, 16, 'For printing');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (last_insert_rowid(), 16, 16);")
         b.Get("ChangeStatusCommon.aspx?iProposalId=1513&iMsgID=1513&DrawingState=8")
         Assert.Contains("<option value=""14"">Printing Verify</option>", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "14"}, {"txtRemarks", "Print verified"}})

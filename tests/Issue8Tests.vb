@@ -218,7 +218,7 @@ Public Class Issue8Tests
         Assert.Equal("Demo Building Inspector", b.ValueOf("fpsUserRemarks_r0c0"))
         Assert.Equal("Setbacks checked", b.ValueOf("fpsUserRemarks_r0c5"))
         ' A heading row, then one row per rejection; a status without remarks shows "-".
-        Assert.Equal("Reject By", b.ValueOf("FpRejectionRemarks_r0c0"))
+        Assert.Equal("Reject/Resubmit By", b.ValueOf("FpRejectionRemarks_r0c0"))
         Assert.Equal("-", b.ValueOf("FpRejectionRemarks_r1c1"))
         Assert.Equal("Document Not Recieve", b.ValueOf("FpRejectionRemarks_r1c3"))
         Assert.Equal("Resubmit", b.ValueOf("FpRejectionRemarks_r1c7"))
