@@ -388,8 +388,9 @@ Partial Public Class BPAMSCommon
         Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
     End Sub
 
+    ''' <summary>Appends a line (the machine identity the browser reported) to MachineLog.txt in the upload folder.</summary>
     Public Sub CreateText(ByVal sText As String)
-        Throw New NotImplementedException("Issue 13: AutoDCR and the DCR cell")
+        File.AppendAllText(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() & "MachineLog.txt", Now.ToString("yyyy-MM-dd HH:mm:ss") & "  " & sText & Environment.NewLine)
     End Sub
 
     Public Sub DeleteSanctionDetails(ByVal iProposalID As Integer)

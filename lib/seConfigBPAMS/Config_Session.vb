@@ -168,7 +168,7 @@ Namespace seConfigBPAMS
             NameID = UserID
             ParentOfficeID = 120
             Path_CustomerSpecific_Challan_ReceiptMode = 121
-            PersonCodeValidFor = 122
+            PersonCodeValidFor = UserID ' the person whose registered machines the operator's code is checked against (MachineRegistration saves NameID)
             PortalOrgName = 123
             PortalToMonitoring = 124
             Profileid = UserID

@@ -56,11 +56,11 @@ Namespace RALNETEC.BPAMS
                 Digest(Trim(sNewCode)), Trim(If(sMobileNo, "")), Digest(Trim(sOldCode)), iIsActive) > 0
         End Function
 
-        ''' <summary>The operators whose IsActive is in the list ("0,1"), with their office's name (LocationName).</summary>
+        ''' <summary>The operators whose IsActive is in the list ("0,1"), with their office's name (LocationName, the BP_Misc office of UseType 4 the registration form lists).</summary>
         Public Shared Function GetAllDraftMan(ByVal sIsActive As String) As DataSet
             Dim sList As String = B_Rows.NumberList(sIsActive)
             If sList Is Nothing Then sList = "0,1"
-            Return B_Rows.AsDataSet(Db.Table("SELECT d.*, COALESCE(l.LocationName, '') AS LocationName FROM B_Draftman d LEFT JOIN Location l ON l.ID = d.LocationId " &
+            Return B_Rows.AsDataSet(Db.Table("SELECT d.*, COALESCE(l.LocationName, '') AS LocationName FROM B_Draftman d LEFT JOIN (SELECT ID, Description AS LocationName FROM BP_Misc WHERE UseType = 4) l ON l.ID = d.LocationId " &
                 "WHERE d.IsActive IN (" & sList & ") ORDER BY d.Name"))
         End Function
 

@@ -4,6 +4,7 @@ Namespace RALNETEC.BPAMS
     ''' <summary>
     ''' A machine registered for a DCR-cell operator: the client reports each network adapter as
     ''' Caption#MACAddress#Description, and a person may work only from a registered, active one.
+    ''' IsActive 1 marks a registration still waiting for the administrator, 0 an activated machine.
     ''' </summary>
     Public Class Person_Security
 
@@ -40,18 +41,18 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>
         ''' How many registrations of the person (lPersonID &gt; 0; any person otherwise) match the
-        ''' adapter (description, caption, MAC address) with IsActive in sIsActive ("1" when not given).
+        ''' adapter (description, caption, MAC address) with IsActive in sIsActive (activated, "0", when not given).
         ''' </summary>
         Public Function GetCount(ByVal lPersonID As Long, ByVal sDescription As String, ByVal sCaption As String, ByVal sMACAddress As String,
                                  Optional ByVal sMachineName As String = "", Optional ByVal sMobileNo As String = "",
-                                 Optional ByVal sIsActive As String = "1", Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As Integer
+                                 Optional ByVal sIsActive As String = "0", Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As Integer
             Return CInt(Db.Scalar("SELECT COUNT(*) FROM Person_Security WHERE (@p0 <= 0 OR PersonID = @p0) AND Description = @p1 AND Caption = @p2 AND MACAddress = @p3 " &
                                   "AND IsActive IN (" & clsDataAccessFunctions.IdList(sIsActive) & ")", lPersonID, Trim(sDescription), Trim(sCaption), Trim(sMACAddress)))
         End Function
 
-        ''' <summary>The ID of the person's active registration of that adapter; 0 when none.</summary>
+        ''' <summary>The ID of the person's activated registration of that adapter; 0 when none.</summary>
         Public Function GetId(ByVal lPersonID As Long, ByVal sDescription As String, ByVal sCaption As String, ByVal sMACAddress As String) As Integer
-            Dim o As Object = Db.Scalar("SELECT ID FROM Person_Security WHERE PersonID = @p0 AND Description = @p1 AND Caption = @p2 AND MACAddress = @p3 AND IsActive = 1 ORDER BY ID",
+            Dim o As Object = Db.Scalar("SELECT ID FROM Person_Security WHERE PersonID = @p0 AND Description = @p1 AND Caption = @p2 AND MACAddress = @p3 AND IsActive = 0 ORDER BY ID",
                                         lPersonID, Trim(sDescription), Trim(sCaption), Trim(sMACAddress))
             If o Is Nothing OrElse IsDBNull(o) Then Return 0
             Return CInt(o)

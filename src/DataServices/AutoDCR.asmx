@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../AutoDCR.asmx.vb" Class="BPAMS.Common.AutoDCR" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" CodeBehind="../DCRCell.asmx.vb" Class="BPAMS.Common.DCRCell" %>

@@ -1,0 +1,121 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>AutoDCR and the DCR cell: operator and machine registration, the permission check, the workbench and the file uploads.</summary>
+<Collection("Site")>
+Public Class Issue13Tests
+    Private ReadOnly oSite As Site
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    ''' <summary>An AJAX request of the page's RadAjaxManager1, with the page's other fields changed by oFields.</summary>
+    Private Shared Sub Ajax(ByVal b As Browser, ByVal sArgument As String, Optional ByVal oFields As Dictionary(Of String, String) = Nothing)
+        Dim oForm As New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", sArgument}}
+        If oFields IsNot Nothing Then
+            For Each kv In oFields
+                oForm(kv.Key) = kv.Value
+            Next
+        End If
+        b.PostBack(oForm)
+    End Sub
+
+    ''' <summary>Registers an operator through DCR_Person_Security.aspx?iVal=3 and returns the page's answer.</summary>
+    Private Shared Function RegisterOperator(ByVal b As Browser, ByVal sName As String, ByVal sMobile As String) As String
+        b.Get("DCR_Person_Security.aspx?iVal=3")
+        Ajax(b, "SubmitInfo", New Dictionary(Of String, String) From {{"txtPersonName", sName}, {"txtMobileNoPerson", sMobile},
+            {"cboLocation", "401"}, {"txtCity", "Demo City"}, {"txtZip", "411001"}, {"txtEmail", ""}})
+        Return b.Html
+    End Function
+
+    ''' <summary>The administrator activates the operator through the list; returns the security code the queued SMS carries.</summary>
+    Private Function ActivateOperator(ByVal b As Browser, ByVal sMobile As String) As String
+        b.Get("DCR_Person_Security_List.aspx")
+        Dim sId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '" & sMobile & "'")
+        Assert.Contains("javascript:clkActive(" & sId & ")", b.Html)
+        Ajax(b, "clkActive", New Dictionary(Of String, String) From {{"hidId", sId}})
+        Assert.Contains("javascript:clkDeactivate(" & sId & ")", b.Html)
+        Dim sBody As String = oSite.Query("SELECT Body FROM clsNotification WHERE Target = '" & sMobile & "' ORDER BY ID DESC LIMIT 1")
+        Dim m = Regex.Match(sBody, "Your Security Code is:(\w+)")
+        Assert.True(m.Success, sBody)
+        Return m.Groups(1).Value
+    End Function
+
+    ''' <summary>The operator asks to run (runOther) from DCR_Person_Security.aspx with the machine's adapters.</summary>
+    Private Shared Sub RunOther(ByVal b As Browser, ByVal sMobile As String, ByVal sCode As String, ByVal sAdapters As String)
+        b.Get("DCR_Person_Security.aspx")
+        Ajax(b, "runOther", New Dictionary(Of String, String) From {{"txtMobileNo", sMobile}, {"txtSecurityCode", sCode}, {"hidPersonSecurity", sAdapters}})
+    End Sub
+
+    <Fact>
+    Public Sub OperatorRegistersIsActivatedBySmsAndChangesTheCode()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Assert.Contains("Data is saved.", RegisterOperator(b, "Operator One", "9811100001"))
+        Assert.Contains("You are already registered.", RegisterOperator(b, "Operator One Again", "9811100001"))
+        RunOther(b, "9811100001", "x", "")
+        Assert.Contains("You are not Activated.", b.Html)
+        RunOther(b, "9811100099", "x", "")
+        Assert.Contains("You are not Registered.", b.Html)
+
+        Dim sCode As String = ActivateOperator(b, "9811100001")
+        Assert.Equal("Operator One", b.ValueOf("fpDCRPersonList_r0c1"))
+        Assert.Equal("DCR Cell, Head Office", b.ValueOf("fpDCRPersonList_r0c3"))
+        ' The operator changes the code sent to him; the old code no longer does.
+        b.Get("DCR_Person_Security.aspx?iVal=2")
+        Ajax(b, "UpdateCode", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100001"}, {"txtSecurityCode", "wrong"}, {"txtNewCode", "n3wcode"}})
+        Assert.Contains("Please enter correct Security code.", b.Html)
+        b.Get("DCR_Person_Security.aspx?iVal=2")
+        Ajax(b, "UpdateCode", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100001"}, {"txtSecurityCode", sCode}, {"txtNewCode", "n3wcode"}})
+        Assert.Contains("Your code is Updated.", b.Html)
+        ' Deactivated again: the SMS says so and the operator can no longer run.
+        b.Get("DCR_Person_Security_List.aspx")
+        Dim sId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '9811100001'")
+        Ajax(b, "clkDeactivate", New Dictionary(Of String, String) From {{"hidId", sId}})
+        Assert.Contains("deactivated", oSite.Query("SELECT Body FROM clsNotification WHERE Target = '9811100001' ORDER BY ID DESC LIMIT 1"))
+        RunOther(b, "9811100001", "n3wcode", "")
+        Assert.Contains("You are not Activated.", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OperatorRunsOnlyFromARegisteredActivatedMachine()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        RegisterOperator(b, "Operator Two", "9811100002")
+        Dim sCode As String = ActivateOperator(b, "9811100002")
+        Dim sAdapters As String = "Ethernet#00-1A-2B-3C-4D-5E#Intel Adapter$"
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission. Please Register your machine", b.Html)
+
+        ' The machine is registered through MachineRegistration.aspx, but waits for activation.
+        b.Get("MachineRegistration.aspx")
+        Assert.Equal("Demo DCR Cell", b.ValueOf("txtPersonName"))
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
+        Assert.Equal("DCR-PC-1", b.ValueOf("fpMachine_r0c1"))
+        Assert.Equal("Demo DCR Cell", b.ValueOf("fpMachine_r0c2"))
+        b.Get("MachineRegistration.aspx")
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
+        Assert.Contains("Machine is already registered.", b.Html)
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission.", b.Html)
+
+        ' The administrator's view of MachineRegistration needs UserType 4, which no login of this
+        ' site gives: the activation (UpdateIsActive(ID, 0)) is made here as that view would.
+        oSite.Query("UPDATE Person_Security SET IsActive = 0 WHERE MachineName = 'DCR-PC-1'")
+        Dim sMachineId As String = oSite.Query("SELECT ID FROM Person_Security WHERE MachineName = 'DCR-PC-1'")
+        Dim sPersonId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '9811100002'")
+        RunOther(b, "9811100002", "wrong", sAdapters)
+        Assert.Contains("Please Enter correct Security code.", b.Html)
+        RunOther(b, "9811100002", sCode, "Wi-Fi#99-99-99-99-99-99#Other Adapter$")
+        Assert.Contains("You can not run without permission.", b.Html)
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("runOther(" & sPersonId & "," & sMachineId & ")", b.Html)
+        ' Another login's registration does not count for this one.
+        Dim b2 As New Browser(oSite)
+        b2.Login("ee")
+        RunOther(b2, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission.", b2.Html)
+    End Sub
+End Class
