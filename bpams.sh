@@ -16,6 +16,7 @@ start() {
     local port=${1:-8080} data=${2:-$SRC/App_Data}
     local run=$ROOT/.run/$port fport=$((port + 1000))
     mkdir -p "$data/UploadedFiles" "$run/tmp"
+    [ -f "$data/UploadedFiles/Proposal/Data.XML" ] || { mkdir -p "$data/UploadedFiles/Proposal" && cp "$SRC/App_Data/Data.XML" "$data/UploadedFiles/Proposal/Data.XML"; }
     data=$(cd "$data" && pwd)
     stop "$port" >/dev/null 2>&1 || true
     cat > "$run/nginx.conf" <<CONF

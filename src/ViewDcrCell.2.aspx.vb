@@ -396,7 +396,7 @@ Partial Public Class ViewDcrCell
                         n = 700
                     End If
                 End If
-                fillDocumentCheck(hidProposalID.Value, seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserName), n)
+                fillDocumentCheck(hidProposalID.Value, seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.DepartmentId), n)
 
 
 

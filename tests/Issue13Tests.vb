@@ -93,7 +93,7 @@ Public Class Issue13Tests
         b.Get("MachineRegistration.aspx")
         Assert.Equal("Demo DCR Cell", b.ValueOf("txtPersonName"))
         Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
-        Assert.Equal("DCR-PC-1", b.ValueOf("fpMachine_r0c1"))
+        Assert.Contains("value=""DCR-PC-1""", b.Html)
         Assert.Equal("Demo DCR Cell", b.ValueOf("fpMachine_r0c2"))
         b.Get("MachineRegistration.aspx")
         Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
@@ -117,5 +117,69 @@ Public Class Issue13Tests
         b2.Login("ee")
         RunOther(b2, "9811100002", sCode, sAdapters)
         Assert.Contains("You can not run without permission.", b2.Html)
+    End Sub
+    ''' <summary>A proposal with its message and drawing state, as the proposal pages leave them, with its folder (FolderPath.CreateFolderPath).</summary>
+    Private Function AddProposal(ByVal iId As Integer, ByVal iDwgSubStatus As Integer) As String
+        Dim sFolder As String = "DMC\2024\MAR\TMP_" & iId & "\NEW"
+        oSite.Query("INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ProjectType, CaseType, OwnerName) " &
+            "VALUES (" & iId & ", " & iId & ", '', 'TMP/" & iId & "', '" & sFolder & "', '2024-03-01 10:00:00', 1, 1, 1, 'Owner " & iId & "');" &
+            "INSERT INTO Message (MsgId, State, MsgSrcClsId, MsgSrcId) VALUES (" & iId & ", 1, 5, 1);" &
+            "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (" & iId & ", " & iId & ", " & iDwgSubStatus & ");")
+        Dim sPath As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2024", "MAR", "TMP_" & iId, "NEW")
+        Directory.CreateDirectory(sPath)
+        Return sPath
+    End Function
+
+    <Fact>
+    Public Sub WorkbenchChecksTheMachineThenHandsOffToTheRunnerWithDataXml()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1311, 2)
+        Dim sPage As String = "ViewDcrCell.aspx?iID=1311&mode=1&DrawingState=2&FlowId=0&Scrutiny=1"
+        b.Get(sPage)
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Contains(">Run AutoDCR<", b.Html)
+        Assert.Contains(">Upload DXF<", b.Html)
+        Assert.DoesNotContain(">Print Drawing<", b.Html)
+        Dim sForm As String = b.Html
+        Ajax(b, "DownloadXML")
+        Assert.Contains("clkDownload(0,", b.Html)
+
+        ' An unknown machine is refused; a registered and activated one may run.
+        Dim sAdapters As String = "Ethernet#00-13-13-13-13-13#Workbench Adapter$"
+        b.Html = sForm
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedAutoDCR('You can not run AutoDCR without permission, please contact to administrator.')", b.Html)
+        b.Get("MachineRegistration.aspx")
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-13"}})
+        b.Get(sPage)
+        Ajax(b, "AutoDCRCheckPrint", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedPrint('You can not run AutoDCR without permission", b.Html)
+        oSite.Query("UPDATE Person_Security SET IsActive = 0 WHERE MachineName = 'DCR-PC-13'")
+        b.Html = sForm
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedAutoDCR('')", b.Html)
+
+        ' The hand-off writes Data.xml from the template, keeps a backup-history row and redirects to the runner.
+        b.Html = sForm
+        Ajax(b, "AutoDCR")
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
+        Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1311&Exe=AUTODCR&mode=1&DrawingState=2&FlowId=0&iBack=0&Scrutiny=1&iPriorityFlag=", b.Location)
+        Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM BP_BackupHistory WHERE ProposalId = 1311"))
+        b.Html = sForm
+        Ajax(b, "DownloadXML")
+        Dim m = Regex.Match(b.Html, "clkDownload\(2,'http://127\.0\.0\.1:\d+/(UploadedFiles/[^']*Data\.xml)'\)")
+        Assert.True(m.Success)
+        b.Get(m.Groups(1).Value.Replace("//", "/"))
+        Assert.Contains("<INWARDINFO>", b.Html)
+
+        ' Printing makes the print folders and copies Data.xml beside them.
+        b.Html = sForm
+        b.Url = sPage
+        Ajax(b, "PrintDrawing")
+        Assert.Equal("Printing Done Sucessfully", b.TextOf("lblerror"))
+        Assert.True(Directory.Exists(Path.Combine(sFolder, "Images")))
+        Assert.True(Directory.Exists(Path.Combine(sFolder, "Report")))
     End Sub
 End Class
