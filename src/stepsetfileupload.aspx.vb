@@ -27,7 +27,7 @@ Partial Public Class SetFileUpload
     Inherits System.Web.UI.Page
 
 #Region "--Events Of Page--"
-    Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         seConfigBPAMS.Web.Config.IniPage(Me.Page, "")
 
         If iProposalid.ToString() <> "" And iProposalid <> 0 Then

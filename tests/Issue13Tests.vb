@@ -119,14 +119,14 @@ Public Class Issue13Tests
         Assert.Contains("You can not run without permission.", b2.Html)
     End Sub
     ''' <summary>A proposal with its message and drawing state, as the proposal pages leave them, with its folder (FolderPath.CreateFolderPath).</summary>
-    Private Function AddProposal(ByVal iId As Integer, ByVal iDwgSubStatus As Integer) As String
+    Private Function AddProposal(ByVal iId As Integer, ByVal iDwgSubStatus As Integer, Optional ByVal sFileNo As String = "") As String
         Dim sFolder As String = "DMC\2024\MAR\TMP_" & iId & "\NEW"
         oSite.Query("INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ProjectType, CaseType, OwnerName) " &
-            "VALUES (" & iId & ", " & iId & ", '', 'TMP/" & iId & "', '" & sFolder & "', '2024-03-01 10:00:00', 1, 1, 1, 'Owner " & iId & "');" &
+            "VALUES (" & iId & ", " & iId & ", '" & sFileNo & "', 'TMP/" & iId & "', '" & sFolder & "', '2024-03-01 10:00:00', 1, 1, 1, 'Owner " & iId & "');" &
             "INSERT INTO Message (MsgId, State, MsgSrcClsId, MsgSrcId) VALUES (" & iId & ", 1, 5, 1);" &
             "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (" & iId & ", " & iId & ", " & iDwgSubStatus & ");")
         Dim sPath As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2024", "MAR", "TMP_" & iId, "NEW")
-        Directory.CreateDirectory(sPath)
+        Directory.CreateDirectory(Path.Combine(sPath, "Report"))
         Return sPath
     End Function
 
@@ -181,5 +181,52 @@ Public Class Issue13Tests
         Assert.Equal("Printing Done Sucessfully", b.TextOf("lblerror"))
         Assert.True(Directory.Exists(Path.Combine(sFolder, "Images")))
         Assert.True(Directory.Exists(Path.Combine(sFolder, "Report")))
+    End Sub
+    ''' <summary>A file the upload popup has put in the upload folder; returns its path under the folder.</summary>
+    Private Function PutUpload(ByVal sName As String, ByVal sText As String) As String
+        Dim sDir As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Temp13")
+        Directory.CreateDirectory(sDir)
+        File.WriteAllText(Path.Combine(sDir, sName), sText)
+        Return "Temp13\" & sName
+    End Function
+
+    <Fact>
+    Public Sub OperatorFindsTheFileUploadsReportsAndMarksScrutinyDone()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1321, 2, "DMC/BP/1321")
+        b.Get("SetFileUpload.aspx")
+        Dim sForm As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "NO/SUCH/FILE"}})
+        Assert.Contains("This is not a valid proposal. Please enter valid file No.", b.Html)
+        b.Html = sForm
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1321"}})
+        Assert.Equal("Owner 1321", b.TextOf("lblOwnerName"))
+        Dim sFound As String = b.Html
+
+        ' Only the scrutiny reports AutoDCR writes are taken, each under its own name in Report.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("other.html", "x")}, {"hidReportFileName", "other.html"}})
+        Assert.Contains("Please Upload Scrutiny Reports", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("failedlist.html", "<p>failed 0</p>")}, {"hidReportFileName", "failedlist.html"}})
+        Assert.Contains("Report Uploaded Successfully", b.Html)
+        Assert.Equal("<p>failed 0</p>", File.ReadAllText(Path.Combine(sFolder, "Report", "failedlist.html")))
+        ' Scrutiny is done only when both the failed list and the checklist are there.
+        b.Html = sFound
+        Ajax(b, "SrutinyDone")
+        Assert.Contains("Please Run AutoDCR.", b.Html)
+        Assert.Equal("2", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1321"))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("checklist.html", "<p>checklist</p>")}, {"hidReportFileName", "checklist.html"}})
+        Assert.Contains("Report Uploaded Successfully", b.Html)
+        b.Html = sFound
+        Ajax(b, "SrutinyDone")
+        Assert.DoesNotContain("Please Run AutoDCR.", b.Html)
+        Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1321"))
+
+        ' The workbench reads the state back: scrutiny done shows the drawing-complete tool.
+        b.Get("ViewDcrCell.aspx?iID=1321&mode=1&DrawingState=4&FlowId=0&Scrutiny=1")
+        Assert.Contains(">Drawing Complete<", b.Html)
+        Assert.Equal("0", b.ValueOf("hidAutoDCRRun"))
     End Sub
 End Class
