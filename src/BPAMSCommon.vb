@@ -393,8 +393,12 @@ Partial Public Class BPAMSCommon
         File.AppendAllText(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() & "MachineLog.txt", Now.ToString("yyyy-MM-dd HH:mm:ss") & "  " & sText & Environment.NewLine)
     End Sub
 
+    ''' <summary>Drops the sanction data a proposal's last scrutiny saved (previous sanction data with its floors, sanction plots), before a new run.</summary>
     Public Sub DeleteSanctionDetails(ByVal iProposalID As Integer)
-        Throw New NotImplementedException("Issue 13: AutoDCR and the DCR cell")
+        Dim objSanction As New RALNETEC.BPAMS.LORRETORPreviousSanctionData
+        objSanction.DeletePreviousSanactionData(iProposalID, -1)
+        Dim objPlots As New RALNETEC.BPAMS.B_SanctionPlots
+        objPlots.DeleteplotData(iProposalID, -1)
     End Sub
 
 #End Region

@@ -314,7 +314,7 @@ Partial Public Class SetFileUpload
     End Sub
 
 
-    Protected Sub lnkSave_Click(sender As Object, e As System.EventArgs)
+    Protected Sub lnkSave_Click(sender As Object, e As System.EventArgs) Handles lnkSave.Click
         Try
             Dim objProposal As New B_ProjectDetails
             objProposal.GetDetailById(B_ProjectDetails.enGetByID.DocId, hidMessageID.Value, "TCDataSource")

@@ -215,10 +215,22 @@ Public Class Issue13Tests
         b.Html = sFound
         Ajax(b, "SrutinyDone")
         Assert.Contains("Please Run AutoDCR.", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadXML"}, {"hidXMLFilePath", PutUpload("Data.xml", "<INWARDINFO />")}})
+        Assert.Contains("Please Run AutoDCR.", b.Html)
         Assert.Equal("2", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1321"))
         b.Html = sFound
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("checklist.html", "<p>checklist</p>")}, {"hidReportFileName", "checklist.html"}})
         Assert.Contains("Report Uploaded Successfully", b.Html)
+        ' The AutoDCR output Data.xml is taken once the reports are there, the old one kept in BackupFiles; its plot data is saved.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadXML"},
+            {"hidXMLFilePath", PutUpload("Data.xml", "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Residential</PLOT_USE><GROSS_PLOT_AREA>512.5</GROSS_PLOT_AREA></PLOT_DETAILS></INWARDINFO>")}})
+        Assert.Contains("XML file Uploaded Successfully", b.Html)
+        Assert.Equal("Residential|512.5", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1321"))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadXML"}})
+        Assert.Contains("<GROSS_PLOT_AREA>512.5</GROSS_PLOT_AREA>", b.Html)
         b.Html = sFound
         Ajax(b, "SrutinyDone")
         Assert.DoesNotContain("Please Run AutoDCR.", b.Html)
