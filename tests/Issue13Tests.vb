@@ -241,4 +241,31 @@ Public Class Issue13Tests
         Assert.Contains(">Drawing Complete<", b.Html)
         Assert.Equal("0", b.ValueOf("hidAutoDCRRun"))
     End Sub
+    <Fact>
+    Public Sub AutoDcrFilesListTheDrawingsAndDcrCellTheRemarks()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1331, 7)
+        ' The drawing and a PDF as the drawing attachment pages leave them on the message.
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1331, 'plan1331.dwg', 'Proposal\DMC\2024\MAR\TMP_1331\NEW\plan1331.dwg', 1, '2024-03-02 10:00:00', '.DWG', 1)," &
+            "(1331, 'notes1331.pdf', 'Proposal\DMC\2024\MAR\TMP_1331\NEW\notes1331.pdf', 1, '2024-03-03 10:00:00', '.PDF', 2);" &
+            "UPDATE BP_Proposal_Status SET DwgRemark = 'DCR Cell$#$Plot area checked$:$01/03/2024$($Scrutiny done$)$<br>' WHERE ProposalID = 1331;")
+        b.Get("AutoDCRFiles.aspx?iPID=1331&iID=1331")
+        Assert.Contains("Data_Param_MessageID=""1331""", b.Html)
+        Assert.Contains("Data_Param_DwgSubStatus=""7""", b.Html)
+        Dim oArgs As New Dictionary(Of String, String) From {{"MessageID", "1331"}, {"iProposalID", "1331"}, {"DwgSubStatus", "7"}, {"noChkExtention", "0"}}
+        Dim sGrid As String = WebUtility.HtmlDecode(b.Post("DataServices/AutoDCR.asmx/GetAutoDCRDetails", oArgs))
+        Assert.Contains("AttachFileName=""plan1331.dwg""", sGrid)
+        Assert.Contains("EngineerName=""Demo Architect""", sGrid)
+        Assert.Contains("check.gif", sGrid)
+        Assert.DoesNotContain("notes1331.pdf", sGrid)
+        oArgs("noChkExtention") = "1"
+        Assert.Contains("AttachFileName=""notes1331.pdf""", WebUtility.HtmlDecode(b.Post("DataServices/AutoDCR.asmx/GetAutoDCRDetails", oArgs)))
+
+        sGrid = WebUtility.HtmlDecode(b.Post("DataServices/DCRCell.asmx/GetDCRCellDetails", New Dictionary(Of String, String) From {{"ProposalID", "1331"}}))
+        Assert.Contains("Workflow=""DCR Cell""", sGrid)
+        Assert.Contains("Workflow1=""Plot area checked""", sGrid)
+        Assert.Contains("WorkedDate=""Scrutiny done""", sGrid)
+    End Sub
 End Class
