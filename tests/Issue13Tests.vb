@@ -268,4 +268,18 @@ Public Class Issue13Tests
         Assert.Contains("Workflow1=""Plot area checked""", sGrid)
         Assert.Contains("WorkedDate=""Scrutiny done""", sGrid)
     End Sub
+    <Fact>
+    Public Sub OccupancyWorkbenchHandsOffToTheRunner()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1341, 2)
+        b.Get("ViewDcrCellOccupny.aspx?iID=1341&iProposalID=1341&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Equal("1341", b.ValueOf("hidMsgID"))
+        Ajax(b, "Predcr")
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
+        Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1341&Exe=PREDCR&mode=1&DrawingState=2&FlowId=0&iBack=0&Scrutiny=1", b.Location)
+        Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM BP_BackupHistory WHERE ProposalId = 1341"))
+    End Sub
 End Class
