@@ -365,17 +365,31 @@ Partial Public Class BPAMSCommon
         Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
     End Function
 
+    ''' <summary>Whether the proposal's Data.xml carries the scrutiny date AutoDCR writes with its results (AUTODCR_CHECKS/SCRUTINY_DATE).</summary>
     Public Function bCheckDateInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Boolean
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        Dim objRead As New ReadDataXML
+        Return objRead.ReadScrutinyDate(ProposalDataXmlPath(iProposalID)) > CDate("01/01/1900")
     End Function
 
+    ''' <summary>Reads the AutoDCR results of the proposal's Data.xml back into its flat, sanction and discretion data (ReadAndSaveXMLData), with the scrutiny date the file holds.</summary>
     Public Sub ReadAndSaveXMLDataLatest(ByVal iProposalID As Integer)
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        Dim objRead As New ReadDataXML
+        ReadAndSaveXMLData(CStr(iProposalID), objRead.ReadScrutinyDate(ProposalDataXmlPath(iProposalID)))
     End Sub
 
+    ''' <summary>Saves the sanction data of the proposal's Data.xml: plot and buildings (StoreDataXML), then the floor-wise building details.</summary>
     Public Sub SaveAllSanctionData(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page)
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        Dim sDataFile As String = ProposalDataXmlPath(iProposalID)
+        Dim objStore As New RALNETEC.BPAMS.StoreDataXML
+        objStore.GetAllDataXML(iProposalID, sDataFile, True, True, 1)
+        Dim objBldg As New SaveFloorWiseBldgDetails
+        objBldg.GetData(iProposalID, sDataFile, True, True)
     End Sub
+
+    ''' <summary>The physical path of a proposal's Data.xml.</summary>
+    Private Shared Function ProposalDataXmlPath(ByVal iProposalID As Integer) As String
+        Return seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() & getFilePath(iProposalID) & "\Data.xml"
+    End Function
 
     ''' <summary>Sends (or returns) a message along its flow to the post and person given as "post-person".</summary>
     Public Shared Sub sendProposal(ByVal iSendProposal As enSendProposal, ByVal piMessageId As Integer, ByVal piFlowId As Integer,
