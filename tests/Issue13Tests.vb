@@ -282,4 +282,31 @@ Public Class Issue13Tests
         Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
         Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM BP_BackupHistory WHERE ProposalId = 1341"))
     End Sub
+    <Fact>
+    Public Sub CertificateIsTakenOnlyForAnApprovedFileAndTheOldOneArchived()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1351, 8, "DMC/BP/1351")
+        b.Get("SetFileUpload.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1351"}})
+        Dim sFound As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert1.pdf", "%PDF-1 first")}})
+        Assert.Contains("File not Approved", b.Html)
+        Assert.False(Directory.Exists(Path.Combine(sFolder, "DevelopmentCertificate")))
+
+        ' Approved: the certificate goes to DevelopmentCertificate, a second one archives the first in History.
+        oSite.Query("UPDATE Message SET State = 3 WHERE MsgId = 1351")
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert1.pdf", "%PDF-1 first")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert2.pdf", "%PDF-1 second")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        Dim aHistory As String() = Directory.GetFiles(Path.Combine(sFolder, "History"))
+        Assert.Single(aHistory)
+        Assert.Equal("%PDF-1 first", File.ReadAllText(aHistory(0)))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadCertificate"}})
+        Assert.Equal("%PDF-1 second", b.Html)
+    End Sub
 End Class
