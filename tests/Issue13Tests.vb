@@ -309,4 +309,27 @@ Public Class Issue13Tests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadCertificate"}})
         Assert.Equal("%PDF-1 second", b.Html)
     End Sub
+    <Fact>
+    Public Sub SanctionSavesTheRunnersDataXmlUnlessTheFileIsApproved()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1361, 2, "DMC/BP/1361")
+        ' The AutoDCR runner has written its results into the proposal's Data.xml.
+        File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Commercial</PLOT_USE><GROSS_PLOT_AREA>800</GROSS_PLOT_AREA></PLOT_DETAILS>" &
+            "<SANCTIONS_DETAILS><FLOORWISEBLDGDETAILS><FLOOR Name=""Ground Floor""><BUILDING Name=""Wing A"" FloorTotFSIArea=""150.5"" FloorBuiltupArea=""160.25"" /></FLOOR>" &
+            "</FLOORWISEBLDGDETAILS></SANCTIONS_DETAILS></INWARDINFO>")
+        b.Get("SetFileUpload.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1361"}})
+        Dim sFound As String = b.Html
+        oSite.Query("UPDATE Message SET State = 3 WHERE MsgId = 1361")
+        Ajax(b, "Sanction")
+        Assert.Contains("File is Already Approved", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
+        oSite.Query("UPDATE Message SET State = 1 WHERE MsgId = 1361")
+        b.Html = sFound
+        Ajax(b, "Sanction")
+        Assert.Equal("Ground Floor|Wing A|150.5|160.25", oSite.Query("SELECT FloorName || '|' || BuildingName || '|' || FloorFSI || '|' || FloorBUArea FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
+        Assert.Equal("Commercial|800.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
+        Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+    End Sub
 End Class
