@@ -112,6 +112,12 @@ Public Class Issue13Tests
         Assert.Contains("You can not run without permission.", b.Html)
         RunOther(b, "9811100002", sCode, sAdapters)
         Assert.Contains("runOther(" & sPersonId & "," & sMachineId & ")", b.Html)
+        ' Run from a proposal's workbench: the check hands back to the AutoDCR run and logs the event.
+        AddProposal(1371, 2)
+        b.Get("DCR_Person_Security.aspx?iDocId=1371&iEvent=2&iStatus=2")
+        Ajax(b, "runAutoDCRPreDCR", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100002"}, {"txtSecurityCode", sCode}, {"hidPersonSecurity", sAdapters}})
+        Assert.Matches("//<!\[CDATA\[\s*runAutoDCR\(\)", b.Html)
+        Assert.Equal("2|Run AutoDCR", oSite.Query("SELECT ActionType || '|' || Remarks FROM VRecordFlow WHERE RecId = 1371"))
         ' Another login's registration does not count for this one.
         Dim b2 As New Browser(oSite)
         b2.Login("ee")
