@@ -403,7 +403,7 @@ Partial Public Class SetFileUpload
                         Directory.CreateDirectory(sFilePath)
 
                     End If
-                    strFilePath = sFilePath & "\" & sFileNo & ".Pdf"
+                    strFilePath = sFilePath & "\" & sFileNo & ".PDF"
                     If File.Exists(strFilePath) Then
                         File.Copy(strFilePath, sPreviousPath1 & "\" & Format(Now, "dd-MM-yyyy hh-mm-ss") & sFileNo & ".Pdf", True)
                         File.Copy(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & hidUploadPdfFilePath.Value, strFilePath, True)

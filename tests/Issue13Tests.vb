@@ -314,6 +314,15 @@ Public Class Issue13Tests
         b.Html = sFound
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadCertificate"}})
         Assert.Equal("%PDF-1 second", b.Html)
+
+        ' The approved drawing PDF goes beside Data.xml under the file number; the workbench offers it.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadPdf"}, {"hidUploadPdfFilePath", PutUpload("approved.pdf", "%PDF-1 approved")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        Assert.Equal("%PDF-1 approved", File.ReadAllText(Path.Combine(sFolder, "DMC_BP_1351.PDF")))
+        b.Get("ViewDcrCell.aspx?iID=1351&mode=1&DrawingState=8&FlowId=0&Scrutiny=1")
+        Ajax(b, "DownloadPDF")
+        Assert.Matches("clkDownload\(1,'[^']*DMC_BP_1351\.PDF'\)", b.Html)
     End Sub
     <Fact>
     Public Sub SanctionSavesTheRunnersDataXmlUnlessTheFileIsApproved()
