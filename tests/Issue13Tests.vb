@@ -273,6 +273,11 @@ Public Class Issue13Tests
         Assert.Contains("Workflow=""DCR Cell""", sGrid)
         Assert.Contains("Workflow1=""Plot area checked""", sGrid)
         Assert.Contains("WorkedDate=""Scrutiny done""", sGrid)
+        ' The discretions the AutoDCR import saved, with the officers of the designation to approve them.
+        oSite.Query("INSERT INTO LORRETORDiscretion (ProposalID, DiscretionName, Description, Required, Proposed, Status) VALUES (1331, 'Front margin', 'Front margin relaxed', '3.0', '2.5', 1)")
+        sGrid = WebUtility.HtmlDecode(b.Post("DataServices/DCRCell.asmx/LoadDiscretions", New Dictionary(Of String, String) From {{"iProposalID", "1331"}, {"iDesignationID", "9"}}))
+        Assert.Contains("DN=""Front margin"" DSP=""Front margin relaxed"" REQ=""3.0"" P=""2.5""", sGrid)
+        Assert.Contains("AAEnum=""|Executive Engineer"" AAEnumKeys=""|9""", sGrid)
     End Sub
     <Fact>
     Public Sub OccupancyWorkbenchHandsOffToTheRunner()

@@ -58,7 +58,7 @@ CREATE TABLE Person_Security (ID INTEGER PRIMARY KEY, PersonID INTEGER, PersonNa
 CREATE TABLE LORRETORDiscretion (DiscretionID INTEGER PRIMARY KEY, ProposalID INTEGER, DiscretionName TEXT DEFAULT '',
     Description TEXT DEFAULT '', Required TEXT DEFAULT '', Proposed TEXT DEFAULT '', Flag INTEGER DEFAULT 0, Status INTEGER DEFAULT 0,
     Remarks TEXT DEFAULT '', RemarkName TEXT DEFAULT '', AUTODCRID INTEGER DEFAULT 0, VERSION INTEGER DEFAULT 0,
-    ParentId INTEGER DEFAULT 0, DeleteStatus INTEGER DEFAULT 0, OtherStatus INTEGER DEFAULT 0, Concessionby TEXT DEFAULT '');
+    ParentId INTEGER DEFAULT 0, DeleteStatus INTEGER DEFAULT 0, OtherStatus INTEGER DEFAULT 0, Concessionby TEXT DEFAULT '', ApprovedBy INTEGER DEFAULT 0);
 
 -- Plot data of the AutoDCR scrutiny (one row per import) and its buildings (UnitType 1) and floors (2).
 CREATE TABLE LORRETORPreviousSanctionData (PrevSanctionID INTEGER PRIMARY KEY, ProposalID INTEGER DEFAULT 0, BuildingUseGroup TEXT DEFAULT '', ZoneName TEXT DEFAULT '',

@@ -23,7 +23,7 @@ Namespace RALNETEC.BPAMS
         Public Function getDiscretionAll(ByVal lProposalID As Long, Optional ByVal lDiscretionID As Long = -1, Optional ByVal iDeleteStatus As Integer = 0,
                                          Optional ByVal lParentID As Long = -1, Optional ByVal iVersion As Integer = -1) As DataSet
             Dim dt As DataTable = Db.Table("SELECT DiscretionID, ProposalID, DiscretionName, Description, Required, Proposed, Flag, Status, Remarks, RemarkName, " &
-                                           "AUTODCRID, VERSION, ParentId, DeleteStatus, OtherStatus, Concessionby FROM LORRETORDiscretion WHERE ProposalID = @p0" &
+                                           "AUTODCRID, VERSION, ParentId, DeleteStatus, OtherStatus, Concessionby, ApprovedBy FROM LORRETORDiscretion WHERE ProposalID = @p0" &
                                            If(lDiscretionID >= 0, " AND DiscretionID = @p1", "") & If(iDeleteStatus >= 0, " AND DeleteStatus = @p2", "") &
                                            If(lParentID >= 0, " AND ParentId = @p3", "") & If(iVersion >= 0, " AND VERSION = @p4", "") & " ORDER BY DiscretionID",
                                            lProposalID, lDiscretionID, iDeleteStatus, lParentID, iVersion)
