@@ -17,7 +17,7 @@ function clkDownload(iType, sUrl) { if (iType == 0) { alert('File not found.'); 
 function clkEdit() { document.location.href = 'SetFileUpload.aspx?iProposalId=' + document.getElementById('<%= hidProposalID.ClientID %>').value + '&iExecuteCheck=1'; }
 function clkBack() { history.back(); }
 function clkClose() { window.close(); }
-function Download(iRow) { document.getElementById('<%= hidActionID.ClientID %>').value = iRow; __doPostBack('<%= Attached.UniqueID %>', ''); }
+function Download(iRow) { document.getElementById('<%= hidFileNo.ClientID %>').value = iRow; __doPostBack('<%= Attached.UniqueID %>', ''); }
 function DownloadDocAttach(iRow) { document.getElementById('<%= hidDocAttachRowID.ClientID %>').value = iRow; __doPostBack('<%= DocAttachedM.UniqueID %>', ''); }
 function DownloadConditionalDocAttach(iRow) { document.getElementById('<%= hidDocAttachRowID.ClientID %>').value = iRow; __doPostBack('<%= DocAttachedO.UniqueID %>', ''); }
 function DownloadAllDocAttach(iRow) { document.getElementById('<%= hidDocAttachRowID.ClientID %>').value = iRow; __doPostBack('<%= DocAttachedA.UniqueID %>', ''); }

@@ -141,9 +141,18 @@ Public Class Issue13Tests
         Dim b As New Browser(oSite)
         b.Login("dcr")
         Dim sFolder As String = AddProposal(1311, 2)
+        ' The architect's drawing, as the drawing pages leave it, copied into the proposal's folder.
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1311, 'plan1311.dwg', 'Doc\Doc\DocDepo\plan1311.dwg', 1, '2024-03-02 10:00:00', '.DWG', 1)")
+        File.WriteAllText(Path.Combine(sFolder, "plan1311.dwg"), "DWG 1311")
         Dim sPage As String = "ViewDcrCell.aspx?iID=1311&mode=1&DrawingState=2&FlowId=0&Scrutiny=1"
         b.Get(sPage)
         Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Contains("javascript:Download(0)", b.Html)
+        Dim sForm0 As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidFileNo", "0"}})
+        Assert.Equal("DWG 1311", b.Html)
+        b.Html = sForm0
         Assert.Contains(">Run AutoDCR<", b.Html)
         Assert.Contains(">Upload DXF<", b.Html)
         Assert.DoesNotContain(">Print Drawing<", b.Html)
