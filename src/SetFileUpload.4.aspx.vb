@@ -451,8 +451,8 @@ Partial Public Class SetFileUpload
 
                 End Try
                 Try
-                    If Not File.Exists(strPath & "\Data.XML") Then
-                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.XML")
+                    If Not File.Exists(strPath & "\Data.xml") Then
+                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.xml")
 
                     Else
 
@@ -460,7 +460,7 @@ Partial Public Class SetFileUpload
                             MoveDataXML(iReportcount, strPath, strDrawingsPath)
                         End If
                         File.Delete(strPath & "\Data.xml")
-                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.XML")
+                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.xml")
 
                     End If
                 Catch ex As Exception

@@ -360,5 +360,13 @@ Public Class Issue13Tests
         Assert.Equal("Ground Floor|Wing A|150.5|160.25", oSite.Query("SELECT FloorName || '|' || BuildingName || '|' || FloorFSI || '|' || FloorBUArea FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
         Assert.Equal("Commercial|800.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
         Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+
+        ' Saving the file for a new run drops that sanction data, resets Data.xml and sends the drawing back to conversion.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSave"}})
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
+        Assert.Equal("1", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+        Assert.Equal("1", oSite.Query("SELECT CheckList1 FROM B_Project_AnnexureA2 WHERE ProposalID = 1361"))
+        Assert.DoesNotContain("SANCTIONS_DETAILS", File.ReadAllText(Path.Combine(sFolder, "Data.xml")))
     End Sub
 End Class
