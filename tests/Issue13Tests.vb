@@ -189,6 +189,13 @@ Public Class Issue13Tests
         b.Get(m.Groups(1).Value.Replace("//", "/"))
         Assert.Contains("<INWARDINFO>", b.Html)
 
+        ' The runner has written its results back into Data.xml: the sanction data is saved from it.
+        File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Residential</PLOT_USE><GROSS_PLOT_AREA>420</GROSS_PLOT_AREA></PLOT_DETAILS></INWARDINFO>")
+        b.Html = sForm
+        b.Url = sPage
+        Ajax(b, "SanctionData")
+        Assert.Equal("Residential|420.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1311"))
+
         ' Printing makes the print folders and copies Data.xml beside them.
         b.Html = sForm
         b.Url = sPage
