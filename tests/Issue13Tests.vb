@@ -165,6 +165,10 @@ Public Class Issue13Tests
         b.Html = sForm
         Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
         Assert.Contains("clkRunCheckedAutoDCR('You can not run AutoDCR without permission, please contact to administrator.')", b.Html)
+        ' The workbench logs the identity the browser reported, for the administrator to register.
+        b.Html = sForm
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("MACAddress: 00-13-13-13-13-13", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "MachineLog.txt")))
         b.Get("MachineRegistration.aspx")
         Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-13"}})
         b.Get(sPage)
