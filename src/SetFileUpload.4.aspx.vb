@@ -314,7 +314,7 @@ Partial Public Class SetFileUpload
     End Sub
 
 
-    Protected Sub lnkSave_Click(sender As Object, e As System.EventArgs)
+    Protected Sub lnkSave_Click(sender As Object, e As System.EventArgs) Handles lnkSave.Click
         Try
             Dim objProposal As New B_ProjectDetails
             objProposal.GetDetailById(B_ProjectDetails.enGetByID.DocId, hidMessageID.Value, "TCDataSource")
@@ -451,8 +451,8 @@ Partial Public Class SetFileUpload
 
                 End Try
                 Try
-                    If Not File.Exists(strPath & "\Data.XML") Then
-                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.XML")
+                    If Not File.Exists(strPath & "\Data.xml") Then
+                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.xml")
 
                     Else
 
@@ -460,7 +460,7 @@ Partial Public Class SetFileUpload
                             MoveDataXML(iReportcount, strPath, strDrawingsPath)
                         End If
                         File.Delete(strPath & "\Data.xml")
-                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.XML")
+                        File.Copy(sMainPath & "Proposal\Data.XML", strPath & "\Data.xml")
 
                     End If
                 Catch ex As Exception

@@ -1,0 +1,383 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>AutoDCR and the DCR cell: operator and machine registration, the permission check, the workbench and the file uploads.</summary>
+Public Class Issue13Tests
+    Implements IClassFixture(Of Site)
+    Private ReadOnly oSite As Site
+
+    Public Sub New(ByVal site As Site)
+        oSite = site
+    End Sub
+
+    ''' <summary>An AJAX request of the page's RadAjaxManager1, with the page's other fields changed by oFields.</summary>
+    Private Shared Sub Ajax(ByVal b As Browser, ByVal sArgument As String, Optional ByVal oFields As Dictionary(Of String, String) = Nothing)
+        Dim oForm As New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", sArgument}}
+        If oFields IsNot Nothing Then
+            For Each kv In oFields
+                oForm(kv.Key) = kv.Value
+            Next
+        End If
+        b.PostBack(oForm)
+    End Sub
+
+    ''' <summary>Registers an operator through DCR_Person_Security.aspx?iVal=3 and returns the page's answer.</summary>
+    Private Shared Function RegisterOperator(ByVal b As Browser, ByVal sName As String, ByVal sMobile As String) As String
+        b.Get("DCR_Person_Security.aspx?iVal=3")
+        Ajax(b, "SubmitInfo", New Dictionary(Of String, String) From {{"txtPersonName", sName}, {"txtMobileNoPerson", sMobile},
+            {"cboLocation", "401"}, {"txtCity", "Demo City"}, {"txtZip", "411001"}, {"txtEmail", ""}})
+        Return b.Html
+    End Function
+
+    ''' <summary>The administrator activates the operator through the list; returns the security code the queued SMS carries.</summary>
+    Private Function ActivateOperator(ByVal b As Browser, ByVal sMobile As String) As String
+        b.Get("DCR_Person_Security_List.aspx")
+        Dim sId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '" & sMobile & "'")
+        Assert.Contains("javascript:clkActive(" & sId & ")", b.Html)
+        Ajax(b, "clkActive", New Dictionary(Of String, String) From {{"hidId", sId}})
+        Assert.Contains("javascript:clkDeactivate(" & sId & ")", b.Html)
+        Dim sBody As String = oSite.Query("SELECT Body FROM clsNotification WHERE Target = '" & sMobile & "' ORDER BY ID DESC LIMIT 1")
+        Dim m = Regex.Match(sBody, "Your Security Code is:(\w+)")
+        Assert.True(m.Success, sBody)
+        Return m.Groups(1).Value
+    End Function
+
+    ''' <summary>The operator asks to run (runOther) from DCR_Person_Security.aspx with the machine's adapters.</summary>
+    Private Shared Sub RunOther(ByVal b As Browser, ByVal sMobile As String, ByVal sCode As String, ByVal sAdapters As String)
+        b.Get("DCR_Person_Security.aspx")
+        Ajax(b, "runOther", New Dictionary(Of String, String) From {{"txtMobileNo", sMobile}, {"txtSecurityCode", sCode}, {"hidPersonSecurity", sAdapters}})
+    End Sub
+
+    <Fact>
+    Public Sub OperatorRegistersIsActivatedBySmsAndChangesTheCode()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Assert.Contains("Data is saved.", RegisterOperator(b, "Operator One", "9811100001"))
+        Assert.Contains("You are already registered.", RegisterOperator(b, "Operator One Again", "9811100001"))
+        RunOther(b, "9811100001", "x", "")
+        Assert.Contains("You are not Activated.", b.Html)
+        RunOther(b, "9811100099", "x", "")
+        Assert.Contains("You are not Registered.", b.Html)
+
+        Dim sCode As String = ActivateOperator(b, "9811100001")
+        Assert.Equal("Operator One", b.ValueOf("fpDCRPersonList_r0c1"))
+        Assert.Equal("DCR Cell, Head Office", b.ValueOf("fpDCRPersonList_r0c3"))
+        ' The operator changes the code sent to him; the old code no longer does.
+        b.Get("DCR_Person_Security.aspx?iVal=2")
+        Ajax(b, "UpdateCode", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100001"}, {"txtSecurityCode", "wrong"}, {"txtNewCode", "n3wcode"}})
+        Assert.Contains("Please enter correct Security code.", b.Html)
+        b.Get("DCR_Person_Security.aspx?iVal=2")
+        Ajax(b, "UpdateCode", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100001"}, {"txtSecurityCode", sCode}, {"txtNewCode", "n3wcode"}})
+        Assert.Contains("Your code is Updated.", b.Html)
+        ' Deactivated again: the SMS says so and the operator can no longer run.
+        b.Get("DCR_Person_Security_List.aspx")
+        Dim sId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '9811100001'")
+        Ajax(b, "clkDeactivate", New Dictionary(Of String, String) From {{"hidId", sId}})
+        Assert.Contains("deactivated", oSite.Query("SELECT Body FROM clsNotification WHERE Target = '9811100001' ORDER BY ID DESC LIMIT 1"))
+        RunOther(b, "9811100001", "n3wcode", "")
+        Assert.Contains("You are not Activated.", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub OperatorRunsOnlyFromARegisteredActivatedMachine()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        RegisterOperator(b, "Operator Two", "9811100002")
+        Dim sCode As String = ActivateOperator(b, "9811100002")
+        Dim sAdapters As String = "Ethernet#00-1A-2B-3C-4D-5E#Intel Adapter$"
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission. Please Register your machine", b.Html)
+
+        ' The machine is registered through MachineRegistration.aspx, but waits for activation.
+        b.Get("MachineRegistration.aspx")
+        Assert.Equal("Demo DCR Cell", b.ValueOf("txtPersonName"))
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
+        Assert.Contains("value=""DCR-PC-1""", b.Html)
+        Assert.Equal("Demo DCR Cell", b.ValueOf("fpMachine_r0c2"))
+        b.Get("MachineRegistration.aspx")
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-1"}})
+        Assert.Contains("Machine is already registered.", b.Html)
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission.", b.Html)
+
+        ' The administrator's view of MachineRegistration needs UserType 4, which no login of this
+        ' site gives: the activation (UpdateIsActive(ID, 0)) is made here as that view would.
+        oSite.Query("UPDATE Person_Security SET IsActive = 0 WHERE MachineName = 'DCR-PC-1'")
+        Dim sMachineId As String = oSite.Query("SELECT ID FROM Person_Security WHERE MachineName = 'DCR-PC-1'")
+        Dim sPersonId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '9811100002'")
+        RunOther(b, "9811100002", "wrong", sAdapters)
+        Assert.Contains("Please Enter correct Security code.", b.Html)
+        RunOther(b, "9811100002", sCode, "Wi-Fi#99-99-99-99-99-99#Other Adapter$")
+        Assert.Contains("You can not run without permission.", b.Html)
+        RunOther(b, "9811100002", sCode, sAdapters)
+        Assert.Contains("runOther(" & sPersonId & "," & sMachineId & ")", b.Html)
+        ' Run from a proposal's workbench: the check hands back to the AutoDCR run and logs the event.
+        AddProposal(1371, 2)
+        b.Get("DCR_Person_Security.aspx?iDocId=1371&iEvent=2&iStatus=2")
+        Ajax(b, "runAutoDCRPreDCR", New Dictionary(Of String, String) From {{"txtMobileNo", "9811100002"}, {"txtSecurityCode", sCode}, {"hidPersonSecurity", sAdapters}})
+        Assert.Matches("//<!\[CDATA\[\s*runAutoDCR\(\)", b.Html)
+        Assert.Equal("2|Run AutoDCR", oSite.Query("SELECT ActionType || '|' || Remarks FROM VRecordFlow WHERE RecId = 1371"))
+        ' Another login's registration does not count for this one.
+        Dim b2 As New Browser(oSite)
+        b2.Login("ee")
+        RunOther(b2, "9811100002", sCode, sAdapters)
+        Assert.Contains("You can not run without permission.", b2.Html)
+    End Sub
+    ''' <summary>A proposal with its message and drawing state, as the proposal pages leave them, with its folder (FolderPath.CreateFolderPath).</summary>
+    Private Function AddProposal(ByVal iId As Integer, ByVal iDwgSubStatus As Integer, Optional ByVal sFileNo As String = "") As String
+        Dim sFolder As String = "DMC\2024\MAR\TMP_" & iId & "\NEW"
+        oSite.Query("INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ProjectType, CaseType, OwnerName) " &
+            "VALUES (" & iId & ", " & iId & ", '" & sFileNo & "', 'TMP/" & iId & "', '" & sFolder & "', '2024-03-01 10:00:00', 1, 1, 1, 'Owner " & iId & "');" &
+            "INSERT INTO Message (MsgId, State, MsgSrcClsId, MsgSrcId) VALUES (" & iId & ", 1, 5, 1);" &
+            "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (" & iId & ", " & iId & ", " & iDwgSubStatus & ");")
+        Dim sPath As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2024", "MAR", "TMP_" & iId, "NEW")
+        Directory.CreateDirectory(Path.Combine(sPath, "Report"))
+        Return sPath
+    End Function
+
+    <Fact>
+    Public Sub WorkbenchChecksTheMachineThenHandsOffToTheRunnerWithDataXml()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1311, 2)
+        ' The architect's drawing, as the drawing pages leave it, copied into the proposal's folder.
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1311, 'plan1311.dwg', 'Doc\Doc\DocDepo\plan1311.dwg', 1, '2024-03-02 10:00:00', '.DWG', 1)")
+        File.WriteAllText(Path.Combine(sFolder, "plan1311.dwg"), "DWG 1311")
+        Dim sPage As String = "ViewDcrCell.aspx?iID=1311&mode=1&DrawingState=2&FlowId=0&Scrutiny=1"
+        b.Get(sPage)
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Contains("javascript:Download(0)", b.Html)
+        Dim sForm0 As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidFileNo", "0"}})
+        Assert.Equal("DWG 1311", b.Html)
+        b.Html = sForm0
+        Assert.Contains(">Run AutoDCR<", b.Html)
+        Assert.Contains(">Upload DXF<", b.Html)
+        Assert.DoesNotContain(">Print Drawing<", b.Html)
+        Dim sForm As String = b.Html
+        Ajax(b, "DownloadXML")
+        Assert.Contains("clkDownload(0,", b.Html)
+
+        ' An unknown machine is refused; a registered and activated one may run.
+        Dim sAdapters As String = "Ethernet#00-13-13-13-13-13#Workbench Adapter$"
+        b.Html = sForm
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedAutoDCR('You can not run AutoDCR without permission, please contact to administrator.')", b.Html)
+        ' The workbench logs the identity the browser reported, for the administrator to register.
+        b.Html = sForm
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("MACAddress: 00-13-13-13-13-13", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "MachineLog.txt")))
+        b.Get("MachineRegistration.aspx")
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-13"}})
+        b.Get(sPage)
+        Ajax(b, "AutoDCRCheckPrint", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedPrint('You can not run AutoDCR without permission", b.Html)
+        oSite.Query("UPDATE Person_Security SET IsActive = 0 WHERE MachineName = 'DCR-PC-13'")
+        b.Html = sForm
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedAutoDCR('')", b.Html)
+
+        ' The hand-off writes Data.xml from the template, keeps a backup-history row and redirects to the runner.
+        b.Html = sForm
+        Ajax(b, "AutoDCR")
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
+        Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1311&Exe=AUTODCR&mode=1&DrawingState=2&FlowId=0&iBack=0&Scrutiny=1&iPriorityFlag=", b.Location)
+        Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM BP_BackupHistory WHERE ProposalId = 1311"))
+        b.Html = sForm
+        Ajax(b, "DownloadXML")
+        Dim m = Regex.Match(b.Html, "clkDownload\(2,'http://127\.0\.0\.1:\d+/(UploadedFiles/[^']*Data\.xml)'\)")
+        Assert.True(m.Success)
+        b.Get(m.Groups(1).Value.Replace("//", "/"))
+        Assert.Contains("<INWARDINFO>", b.Html)
+
+        ' The runner has written its results back into Data.xml: the sanction data is saved from it.
+        File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Residential</PLOT_USE><GROSS_PLOT_AREA>420</GROSS_PLOT_AREA></PLOT_DETAILS></INWARDINFO>")
+        b.Html = sForm
+        b.Url = sPage
+        Ajax(b, "SanctionData")
+        Assert.Equal("Residential|420.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1311"))
+
+        ' Printing makes the print folders and copies Data.xml beside them.
+        b.Html = sForm
+        b.Url = sPage
+        Ajax(b, "PrintDrawing")
+        Assert.Equal("Printing Done Sucessfully", b.TextOf("lblerror"))
+        Assert.True(Directory.Exists(Path.Combine(sFolder, "Images")))
+        Assert.True(Directory.Exists(Path.Combine(sFolder, "Report")))
+    End Sub
+    ''' <summary>A file the upload popup has put in the upload folder; returns its path under the folder.</summary>
+    Private Function PutUpload(ByVal sName As String, ByVal sText As String) As String
+        Dim sDir As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Temp13")
+        Directory.CreateDirectory(sDir)
+        File.WriteAllText(Path.Combine(sDir, sName), sText)
+        Return "Temp13\" & sName
+    End Function
+
+    <Fact>
+    Public Sub OperatorFindsTheFileUploadsReportsAndMarksScrutinyDone()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1321, 2, "DMC/BP/1321")
+        b.Get("SetFileUpload.aspx")
+        Dim sForm As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "NO/SUCH/FILE"}})
+        Assert.Contains("This is not a valid proposal. Please enter valid file No.", b.Html)
+        b.Html = sForm
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1321"}})
+        Assert.Equal("Owner 1321", b.TextOf("lblOwnerName"))
+        Dim sFound As String = b.Html
+
+        ' Only the scrutiny reports AutoDCR writes are taken, each under its own name in Report.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("other.html", "x")}, {"hidReportFileName", "other.html"}})
+        Assert.Contains("Please Upload Scrutiny Reports", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("failedlist.html", "<p>failed 0</p>")}, {"hidReportFileName", "failedlist.html"}})
+        Assert.Contains("Report Uploaded Successfully", b.Html)
+        Assert.Equal("<p>failed 0</p>", File.ReadAllText(Path.Combine(sFolder, "Report", "failedlist.html")))
+        ' Scrutiny is done only when both the failed list and the checklist are there.
+        b.Html = sFound
+        Ajax(b, "SrutinyDone")
+        Assert.Contains("Please Run AutoDCR.", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadXML"}, {"hidXMLFilePath", PutUpload("Data.xml", "<INWARDINFO />")}})
+        Assert.Contains("Please Run AutoDCR.", b.Html)
+        Assert.Equal("2", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1321"))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUpload"}, {"hidReportFilePath", PutUpload("checklist.html", "<p>checklist</p>")}, {"hidReportFileName", "checklist.html"}})
+        Assert.Contains("Report Uploaded Successfully", b.Html)
+        ' The AutoDCR output Data.xml is taken once the reports are there, the old one kept in BackupFiles; its plot data is saved.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadXML"},
+            {"hidXMLFilePath", PutUpload("Data.xml", "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Residential</PLOT_USE><GROSS_PLOT_AREA>512.5</GROSS_PLOT_AREA></PLOT_DETAILS></INWARDINFO>")}})
+        Assert.Contains("XML file Uploaded Successfully", b.Html)
+        Assert.Equal("Residential|512.5", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1321"))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadXML"}})
+        Assert.Contains("<GROSS_PLOT_AREA>512.5</GROSS_PLOT_AREA>", b.Html)
+        b.Html = sFound
+        Ajax(b, "SrutinyDone")
+        Assert.DoesNotContain("Please Run AutoDCR.", b.Html)
+        Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1321"))
+
+        ' The workbench reads the state back: scrutiny done shows the drawing-complete tool.
+        b.Get("ViewDcrCell.aspx?iID=1321&mode=1&DrawingState=4&FlowId=0&Scrutiny=1")
+        Assert.Contains(">Drawing Complete<", b.Html)
+        Assert.Equal("0", b.ValueOf("hidAutoDCRRun"))
+    End Sub
+    <Fact>
+    Public Sub AutoDcrFilesListTheDrawingsAndDcrCellTheRemarks()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1331, 7)
+        ' The drawing and a PDF as the drawing attachment pages leave them on the message.
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1331, 'plan1331.dwg', 'Proposal\DMC\2024\MAR\TMP_1331\NEW\plan1331.dwg', 1, '2024-03-02 10:00:00', '.DWG', 1)," &
+            "(1331, 'notes1331.pdf', 'Proposal\DMC\2024\MAR\TMP_1331\NEW\notes1331.pdf', 1, '2024-03-03 10:00:00', '.PDF', 2);" &
+            "UPDATE BP_Proposal_Status SET DwgRemark = 'DCR Cell$#$Plot area checked$:$01/03/2024$($Scrutiny done$)$<br>' WHERE ProposalID = 1331;")
+        b.Get("AutoDCRFiles.aspx?iPID=1331&iID=1331")
+        Assert.Contains("Data_Param_MessageID=""1331""", b.Html)
+        Assert.Contains("Data_Param_DwgSubStatus=""7""", b.Html)
+        Dim oArgs As New Dictionary(Of String, String) From {{"MessageID", "1331"}, {"iProposalID", "1331"}, {"DwgSubStatus", "7"}, {"noChkExtention", "0"}}
+        Dim sGrid As String = WebUtility.HtmlDecode(b.Post("DataServices/AutoDCR.asmx/GetAutoDCRDetails", oArgs))
+        Assert.Contains("AttachFileName=""plan1331.dwg""", sGrid)
+        Assert.Contains("EngineerName=""Demo Architect""", sGrid)
+        Assert.Contains("check.gif", sGrid)
+        Assert.DoesNotContain("notes1331.pdf", sGrid)
+        oArgs("noChkExtention") = "1"
+        Assert.Contains("AttachFileName=""notes1331.pdf""", WebUtility.HtmlDecode(b.Post("DataServices/AutoDCR.asmx/GetAutoDCRDetails", oArgs)))
+
+        sGrid = WebUtility.HtmlDecode(b.Post("DataServices/DCRCell.asmx/GetDCRCellDetails", New Dictionary(Of String, String) From {{"ProposalID", "1331"}}))
+        Assert.Contains("Workflow=""DCR Cell""", sGrid)
+        Assert.Contains("Workflow1=""Plot area checked""", sGrid)
+        Assert.Contains("WorkedDate=""Scrutiny done""", sGrid)
+        ' The discretions the AutoDCR import saved, with the officers of the designation to approve them.
+        oSite.Query("INSERT INTO LORRETORDiscretion (ProposalID, DiscretionName, Description, Required, Proposed, Status) VALUES (1331, 'Front margin', 'Front margin relaxed', '3.0', '2.5', 1)")
+        sGrid = WebUtility.HtmlDecode(b.Post("DataServices/DCRCell.asmx/LoadDiscretions", New Dictionary(Of String, String) From {{"iProposalID", "1331"}, {"iDesignationID", "9"}}))
+        Assert.Contains("DN=""Front margin"" DSP=""Front margin relaxed"" REQ=""3.0"" P=""2.5""", sGrid)
+        Assert.Contains("AAEnum=""|Executive Engineer"" AAEnumKeys=""|9""", sGrid)
+    End Sub
+    <Fact>
+    Public Sub OccupancyWorkbenchHandsOffToTheRunner()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1341, 2)
+        b.Get("ViewDcrCellOccupny.aspx?iID=1341&iProposalID=1341&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Equal("1341", b.ValueOf("hidMsgID"))
+        Ajax(b, "Predcr")
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
+        Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1341&Exe=PREDCR&mode=1&DrawingState=2&FlowId=0&iBack=0&Scrutiny=1", b.Location)
+        Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM BP_BackupHistory WHERE ProposalId = 1341"))
+    End Sub
+    <Fact>
+    Public Sub CertificateIsTakenOnlyForAnApprovedFileAndTheOldOneArchived()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1351, 8, "DMC/BP/1351")
+        b.Get("SetFileUpload.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1351"}})
+        Dim sFound As String = b.Html
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert1.pdf", "%PDF-1 first")}})
+        Assert.Contains("File not Approved", b.Html)
+        Assert.False(Directory.Exists(Path.Combine(sFolder, "DevelopmentCertificate")))
+
+        ' Approved: the certificate goes to DevelopmentCertificate, a second one archives the first in History.
+        oSite.Query("UPDATE Message SET State = 3 WHERE MsgId = 1351")
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert1.pdf", "%PDF-1 first")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadCertificate"}, {"hidCertificateFilePath", PutUpload("cert2.pdf", "%PDF-1 second")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        Dim aHistory As String() = Directory.GetFiles(Path.Combine(sFolder, "History"))
+        Assert.Single(aHistory)
+        Assert.Equal("%PDF-1 first", File.ReadAllText(aHistory(0)))
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadCertificate"}})
+        Assert.Equal("%PDF-1 second", b.Html)
+
+        ' The approved drawing PDF goes beside Data.xml under the file number; the workbench offers it.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnUploadPdf"}, {"hidUploadPdfFilePath", PutUpload("approved.pdf", "%PDF-1 approved")}})
+        Assert.Contains("file Uploaded Successfully", b.Html)
+        Assert.Equal("%PDF-1 approved", File.ReadAllText(Path.Combine(sFolder, "DMC_BP_1351.PDF")))
+        b.Get("ViewDcrCell.aspx?iID=1351&mode=1&DrawingState=8&FlowId=0&Scrutiny=1")
+        Ajax(b, "DownloadPDF")
+        Assert.Matches("clkDownload\(1,'[^']*DMC_BP_1351\.PDF'\)", b.Html)
+    End Sub
+    <Fact>
+    Public Sub SanctionSavesTheRunnersDataXmlUnlessTheFileIsApproved()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1361, 2, "DMC/BP/1361")
+        ' The AutoDCR runner has written its results into the proposal's Data.xml.
+        File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Commercial</PLOT_USE><GROSS_PLOT_AREA>800</GROSS_PLOT_AREA></PLOT_DETAILS>" &
+            "<SANCTIONS_DETAILS><FLOORWISEBLDGDETAILS><FLOOR Name=""Ground Floor""><BUILDING Name=""Wing A"" FloorTotFSIArea=""150.5"" FloorBuiltupArea=""160.25"" /></FLOOR>" &
+            "</FLOORWISEBLDGDETAILS></SANCTIONS_DETAILS></INWARDINFO>")
+        b.Get("SetFileUpload.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1361"}})
+        Dim sFound As String = b.Html
+        oSite.Query("UPDATE Message SET State = 3 WHERE MsgId = 1361")
+        Ajax(b, "Sanction")
+        Assert.Contains("File is Already Approved", b.Html)
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
+        oSite.Query("UPDATE Message SET State = 1 WHERE MsgId = 1361")
+        b.Html = sFound
+        Ajax(b, "Sanction")
+        Assert.Equal("Ground Floor|Wing A|150.5|160.25", oSite.Query("SELECT FloorName || '|' || BuildingName || '|' || FloorFSI || '|' || FloorBUArea FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
+        Assert.Equal("Commercial|800.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
+        Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+
+        ' Saving the file for a new run drops that sanction data, resets Data.xml and sends the drawing back to conversion.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSave"}})
+        Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
+        Assert.Equal("1", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+        Assert.Equal("1", oSite.Query("SELECT CheckList1 FROM B_Project_AnnexureA2 WHERE ProposalID = 1361"))
+        Assert.DoesNotContain("SANCTIONS_DETAILS", File.ReadAllText(Path.Combine(sFolder, "Data.xml")))
+    End Sub
+End Class
