@@ -59,7 +59,7 @@ Public Class Issue15Tests
         Assert.Contains("id='btnMakeActive'", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "MakeActive"}})
         Assert.Equal("Flow Updated!!!", b.TextOf("lblError"))
-        Assert.Equal("1", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = 1503"))
+        Assert.Equal("1", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = (SELECT MIN(FlowId) FROM VMsgFlow WHERE MsgId = 1503)"))
     End Sub
 
     <Fact>
@@ -233,7 +233,7 @@ Public Class Issue15Tests
         Assert.Equal("3|Plot boundary missing", oSite.Query("SELECT DwgSubStatus || '|' || Remark FROM BP_Proposal_Status WHERE ProposalID = 1511"))
         ' The file is back with the architect, with the rejection among its remarks.
         Assert.Equal("1|1|Scrutiny Rejected|2", oSite.Query("SELECT t.TargetId || '|' || t.ResponderActive || '|' || f.Remarks || '|' || f.FlowGroup FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1511 ORDER BY f.FlowId DESC LIMIT 1"))
-        Assert.Equal("4", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = 1511"))
+        Assert.Equal("4", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = (SELECT MIN(FlowId) FROM VMsgFlow WHERE MsgId = 1511)"))
         Dim sXml As String = GridXml(b.Post("DataServices/RejectionRemark.asmx/GetRejectionRemarkDetails", New Dictionary(Of String, String) From {{"sProposalID", "1511"}}))
         Assert.Contains("RejectResubmitBy=""Demo DCR Cell""", sXml)
         Assert.Contains("OtherRemarks=""Plot boundary missing""", sXml)
