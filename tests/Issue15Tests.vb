@@ -148,6 +148,29 @@ Public Class Issue15Tests
         Assert.Equal("", oSite.Query("SELECT FileNo FROM B_ProjectDetails WHERE ProposalId = 1506"))
     End Sub
     <Fact>
+    Public Sub SingleWindowGeneratesTheFileNumberOnceTheDocumentsAreReceived()
+        AddProposal(1516)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DocSubStatus) VALUES (1516, 1516, 0);" &
+            "INSERT INTO NT_DocumentChecklist (ProposalID, DocumentID, AttachedFlag) VALUES (1516, 1, 1), (1516, 2, 1), (1516, 3, 1);" &
+            "INSERT INTO B_ProposalChallans (ProposalID, ChallanNo, ChallanType, ChallanStatus, PaymentStatus, TotalAmountByAuthority) VALUES (1516, 'CH/1516', 3, 1, 1, 2500);")
+        ' The clerk confirms the hard copies and receives the attached documents on the checklist.
+        Dim b As New Browser(oSite)
+        b.Login("sw")
+        b.Get("DocChklst.aspx?iProposalID=1516&iCaseType=1&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Confirm"}, {"txtProposalRecDate", "16/01/2024"}})
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"HidSaveDocData", "1,1,1,0,0#2,1,1,0,0#3,1,1,0,0"}})
+        Assert.Contains("radalert('Document(s) Recieved!'", b.Html)
+        b.Get("ApplicationFrm.aspx?iProposalID=1516&iID=1516&mode=2&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "ToolbarControl$RadAjaxManager1"}, {"__EVENTARGUMENT", "GenerateNo"}})
+        Assert.DoesNotContain("are not received", b.Html)
+        Dim sFileNo As String = oSite.Query("SELECT FileNo FROM B_ProjectDetails WHERE ProposalId = 1516")
+        Assert.Matches("^DMC/BP/\d{4}/\d+$", sFileNo)
+        Assert.Contains("UpdateLabel('" & sFileNo & "');", b.Html)
+        ' The file opened again shows its number.
+        b.Get("ApplicationFrm.aspx?iProposalID=1516&iID=1516&mode=2&FlowId=0")
+        Assert.Equal(sFileNo, b.ValueOf("ToolbarControl_hidFileNo"))
+    End Sub
+    <Fact>
     Public Sub OnlyTheAuthorityOverridesTheStatuses()
         Dim b As New Browser(oSite)
         b.Login("ee")

@@ -39,8 +39,8 @@ Namespace RALNETEC.BPAMS
         ''' RemarkBy, RemarkDate, VersionNo, Attachment (path of the latest file), AttachmentFileName and
         ''' AttachID. Filters: oDocumentType (DocumentType), iDocumentGroup (&gt; 0), lDocumentID (&gt; 0),
         ''' oDeptID (&gt; 0: documents of that department or of all), sDocumentIDs (a list of IDs).
-        ''' sOrderBy is a list of columns (NTDM.DocumentID, SortID, ...). The other flags do not
-        ''' narrow the list.
+        ''' b13: only the documents received (ValidateFlag) if b14, else those not received. sOrderBy
+        ''' is a list of columns (NTDM.DocumentID, SortID, ...). The other flags do not narrow the list.
         ''' </summary>
         Public Function GetDocumentCheckList(ByVal oCaseType As Object, ByVal oDocumentType As Object, ByVal oProposalID As Object,
                 Optional ByVal b4 As Boolean = False, Optional ByVal i5 As Integer = 0, Optional ByVal iDocumentGroup As Integer = 0,
@@ -79,6 +79,8 @@ Namespace RALNETEC.BPAMS
             If lDocumentID > 0 Then sWhere &= " AND M.DocumentID = @p5"
             If iDept > 0 Then sWhere &= " AND IFNULL(M.DeptID, 0) IN (0, @p6)"
             If Trim(If(sDocumentIDs, "")) <> "" Then sWhere &= " AND M.DocumentID IN (" & clsDataAccessFunctions.IdList(sDocumentIDs) & ")"
+            ' b13: only the documents received (b14 True) or not yet received (b14 False): the receiver's ValidateFlag
+            If b13 Then sWhere &= " AND IFNULL(C.ValidateFlag, 0) = @p7"
             Dim sSql As String =
                 "SELECT * FROM (SELECT M.DocumentID, M.DocumentName, M.OtherLang_Name, M.DocumentType, M.DocumentGroupID, M.SortID, M.CaseType, " &
                 "M.DeptID, M.ObjectionRequire, IFNULL(C.AttachedFlag, 0) AS AttachedFlag, IFNULL(C.VerifiedFlag, 0) AS VerifiedFlag, " &
@@ -89,7 +91,7 @@ Namespace RALNETEC.BPAMS
                 "LEFT JOIN NT_DocumentChecklist C ON C.DocumentID = M.DocumentID AND C.ProposalID = @p2 " &
                 "LEFT JOIN NT_DocumentAttachment A ON A.AttachID = (SELECT MAX(AttachID) FROM NT_DocumentAttachment X WHERE X.ProposalID = @p2 AND X.DocumentId = M.DocumentID) " &
                 "WHERE 1 = 1" & sWhere & ") AS NTDM" & clsDataAccessFunctions.OrderBy(sOrderBy, "SortID", iSortOrder)
-            Dim dt As DataTable = Db.Table(sSql, sCase, iType, lProposalID, iFirst, iDocumentGroup, lDocumentID, iDept)
+            Dim dt As DataTable = Db.Table(sSql, sCase, iType, lProposalID, iFirst, iDocumentGroup, lDocumentID, iDept, If(b14, 1, 0))
             dt.TableName = "NT_DocumentMaster"
             Dim ds As New DataSet
             ds.Tables.Add(dt)
