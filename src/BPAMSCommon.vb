@@ -357,12 +357,24 @@ Partial Public Class BPAMSCommon
         Return File.Exists(sReportPath & "checklist.html") AndAlso File.Exists(sReportPath & "failedlist.html")
     End Function
 
+    ''' <summary>Whether PreDCR has verified the drawing's conversion: the PREDCR result (1: passed) it writes under AUTODCR_CHECKS of the proposal's Data.xml.</summary>
     Public Function bCheckPreDCRInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Boolean
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        Return AutoDCRCheckInXML(iProposalID, "PREDCR") = 1
     End Function
 
+    ''' <summary>The AutoDCR scrutiny result under AUTODCR_CHECKS of the proposal's Data.xml: 1 when the drawing passed the rules, 0 when it failed or has not been run.</summary>
     Public Function bCheckAutoDCRInXML(ByVal iProposalID As Integer, ByVal objPage As System.Web.UI.Page) As Integer
-        Throw New NotImplementedException("Issue 15: workflow, status changes and remarks")
+        Return AutoDCRCheckInXML(iProposalID, "AUTODCR")
+    End Function
+
+    Private Shared Function AutoDCRCheckInXML(ByVal iProposalID As Integer, ByVal sNode As String) As Integer
+        Dim sFile As String = ProposalDataXmlPath(iProposalID)
+        If Not File.Exists(sFile) Then Return 0
+        Dim oDoc As New XmlDocument
+        oDoc.Load(sFile)
+        Dim oNode As XmlNode = oDoc.SelectSingleNode("/INWARDINFO/AUTODCR_CHECKS/" & sNode)
+        If oNode Is Nothing Then Return 0
+        Return CInt(Val(oNode.InnerText))
     End Function
 
     ''' <summary>Whether the proposal's Data.xml carries the scrutiny date AutoDCR writes with its results (AUTODCR_CHECKS/SCRUTINY_DATE).</summary>

@@ -101,10 +101,14 @@ Public Class Issue13Tests
         RunOther(b, "9811100002", sCode, sAdapters)
         Assert.Contains("You can not run without permission.", b.Html)
 
-        ' The administrator's view of MachineRegistration needs UserType 4, which no login of this
-        ' site gives: the activation (UpdateIsActive(ID, 0)) is made here as that view would.
-        oSite.Query("UPDATE Person_Security SET IsActive = 0 WHERE MachineName = 'DCR-PC-1'")
+        ' The administrator activates it on MachineRegistration.aspx.
         Dim sMachineId As String = oSite.Query("SELECT ID FROM Person_Security WHERE MachineName = 'DCR-PC-1'")
+        Dim a As New Browser(oSite)
+        a.Login("admin")
+        a.Get("MachineRegistration.aspx")
+        Assert.Contains("javascript:clkActive(" & sMachineId & ")", a.Html)
+        Ajax(a, "clkActive", New Dictionary(Of String, String) From {{"hidId", sMachineId}})
+        Assert.Contains("javascript:clkDeactivate(" & sMachineId & ")", a.Html)
         Dim sPersonId As String = oSite.Query("SELECT ID FROM B_Draftman WHERE MobileNo = '9811100002'")
         RunOther(b, "9811100002", "wrong", sAdapters)
         Assert.Contains("Please Enter correct Security code.", b.Html)

@@ -319,4 +319,31 @@ Public Class Issue15Tests
         Assert.Equal("1", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1514"))
         Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM B_ProjectSiteVisits WHERE ProposalID = 1514"))
     End Sub
+    <Fact>
+    Public Sub DcrCellOffersConversionAndPassInRulesByTheResultsInDataXml()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1515)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1515, 1515, 11);")
+        Dim sXml As String = IO.Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I15_1515", "Data.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sXml))
+        ' Conversion pending: "Conversion Done" only once PreDCR has passed the drawing.
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1515&iMsgID=1515&DrawingState=11")
+        Assert.Equal("Drawing conversion check is not yet completed. Please verify drawing with preDCR.", b.TextOf("lblerror"))
+        Assert.DoesNotContain("Conversion Done", b.Html)
+        IO.File.WriteAllText(sXml, "<INWARDINFO><AUTODCR_CHECKS><PREDCR>1</PREDCR></AUTODCR_CHECKS></INWARDINFO>")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1515&iMsgID=1515&DrawingState=11")
+        Assert.Contains("<option value=""13"">Conversion Done</option>", b.Html)
+        ' Scrutiny done: the AutoDCR result decides between failed and passed in rules.
+        oSite.Query("UPDATE BP_Proposal_Status SET DwgSubStatus = 4 WHERE ProposalID = 1515;")
+        IO.File.WriteAllText(sXml, "<INWARDINFO><AUTODCR_CHECKS><SCRUTINY_DATE>15-05-2024</SCRUTINY_DATE><AUTODCR>0</AUTODCR></AUTODCR_CHECKS></INWARDINFO>")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1515&iMsgID=1515&DrawingState=4")
+        Assert.Equal("This case is in Drawing Failed In Rules.", b.TextOf("lblerror"))
+        Assert.Contains("<option value=""9"">Drawing Failed In Rules</option>", b.Html)
+        Assert.DoesNotContain("Printing Pending", b.Html)
+        IO.File.WriteAllText(sXml, "<INWARDINFO><AUTODCR_CHECKS><SCRUTINY_DATE>15-05-2024</SCRUTINY_DATE><AUTODCR>1</AUTODCR></AUTODCR_CHECKS></INWARDINFO>")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1515&iMsgID=1515&DrawingState=4")
+        Assert.Equal("Drawing is passed for this case.", b.TextOf("lblerror"))
+        Assert.Contains("<option value=""7"">Printing Pending</option>", b.Html)
+    End Sub
 End Class

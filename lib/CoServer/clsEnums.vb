@@ -1,10 +1,10 @@
 Namespace CoServer
     Public Class clsEnums
-        ''' <summary>The module a login belongs to (first column of CoLogin.Login).</summary>
+        ''' <summary>The module a login belongs to (first column of CoLogin.Login); AdmInst is the administrator's user type, the 4 MachineRegistration checks.</summary>
         Public Enum enModule
             Master = 1
             Employee = 2
-            AdmInst = 3
+            AdmInst = 4
         End Enum
 
         Public Enum enOffice

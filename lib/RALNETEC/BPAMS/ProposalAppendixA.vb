@@ -198,9 +198,20 @@ Namespace RALNETEC.BPAMS
             Return Trim(If(sPrefix, "")) & CStr(Db.Scalar("SELECT LastNumber FROM CCDocumentSerialNo WHERE DocKey = @p0", sKey)) & "/" & iYear
         End Function
 
-        ''' <summary>Moves the proposal to the post and designation of the flow step after iCurrentSequence.</summary>
+        ''' <summary>
+        ''' Records the designation of the flow step after iCurrentSequence, in the workflow template of
+        ''' the proposal's zone (and ward, where the flow goes by ward), as the one its message is with.
+        ''' </summary>
         Public Sub setNext_PostID_DesignationID(ByVal iCurrentSequence As Integer)
-            Throw New NotImplementedException("Issue 15: workflow: status, remarks, approval flow, toolbars")
+            Dim iWard As Integer = If(Trim(seConfigBPAMS.Config_Session.GetConfigValue("IsFlowBasedOnWard")) = "1", CInt(WardID), -1)
+            Dim ds As DataSet = New clsWorkFlowTemplate().GetAllWorkFlowTemplate(-1, -1, CInt(AreaCode), iWard, -1, -1, 0, 0, -1, -1)
+            If ds.Tables(0).Rows.Count = 0 Then Exit Sub
+            ds = New clsWorkFlowDetails().GetFlowTemplateDetailsNextPrevious(clsWorkFlowDetails.enNextPreviuos.Next_Level, iCurrentSequence,
+                CLng(ds.Tables(0).Rows(0)("ID")), clsEnums.enWorkFlowTemplate.ProposalWorkFlowType, -1)
+            If ds.Tables(0).Rows.Count = 0 Then Exit Sub
+            Dim oMsg As New CSMsgFLow.Message
+            oMsg.CurrentDesignationID = CInt(ds.Tables(0).Rows(0)("DesignationID"))
+            oMsg.UpdateCurrentDesignationID(DocID)
         End Sub
 
         ''' <summary>Writes this structure's row of the proposal (ProposalAppendixA), adding it when missing.</summary>

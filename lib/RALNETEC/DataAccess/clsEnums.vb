@@ -14,7 +14,7 @@ Namespace RALNETEC.DataAccess
         Public Enum enModule
             Master = 1
             Employee = 2
-            AdmInst = 3
+            AdmInst = 4
         End Enum
     End Class
 End Namespace
