@@ -187,7 +187,7 @@ Namespace RALNETEC.BPAMS
     End Class
 
     ''' <summary>
-    ''' Row helpers of the BP_*/CALRERA* data classes (each class keeps one table named as the class,
+    ''' Row helpers of the B_*, BP_* and CALRERA* data classes (each class keeps one table named as the class,
     ''' whose columns are named as its properties): load an object from the first row of a query,
     ''' insert or update an object's table from its properties, look at a table's columns.
     ''' </summary>
@@ -306,6 +306,23 @@ Namespace RALNETEC.BPAMS
             If sCol.Contains(".") Then sCol = sCol.Substring(sCol.LastIndexOf("."c) + 1)
             If sCol = "" OrElse Not oName.IsMatch(sCol) OrElse Not Array.Exists(sAllowed, Function(s) String.Equals(s, sCol, StringComparison.OrdinalIgnoreCase)) Then sCol = sDefault
             Return " ORDER BY " & sCol & If(iSort = 2, " DESC", "")
+        End Function
+
+        ''' <summary>
+        ''' ORDER BY a caller's column ("Msg.MsgCreateDt" keeps its last part) when it is a column of
+        ''' one of the tables, else by sDefault.
+        ''' </summary>
+        Friend Function TableOrderBy(ByVal sColumn As String, ByVal bDescending As Boolean, ByVal sDefault As String, ByVal ParamArray sTables() As String) As String
+            Dim sCol As String = Trim(If(sColumn, ""))
+            If sCol.Contains(".") Then sCol = sCol.Substring(sCol.LastIndexOf("."c) + 1)
+            Dim bKnown As Boolean = False
+            If sCol <> "" AndAlso oName.IsMatch(sCol) Then
+                For Each sTable In sTables
+                    If HasColumns(sTable, sCol) Then bKnown = True
+                Next
+            End If
+            If Not bKnown Then sCol = sDefault
+            Return " ORDER BY " & CheckName(sCol) & If(bDescending, " DESC", "")
         End Function
 
         ''' <summary>The numbers of a comma list ("1,2") for an IN (...) clause; Nothing when there are none.</summary>

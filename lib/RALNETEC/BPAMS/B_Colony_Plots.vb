@@ -31,9 +31,9 @@ Namespace RALNETEC.BPAMS
             Dim lPlotId As Long = CLng(Val(If(oPlotId, 0)))
             Dim bFound As Boolean
             If lPlotId > 0 Then
-                bFound = B_Rows.Load(Me, "SELECT * FROM B_Colony_Plots WHERE PlotID = @p0", lPlotId)
+                bFound = BP_Rows.Load(Me, "SELECT * FROM B_Colony_Plots WHERE PlotID = @p0", lPlotId)
             Else
-                bFound = B_Rows.Load(Me, "SELECT * FROM B_Colony_Plots WHERE ProposalId = @p0 ORDER BY PlotID LIMIT 1", CLng(Val(If(oProposalId, 0))))
+                bFound = BP_Rows.Load(Me, "SELECT * FROM B_Colony_Plots WHERE ProposalId = @p0 ORDER BY PlotID LIMIT 1", CLng(Val(If(oProposalId, 0))))
             End If
             If bFound Then Return Me
             Return Nothing

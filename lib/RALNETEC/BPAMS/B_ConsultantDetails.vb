@@ -8,7 +8,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the proposal's consultant into this object.</summary>
         Public Sub GetConsultantDetailsById(ByVal oProposalId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ConsultantDetails WHERE ProposalId = @p0", CLng(Val(If(oProposalId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ConsultantDetails WHERE ProposalId = @p0", CLng(Val(If(oProposalId, 0))))
         End Sub
     End Class
 End Namespace

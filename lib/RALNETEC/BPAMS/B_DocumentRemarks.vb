@@ -14,19 +14,19 @@ Namespace RALNETEC.BPAMS
         Public Function GetDocumentRemarks(ByVal oProposalId As Object, ByVal oDocumentId As Object, Optional ByVal iRemarkBy As Integer = -1) As DataSet
             Dim sSql As String = "SELECT * FROM B_DocumentRemarks WHERE ProposalID = @p0 AND DocumentID = @p1"
             If iRemarkBy > 0 Then sSql &= " AND RemarkBy = @p2"
-            Return B_Rows.AsDataSet(Db.Table(sSql & " ORDER BY ID", CLng(Val(If(oProposalId, 0))), CLng(Val(If(oDocumentId, 0))), iRemarkBy))
+            Return BP_Rows.AsDataSet(Db.Table(sSql & " ORDER BY ID", CLng(Val(If(oProposalId, 0))), CLng(Val(If(oDocumentId, 0))), iRemarkBy))
         End Function
 
         ''' <summary>Adds this remark.</summary>
         Public Sub Save()
             ID = 0
-            B_Rows.Insert(Me, "B_DocumentRemarks", "ID")
+            BP_Rows.Insert(Me, "B_DocumentRemarks", "ID")
         End Sub
 
         ''' <summary>Replaces the remark this person made on this document of the proposal.</summary>
         Public Sub Update()
             Db.Execute("UPDATE B_DocumentRemarks SET RemarkDate = @p0, Remarks = @p1 WHERE ProposalID = @p2 AND DocumentID = @p3 AND RemarkBy = @p4",
-                B_Rows.DbValue(RemarkDate), If(Remarks, ""), ProposalID, DocumentID, RemarkBy)
+                BP_Rows.DbValue(RemarkDate), If(Remarks, ""), ProposalID, DocumentID, RemarkBy)
         End Sub
     End Class
 End Namespace

@@ -35,7 +35,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>True when an operator with that mobile number has an IsActive value in the list ("0,1").</summary>
         Public Function CheckForUniqueDraftMan(ByVal sMobileNo As String, ByVal sIsActive As String) As Boolean
-            Dim sList As String = B_Rows.NumberList(sIsActive)
+            Dim sList As String = BP_Rows.NumberList(sIsActive)
             If sList Is Nothing Then sList = "0,1"
             Return CLng(Db.Scalar("SELECT COUNT(*) FROM B_Draftman WHERE MobileNo = @p0 AND IsActive IN (" & sList & ")", Trim(If(sMobileNo, "")))) > 0
         End Function
@@ -58,9 +58,9 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The operators whose IsActive is in the list ("0,1"), with their office's name (LocationName, the BP_Misc office of UseType 4 the registration form lists).</summary>
         Public Shared Function GetAllDraftMan(ByVal sIsActive As String) As DataSet
-            Dim sList As String = B_Rows.NumberList(sIsActive)
+            Dim sList As String = BP_Rows.NumberList(sIsActive)
             If sList Is Nothing Then sList = "0,1"
-            Return B_Rows.AsDataSet(Db.Table("SELECT d.*, COALESCE(l.LocationName, '') AS LocationName FROM B_Draftman d LEFT JOIN (SELECT ID, Description AS LocationName FROM BP_Misc WHERE UseType = 4) l ON l.ID = d.LocationId " &
+            Return BP_Rows.AsDataSet(Db.Table("SELECT d.*, COALESCE(l.LocationName, '') AS LocationName FROM B_Draftman d LEFT JOIN (SELECT ID, Description AS LocationName FROM BP_Misc WHERE UseType = 4) l ON l.ID = d.LocationId " &
                 "WHERE d.IsActive IN (" & sList & ") ORDER BY d.Name"))
         End Function
 
@@ -73,14 +73,14 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the operator of that ID into this object.</summary>
         Public Sub GetMyDetail(ByVal oId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_Draftman WHERE ID = @p0", CLng(Val(If(oId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_Draftman WHERE ID = @p0", CLng(Val(If(oId, 0))))
         End Sub
 
         ''' <summary>Registers this operator; ID holds the new ID.</summary>
         Public Function Save() As Integer
             ID = 0
             AuthenticationCode = Digest(AuthenticationCode)
-            Return CInt(B_Rows.Insert(Me, "B_Draftman", "ID"))
+            Return CInt(BP_Rows.Insert(Me, "B_Draftman", "ID"))
         End Function
     End Class
 End Namespace

@@ -9,7 +9,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the firm of that ID into this object.</summary>
         Public Sub GetFirmDetailById(ByVal oFirmId As Object, Optional ByVal sConnName As String = "DataSource")
-            B_Rows.Load(Me, "SELECT * FROM B_FirmDetails WHERE FirmId = @p0", CLng(Val(If(oFirmId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_FirmDetails WHERE FirmId = @p0", CLng(Val(If(oFirmId, 0))))
         End Sub
     End Class
 End Namespace

@@ -18,7 +18,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this row (a new one each time).</summary>
         Public Function Save() As Integer
             ID = 0
-            Return CInt(B_Rows.Insert(Me, "B_FloorWiseBuildDetails", "ID"))
+            Return CInt(BP_Rows.Insert(Me, "B_FloorWiseBuildDetails", "ID"))
         End Function
     End Class
 End Namespace

@@ -22,13 +22,13 @@ Namespace RALNETEC.BPAMS
             If IsNumeric(Trim(If(sBudgetId, ""))) Then sSql &= " AND ID = @p0"
             If Trim(If(sDescription, "")) <> "" AndAlso UCase(Trim(sDescription)) <> "ALL" Then sSql &= " AND UPPER(Description) LIKE @p1"
             If Trim(If(sBudgetType, "")) <> "" AndAlso UCase(Trim(sBudgetType)) <> "ALL" Then sSql &= " AND UPPER(BudgetType) = @p2"
-            Return B_Rows.AsDataSet(Db.Table(sSql & B_Rows.OrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_MstBudgetHeads") & ", ID",
+            Return BP_Rows.AsDataSet(Db.Table(sSql & BP_Rows.TableOrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_MstBudgetHeads") & ", ID",
                 CLng(Val(If(sBudgetId, 0))), "%" & UCase(Trim(If(sDescription, ""))) & "%", UCase(Trim(If(sBudgetType, "")))))
         End Function
 
         ''' <summary>Loads the head of that ID into this object.</summary>
         Public Sub GetBudgetMasterByID(ByVal oId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_MstBudgetHeads WHERE ID = @p0", CLng(Val(If(oId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_MstBudgetHeads WHERE ID = @p0", CLng(Val(If(oId, 0))))
         End Sub
     End Class
 End Namespace

@@ -32,17 +32,17 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the affidavit row of that ID into this object.</summary>
         Public Sub GetDetailsById(ByVal oId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ProjectAffidavits WHERE Id = @p0", CLng(Val(If(oId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ProjectAffidavits WHERE Id = @p0", CLng(Val(If(oId, 0))))
         End Sub
 
         ''' <summary>Adds this row; Id holds its new ID.</summary>
         Public Function Save() As Integer
             Id = 0
-            Return CInt(B_Rows.Insert(Me, "B_ProjectAffidavits", "Id"))
+            Return CInt(BP_Rows.Insert(Me, "B_ProjectAffidavits", "Id"))
         End Function
 
         Public Sub Update()
-            B_Rows.Update(Me, "B_ProjectAffidavits", "Id")
+            BP_Rows.Update(Me, "B_ProjectAffidavits", "Id")
         End Sub
 
         ''' <summary>True when the proposal's affidavit of that year and quarter has that FinalStatus.</summary>
@@ -53,7 +53,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The proposal's affidavit rows of that year and quarter.</summary>
         Public Function GetAffidavitByStatus(ByVal oProposalId As Object, ByVal oYear As Object, ByVal oQuarter As Object, Optional ByVal sStatus As String = "") As DataSet
-            Return B_Rows.AsDataSet(Db.Table("SELECT * FROM B_ProjectAffidavits WHERE ProposalId = @p0 AND Years = @p1 AND QuarterType = @p2 ORDER BY Id",
+            Return BP_Rows.AsDataSet(Db.Table("SELECT * FROM B_ProjectAffidavits WHERE ProposalId = @p0 AND Years = @p1 AND QuarterType = @p2 ORDER BY Id",
                 CLng(Val(If(oProposalId, 0))), CLng(Val(If(oYear, 0))), CLng(Val(If(oQuarter, 0)))))
         End Function
 

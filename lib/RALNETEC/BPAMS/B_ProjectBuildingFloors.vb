@@ -19,12 +19,12 @@ Namespace RALNETEC.BPAMS
         Public Property ServiceArea As Double
 
         Public Function GetBuildingFloorsByBuildingId(ByVal oBuildingId As Object) As DataSet
-            Return B_Rows.AsDataSet(Db.Table("SELECT * FROM B_ProjectBuildingFloors WHERE BuildingId = @p0 ORDER BY FloorId", CLng(Val(If(oBuildingId, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table("SELECT * FROM B_ProjectBuildingFloors WHERE BuildingId = @p0 ORDER BY FloorId", CLng(Val(If(oBuildingId, 0)))))
         End Function
 
         ''' <summary>Loads the floor of that ID into this object (FloorId stays 0 when there is none).</summary>
         Public Sub GetDetailByFloorId(ByVal oFloorId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ProjectBuildingFloors WHERE FloorId = @p0", CLng(Val(If(oFloorId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ProjectBuildingFloors WHERE FloorId = @p0", CLng(Val(If(oFloorId, 0))))
         End Sub
 
         Public Sub DeleteByFloorID(ByVal oFloorId As Object)
@@ -34,11 +34,11 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this floor; FloorId holds its new ID.</summary>
         Public Function Save() As Integer
             FloorId = 0
-            Return CInt(B_Rows.Insert(Me, "B_ProjectBuildingFloors", "FloorId"))
+            Return CInt(BP_Rows.Insert(Me, "B_ProjectBuildingFloors", "FloorId"))
         End Function
 
         Public Sub Update()
-            B_Rows.Update(Me, "B_ProjectBuildingFloors", "FloorId")
+            BP_Rows.Update(Me, "B_ProjectBuildingFloors", "FloorId")
         End Sub
     End Class
 End Namespace

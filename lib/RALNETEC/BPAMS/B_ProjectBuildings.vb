@@ -36,28 +36,28 @@ Namespace RALNETEC.BPAMS
             If Val(If(oPlotId, 0)) > 0 Then sSql &= " AND PlotId = @p0"
             If Val(If(oProposalId, 0)) > 0 Then sSql &= " AND ProposalId = @p1"
             If Val(If(oPlotId, 0)) <= 0 AndAlso Val(If(oProposalId, 0)) <= 0 Then sSql &= " AND 0 = 1"
-            Return B_Rows.AsDataSet(Db.Table(sSql & " ORDER BY BuildingId", CLng(Val(If(oPlotId, 0))), CLng(Val(If(oProposalId, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table(sSql & " ORDER BY BuildingId", CLng(Val(If(oPlotId, 0))), CLng(Val(If(oProposalId, 0)))))
         End Function
 
         ''' <summary>The buildings on the plots of a colony (B_Colony_Plots.ColonyID).</summary>
         Public Function GetByColonyID(ByVal oColonyId As Object) As DataSet
-            Return B_Rows.AsDataSet(Db.Table("SELECT b.* FROM B_ProjectBuildings b JOIN B_Colony_Plots p ON p.PlotID = b.PlotId WHERE p.ColonyID = @p0 ORDER BY b.BuildingId",
+            Return BP_Rows.AsDataSet(Db.Table("SELECT b.* FROM B_ProjectBuildings b JOIN B_Colony_Plots p ON p.PlotID = b.PlotId WHERE p.ColonyID = @p0 ORDER BY b.BuildingId",
                 CLng(Val(If(oColonyId, 0)))))
         End Function
 
         ''' <summary>Loads the building of that ID into this object.</summary>
         Public Sub GetProjectBuildingsById(ByVal oBuildingId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ProjectBuildings WHERE BuildingId = @p0", CLng(Val(If(oBuildingId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ProjectBuildings WHERE BuildingId = @p0", CLng(Val(If(oBuildingId, 0))))
         End Sub
 
         ''' <summary>Adds this building; BuildingId holds its new ID.</summary>
         Public Function Save() As Integer
             BuildingId = 0
-            Return CInt(B_Rows.Insert(Me, "B_ProjectBuildings", "BuildingId"))
+            Return CInt(BP_Rows.Insert(Me, "B_ProjectBuildings", "BuildingId"))
         End Function
 
         Public Sub UpdateProjectBuildings()
-            B_Rows.Update(Me, "B_ProjectBuildings", "BuildingId")
+            BP_Rows.Update(Me, "B_ProjectBuildings", "BuildingId")
         End Sub
 
         Public Sub DeleteByID(ByVal oBuildingId As Object)

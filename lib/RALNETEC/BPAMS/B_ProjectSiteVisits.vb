@@ -35,14 +35,14 @@ Namespace RALNETEC.BPAMS
             If Trim(If(sOrderBy, "")) = "" Then
                 sSql &= " ORDER BY ID DESC"
             Else
-                sSql &= B_Rows.OrderBy(sOrderBy, bDescending, "ID", "B_ProjectSiteVisits") & ", ID DESC"
+                sSql &= BP_Rows.TableOrderBy(sOrderBy, bDescending, "ID", "B_ProjectSiteVisits") & ", ID DESC"
             End If
-            Return B_Rows.AsDataSet(Db.Table(sSql, CLng(Val(If(oProposalId, 0))), CInt(eStatus), iActionId))
+            Return BP_Rows.AsDataSet(Db.Table(sSql, CLng(Val(If(oProposalId, 0))), CInt(eStatus), iActionId))
         End Function
 
         ''' <summary>Loads the visit of that proposal and action item.</summary>
         Public Sub GetDetailsById(ByVal oProposalId As Object, ByVal oActionId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ProjectSiteVisits WHERE ProposalID = @p0 AND ActionId = @p1 ORDER BY ID DESC LIMIT 1",
+            BP_Rows.Load(Me, "SELECT * FROM B_ProjectSiteVisits WHERE ProposalID = @p0 AND ActionId = @p1 ORDER BY ID DESC LIMIT 1",
                 CLng(Val(If(oProposalId, 0))), CLng(Val(If(oActionId, 0))))
         End Sub
 
@@ -56,11 +56,11 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds the visit; returns its ID.</summary>
         Public Function Save() As Integer
             ID = 0
-            Return CInt(B_Rows.Insert(Me, "B_ProjectSiteVisits", "ID"))
+            Return CInt(BP_Rows.Insert(Me, "B_ProjectSiteVisits", "ID"))
         End Function
 
         Public Sub Update()
-            B_Rows.Update(Me, "B_ProjectSiteVisits", "ID")
+            BP_Rows.Update(Me, "B_ProjectSiteVisits", "ID")
         End Sub
     End Class
 End Namespace

@@ -8,7 +8,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the proposal's annexure into this object (ProposalID stays 0 when there is none).</summary>
         Public Sub GetByProposalID(ByVal oProposalId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_Project_AnnexureA2 WHERE ProposalID = @p0", CLng(Val(If(oProposalId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_Project_AnnexureA2 WHERE ProposalID = @p0", CLng(Val(If(oProposalId, 0))))
         End Sub
 
         Public Sub Save()
@@ -16,7 +16,7 @@ Namespace RALNETEC.BPAMS
         End Sub
 
         Public Sub Update()
-            B_Rows.Update(Me, "B_Project_AnnexureA2", "ProposalID")
+            BP_Rows.Update(Me, "B_Project_AnnexureA2", "ProposalID")
         End Sub
     End Class
 End Namespace

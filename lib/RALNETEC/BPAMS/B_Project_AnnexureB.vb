@@ -7,7 +7,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the proposal's annexure into this object (ProposalID stays 0 when there is none).</summary>
         Public Sub GetByProposalID(ByVal oProposalId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_Project_AnnexureB WHERE ProposalID = @p0", CLng(Val(If(oProposalId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_Project_AnnexureB WHERE ProposalID = @p0", CLng(Val(If(oProposalId, 0))))
         End Sub
     End Class
 End Namespace

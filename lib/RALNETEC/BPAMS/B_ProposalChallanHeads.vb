@@ -29,7 +29,7 @@ Namespace RALNETEC.BPAMS
                 Optional ByVal s7 As String = "", Optional ByVal s8 As String = "", Optional ByVal i9 As Integer = -1) As DataSet
             Dim sSql As String = sSelect & "WHERE h.ChallanID = @p0"
             If IsNumeric(Trim(If(sBudgetId, ""))) Then sSql &= " AND h.BudgetID = @p1"
-            Return B_Rows.AsDataSet(Db.Table(sSql & B_Rows.OrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_ProposalChallanHeads", "B_MstBudgetHeads") & ", h.ID",
+            Return BP_Rows.AsDataSet(Db.Table(sSql & BP_Rows.TableOrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_ProposalChallanHeads", "B_MstBudgetHeads") & ", h.ID",
                 CLng(Val(If(oChallanId, 0))), CLng(Val(If(sBudgetId, 0)))))
         End Function
 
@@ -46,20 +46,20 @@ Namespace RALNETEC.BPAMS
             Dim sSql As String = "SELECT m.*, COALESCE(h.AmountBySystem, 0) AS AmountBySystem, COALESCE(h.AmountByAuthority, 0) AS AmountByAuthority, " &
                 "COALESCE(h.PreviousAmount, 0) AS PreviousAmount, COALESCE(h.PaidAmount, 0) AS PaidAmount, COALESCE(h.Remarks, '') AS Remarks, h.ChallanID, h.ID AS HeadID " &
                 "FROM B_MstBudgetHeads m " & If(lChallanId > 0, "", "LEFT ") & "JOIN B_ProposalChallanHeads h ON h.BudgetID = m.ID AND h.ChallanID = @p0 WHERE 1 = 1"
-            Dim sList As String = B_Rows.NumberList(sBudgetIds)
+            Dim sList As String = BP_Rows.NumberList(sBudgetIds)
             If sList IsNot Nothing Then sSql &= " AND m.ID IN (" & sList & ")"
             If IsNumeric(Trim(If(sBudgetId, ""))) Then sSql &= " AND m.ID = @p1"
-            Return B_Rows.AsDataSet(Db.Table(sSql & B_Rows.OrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_ProposalChallanHeads", "B_MstBudgetHeads"), lChallanId, CLng(Val(If(sBudgetId, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table(sSql & BP_Rows.TableOrderBy(sOrderBy, iSortOrder = 2, "SortID", "B_ProposalChallanHeads", "B_MstBudgetHeads"), lChallanId, CLng(Val(If(sBudgetId, 0)))))
         End Function
 
         ''' <summary>Loads the head of a challan into this object.</summary>
         Public Sub GetChallanBudgetHead(ByVal oBudgetId As Object, ByVal oChallanId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ProposalChallanHeads WHERE BudgetID = @p0 AND ChallanID = @p1", CLng(Val(If(oBudgetId, 0))), CLng(Val(If(oChallanId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ProposalChallanHeads WHERE BudgetID = @p0 AND ChallanID = @p1", CLng(Val(If(oBudgetId, 0))), CLng(Val(If(oChallanId, 0))))
         End Sub
 
         ''' <summary>The heads of the proposal's unpaid challans.</summary>
         Public Function GetUnpaidChallanBudgetHead(ByVal oProposalId As Object, Optional ByVal s2 As String = "") As DataSet
-            Return B_Rows.AsDataSet(Db.Table(sSelect & "JOIN B_ProposalChallans c ON c.ChallanId = h.ChallanID WHERE c.ProposalID = @p0 AND COALESCE(c.PaymentStatus, 0) = 0 ORDER BY h.ID",
+            Return BP_Rows.AsDataSet(Db.Table(sSelect & "JOIN B_ProposalChallans c ON c.ChallanId = h.ChallanID WHERE c.ProposalID = @p0 AND COALESCE(c.PaymentStatus, 0) = 0 ORDER BY h.ID",
                 CLng(Val(If(oProposalId, 0)))))
         End Function
 
@@ -74,7 +74,7 @@ Namespace RALNETEC.BPAMS
         End Function
 
         Private Function Total(ByVal sAmount As String, ByVal sStatusColumn As String, ByVal oProposalId As Object, ByVal oBudgetId As Object, ByVal sStatuses As String) As Double
-            Dim sList As String = B_Rows.NumberList(sStatuses)
+            Dim sList As String = BP_Rows.NumberList(sStatuses)
             Dim sSql As String = "SELECT COALESCE(SUM(" & sAmount & "), 0) FROM B_ProposalChallanHeads h JOIN B_ProposalChallans c ON c.ChallanId = h.ChallanID WHERE c.ProposalID = @p0 AND h.BudgetID = @p1"
             If sList IsNot Nothing Then sSql &= " AND COALESCE(" & sStatusColumn & ", 0) IN (" & sList & ")"
             Return CDbl(Db.Scalar(sSql, CLng(Val(If(oProposalId, 0))), CLng(Val(If(oBudgetId, 0)))))
@@ -94,7 +94,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this head to its challan; ID holds the new row's ID.</summary>
         Public Sub CreateChallanBudgetHeads()
             ID = 0
-            B_Rows.Insert(Me, "B_ProposalChallanHeads", "ID")
+            BP_Rows.Insert(Me, "B_ProposalChallanHeads", "ID")
         End Sub
 
         ''' <summary>

@@ -25,7 +25,7 @@ Namespace RALNETEC.BPAMS
             If iReceiptId > 0 Then sSql &= " AND r.ID = @p1"
             Dim dt As DataTable = Db.Table(sSql & " ORDER BY r.ID", CLng(Val(If(oChallanId, 0))), iReceiptId)
             If dt.Rows.Count > 0 Then Db.Fill(Me, dt.Rows(0))
-            Return B_Rows.AsDataSet(dt)
+            Return BP_Rows.AsDataSet(dt)
         End Function
 
         ''' <summary>True when a receipt of that bank, number and payment mode exists already.</summary>
@@ -37,12 +37,12 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this receipt; ID holds its new ID.</summary>
         Public Sub Create()
             ID = 0
-            B_Rows.Insert(Me, "B_ProposalChallanReceipt", "ID")
+            BP_Rows.Insert(Me, "B_ProposalChallanReceipt", "ID")
         End Sub
 
         ''' <summary>Writes this receipt; returns its BankID.</summary>
         Public Function Update() As Integer
-            B_Rows.Update(Me, "B_ProposalChallanReceipt", "ID")
+            BP_Rows.Update(Me, "B_ProposalChallanReceipt", "ID")
             Return BankID
         End Function
     End Class

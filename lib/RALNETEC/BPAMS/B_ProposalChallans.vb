@@ -98,7 +98,7 @@ Namespace RALNETEC.BPAMS
                 oValues.Add("%" & Trim(sChallanNo) & "%")
             End If
             ' SortOrder: 2 is Descending
-            Return B_Rows.AsDataSet(Db.Table(sSelect & sWhere & B_Rows.OrderBy(sOrderBy, iSortOrder = 2, "ChallanId", "B_ProposalChallans"), oValues.ToArray()))
+            Return BP_Rows.AsDataSet(Db.Table(sSelect & sWhere & BP_Rows.TableOrderBy(sOrderBy, iSortOrder = 2, "ChallanId", "B_ProposalChallans"), oValues.ToArray()))
         End Function
 
         ''' <summary>Loads the challan into this object and returns it as a DataSet (no row when there is none).</summary>
@@ -126,7 +126,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Keeps the rows of the challans listed ("3,5"); all rows when the list is empty.</summary>
         Private Shared Function KeepChallans(ByVal ds As DataSet, ByVal sChallanIds As String) As DataSet
-            Dim sList As String = B_Rows.NumberList(sChallanIds)
+            Dim sList As String = BP_Rows.NumberList(sChallanIds)
             If sList Is Nothing Then Return ds
             Dim oIds As New List(Of String)(sList.Split(","c))
             For i As Integer = ds.Tables(0).Rows.Count - 1 To 0 Step -1
@@ -155,7 +155,7 @@ Namespace RALNETEC.BPAMS
                 Optional ByVal oPaymentStatus As Object = -1, Optional ByVal s11 As String = "-1", Optional ByVal sChallanNo As String = "",
                 Optional ByVal i13 As Integer = -1, Optional ByVal i14 As Integer = -1) As DataSet
             Dim lApplicantId As Long = CLng(Val(If(oApplicantId, 0)))
-            If lApplicantId <= 0 Then Return B_Rows.AsDataSet(Db.Table(sSelect & "WHERE 0 = 1"))
+            If lApplicantId <= 0 Then Return BP_Rows.AsDataSet(Db.Table(sSelect & "WHERE 0 = 1"))
             Return List(iProposalId, -1, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, lApplicantId, sChallanNo, iChallanStatus)
         End Function
 
@@ -170,7 +170,7 @@ Namespace RALNETEC.BPAMS
         ''' text: iType 1 their amounts (by authority), 0 their count.
         ''' </summary>
         Public Function GetTotalBudgetHeadAmtById(ByVal sBudgetIds As String, ByVal oProposalId As Object, ByVal iType As Integer) As String
-            Dim sList As String = B_Rows.NumberList(sBudgetIds)
+            Dim sList As String = BP_Rows.NumberList(sBudgetIds)
             If sList Is Nothing Then sList = "-1"
             Dim sFrom As String = " FROM B_ProposalChallans c WHERE c.ProposalID = @p0 AND EXISTS (SELECT 1 FROM B_ProposalChallanHeads h WHERE h.ChallanID = c.ChallanId AND h.BudgetID IN (" & sList & "))"
             Dim oTotal As Object = Db.Scalar(If(iType = 1, "SELECT COALESCE(SUM(c.TotalAmountByAuthority), 0)", "SELECT COUNT(*)") & sFrom, CLng(Val(If(oProposalId, 0))))
@@ -180,11 +180,11 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this challan; ChallanId holds its new ID.</summary>
         Public Sub CreateChallan()
             ChallanId = 0
-            B_Rows.Insert(Me, "B_ProposalChallans", "ChallanId")
+            BP_Rows.Insert(Me, "B_ProposalChallans", "ChallanId")
         End Sub
 
         Public Sub updateChallan()
-            B_Rows.Update(Me, "B_ProposalChallans", "ChallanId")
+            BP_Rows.Update(Me, "B_ProposalChallans", "ChallanId")
         End Sub
 
         ''' <summary>Sets the payment status of another challan.</summary>

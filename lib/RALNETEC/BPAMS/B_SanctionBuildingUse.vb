@@ -5,7 +5,7 @@ Namespace RALNETEC.BPAMS
     Public Class B_SanctionBuildingUse
         ''' <summary>The uses of a building: BuildingUseId, BuildingId, BuildingUse, BuildingSubUse.</summary>
         Public Function GetSantionBuildingUse(ByVal oBuildingId As Object) As DataSet
-            Return B_Rows.AsDataSet(Db.Table("SELECT * FROM B_SanctionBuildingUse WHERE BuildingId = @p0 ORDER BY BuildingUseId", CLng(Val(If(oBuildingId, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table("SELECT * FROM B_SanctionBuildingUse WHERE BuildingId = @p0 ORDER BY BuildingUseId", CLng(Val(If(oBuildingId, 0)))))
         End Function
     End Class
 End Namespace

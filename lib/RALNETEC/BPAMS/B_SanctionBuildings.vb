@@ -42,26 +42,26 @@ Namespace RALNETEC.BPAMS
             Dim sSql As String = "SELECT * FROM B_SanctionBuildings WHERE PlotId = @p0"
             If eStatus = enBuildStatus.Final Then sSql &= " AND COALESCE(DeleteStatus, 0) = 0"
             If iBuildingId > 0 Then sSql &= " AND BuildingId = @p1"
-            Return B_Rows.AsDataSet(Db.Table(sSql & " ORDER BY BuildingId" & If(UCase(Trim(If(sOrder, ""))) = "DESC", " DESC", ""), CLng(Val(If(oPlotId, 0))), iBuildingId))
+            Return BP_Rows.AsDataSet(Db.Table(sSql & " ORDER BY BuildingId" & If(UCase(Trim(If(sOrder, ""))) = "DESC", " DESC", ""), CLng(Val(If(oPlotId, 0))), iBuildingId))
         End Function
 
         ''' <summary>Loads the building of that ID into this object; Nothing when there is none.</summary>
         Public Function GetBuildingById(ByVal oBuildingId As Object, Optional ByVal eStatus As enBuildStatus = enBuildStatus.All) As B_SanctionBuildings
             Dim sSql As String = "SELECT * FROM B_SanctionBuildings WHERE BuildingId = @p0"
             If eStatus = enBuildStatus.Final Then sSql &= " AND COALESCE(DeleteStatus, 0) = 0"
-            If B_Rows.Load(Me, sSql, CLng(Val(If(oBuildingId, 0)))) Then Return Me
+            If BP_Rows.Load(Me, sSql, CLng(Val(If(oBuildingId, 0)))) Then Return Me
             Return Nothing
         End Function
 
         ''' <summary>Adds this building; returns its new ID.</summary>
         Public Function SaveSanctionBuildings() As Integer
             BuildingId = 0
-            Return CInt(B_Rows.Insert(Me, "B_SanctionBuildings", "BuildingId"))
+            Return CInt(BP_Rows.Insert(Me, "B_SanctionBuildings", "BuildingId"))
         End Function
 
         ''' <summary>Writes this building; returns its ID.</summary>
         Public Function UpdateBuildingDetails() As Integer
-            B_Rows.Update(Me, "B_SanctionBuildings", "BuildingId")
+            BP_Rows.Update(Me, "B_SanctionBuildings", "BuildingId")
             Return BuildingId
         End Function
 
@@ -73,8 +73,8 @@ Namespace RALNETEC.BPAMS
         Private Shared Function ValueColumn(ByVal oValue As Object) As String
             Dim sCol As String = Trim(CStr(If(oValue, "")))
             If IsNumeric(sCol) Then sCol = [Enum].GetName(GetType(enBuldingValue), CInt(Val(sCol)))
-            If sCol Is Nothing OrElse Not B_Rows.HasColumns("B_SanctionBuildings", sCol) Then Return Nothing
-            Return B_Rows.CheckName(sCol)
+            If sCol Is Nothing OrElse Not BP_Rows.HasColumns("B_SanctionBuildings", sCol) Then Return Nothing
+            Return BP_Rows.CheckName(sCol)
         End Function
 
         Private Const sOfProposal As String = " FROM B_SanctionBuildings b WHERE COALESCE(b.DeleteStatus, 0) = 0 AND b.PlotId IN (SELECT PlotID FROM B_SanctionPlots WHERE ProposalId = @p0)"
@@ -106,7 +106,7 @@ Namespace RALNETEC.BPAMS
                 "FROM B_SanctionBuildings b WHERE COALESCE(b.DeleteStatus, 0) = 0 AND b.PlotId IN (SELECT PlotID FROM B_SanctionPlots WHERE ProposalId = @p0" &
                 If(IsNumeric(Trim(If(sPlotDetails, ""))), " AND PlotDetailsType = @p1", "") & ")"
             If Val(If(oBuildType, 0)) = 2 Then sSql &= " AND b.BuildingId IN (SELECT u.BuildingId FROM B_SanctionBuildingUse u WHERE u.BuildingUse = @p2)"
-            Return B_Rows.AsDataSet(Db.Table(sSql, CLng(Val(If(oProposalId, 0))), CLng(Val(If(sPlotDetails, 0))), CLng(Val(If(sBuildingUse, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table(sSql, CLng(Val(If(oProposalId, 0))), CLng(Val(If(sPlotDetails, 0))), CLng(Val(If(sBuildingUse, 0)))))
         End Function
     End Class
 End Namespace

@@ -17,23 +17,23 @@ Namespace RALNETEC.BPAMS
             Dim sSql As String = "SELECT * FROM B_SanctionFloors WHERE BuildingId = @p0"
             If eStatus = B_SanctionBuildings.enBuildStatus.Final Then sSql &= " AND COALESCE(DeleteStatus, 0) = 0"
             If Val(If(oBuildingUseId, 0)) > 0 Then sSql &= " AND BuildingUseId = @p1"
-            Return B_Rows.AsDataSet(Db.Table(sSql & " ORDER BY FloorId" & If(UCase(Trim(If(sOrder, ""))) = "DESC", " DESC", ""),
+            Return BP_Rows.AsDataSet(Db.Table(sSql & " ORDER BY FloorId" & If(UCase(Trim(If(sOrder, ""))) = "DESC", " DESC", ""),
                 CLng(Val(If(oBuildingId, 0))), CLng(Val(If(oBuildingUseId, 0)))))
         End Function
 
         ''' <summary>Loads the floor of that ID into this object.</summary>
         Public Sub GetFloorDetailsById(ByVal oFloorId As Object, Optional ByVal eStatus As B_SanctionBuildings.enBuildStatus = B_SanctionBuildings.enBuildStatus.All)
-            B_Rows.Load(Me, "SELECT * FROM B_SanctionFloors WHERE FloorId = @p0", CLng(Val(If(oFloorId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_SanctionFloors WHERE FloorId = @p0", CLng(Val(If(oFloorId, 0))))
         End Sub
 
         ''' <summary>Adds this floor; returns its new ID.</summary>
         Public Function SaveSanctionFloors() As Integer
             FloorId = 0
-            Return CInt(B_Rows.Insert(Me, "B_SanctionFloors", "FloorId"))
+            Return CInt(BP_Rows.Insert(Me, "B_SanctionFloors", "FloorId"))
         End Function
 
         Public Sub UpdateBuildingFloor()
-            B_Rows.Update(Me, "B_SanctionFloors", "FloorId")
+            BP_Rows.Update(Me, "B_SanctionFloors", "FloorId")
         End Sub
     End Class
 End Namespace

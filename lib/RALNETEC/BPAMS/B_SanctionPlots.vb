@@ -57,7 +57,7 @@ Namespace RALNETEC.BPAMS
         Public Function GetSanctionPlots(ByVal oProposalId As Object, Optional ByVal iPlotDetails As Integer = -1) As B_SanctionPlots
             Dim sSql As String = "SELECT * FROM B_SanctionPlots WHERE ProposalId = @p0"
             If iPlotDetails >= 0 Then sSql &= " AND PlotDetailsType = @p1"
-            If B_Rows.Load(Me, sSql & " ORDER BY PlotID LIMIT 1", CLng(Val(If(oProposalId, 0))), iPlotDetails) Then Return Me
+            If BP_Rows.Load(Me, sSql & " ORDER BY PlotID LIMIT 1", CLng(Val(If(oProposalId, 0))), iPlotDetails) Then Return Me
             Return Nothing
         End Function
 
@@ -76,7 +76,7 @@ Namespace RALNETEC.BPAMS
                 If oFirst Is Nothing OrElse IsDBNull(oFirst) Then Return
                 lPlotId = CLng(oFirst)
             End If
-            Dim oCols As List(Of String) = B_Rows.Columns("B_SanctionPlots")
+            Dim oCols As List(Of String) = BP_Rows.Columns("B_SanctionPlots")
             oCols.RemoveAll(Function(s) s = "PlotID" OrElse s = "PlotDetailsType" OrElse s = "ProposalId")
             Dim sCols As String = String.Join(", ", oCols)
             Db.Execute("INSERT INTO B_SanctionPlots (ProposalId, PlotDetailsType, " & sCols & ") SELECT @p0, @p1, " & sCols & " FROM B_SanctionPlots WHERE PlotID = @p2",
@@ -85,7 +85,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Writes this plot's data.</summary>
         Public Sub UpdatePlotData()
-            B_Rows.Update(Me, "B_SanctionPlots", "PlotID")
+            BP_Rows.Update(Me, "B_SanctionPlots", "PlotID")
         End Sub
 
         ''' <summary>Removes the proposal's plot data of that kind (-1 any) with its buildings, uses, floors and units.</summary>

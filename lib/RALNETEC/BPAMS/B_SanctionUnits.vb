@@ -11,22 +11,22 @@ Namespace RALNETEC.BPAMS
         Public Property DeleteStatus As Integer
 
         Public Function GetUnitsOnFloor(ByVal oFloorId As Object) As DataSet
-            Return B_Rows.AsDataSet(Db.Table("SELECT * FROM B_SanctionUnits WHERE FloorId = @p0 ORDER BY UnitId", CLng(Val(If(oFloorId, 0)))))
+            Return BP_Rows.AsDataSet(Db.Table("SELECT * FROM B_SanctionUnits WHERE FloorId = @p0 ORDER BY UnitId", CLng(Val(If(oFloorId, 0)))))
         End Function
 
         ''' <summary>Loads the unit of that ID into this object.</summary>
         Public Sub GetUnits(ByVal oUnitId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_SanctionUnits WHERE UnitId = @p0", CLng(Val(If(oUnitId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_SanctionUnits WHERE UnitId = @p0", CLng(Val(If(oUnitId, 0))))
         End Sub
 
         ''' <summary>Adds this unit; returns its new ID.</summary>
         Public Function SaveSanctionUnits() As Integer
             UnitId = 0
-            Return CInt(B_Rows.Insert(Me, "B_SanctionUnits", "UnitId"))
+            Return CInt(BP_Rows.Insert(Me, "B_SanctionUnits", "UnitId"))
         End Function
 
         Public Sub UpdateUnits()
-            B_Rows.Update(Me, "B_SanctionUnits", "UnitId")
+            BP_Rows.Update(Me, "B_SanctionUnits", "UnitId")
         End Sub
     End Class
 End Namespace

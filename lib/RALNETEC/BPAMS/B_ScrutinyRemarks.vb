@@ -18,7 +18,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the remark of that ID into this object.</summary>
         Public Sub GetMyDetail(ByVal oId As Object)
-            B_Rows.Load(Me, "SELECT * FROM B_ScrutinyRemarks WHERE Id = @p0", CLng(Val(If(oId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_ScrutinyRemarks WHERE Id = @p0", CLng(Val(If(oId, 0))))
         End Sub
 
         ''' <summary>Writes the text of the remark of that ID (and its language when iLanguageId is 0 or more).</summary>
@@ -30,7 +30,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Adds this remark; Id holds its new ID.</summary>
         Public Function Save() As Integer
             Id = 0
-            Return CInt(B_Rows.Insert(Me, "B_ScrutinyRemarks", "Id"))
+            Return CInt(BP_Rows.Insert(Me, "B_ScrutinyRemarks", "Id"))
         End Function
 
         ''' <summary>
@@ -50,7 +50,7 @@ Namespace RALNETEC.BPAMS
         Public Function GetScrutinyRemarksByProposalId(ByVal oProposalId As Object, Optional ByVal sNoTypes As String = "", Optional ByVal i3 As Integer = -1,
                 Optional ByVal i4 As Integer = -1, Optional ByVal i5 As Integer = -1, Optional ByVal oMessageId As Object = -1) As DataTable
             Dim sSql As String = "SELECT r.*, e.Name AS AutorityName FROM B_ScrutinyRemarks r LEFT JOIN Expert e ON e.ExpertID = r.AuthorityId WHERE r.ProposalId IN (@p0, @p1)"
-            Dim sList As String = B_Rows.NumberList(sNoTypes)
+            Dim sList As String = BP_Rows.NumberList(sNoTypes)
             If sList IsNot Nothing Then sSql &= " AND r.NoType IN (" & sList & ")"
             Return Db.Table(sSql & " ORDER BY r.RemarksDate, r.Id", CLng(Val(If(oProposalId, 0))), CLng(Val(If(oMessageId, 0))))
         End Function

@@ -10,7 +10,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Loads the proposal's site information into this object.</summary>
         Public Sub GetSiteInformationById(ByVal oProposalId As Object, Optional ByVal s2 As String = "", Optional ByVal sConnName As String = "DataSource")
-            B_Rows.Load(Me, "SELECT * FROM B_SiteInformation WHERE ProposalId = @p0", CLng(Val(If(oProposalId, 0))))
+            BP_Rows.Load(Me, "SELECT * FROM B_SiteInformation WHERE ProposalId = @p0", CLng(Val(If(oProposalId, 0))))
         End Sub
     End Class
 End Namespace
