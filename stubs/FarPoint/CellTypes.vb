@@ -282,16 +282,10 @@ Namespace FarPoint.Web.Spread
         End Function
     End Class
 
-    ''' <summary>A drop-down list; the value is the value of the chosen entry. With AutoPostBack a
-    ''' change posts back and raises ButtonCommand for the cell.</summary>
-    <Serializable()> Public Class ComboBoxCellType
+    ''' <summary>A cell type that shows one of a list of entries (texts, with values); the value is the value of the chosen entry.</summary>
+    <Serializable()> Public MustInherit Class ListCellType
         Inherits BaseCellType
-        Private mList As New ListEntries
-        Private mAutoPostBack As Boolean
-        Private mShowButton As Boolean
-
-        Public Sub New()
-        End Sub
+        Friend mList As New ListEntries
 
         Public Property Items() As String()
             Get
@@ -299,15 +293,6 @@ Namespace FarPoint.Web.Spread
             End Get
             Set(ByVal value As String())
                 mList.Items = If(value, New String() {})
-            End Set
-        End Property
-
-        Public Property Values() As String()
-            Get
-                Return mList.Values
-            End Get
-            Set(ByVal value As String())
-                mList.Values = If(value, New String() {})
             End Set
         End Property
 
@@ -332,6 +317,26 @@ Namespace FarPoint.Web.Spread
             If mList.Same(posted, current) Then Return current
             Return MyBase.ParseEditor(kind, posted, current)
         End Function
+    End Class
+
+    ''' <summary>A drop-down list; the value is the value of the chosen entry. With AutoPostBack a
+    ''' change posts back and raises ButtonCommand for the cell.</summary>
+    <Serializable()> Public Class ComboBoxCellType
+        Inherits ListCellType
+        Private mAutoPostBack As Boolean
+        Private mShowButton As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Property Values() As String()
+            Get
+                Return mList.Values
+            End Get
+            Set(ByVal value As String())
+                mList.Values = If(value, New String() {})
+            End Set
+        End Property
 
         Public Property AutoPostBack() As Boolean
             Get
@@ -372,43 +377,11 @@ Namespace FarPoint.Web.Spread
 
     ''' <summary>A list of radio buttons; the value is the value of the chosen entry.</summary>
     <Serializable()> Public Class RadioButtonListCellType
-        Inherits BaseCellType
-        Private mList As New ListEntries
+        Inherits ListCellType
         Private mRepeatDirection As RepeatDirection = RepeatDirection.Vertical
 
         Public Sub New()
         End Sub
-
-        Public Property Items() As String()
-            Get
-                Return mList.Items
-            End Get
-            Set(ByVal value As String())
-                mList.Items = If(value, New String() {})
-            End Set
-        End Property
-
-        ''' <summary>The entries as list items.</summary>
-        Public Property ListItems() As ListItem()
-            Get
-                Return mList.GetListItems()
-            End Get
-            Set(ByVal value As ListItem())
-                mList.SetListItems(value)
-            End Set
-        End Property
-
-        Friend Overrides Function Format(ByVal value As Object) As String
-            Dim t As String = mList.TextOf(value)
-            If t IsNot Nothing Then Return t
-            Return MyBase.Format(value)
-        End Function
-
-        Friend Overrides Function ParseEditor(ByVal kind As String, ByVal posted As String, ByVal current As Object) As Object
-            If posted Is Nothing Then Return current
-            If mList.Same(posted, current) Then Return current
-            Return MyBase.ParseEditor(kind, posted, current)
-        End Function
 
         Public Property RepeatDirection() As RepeatDirection
             Get
