@@ -8,7 +8,7 @@ Namespace RALNETEC.BPAMS
         ''' </summary>
         Public Function GenerateObjections(ByVal lProposalID As Long, ByVal lArchitectID As Long, ByVal sCaseType As String,
                                            ByVal dtFrom As Date, ByVal bAll As Boolean, ByVal lDocID As Long) As Boolean
-            Throw New NotImplementedException("Issue 9: attachments, documents, drawings")
+            Throw New NotImplementedException("Objections are generated from the verified documents, which no page of this site asks for")
         End Function
     End Class
 End Namespace

@@ -2,11 +2,11 @@ Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>Issue 10: the quarterly affidavits of a sanctioned proposal and the architect discipline.</summary>
-Public Class Issue10Tests
+''' <summary>The quarterly affidavits of a sanctioned proposal and the architect discipline.</summary>
+Public Class AffidavitTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
-    ' The sanctioned demo proposal of the Demo Architect (Seed.Issue10.sql)
+    ' The sanctioned demo proposal of the Demo Architect (Seed.ProposalAffidavits.sql)
     Private Const ProposalId As String = "10"
     Private ReadOnly iYear As Integer = Today.Year
     Private ReadOnly iQuarter As Integer = (Today.Month - 1) \ 3 + 1

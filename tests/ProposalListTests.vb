@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Proposal listing and search: ListProposal, AllProposals, the TreeGrid lists and the citizen search.</summary>
-Public Class Issue7Tests
+Public Class ProposalListTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

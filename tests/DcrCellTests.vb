@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>AutoDCR and the DCR cell: operator and machine registration, the permission check, the workbench and the file uploads.</summary>
-Public Class Issue13Tests
+Public Class DcrCellTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -2,7 +2,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Challans and payments: budget heads, the challan's amounts, receipts, lists and the data service.</summary>
-Public Class Issue14Tests
+Public Class ChallanTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

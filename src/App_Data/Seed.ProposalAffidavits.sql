@@ -1,4 +1,4 @@
--- Issue 10 (affidavits, architect discipline): a sanctioned demo proposal of the Demo Architect
+-- Affidavits and the architect discipline: a sanctioned demo proposal of the Demo Architect
 -- (ExpertID 1), with a developer firm and a commencement certificate, so the quarterly affidavit
 -- lists have a file (no page of this site sanctions a proposal).
 INSERT INTO Expert (ExpertID, Name, DesignationID, DepartmentID, OfficeID, OrgId, PostID, RoleID, ClassID, SubClassID, Email, Mobile, City)

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-Public Class Issue6Tests
+Public Class ProposalCreationTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

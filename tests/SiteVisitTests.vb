@@ -4,7 +4,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Site visits: the calendar, the day's schedule and its export, the site-visit report with its checklist, postponing a visit.</summary>
-Public Class Issue17Tests
+Public Class SiteVisitTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

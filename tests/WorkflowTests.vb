@@ -1,8 +1,8 @@
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>Workflow (issue 15): the proposal toolbar's send, the flow pages, remarks and status changes.</summary>
-Public Class Issue15Tests
+''' <summary>Workflow: the proposal toolbar's send, the flow pages, remarks and status changes.</summary>
+Public Class WorkflowTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -3,11 +3,11 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 Imports System.Xml
 
-''' <summary>Issue 11: the sanction conditions of a proposal (category 1, building permission).</summary>
-Public Class Issue11Tests
+''' <summary>The sanction conditions of a proposal (category 1, building permission).</summary>
+Public Class ConditionTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
-    ' The sanctioned demo proposal and its message (Seed.Issue10.sql)
+    ' The sanctioned demo proposal and its message (Seed.ProposalAffidavits.sql)
     Private Const Query As String = "iproposalId=10&iID=10&ival=1"
     Private Const Construction As String = "The construction shall be carried out strictly as per the approved plans."
     Private Const Occupation As String = "The building shall not be occupied before the occupancy certificate is obtained."

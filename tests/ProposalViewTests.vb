@@ -1,7 +1,7 @@
 Imports System.IO
 
-''' <summary>Issue 8: viewing a proposal (ViewProposal and the views of the follow-on applications, CommonDetails).</summary>
-Public Class Issue8Tests
+''' <summary>Viewing a proposal (ViewProposal and the views of the follow-on applications, CommonDetails).</summary>
+Public Class ProposalViewTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -1,4 +1,4 @@
--- Proposal listing and search (issue 7).
+-- Proposal listing and search.
 
 -- The public (citizen) search list of Common.asmx LoadCitizenSearch: one row per approved proposal
 -- (its message in state 3), with its drawing status, owner, architect, colony (village), survey

@@ -3,7 +3,7 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
 ''' <summary>Buildings and floors of a proposal (the demo proposal 1, whose plot is seeded).</summary>
-Public Class Issue12Tests
+Public Class BuildingFloorTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
 
-Public Class Issue9Tests
+Public Class AttachmentTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>The logged-in shell: the inbox, the messages of an expert, the architect console, the date picker.</summary>
-Public Class Issue5Tests
+Public Class ShellTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 

@@ -2,7 +2,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 
 ''' <summary>Sanction details of the demo proposal 1 (its scrutiny's plot, building Wing A, its use, floors and a flat are seeded).</summary>
-Public Class Issue18Tests
+Public Class SanctionDetailsTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
 
@@ -65,16 +65,16 @@ Public Class Issue18Tests
         ' Buildings: add Wing B, give its works and margins, then delete it.
         b.Get("BuildingDetails.aspx?iProposalId=1&databy=3&ischeckedby=3")
         Dim n = CInt(b.ValueOf("txtNoofbuilding"))
-        b.PostBack(Issue12Tests.Fields(b, "txtNoofbuilding", (n + 1).ToString, "__EVENTTARGET", "txtOnTextChanged"))
+        b.PostBack(BuildingFloorTests.Fields(b, "txtNoofbuilding", (n + 1).ToString, "__EVENTTARGET", "txtOnTextChanged"))
         Dim r = "fpNoOfbuilding$r" & n & "c"
-        b.PostBack(Issue12Tests.Fields(b, r & "1", "Wing B", r & "2", "2", r & "3", "21", "__EVENTTARGET", "save"))
+        b.PostBack(BuildingFloorTests.Fields(b, r & "1", "Wing B", r & "2", "2", r & "3", "21", "__EVENTTARGET", "save"))
         Assert.Equal(" Saved Successfully! ", b.TextOf("ResultMessage"))
         Dim sWingB = Regex.Match(b.Html, "javascript:Details\((\d+)\)""[^>]*>Wing B<").Groups(1).Value
-        b.PostBack(Issue12Tests.Fields(b, "hidBuildingId", sWingB, "__EVENTTARGET", "fillBuildingData"))
+        b.PostBack(BuildingFloorTests.Fields(b, "hidBuildingId", sWingB, "__EVENTTARGET", "fillBuildingData"))
         Assert.Contains("id=""fldDetails""", b.Html)
-        b.PostBack(Issue12Tests.Fields(b, "txtPWORKNAME", "Wing B Works", "txtFrontMargin", "6", "__EVENTTARGET", "save"))
+        b.PostBack(BuildingFloorTests.Fields(b, "txtPWORKNAME", "Wing B Works", "txtFrontMargin", "6", "__EVENTTARGET", "save"))
         Assert.Equal(" Saved Successfully! ", b.TextOf("ResultMessage"))
-        b.PostBack(Issue12Tests.Fields(b, "hidBuildingId", sWingB, "__EVENTTARGET", "Delete"))
+        b.PostBack(BuildingFloorTests.Fields(b, "hidBuildingId", sWingB, "__EVENTTARGET", "Delete"))
         Assert.Equal("Building Deleted!!!", b.TextOf("ResultMessage"))
         Assert.Contains("Deleted Building", b.Html)
 
@@ -95,10 +95,10 @@ Public Class Issue18Tests
         Dim sUnits = "UnitDetails.aspx?iProposalId=1&FloorId=1202&databy=3&ischeckedby=3&flag="
         b.Get(sUnits)
         Dim u = CInt(b.ValueOf("txtNoofUnits"))
-        b.PostBack(Issue12Tests.Fields(b, "txtNoofUnits", (u + 1).ToString, "__EVENTTARGET", "txtOnTextChanged"))
-        b.PostBack(Issue12Tests.Fields(b, "fpUnitDetails$r" & u & "c1", "Shop 1", "fpUnitDetails$r" & u & "c2", "2", "fpUnitDetails$r" & u & "c3", "40", "Save", "Save"))
+        b.PostBack(BuildingFloorTests.Fields(b, "txtNoofUnits", (u + 1).ToString, "__EVENTTARGET", "txtOnTextChanged"))
+        b.PostBack(BuildingFloorTests.Fields(b, "fpUnitDetails$r" & u & "c1", "Shop 1", "fpUnitDetails$r" & u & "c2", "2", "fpUnitDetails$r" & u & "c3", "40", "Save", "Save"))
         Assert.Equal(" Saved Successfully! ", b.TextOf("ResultMessage"))
-        b.PostBack(Issue12Tests.Fields(b, "hidDelUnit", "1201", "__EVENTTARGET", "Delete"))
+        b.PostBack(BuildingFloorTests.Fields(b, "hidDelUnit", "1201", "__EVENTTARGET", "Delete"))
         Assert.Equal("Unit Deleted!!!", b.TextOf("ResultMessage"))
         Assert.Contains("Deleted Unit", b.Html)
 
@@ -155,7 +155,7 @@ Public Class Issue18Tests
         Assert.Equal(" You can not enter less than " & f & "! ", b.TextOf("ResultMessage"))
         b.Get("UnitDetails.aspx?iProposalId=1&FloorId=1202&databy=3&ischeckedby=3&flag=")
         Dim u = CInt(b.ValueOf("txtNoofUnits"))
-        b.PostBack(Issue12Tests.Fields(b, "txtNoofUnits", "0", "__EVENTTARGET", "txtOnTextChanged"))
+        b.PostBack(BuildingFloorTests.Fields(b, "txtNoofUnits", "0", "__EVENTTARGET", "txtOnTextChanged"))
         Assert.Equal(" You can not enter less than " & u & "! ", b.TextOf("ResultMessage"))
     End Sub
 End Class

@@ -1,4 +1,4 @@
--- The proposal flow of every office (issue 15): single window, zonal building clerk, building
+-- The proposal flow of every office: single window, zonal building clerk, building
 -- inspector, executive engineer, commissioner.
 INSERT INTO WorkFlowTemplate (ID, TemplateName, WorkFlowType) VALUES (1, 'Building permission', 1);
 INSERT INTO WorkFlowTemplateDetails (TemplateID, LevelNo, DesignationID, PostID) VALUES

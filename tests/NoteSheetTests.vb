@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>Note sheets: an officer writes, edits and reads the remarks on a proposal's file.</summary>
-Public Class Issue16Tests
+Public Class NoteSheetTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
     Private Const View As String = "ViewNoteSheet.aspx?iProposalID=1&iID=1&iCheck=0&isMultiLang=0"

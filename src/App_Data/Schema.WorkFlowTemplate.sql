@@ -1,4 +1,4 @@
--- Workflow templates (issue 15): which offices, zones and wards, application types and case titles
+-- Workflow templates: which offices, zones and wards, application types and case titles
 -- a flow applies to (-1: any), and its levels in order (LevelNo 1, 2, ...: the designation and post
 -- that handle the file at that step of Message.CurrentSequence).
 CREATE TABLE WorkFlowTemplate (ID INTEGER PRIMARY KEY, TemplateName TEXT DEFAULT '', WorkFlowType INTEGER DEFAULT 1,
