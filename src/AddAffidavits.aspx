@@ -29,7 +29,7 @@
 <script type="text/javascript">
 function clkAttach(iAffidavit, iCategory, iQuarter, iYear) {
     window.open('AttchAffidavitFiles.aspx?iProposalid=' + document.getElementById('<%= hidProposalid.ClientID %>').value + '&iAffidavit=' + (iAffidavit || 0) +
-        '&iCategory=' + iCategory + '&isubCategory=' + iQuarter + '&Years=' + iYear + '&iStatus=' + document.getElementById('<%= hidStatus.ClientID %>').value, 'Attach', 'width=700,height=500');
+        '&iCategory=' + iCategory + '&isubCategory=' + iQuarter + '&Years=' + iYear + '&iStatus=' + document.getElementById('<%= hidStatus.ClientID %>').value + '&ival=1', 'Attach', 'width=700,height=500');
 }
 </script>
 </form>

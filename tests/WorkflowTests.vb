@@ -36,6 +36,8 @@ Public Class WorkflowTests
         Assert.Contains("clkSendFromArc('../../Bpams.common/CommonPages/TG_PLst.aspx?error=This Proposal is Sent to Corporation. Please refer the file no. TMP/1501", b.Html)
         Assert.Equal("1|1|6", oSite.Query("SELECT State || '|' || CurrentSequence || '|' || CurrentDesignationID FROM Message WHERE MsgId = 1501").Trim())
         Assert.Equal("6|6|1|File Submitted", oSite.Query("SELECT t.TargetId || '|' || t.TargetPostId || '|' || t.ResponderActive || '|' || f.Remarks FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1501").Trim())
+        ' The architect's notice (Notification.xml, event 1) is queued.
+        Assert.Equal("9000000001", oSite.Query("SELECT Target FROM clsNotification WHERE Mode = 1 AND Body LIKE 'Your proposal was received as file TMP/1501 on %'"))
         ' The single window clerk finds it in the inbox.
         Dim c As New Browser(oSite)
         c.Login("sw")
@@ -166,6 +168,7 @@ Public Class WorkflowTests
         Dim sFileNo As String = oSite.Query("SELECT FileNo FROM B_ProjectDetails WHERE ProposalId = 1516")
         Assert.Matches("^DMC/BP/\d{4}/\d+$", sFileNo)
         Assert.Contains("UpdateLabel('" & sFileNo & "');", b.Html)
+        Assert.Equal("9000000001", oSite.Query("SELECT Target FROM clsNotification WHERE Mode = 1 AND Body LIKE 'Your proposal was received as file " & sFileNo & " on %'"))
         ' The file opened again shows its number.
         b.Get("ApplicationFrm.aspx?iProposalID=1516&iID=1516&mode=2&FlowId=0")
         Assert.Equal(sFileNo, b.ValueOf("ToolbarControl_hidFileNo"))
@@ -254,6 +257,7 @@ Public Class WorkflowTests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "3"}, {"txtRemarks", "Plot boundary missing"}})
         Assert.Equal("Status has been changed.", b.TextOf("lblerror"))
         Assert.Equal("3|Plot boundary missing", oSite.Query("SELECT DwgSubStatus || '|' || Remark FROM BP_Proposal_Status WHERE ProposalID = 1511"))
+        Assert.Equal("9000000001", oSite.Query("SELECT Target FROM clsNotification WHERE Mode = 1 AND Body LIKE 'File TMP/1511 changed its status on %'"))
         ' The file is back with the architect, with the rejection among its remarks.
         Assert.Equal("1|1|Scrutiny Rejected|2", oSite.Query("SELECT t.TargetId || '|' || t.ResponderActive || '|' || f.Remarks || '|' || f.FlowGroup FROM VMsgFlow f JOIN VMsgFlowTarget t ON t.FlowId = f.FlowId WHERE f.MsgId = 1511 ORDER BY f.FlowId DESC LIMIT 1"))
         Assert.Equal("4", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = (SELECT MIN(FlowId) FROM VMsgFlow WHERE MsgId = 1511)"))
