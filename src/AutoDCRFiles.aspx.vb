@@ -78,7 +78,7 @@ Partial Public Class AutoDCRFiles
         objAppendix = Nothing
         DtAutoDCR = CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageId, -1, 0, "AttachedOn", False, ".DWG").Tables(0)
 
-        Dim i As Integer
+        Dim i As Integer = Math.Max(0, DtAutoDCR.Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) CStr(r("Attachment")) = hidFilePath.Value))
         If DtAutoDCR.Rows.Count > 0 Then
             sourcepath = hidFilePath.Value
         End If

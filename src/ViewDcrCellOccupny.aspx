@@ -8,11 +8,9 @@ function ajaxRequest(sArg) { __doPostBack('<%= RadAjaxManager1.UniqueID %>', sAr
 function clkDownloadXML() { ajaxRequest('DownloadXML'); }
 function clkDownloadPDF() { ajaxRequest('DownloadPDF'); }
 function clkPreDCR() { ajaxRequest('Predcr'); }
-function clkAutoDCR() { ajaxRequest('AutoDCRCheck'); }
-function clkPrint() { ajaxRequest('AutoDCRCheckPrint'); }
+function clkAutoDCR() { ajaxRequest('AutoDCR'); }
+function clkPrint() { ajaxRequest('PrintDrawing'); }
 function clkSanctionData() { ajaxRequest('SanctionData'); }
-function clkRunCheckedAutoDCR(sMsg) { if (sMsg != '') { alert(sMsg); return; } ajaxRequest('AutoDCR'); }
-function clkRunCheckedPrint(sMsg) { if (sMsg != '') { alert(sMsg); return; } ajaxRequest('PrintDrawing'); }
 function clkDownload(iType, sUrl) { if (iType == 0) { alert('File not found.'); return; } document.getElementById('<%= frmAttachmentForDownload.ClientID %>').src = sUrl; }
 function clkEdit() { document.location.href = 'SetFileUpload.aspx?iProposalId=' + document.getElementById('<%= hidProposalID.ClientID %>').value + '&iExecuteCheck=1'; }
 function clkBack() { history.back(); }
