@@ -16,6 +16,26 @@ function clkHideTable() { }
 function clkHideDocTable() { }
 function ClickDocAttachCommon(iRow, sMorO) { document.getElementById('<%= hidDocAttachRowID.ClientID %>').value = iRow; document.getElementById('<%= hidFindDocIsMorO.ClientID %>').value = sMorO; }
 function postLink(sId) { __doPostBack(sId, ''); }
+// Each upload: the upload popup (with the ival that admits its file type) hands back name##path to SetAttachment,
+// which fills that upload's fields and posts its link.
+var aUpload = {
+    lnkbtnUpload: ['<%= hidReportFileName.ClientID %>', '<%= hidReportFilePath.ClientID %>'],
+    lnkbtnUploadDrawing: ['<%= hidReportFileName.ClientID %>', '<%= hidReportFilePath.ClientID %>'],
+    lnkbtnUploadXML: ['<%= hidXMLFileName.ClientID %>', '<%= hidXMLFilePath.ClientID %>'],
+    lnkbtnUploadCertificate: ['<%= hidCertificateFileName.ClientID %>', '<%= hidCertificateFilePath.ClientID %>'],
+    lnkbtnUploadPdf: ['<%= hidUploadPdfFileName.ClientID %>', '<%= hidUploadPdfFilePath.ClientID %>']
+};
+var sUploadLink = '';
+function clkUpload(sId, iVal) {
+    sUploadLink = sId;
+    window.open('CommonAttachmentFiles.aspx?ival=' + iVal + '&Modal=1&sBackFuntion=SetAttachment', 'Attach', 'width=500,height=250');
+}
+function SetAttachment(sValue) {
+    var a = sValue.split('##');
+    document.getElementById(aUpload[sUploadLink][0]).value = a[0];
+    document.getElementById(aUpload[sUploadLink][1]).value = a[1];
+    postLink(sUploadLink);
+}
 </script>
 </head>
 <body>
@@ -38,20 +58,20 @@ function postLink(sId) { __doPostBack(sId, ''); }
 <tr><td>Proposal Date</td><td><asp:Label ID="lblProposalDate" runat="server" /></td></tr>
 <tr><td>Proposal Status</td><td><asp:Label ID="lblProposalStatus" runat="server" /></td></tr>
 <tr><td>Drawing Status</td><td><asp:Label ID="lblDrawingStatus" runat="server" /></td></tr>
-<tr id="trUploadXml" runat="server"><td>Data.xml</td><td><input type="button" id="btnUploadXML" runat="server" value="Upload XML" onclick="postLink('lnkbtnUploadXML');" />
+<tr id="trUploadXml" runat="server"><td>Data.xml</td><td><input type="button" id="btnUploadXML" runat="server" value="Upload XML" onclick="clkUpload('lnkbtnUploadXML', 7);" />
 <input type="button" id="btnDownloadXML" runat="server" value="Download XML" onclick="postLink('lnkbtnDownloadXML');" /></td></tr>
 <tr id="trUploadXml1" runat="server"><td colspan="2"></td></tr>
-<tr id="truploadDrawing1" runat="server"><td>Drawing</td><td><input type="button" id="Button2" runat="server" value="Upload Drawing" onclick="postLink('lnkbtnUploadDrawing');" />
+<tr id="truploadDrawing1" runat="server"><td>Drawing</td><td><input type="button" id="Button2" runat="server" value="Upload Drawing" onclick="clkUpload('lnkbtnUploadDrawing', 3);" />
 <input type="button" id="Button3" runat="server" value="Download Drawing" onclick="postLink('lnkbtnDownloadDrawing');" /></td></tr>
 <tr id="truploadDrawing2" runat="server"><td colspan="2"></td></tr>
-<tr id="trdevelopmentcerti" runat="server"><td>Certificate</td><td><input type="button" id="Button5" runat="server" value="Upload Certificate" onclick="postLink('lnkbtnUploadCertificate');" />
+<tr id="trdevelopmentcerti" runat="server"><td>Certificate</td><td><input type="button" id="Button5" runat="server" value="Upload Certificate" onclick="clkUpload('lnkbtnUploadCertificate', 6);" />
 <input type="button" id="Button6" runat="server" value="Download Certificate" onclick="postLink('lnkbtnDownloadCertificate');" /></td></tr>
 <tr id="tr2" runat="server"><td colspan="2"></td></tr>
-<tr id="trUploadXml2" runat="server"><td>Reports</td><td><input type="button" id="btnUploadFile" runat="server" value="Upload Report" onclick="postLink('lnkbtnUpload');" /></td></tr>
+<tr id="trUploadXml2" runat="server"><td>Reports</td><td><input type="button" id="btnUploadFile" runat="server" value="Upload Report" onclick="clkUpload('lnkbtnUpload', 18);" /></td></tr>
 <tr id="trUploadXml3" runat="server"><td colspan="2"></td></tr>
 <tr id="trCContents" runat="server"><td><input type="button" id="btnDownloadCXml" runat="server" value="Download XML" onclick="postLink('lnkbtnDownloadXML');" />
 <input type="button" id="btnDownloadCDwg" runat="server" value="Download Drawing" onclick="postLink('lnkbtnDownloadDrawing');" /></td>
-<td id="tdCUploadPdf" runat="server"><input type="button" id="btnUploadCPdf" runat="server" value="Upload PDF" onclick="postLink('lnkbtnUploadPdf');" /></td></tr>
+<td id="tdCUploadPdf" runat="server"><input type="button" id="btnUploadCPdf" runat="server" value="Upload PDF" onclick="clkUpload('lnkbtnUploadPdf', 6);" /></td></tr>
 <tr id="trRunDCR" runat="server"><td colspan="2"><input type="button" id="btnRunDCR" runat="server" value="Run AutoDCR" onclick="clkRunDCR();" />
 <input type="button" id="btnScrutinyDone" runat="server" value="Scrutiny Done" onclick="clkScrutinyDone();" />
 <asp:Label ID="lblAutodcrErr" runat="server" /></td></tr>
