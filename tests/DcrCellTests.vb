@@ -49,6 +49,151 @@ Public Class DcrCellTests
         Ajax(b, "runOther", New Dictionary(Of String, String) From {{"txtMobileNo", sMobile}, {"txtSecurityCode", sCode}, {"hidPersonSecurity", sAdapters}})
     End Sub
 
+    ''' <summary>The AJAX argument the page's script posts for a toolbar tool: the tool's function, then what it posts.</summary>
+    Private Shared Function ToolArgument(ByVal sHtml As String, ByVal sTool As String) As String
+        Dim sFunction As String = Regex.Match(sHtml, "onclick=""javascript:(\w+)\(\);return false;"" class=""toolbarItem"">" & sTool & "<").Groups(1).Value
+        Return Regex.Match(sHtml, "function " & sFunction & "\(\) \{ ajaxRequest\('(\w+)'\); \}").Groups(1).Value
+    End Function
+
+    ''' <summary>Picks a file through the upload popup a SetFileUpload button opens and posts it back as the page's
+    ''' SetAttachment does: the button's link, with the popup's name and path in that upload's fields.</summary>
+    Private Shared Function UploadThroughPopup(ByVal b As Browser, ByVal sButton As String, ByVal sName As String, ByVal sContent As String) As String
+        Dim sPage As String = b.Html
+        Dim m = Regex.Match(b.ValueOf(sButton, "onclick"), "clkUpload\('(\w+)', (\d+)\)")
+        Dim oFields = Regex.Match(sPage, m.Groups(1).Value & ": \['(\w+)', '(\w+)'\]").Groups
+        b.Get("CommonAttachmentFiles.aspx?ival=" & m.Groups(2).Value & "&Modal=1&sBackFuntion=SetAttachment")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", sName, Text.Encoding.ASCII.GetBytes(sContent))
+        Dim sBack As String() = Regex.Match(b.Html, "'SetAttachment'\.split\('\.'\),'([^']*)'").Groups(1).Value.Replace("\\", "\").Split({"##"}, StringSplitOptions.None)
+        b.Html = sPage
+        b.Url = "SetFileUpload.aspx"
+        Return b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", m.Groups(1).Value}, {oFields(1).Value, sBack(0)}, {oFields(2).Value, sBack(1)}})
+    End Function
+
+    <Fact>
+    Public Sub OccupancyToolbarRunsAutoDcrAndPrintsTheDrawing()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1301, 7)
+        Dim sPage As String = "ViewDcrCellOccupny.aspx?iID=1301&iProposalID=1301&mode=1&DrawingState=7&FlowId=0&Scrutiny=1"
+        b.Get(sPage)
+        Dim sForm As String = b.Html
+        Ajax(b, ToolArgument(sForm, "Run AutoDCR"))
+        Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1301&Exe=AUTODCR&mode=1&DrawingState=7&FlowId=0&iBack=0&Scrutiny=1", b.Location)
+        b.Html = sForm
+        b.Url = sPage
+        Ajax(b, ToolArgument(sForm, "Print Drawing"))
+        Assert.Equal("Printing Done Sucessfully", b.TextOf("lblerror"))
+        Assert.True(Directory.Exists(Path.Combine(sFolder, "Images")))
+    End Sub
+
+    <Fact>
+    Public Sub UploadsTakeTheFilePickedThroughThePopupWhereTheirDownloadsFindIt()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1302, 2, "DMC/BP/1302")
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1302, 'plan1302.dwg', 'Doc\Doc\DocDepo\plan1302.dwg', 1, '2024-03-02 10:00:00', '.DWG', 1)")
+        File.WriteAllText(Path.Combine(sFolder, "plan1302.dwg"), "DWG old")
+        b.Get("SetFileUpload.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1302"}})
+        Dim sFound As String = b.Html
+        Assert.Contains("Report Uploaded Successfully", UploadThroughPopup(b, "btnUploadFile", "failedlist.html", "<p>failed 0</p>"))
+        b.Html = sFound
+        UploadThroughPopup(b, "btnUploadFile", "checklist.html", "<p>checklist</p>")
+        Assert.Equal("<p>checklist</p>", File.ReadAllText(Path.Combine(sFolder, "Report", "checklist.html")))
+        b.Html = sFound
+        Assert.Contains("XML file Uploaded Successfully", UploadThroughPopup(b, "btnUploadXML", "Data.xml", "<INWARDINFO><PLOT_DETAILS /></INWARDINFO>"))
+        b.Html = sFound
+        Assert.Equal("<INWARDINFO><PLOT_DETAILS /></INWARDINFO>", b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadXML"}}))
+        b.Html = sFound
+        Assert.Contains("Drawing Uploaded Successfully", UploadThroughPopup(b, "Button2", "plan1302.dwg", "DWG new"))
+        b.Html = sFound
+        Assert.Equal("DWG new", b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkbtnDownloadDrawing"}}))
+        ' Approved: the drawing PDF goes under the file number, where the workbench's download finds it.
+        oSite.Query("UPDATE Message SET State = 3 WHERE MsgId = 1302")
+        b.Html = sFound
+        Assert.Contains("file Uploaded Successfully", UploadThroughPopup(b, "btnUploadCPdf", "approved.pdf", "%PDF-1 approved"))
+        b.Get("ViewDcrCell.aspx?iID=1302&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Ajax(b, "DownloadPDF")
+        Assert.Equal("%PDF-1 approved", b.Get(Regex.Match(b.Html, "clkDownload\(1,'http://127\.0\.0\.1:\d+/([^']*)'\)").Groups(1).Value.Replace("//", "/")))
+    End Sub
+
+    <Fact>
+    Public Sub MachineRegisteredWithTheIdentityTheScriptFillsLetsTheWorkbenchRun()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1303, 2)
+        ' The page's script reads the IP-enabled adapters through WMI into the field, as Caption#MACAddress#Description$.
+        b.Get("MachineRegistration.aspx")
+        Assert.Contains("ExecQuery('SELECT Caption, MACAddress, Description FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True')", b.Html)
+        Assert.Contains("document.getElementById('hidPersonSecurity').value = s;", b.Html)
+        Dim sAdapters As String = "[00000007] Intel(R) Ethernet Connection#00:1A:2B:3C:4D:07#Intel(R) Ethernet Connection$"
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-7"}})
+        Dim sMachineId As String = oSite.Query("SELECT ID FROM Person_Security WHERE MachineName = 'DCR-PC-7'")
+        Dim a As New Browser(oSite)
+        a.Login("admin")
+        a.Get("MachineRegistration.aspx")
+        Ajax(a, "clkActive", New Dictionary(Of String, String) From {{"hidId", sMachineId}})
+        Assert.Contains("javascript:clkDeactivate(" & sMachineId & ")", a.Html)
+
+        b.Get("ViewDcrCell.aspx?iID=1303&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Contains("Win32_NetworkAdapterConfiguration", b.Html)
+        Dim sForm As String = b.Html
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
+        Assert.Contains("clkRunCheckedAutoDCR('')", b.Html)
+        b.Html = sForm
+        Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", "[00000008] Wi-Fi#00:1A:2B:3C:4D:08#Wireless Adapter$"}})
+        Assert.Contains("clkRunCheckedAutoDCR('You can not run AutoDCR without permission", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub AutoDcrFilesGivesEachDrawingItsOwnContent()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1304, 7)
+        ' Two drawings attached through the upload popup, the second one newer.
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachedOn, Extension, AttachOrder) VALUES " &
+            "(1304, 'first.dwg', '\Doc\DocDepo\41-01-03-2024 10-00-00$_$first.dwg', 1, '2024-03-01 10:00:00', '.DWG', 1)," &
+            "(1304, 'second.dwg', '\Doc\DocDepo\42-02-03-2024 10-00-00$_$second.dwg', 1, '2024-03-02 10:00:00', '.DWG', 2)")
+        Dim sDepo As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Doc", "DocDepo")
+        Directory.CreateDirectory(sDepo)
+        File.WriteAllText(Path.Combine(sDepo, "41-01-03-2024 10-00-00$_$first.dwg"), "DWG first")
+        File.WriteAllText(Path.Combine(sDepo, "42-02-03-2024 10-00-00$_$second.dwg"), "DWG second")
+        b.Get("AutoDCRFiles.aspx?iPID=1304&iID=1304")
+        Dim sForm As String = b.Html
+        For Each sName As String In {"first", "second"}
+            b.Html = sForm
+            b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidFileName", sName & ".dwg"},
+                {"hidFilePath", oSite.Query("SELECT Attachment FROM Attachment WHERE MsgId = 1304 AND AttachedFileName = '" & sName & ".dwg'")}})
+            Assert.Equal("DWG " & sName, b.Html)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DcrStatusChangesSendTheFileOnToTheNextLevel()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        Dim sFolder As String = AddProposal(1305, 6)
+        oSite.Query("INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, Remarks) VALUES (1305, 0, '2024-05-07 10:00:00', 9, 9, 'For scrutiny');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (last_insert_rowid(), 16, 16);")
+        File.WriteAllText(Path.Combine(sFolder, "Report", "checklist.html"), "<p>checklist</p>")
+        File.WriteAllText(Path.Combine(sFolder, "Report", "failedlist.html"), "<p>failed 0</p>")
+        Dim sLog As String = Path.Combine(oSite.DataFolder, "ErrorLog.txt")
+        Dim sLogBefore As String = If(File.Exists(sLog), File.ReadAllText(sLog), "")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1305&iMsgID=1305&DrawingState=6")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "4"}, {"txtRemarks", "Scrutinised"}})
+        Assert.Equal("Status has been changed.", b.TextOf("lblerror"))
+        File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><AUTODCR_CHECKS><SCRUTINY_DATE>15-05-2024</SCRUTINY_DATE><SCRUTINY_TIME>10:30</SCRUTINY_TIME>" &
+            "<AUTODCR>1</AUTODCR></AUTODCR_CHECKS></INWARDINFO>")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1305&iMsgID=1305&DrawingState=4")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "7"}, {"txtRemarks", "For printing"}})
+        Assert.Equal("Status has been changed.", b.TextOf("lblerror"))
+        ' Each change opened a DCR-cell flow to the next level's post and person; the earlier one is closed.
+        Assert.Equal("Scrutinised|16|16|4|4" & vbLf & "For printing|16|16|7|1", oSite.Query("SELECT f.Remarks || '|' || t.TargetPostId || '|' || t.TargetId || '|' || " &
+            "t.ScrutinyStatus || '|' || t.ResponderActive FROM VRecordFlow f JOIN VRecordFlowTarget t ON t.FlowId = f.FlowId WHERE f.RecId = 1305 ORDER BY f.FlowId"))
+        Assert.Equal(sLogBefore, If(File.Exists(sLog), File.ReadAllText(sLog), ""))
+    End Sub
+
     <Fact>
     Public Sub OperatorRegistersIsActivatedBySmsAndChangesTheCode()
         Dim b As New Browser(oSite)
