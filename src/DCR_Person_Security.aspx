@@ -45,19 +45,8 @@ function RunChangeStatus(iPersonId, iMachineId) { if (window.opener && window.op
 <asp:HiddenField ID="hidiVal" runat="server" />
 <asp:HiddenField ID="hidDocId" runat="server" />
 <asp:HiddenField ID="hidPersonSecurity" runat="server" />
-<script type="text/javascript">
-// The machine's identity for the machine check: each IP-enabled network adapter as Caption#MACAddress#Description$,
-// read through WMI where the browser allows its ActiveX object; empty where it does not.
-(function () {
-    var s = '';
-    try {
-        var oWmi = new ActiveXObject('WbemScripting.SWbemLocator').ConnectServer('.', 'root\\cimv2');
-        var e = new Enumerator(oWmi.ExecQuery('SELECT Caption, MACAddress, Description FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True'));
-        for (; !e.atEnd(); e.moveNext()) { s += e.item().Caption + '#' + e.item().MACAddress + '#' + e.item().Description + '$'; }
-    } catch (ex) { s = ''; }
-    document.getElementById('<%= hidPersonSecurity.ClientID %>').value = s;
-})();
-</script>
+<script type="text/javascript" src="MachineIdentity.js"></script>
+<script type="text/javascript">fillMachineIdentity('<%= hidPersonSecurity.ClientID %>');</script>
 </form>
 </body>
 </html>

@@ -29,19 +29,8 @@ function clkDeactivate(iId) { document.getElementById('<%= hidId.ClientID %>').v
 <ralnetec:CaptionBar ID="Captionbar2" runat="server" Text="Registered Machines" />
 <FarPoint:FpSpread ID="fpMachine" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5"/></Sheets></FarPoint:FpSpread>
 <asp:HiddenField ID="hidPersonSecurity" runat="server" />
-<script type="text/javascript">
-// The machine's identity for the machine check: each IP-enabled network adapter as Caption#MACAddress#Description$,
-// read through WMI where the browser allows its ActiveX object; empty where it does not.
-(function () {
-    var s = '';
-    try {
-        var oWmi = new ActiveXObject('WbemScripting.SWbemLocator').ConnectServer('.', 'root\\cimv2');
-        var e = new Enumerator(oWmi.ExecQuery('SELECT Caption, MACAddress, Description FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True'));
-        for (; !e.atEnd(); e.moveNext()) { s += e.item().Caption + '#' + e.item().MACAddress + '#' + e.item().Description + '$'; }
-    } catch (ex) { s = ''; }
-    document.getElementById('<%= hidPersonSecurity.ClientID %>').value = s;
-})();
-</script>
+<script type="text/javascript" src="MachineIdentity.js"></script>
+<script type="text/javascript">fillMachineIdentity('<%= hidPersonSecurity.ClientID %>');</script>
 <asp:HiddenField ID="hidId" runat="server" />
 <asp:HiddenField ID="hidMachineName" runat="server" />
 <uc:footer ID="Footer1" runat="server" />
