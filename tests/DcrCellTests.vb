@@ -125,8 +125,7 @@ Public Class DcrCellTests
         AddProposal(1303, 2)
         ' The page's script reads the IP-enabled adapters through WMI into the field, as Caption#MACAddress#Description$.
         b.Get("MachineRegistration.aspx")
-        Assert.Contains("ExecQuery('SELECT Caption, MACAddress, Description FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True')", b.Html)
-        Assert.Contains("document.getElementById('hidPersonSecurity').value = s;", b.Html)
+        Assert.Contains("fillMachineIdentity('hidPersonSecurity');", b.Html)
         Dim sAdapters As String = "[00000007] Intel(R) Ethernet Connection#00:1A:2B:3C:4D:07#Intel(R) Ethernet Connection$"
         Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}, {"txtMachineName", "DCR-PC-7"}})
         Dim sMachineId As String = oSite.Query("SELECT ID FROM Person_Security WHERE MachineName = 'DCR-PC-7'")
@@ -137,7 +136,7 @@ Public Class DcrCellTests
         Assert.Contains("javascript:clkDeactivate(" & sMachineId & ")", a.Html)
 
         b.Get("ViewDcrCell.aspx?iID=1303&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
-        Assert.Contains("Win32_NetworkAdapterConfiguration", b.Html)
+        Assert.Contains("fillMachineIdentity('hidPersonSecurity');", b.Html)
         Dim sForm As String = b.Html
         Ajax(b, "AutoDCRCheck", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
         Assert.Contains("clkRunCheckedAutoDCR('')", b.Html)
