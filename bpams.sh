@@ -50,6 +50,16 @@ http {
             fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
             fastcgi_param PATH_INFO "";
             fastcgi_index Default.aspx;
+            # The code names this site's pages, services and images under the folders of the
+            # larger program (BPAMS.Common/CommonPages/, Proposals/, ../DataServices/ seen from
+            # those, ...): a path that does not exist is served from the same name one folder up.
+            fastcgi_intercept_errors on;
+            recursive_error_pages on;
+            error_page 404 = @up;
+        }
+        location @up {
+            rewrite "(?i)^/(?:bpams\.common|commonpages|proposals|dataservices)/(.+)\$" /\$1 last;
+            return 404;
         }
     }
 }
