@@ -317,7 +317,7 @@ Public Class AttachmentTests
         Dim m = Regex.Match(b.Html, "window.returnValue='section.dwg##([^']*)';")
         Assert.True(m.Success, b.Html)
         Dim sPath = m.Groups(1).Value.Replace("\\", "\")
-        Const sPanel As String = "AttachFile1.aspx?iMessageID=1&iAttachCount=9&iVal=0"
+        Const sPanel As String = "AttachFile.aspx?iMessageID=1&iAttachCount=9&iVal=0"
         b.Get(sPanel)
         Assert.Equal("CommonAttachmentFiles.aspx?ival=0", b.ValueOf("hidAttachPagePath"))
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
