@@ -85,8 +85,6 @@ Namespace seConfigBPAMS
             Organization = OrgShortName ' the login of BPAMSCommon writes the short name here
             mnUserType = OrgShortName ' compared with an organisation's code and the folder of MinimumAmount.xml
             ProjectName = OrgShortName ' the folder of the logo, compared with organisations' codes
-            SearchType = OrgShortName ' the folder of DocumentChecklist.xml
-            Path_CustomerSpecific_Challan_ReceiptMode = OrgShortName ' the folder of PaymentMode.xml
             ORGFullNm = 8
             UserName = 9
             SS_USERNAME = UserName
@@ -163,12 +161,14 @@ Namespace seConfigBPAMS
             LOGIN_LOCATION_SHORTNAME = 118
             NameID = UserID
             ParentOfficeID = 120
+            Path_CustomerSpecific_Challan_ReceiptMode = 121
             PersonCodeValidFor = UserID ' the person whose registered machines the operator's code is checked against (MachineRegistration saves NameID)
             PortalOrgName = 123
             PortalToMonitoring = 124
             Profileid = UserID
             Project = 126
             sAppObjValue = 128
+            SearchType = 129
             SessionDP = 130
             seUserCategoryID = 131
             SS_YEAR = 132
