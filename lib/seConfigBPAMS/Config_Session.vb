@@ -48,13 +48,12 @@ Namespace seConfigBPAMS
             AZURE_USER_ID = UserId
             LoginID = UserId
             LoggedInEmployee = UserId
+            LoggedOfficeID = UserId ' the logged-in officer of SiteVisitDetails: the visit's VisitedBy, the sender of class Expert
             RoleID = 4
             SS_RoleID = RoleID
             iRoleId = RoleID
             OfficeID = 5
             SS_POSTID = OfficeID
-            LoggedOfficeID = OfficeID
-            LocationId = OfficeID
             OrgID = 6
             SS_ORGID = OrgID
             Org_ID = OrgID
@@ -112,6 +111,7 @@ Namespace seConfigBPAMS
             UserClass = ConsoleID ' compared with DCRCellID (BudgetHeads)
             CurrentActivityID = ConsoleID ' compared with DCRCellID (AttachFile1)
             AS_PST_ID = ConsoleID ' TG_PList's designation
+            LocationId = ConsoleID ' compared with DCRCellID (PaymentListGridaspx)
             DepartmentId = 11
             SS_DEPARTMENTID = DepartmentId
             iDepartmentID = DepartmentId
