@@ -31,7 +31,7 @@ Public Class SessionTests
     <Fact>
     Public Sub DcrCellNeitherAttachesNorRemovesDrawings()
         oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachOrder) VALUES (1, 'plan.dwg', '\Proposal\DMC_TMP_2024_0001\plan.dwg', 1, 1)")
-        Const sPanel As String = "AttachFile1.aspx?iMessageID=1&iAttachCount=9&iVal=0"
+        Const sPanel As String = "AttachFile.aspx?iMessageID=1&iAttachCount=9&iVal=0"
         Dim b As New Browser(oSite)
         b.Login("arch")
         b.Get(sPanel)
