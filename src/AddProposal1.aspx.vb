@@ -979,6 +979,9 @@ Public Class Addproposal1
             'A new proposal of the applicant: its row, its message (DocId = ProposalId), its temporary number and folder
             objProjectDetails.ApplicantId = iSessionID
             objProjectDetails.CaseType = Val(txtCaseType.Value)
+            'The page makes a building plan (ProposedProject 1 of AddProposal.xml) for a building permission (the site-visit checklist's type)
+            objProjectDetails.ProjectType = 1
+            objProjectDetails.Category = RALNETEC.BPAMS.clsEnums.enApplicationType.Building
             objProjectDetails.ProposalDate = Now
             objProjectDetails.CreatedOfficeId = Val(config_session.SessionValue(config_session.enConfigKeys.OfficeID))
             objProjectDetails.Save()

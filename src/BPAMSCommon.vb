@@ -403,17 +403,26 @@ Partial Public Class BPAMSCommon
         Return seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() & getFilePath(iProposalID) & "\Data.xml"
     End Function
 
-    ''' <summary>Sends (or returns) a message along its flow to the post and person given as "post-person".</summary>
+    ''' <summary>
+    ''' Sends (or returns) a message along its flow to the post and person given as "post-person".
+    ''' The new flow keeps what the caller gives; -1 (False) leaves a value as a new flow has it:
+    ''' iLanguageType (VFlow.enLanguageType), iTargetType (1 approval, 2 copy), iReject
+    ''' (enResubmit.Yes: the file goes back as rejected, FlowStatus Rejected), the sender
+    ''' (iMsgFlowSrcId, iMsgFlowSrcPostId; else the session's user and post), iMsgFlowStatus,
+    ''' iNextPostId, iLeafID (its action item), iActionType (4: sent by the system or the DCR cell,
+    ''' as UserRemark's filter reads it), the target's class and responder state, and pbDCRCellFlow
+    ''' (FlowType DCRCellFlow).
+    ''' </summary>
     Public Shared Sub sendProposal(ByVal iSendProposal As enSendProposal, ByVal piMessageId As Integer, ByVal piFlowId As Integer,
                                    ByVal psPostExpertId As String, ByVal piNxtPrvDesignation As Integer, ByVal pstxtRemarks As String,
-                                   Optional ByVal p7 As Integer = 1, Optional ByVal p8 As Integer = -1, Optional ByVal pbFlowGroupIncrement As Boolean = False,
-                                   Optional ByVal p10 As Integer = -1, Optional ByVal p11 As Integer = -1, Optional ByVal p12 As Integer = -1,
-                                   Optional ByVal p13 As Integer = -1, Optional ByVal p14 As Integer = -1, Optional ByVal p15 As Integer = -1,
-                                   Optional ByVal p16 As Integer = -1, Optional ByVal p17 As Integer = -1, Optional ByVal p18 As Integer = -1,
-                                   Optional ByVal p19 As Boolean = False)
+                                   Optional ByVal iLanguageType As Integer = 1, Optional ByVal iTargetType As Integer = -1, Optional ByVal pbFlowGroupIncrement As Boolean = False,
+                                   Optional ByVal iReject As Integer = -1, Optional ByVal iMsgFlowSrcId As Integer = -1, Optional ByVal iMsgFlowSrcPostId As Integer = -1,
+                                   Optional ByVal iMsgFlowStatus As Integer = -1, Optional ByVal iNextPostId As Integer = -1, Optional ByVal iLeafID As Integer = -1,
+                                   Optional ByVal iActionType As Integer = -1, Optional ByVal iTargetClsId As Integer = -1, Optional ByVal iResponderActive As Integer = -1,
+                                   Optional ByVal pbDCRCellFlow As Boolean = False)
         ' The steps of sendReturnDCRCellFlow over the message flow: close the current flow and its
         ' latest target, create the next flow with one target, move the message to its next (or
-        ' previous) step. Errors are swallowed as there.
+        ' previous) step. Errors are logged as there.
         Dim tempArr() As String
         Try
             Dim mPostId, mUserId, mFlowGroup As Integer
@@ -438,11 +447,11 @@ Partial Public Class BPAMSCommon
 
             Dim mTarget As New CSWorkFlow.VMsgFlowTarget()
             With mTarget
-                .TargetClsId = seConfigBPAMS.VFlowTarget.enTargetClass.Eoffice
+                .TargetClsId = If(iTargetClsId <> -1, iTargetClsId, seConfigBPAMS.VFlowTarget.enTargetClass.Eoffice)
                 .TargetId = mUserId
                 .TargetPostId = mPostId
-                .TargetType = 1
-                .ResponderActive = CSWorkFlow.VMsgFlowTarget.ResponderStatus.Active
+                .TargetType = If(iTargetType <> -1, iTargetType, 1)
+                .ResponderActive = If(iResponderActive <> -1, iResponderActive, CSWorkFlow.VMsgFlowTarget.ResponderStatus.Active)
             End With
             Dim vMsgFlow As New CSWorkFlow.VMsgFlow()
             With vMsgFlow
@@ -455,15 +464,21 @@ Partial Public Class BPAMSCommon
                 .Remarks = pstxtRemarks.Trim()
                 .InwardDate = Now
                 .MsgFlowSrcClsId = CSWorkFlow.VFlow.enFlowByClass.Euthority
-                .MsgFlowSrcId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserId)
-                .MsgFlowSrcPostId = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.CurrentPostID)
+                .MsgFlowSrcId = If(iMsgFlowSrcId <> -1, iMsgFlowSrcId, seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserId))
+                .MsgFlowSrcPostId = If(iMsgFlowSrcPostId <> -1, iMsgFlowSrcPostId, seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.CurrentPostID))
                 If iSendProposal = enSendProposal.iReturn Then
                     .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Return
                 Else
                     .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Open
                 End If
+                If iReject = enResubmit.Yes Then .FlowStatus = CSWorkFlow.VFlow.Flow_Status.Rejected
+                If iMsgFlowStatus <> -1 Then .FlowStatus = iMsgFlowStatus
                 .TargetDesignationID = piNxtPrvDesignation
-                .FlowType = CSWorkFlow.VFlow.enFlowType.Normal
+                .FlowType = If(pbDCRCellFlow, CSWorkFlow.VFlow.enFlowType.DCRCellFlow, CSWorkFlow.VFlow.enFlowType.Normal)
+                If iLanguageType <> -1 Then .LanguageType = iLanguageType
+                If iNextPostId <> -1 Then .NextPostId = iNextPostId
+                If iLeafID <> -1 Then .LeafID = iLeafID
+                If iActionType <> -1 Then .ActionType = iActionType
                 .Targets = New ArrayList From {mTarget}
                 .Create()
             End With
@@ -481,7 +496,7 @@ Partial Public Class BPAMSCommon
             objDoc.UpdateCurrentDesignationID(piMessageId)
             objDoc.UpdateCurrentSequence(piMessageId)
         Catch ex As Exception
-
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "BPAMSCommon", "sendProposal", ex.Message)
         End Try
     End Sub
 

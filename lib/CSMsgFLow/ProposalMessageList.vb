@@ -19,10 +19,11 @@ Namespace CSMsgFLow
         Public CaseType As Long
         Public WardId As Long
         Public AreaCode As Long
-        ''' <summary>Lists of numbers: message states (Message.State), project types, ProposalAppendixA.ProposalStatus.</summary>
+        ''' <summary>Lists of numbers: message states (Message.State), ProposalAppendixA.ProposalStatus.</summary>
         Public States As String = ""
-        Public ProjectTypes As String = ""
         Public ProposalStatus As String = ""
+        ''' <summary>States (VMsgFlowTarget.ResponderActive) of the target row of TargetPersonId or TargetPostId; no target, no narrowing.</summary>
+        Public ResponderStates As String = ""
         ''' <summary>Case track (ProposalAppendixA.CaseTrack; a proposal without one is a regular "RT" case).</summary>
         Public CaseTrack As String = ""
         ''' <summary>Parts of the file or temporary number (each must match); CTSNo matches the CTS number too.</summary>
@@ -71,12 +72,12 @@ Namespace CSMsgFLow
             If CaseType > 0 Then fAdd("p.CaseType = @v", CaseType)
             If WardId > 0 Then fAdd("a.WardID = @v", WardId)
             If AreaCode > 0 Then fAdd("a.AreaCode = @v", AreaCode)
-            If TargetPersonId > 0 Then fAdd("EXISTS (SELECT 1 FROM VMsgFlow tf JOIN VMsgFlowTarget tt ON tt.FlowId = tf.FlowId WHERE tf.MsgId = m.MsgId AND tt.TargetId = @v)", TargetPersonId)
-            If TargetPostId > 0 AndAlso ApplicantId <= 0 Then fAdd("EXISTS (SELECT 1 FROM VMsgFlow tf JOIN VMsgFlowTarget tt ON tt.FlowId = tf.FlowId WHERE tf.MsgId = m.MsgId AND tt.TargetPostId = @v)", TargetPostId)
-            Dim sList As String = FlowData.IdList(States)
+            Dim sList As String = FlowData.IdList(ResponderStates)
+            Dim sResponder As String = If(sList <> "", " AND tt.ResponderActive IN (" & sList & ")", "")
+            If TargetPersonId > 0 Then fAdd("EXISTS (SELECT 1 FROM VMsgFlow tf JOIN VMsgFlowTarget tt ON tt.FlowId = tf.FlowId WHERE tf.MsgId = m.MsgId AND tt.TargetId = @v" & sResponder & ")", TargetPersonId)
+            If TargetPostId > 0 AndAlso ApplicantId <= 0 Then fAdd("EXISTS (SELECT 1 FROM VMsgFlow tf JOIN VMsgFlowTarget tt ON tt.FlowId = tf.FlowId WHERE tf.MsgId = m.MsgId AND tt.TargetPostId = @v" & sResponder & ")", TargetPostId)
+            sList = FlowData.IdList(States)
             If sList <> "" Then sWhere &= " AND m.State IN (" & sList & ")"
-            sList = FlowData.IdList(ProjectTypes)
-            If sList <> "" Then sWhere &= " AND p.ProjectType IN (" & sList & ")"
             sList = FlowData.IdList(ProposalStatus)
             If sList <> "" Then sWhere &= " AND CAST(COALESCE(a.ProposalStatus, '0') AS INTEGER) IN (" & sList & ")"
             If CaseTrack <> "" AndAlso UCase(CaseTrack) <> "ALL" Then fAdd("UPPER(COALESCE(NULLIF(TRIM(a.CaseTrack), ''), 'RT')) = @v", UCase(CaseTrack))

@@ -125,53 +125,56 @@ Namespace CSMsgFLow
         End Function
 
         ''' <summary>
-        ''' The proposals' messages of an inbox or list (ListProposal, ListProposalPRIRIVIA), by
-        ''' position: p4 the applicant; p7, p26 a person the message was sent to; p8 the message
-        ''' states ("1,2,3"); p10 the project types; p13 the order column; p17-p18 and p22-p23 the
-        ''' inward date range; p27, p29 parts of the file or temporary number; p28 the case track
-        ''' ("RT", "OC", "ALL") or, as a number, a person the message was sent to; p30, p32 a post
-        ''' it was sent to or, as text, the case track; p31 the file, temporary or CTS number;
-        ''' p33 the area code; p35-p38 plot, final plot, hissa and survey numbers. The message type,
-        ''' subtype and the other positions do not narrow the list. Columns: see ProposalMessageList.
+        ''' The proposals' messages of an inbox or list (ListProposal, ListProposalPRIRIVIA):
+        ''' oApplicantID the applicant; oPersonID, oAbsPersonID a person the message was sent to;
+        ''' msState the message states ("1,2,3"); sResponderStates the states of that person's (or
+        ''' post's) target row (VMsgFlowTarget.ResponderActive): "1,2" or "1,2,3" the files on his
+        ''' desk (new, seen, response pending), "4" those he has sent on (the receipts list), ""
+        ''' any; sOrderBy the order column; the inward date ranges; psBCPNo, psTempNo parts of the
+        ''' file or temporary number; psCaseTrack the case track ("RT", "OC", "ALL") or, as a
+        ''' number, a person the message was sent to; psTargetPostID, DeptId a post it was sent to
+        ''' or, as text, the case track; psCTSNo the file, temporary or CTS number; piAreaCode;
+        ''' plot, final plot, hissa and survey numbers. The message type and subtype, the society
+        ''' and the positions no caller fills do not narrow the list. Columns: see ProposalMessageList.
         ''' </summary>
-        Public Shared Function GetMessageDocument(ByVal iMsgType As Integer, Optional ByVal p2 As Object = Nothing, Optional ByVal p3 As Object = Nothing,
-                Optional ByVal p4 As Object = Nothing, Optional ByVal p5 As Object = Nothing, Optional ByVal p6 As Object = Nothing,
-                Optional ByVal p7 As Object = Nothing, Optional ByVal p8 As Object = Nothing, Optional ByVal p9 As Object = Nothing,
-                Optional ByVal p10 As Object = Nothing, Optional ByVal p11 As Object = Nothing, Optional ByVal p12 As Object = Nothing,
-                Optional ByVal p13 As Object = Nothing, Optional ByVal p14 As Object = Nothing, Optional ByVal p15 As Object = Nothing,
-                Optional ByVal p16 As Object = Nothing, Optional ByVal p17 As Object = Nothing, Optional ByVal p18 As Object = Nothing,
+        Public Shared Function GetMessageDocument(ByVal iMsgType As Integer, Optional ByVal piMsgSubTypeID As Object = Nothing, Optional ByVal p3 As Object = Nothing,
+                Optional ByVal oApplicantID As Object = Nothing, Optional ByVal p5 As Object = Nothing, Optional ByVal p6 As Object = Nothing,
+                Optional ByVal oPersonID As Object = Nothing, Optional ByVal msState As Object = Nothing, Optional ByVal p9 As Object = Nothing,
+                Optional ByVal sResponderStates As Object = Nothing, Optional ByVal p11 As Object = Nothing, Optional ByVal p12 As Object = Nothing,
+                Optional ByVal sOrderBy As Object = Nothing, Optional ByVal p14 As Object = Nothing, Optional ByVal p15 As Object = Nothing,
+                Optional ByVal p16 As Object = Nothing, Optional ByVal dtFromDate As Object = Nothing, Optional ByVal dtToDate As Object = Nothing,
                 Optional ByVal p19 As Object = Nothing, Optional ByVal p20 As Object = Nothing, Optional ByVal p21 As Object = Nothing,
-                Optional ByVal p22 As Object = Nothing, Optional ByVal p23 As Object = Nothing, Optional ByVal p24 As Object = Nothing,
-                Optional ByVal p25 As Object = Nothing, Optional ByVal p26 As Object = Nothing, Optional ByVal p27 As Object = Nothing,
-                Optional ByVal p28 As Object = Nothing, Optional ByVal p29 As Object = Nothing, Optional ByVal p30 As Object = Nothing,
-                Optional ByVal p31 As Object = Nothing, Optional ByVal p32 As Object = Nothing, Optional ByVal p33 As Object = Nothing,
-                Optional ByVal p34 As Object = Nothing, Optional ByVal p35 As Object = Nothing, Optional ByVal p36 As Object = Nothing,
-                Optional ByVal p37 As Object = Nothing, Optional ByVal p38 As Object = Nothing, Optional ByVal p39 As Object = Nothing) As DataTable
+                Optional ByVal dtInwardFrom As Object = Nothing, Optional ByVal dtInwardTo As Object = Nothing, Optional ByVal p24 As Object = Nothing,
+                Optional ByVal p25 As Object = Nothing, Optional ByVal oAbsPersonID As Object = Nothing, Optional ByVal psBCPNo As Object = Nothing,
+                Optional ByVal psCaseTrack As Object = Nothing, Optional ByVal psTempNo As Object = Nothing, Optional ByVal psTargetPostID As Object = Nothing,
+                Optional ByVal psCTSNo As Object = Nothing, Optional ByVal DeptId As Object = Nothing, Optional ByVal piAreaCode As Object = Nothing,
+                Optional ByVal p34 As Object = Nothing, Optional ByVal psPlotNo As Object = Nothing, Optional ByVal psFinalPlotNo As Object = Nothing,
+                Optional ByVal psHissaNo As Object = Nothing, Optional ByVal psSurveyNo As Object = Nothing, Optional ByVal psSociety As Object = Nothing) As DataTable
             Dim oList As New ProposalMessageList
-            oList.ApplicantId = FlowData.Num(p4)
-            oList.TargetPersonId = Math.Max(FlowData.Num(p7), FlowData.Num(p26))
-            oList.States = If(p8 Is Nothing, "", CStr(p8))
-            oList.ProjectTypes = If(p10 Is Nothing, "", CStr(p10))
-            oList.OrderBy = If(p13 Is Nothing, "", CStr(p13))
-            For Each oPair As Object() In {New Object() {p17, p18}, New Object() {p22, p23}}
+            oList.ApplicantId = FlowData.Num(oApplicantID)
+            oList.TargetPersonId = Math.Max(FlowData.Num(oPersonID), FlowData.Num(oAbsPersonID))
+            oList.States = If(msState Is Nothing, "", CStr(msState))
+            oList.ResponderStates = If(sResponderStates Is Nothing, "", CStr(sResponderStates))
+            oList.OrderBy = If(sOrderBy Is Nothing, "", CStr(sOrderBy))
+            For Each oPair As Object() In {New Object() {dtFromDate, dtToDate}, New Object() {dtInwardFrom, dtInwardTo}}
                 If FlowData.DateOf(oPair(0)).Year > 1900 Then oList.DateFrom = FlowData.DateOf(oPair(0))
                 If FlowData.DateOf(oPair(1)).Year > 1900 Then oList.DateTo = FlowData.DateOf(oPair(1))
             Next
-            oList.AddFileNo(p27)
-            oList.AddFileNo(p29)
-            If p28 IsNot Nothing AndAlso IsNumeric(p28) Then
-                If FlowData.Num(p28) > 0 Then oList.TargetPersonId = FlowData.Num(p28)
+            oList.AddFileNo(psBCPNo)
+            oList.AddFileNo(psTempNo)
+            If psCaseTrack IsNot Nothing AndAlso IsNumeric(psCaseTrack) Then
+                If FlowData.Num(psCaseTrack) > 0 Then oList.TargetPersonId = FlowData.Num(psCaseTrack)
             Else
-                oList.TakeTrackOrPost(p28)
+                oList.TakeTrackOrPost(psCaseTrack)
             End If
-            oList.TakeTrackOrPost(p30)
-            oList.TakeTrackOrPost(p32)
-            oList.CTSNo = If(p31 Is Nothing, "", CStr(p31))
-            oList.AreaCode = FlowData.Num(p33)
-            oList.PlotNo = If(p35 Is Nothing, "", CStr(p35))
-            oList.FinalPlotNo = If(p36 Is Nothing, "", CStr(p36))
-            oList.HissaNo = If(p37 Is Nothing, "", CStr(p37))
-            oList.SurveyNo = If(p38 Is Nothing, "", CStr(p38))
+            oList.TakeTrackOrPost(psTargetPostID)
+            oList.TakeTrackOrPost(DeptId)
+            oList.CTSNo = If(psCTSNo Is Nothing, "", CStr(psCTSNo))
+            oList.AreaCode = FlowData.Num(piAreaCode)
+            oList.PlotNo = If(psPlotNo Is Nothing, "", CStr(psPlotNo))
+            oList.FinalPlotNo = If(psFinalPlotNo Is Nothing, "", CStr(psFinalPlotNo))
+            oList.HissaNo = If(psHissaNo Is Nothing, "", CStr(psHissaNo))
+            oList.SurveyNo = If(psSurveyNo Is Nothing, "", CStr(psSurveyNo))
             Return oList.Rows()
         End Function
     End Class

@@ -142,11 +142,16 @@ Namespace RALNETEC.BPAMS
         ''' <summary>
         ''' Proposals for the lists and consoles: the proposal's columns with MsgId (its message), State
         ''' (the message's state), DwgSubStatus (BP_Proposal_Status), FlowID and Remarks (the message's
-        ''' last flow). Filters: oApplicantId (the architect) when above 0; sStates, the message states
-        ''' ("0", "50", "1,2,4"); sDwgSubStatus, drawing sub-statuses; oProposalId when above 0.
+        ''' last flow). Filters: the applicant (the architect), oApplicantId or oAppTypeID (the
+        ''' session's AppTypeID, the logged-in applicant, which AllProposals also passes as the
+        ''' applicant of its challans and console lists) when above 0; PersonPostID, a post the
+        ''' message was sent to, when no applicant is given (as the officers' console passes it; the
+        ''' applicant's own lists are not narrowed by it); the folder (AllProposals' window: 1 the
+        ''' rejected files, message state 2; 2 the approved ones, state 3; else sStates, the message
+        ''' states "0", "50", "1,2,4"); sDwgSubStatus, drawing sub-statuses; oProposalId when above 0.
         ''' </summary>
         Public Shared Function GetProposalList(ByVal iListType As Integer, Optional ByVal iFolder As Integer = 0, Optional ByVal oApplicantId As Object = -1,
-                Optional ByVal oAppTypeId As Object = -1, Optional ByVal sPostOrOrg As String = "", Optional ByVal sStates As String = "",
+                Optional ByVal oAppTypeID As Object = -1, Optional ByVal PersonPostID As String = "", Optional ByVal sStates As String = "",
                 Optional ByVal iScrutiny As Integer = 0, Optional ByVal sDwgSubStatus As String = "", Optional ByVal sProjectTypes As String = "",
                 Optional ByVal sOrderBy As String = "ProposalId", Optional ByVal bDescending As Boolean = False,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal s14 As String = "",
@@ -159,24 +164,25 @@ Namespace RALNETEC.BPAMS
                 Optional ByVal s33 As String = "", Optional ByVal s34 As String = "", Optional ByVal s35 As String = "",
                 Optional ByVal s36 As String = "", Optional ByVal b37 As Boolean = False, Optional ByVal b38 As Boolean = False,
                 Optional ByVal i39 As Integer = -1, Optional ByVal s40 As String = "", Optional ByVal s41 As String = "") As DataTable
-            Dim sState As String = "0", sDwg As String = "0", sFlow As String = "0", sRemarks As String = "''"
-            If BP_Rows.HasColumns("VMsgDocument", "DocID", "State") Then sState = "COALESCE((SELECT m.State FROM VMsgDocument m WHERE m.DocID = p.DocId), 0)"
-            If BP_Rows.HasColumns("BP_Proposal_Status", "ProposalID", "DwgSubStatus") Then sDwg = "COALESCE((SELECT s.DwgSubStatus FROM BP_Proposal_Status s WHERE s.ProposalID = p.ProposalId LIMIT 1), 0)"
-            For Each sMsgCol In {"MsgID", "DocID", "MessageID"}
-                If BP_Rows.HasColumns("VMsgFlow", "FlowID", sMsgCol) Then
-                    sFlow = "COALESCE((SELECT MAX(f.FlowID) FROM VMsgFlow f WHERE f." & sMsgCol & " = p.DocId), 0)"
-                    If BP_Rows.HasColumns("VMsgFlow", "Remarks") Then sRemarks = "COALESCE((SELECT f.Remarks FROM VMsgFlow f WHERE f." & sMsgCol & " = p.DocId ORDER BY f.FlowID DESC LIMIT 1), '')"
-                    Exit For
-                End If
-            Next
+            Dim sState As String = "COALESCE((SELECT m.State FROM VMsgDocument m WHERE m.DocID = p.DocId), 0)"
+            Dim sDwg As String = "COALESCE((SELECT s.DwgSubStatus FROM BP_Proposal_Status s WHERE s.ProposalID = p.ProposalId LIMIT 1), 0)"
+            Dim sFlow As String = "COALESCE((SELECT MAX(f.FlowId) FROM VMsgFlow f WHERE f.MsgId = p.DocId), 0)"
+            Dim sRemarks As String = "COALESCE((SELECT f.Remarks FROM VMsgFlow f WHERE f.MsgId = p.DocId ORDER BY f.FlowId DESC LIMIT 1), '')"
             Dim lApplicantId As Long = CLng(Val(If(oApplicantId, 0)))
+            If lApplicantId <= 0 Then lApplicantId = CLng(Val(If(oAppTypeID, 0)))
+            Dim lPostId As Long = CLng(Val(If(PersonPostID, "")))
             Dim lProposalId As Long = CLng(Val(If(oProposalId, 0)))
             Dim oValues As New List(Of Object)
             Dim sWhere As String = ""
             If lApplicantId > 0 Then
                 sWhere &= " AND p.ApplicantId = @p" & oValues.Count
                 oValues.Add(lApplicantId)
+            ElseIf lPostId > 0 Then
+                sWhere &= " AND EXISTS (SELECT 1 FROM VMsgFlow tf JOIN VMsgFlowTarget tt ON tt.FlowId = tf.FlowId WHERE tf.MsgId = p.DocId AND tt.TargetPostId = @p" & oValues.Count & ")"
+                oValues.Add(lPostId)
             End If
+            If iFolder = 1 Then sStates = CStr(CSMsgFLow.clsMsgCommon.MsgState.Psstarch)
+            If iFolder = 2 Then sStates = CStr(CSMsgFLow.clsMsgCommon.MsgState.Closed)
             If lProposalId > 0 Then
                 sWhere &= " AND p.ProposalId = @p" & oValues.Count
                 oValues.Add(lProposalId)
