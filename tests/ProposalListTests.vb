@@ -75,6 +75,83 @@ Public Class ProposalListTests
     End Sub
 
     <Fact>
+    Public Sub OfficerReceiptsListTheFilesSentOnFromTheOfficersPost()
+        ' 7121 came to the single window clerk (6), who sent it on to the building inspector (8); 7122 came to the inspector, who sent it on.
+        AddProposal(7121, "I7/RC/7121", 1, 1, "2024-04-01", 6)
+        AddProposal(7122, "I7/RC/7122", 2, 1, "2024-04-02", 8)
+        oSite.Query("UPDATE VMsgFlowTarget SET ResponderActive = 4 WHERE FlowId IN (7121, 7122);" &
+            "INSERT INTO VMsgFlow (FlowId, MsgId, FlowStatus, InwardDate) VALUES (7123, 7121, 0, '2024-04-03');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (7123, 8, 8);")
+        Dim b As New Browser(oSite)
+        b.Login("sw")
+        b.Get("ListProposal.aspx?mode=2")
+        Assert.Contains("I7/RC/7121</a>", b.Html)
+        Assert.DoesNotContain("I7/RC/7122", b.Html)
+        Dim c As New Browser(oSite)
+        c.Login("bi")
+        c.Get("ListProposal.aspx?mode=2")
+        Assert.Contains("I7/RC/7122</a>", c.Html)
+        Assert.DoesNotContain("I7/RC/7121", c.Html)
+        ' The file on his desk is in his list of files in process.
+        c.Get("ListProposal.aspx?mode=1")
+        Assert.Contains("I7/RC/7121</a>", c.Html)
+    End Sub
+
+    <Fact>
+    Public Sub ListShowsTheProjectAndCaseTypeNames()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        AddProposal(7131, "I7/PT/7131", 1, 0)
+        oSite.Query("UPDATE B_ProjectDetails SET ProjectType = 2, CaseType = 10 WHERE ProposalId = 7131;")
+        AddProposal(7132, "I7/PT/7132", 2, 0)
+        b.Get("ListProposal.aspx?mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "1"}, {"txtBCPNO", "I7/PT/"}})
+        Assert.Equal("1", b.TextOf("lblTotalPraposals"))
+        Assert.Equal("Layout Plan", b.ValueOf("fplistProposal_r0c5"))
+        Assert.Equal("Housing", b.ValueOf("fplistProposal_r0c6"))
+    End Sub
+
+    <Fact>
+    Public Sub ProposalMadeOnTheWizardIsListedAsABuildingPlanWithItsSiteVisitChecklist()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("AddProposal1.aspx?iVal=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", "2"}})
+        Dim sId As String = Regex.Match(b.Location, "iProposalId=(\d+)").Groups(1).Value
+        Dim sTempNo As String = oSite.Query("SELECT TempNo FROM B_ProjectDetails WHERE ProposalId = " & sId)
+        b.Get("ListProposal.aspx?mode=1")
+        Assert.Contains(sTempNo & "</a>", b.Html)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnGO"}, {"cboStatus", "1"}, {"txtBCPNO", sTempNo}})
+        Assert.Equal("Building Plan", b.ValueOf("fplistProposal_r0c5"))
+        Assert.Equal("Additional Construction", b.ValueOf("fplistProposal_r0c6"))
+        b.Get("SiteVisitDetails.aspx?iProposalID=" & sId)
+        Assert.Contains("Data_Param_iDevelopmentPermissionType=""1""", b.Html)
+        Dim c As New Browser(oSite)
+        c.Login("le")
+        c.Get("ListProposal.aspx?mode=1")
+        Assert.DoesNotContain(sTempNo, c.Html)
+    End Sub
+
+    <Fact>
+    Public Sub RejectedWindowAndOfficersConsoleListOwnFilesOnly()
+        AddProposal(7241, "I7/RJ/7241", 1, 2)
+        AddProposal(7242, "I7/RJ/7242", 2, 2)
+        AddProposal(7243, "I7/RJ/7243", 1, 1, "2024-03-01", 8)
+        AddProposal(7244, "I7/RJ/7244", 2, 1, "2024-03-01", 9)
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("AllProposals.aspx?ival=2")
+        Assert.Contains("I7/RJ/7241", b.Html)
+        Assert.DoesNotContain("I7/RJ/7242", b.Html)
+        Assert.DoesNotContain("I7/RJ/7243", b.Html)
+        ' The building inspector's console lists the files sent to his post.
+        Dim sGrid As String = GridXml(b.Post("DataServices/AllProposals1.asmx/GetAllProposalData", New Dictionary(Of String, String) From {
+            {"iValue", "1"}, {"radChecked", "0"}, {"DesignationID", "8"}, {"PersonID", "8"}, {"PersonPostID", "8"}}))
+        Assert.Contains("I7/RJ/7243", sGrid)
+        Assert.DoesNotContain("I7/RJ/7244", sGrid)
+    End Sub
+
+    <Fact>
     Public Sub SearchModeGoFiltersByTheChosenStatus()
         Dim b As New Browser(oSite)
         b.Login("ee")

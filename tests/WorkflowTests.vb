@@ -262,6 +262,27 @@ Public Class WorkflowTests
         Assert.Contains("OtherRemarks=""Plot boundary missing""", sXml)
     End Sub
     <Fact>
+    Public Sub DcrCellRejectionIsAmongTheSystemAndDcrCellRemarks()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        AddProposal(1514)
+        oSite.Query("INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgSubStatus) VALUES (1514, 1514, 6);" &
+            "INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId, MsgFlowSrcPostId, Remarks) VALUES (1514, 0, '2024-05-09 10:00:00', 1, 1, 'File Submitted');" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId) VALUES (last_insert_rowid(), 16, 16);")
+        b.Get("ChangeStatusCommon.aspx?iProposalId=1514&iMsgID=1514&DrawingState=6")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmit"}, {"cboStatus", "3"}, {"txtRemarks", "Plot boundary missing"}})
+        Assert.Equal("Status has been changed.", b.TextOf("lblerror"))
+        Dim c As New Browser(oSite)
+        c.Login("arch")
+        c.Get("UserRemarks.aspx?iMessageID=1514&iProposalID=1514&ShowUserRemarkFilter=1")
+        c.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "rdoUserRemarks$2"}, {"rdoUserRemarks", "3"}})
+        Assert.Contains("Data_Param_rdoSelection=""3""", c.Html)
+        Dim sSystem As String = GridXml(c.Post("DataServices/UserRemark.asmx/GetUserRemarkDetails", New Dictionary(Of String, String) From {{"MessageID", "1514"}, {"rdoSelection", "3"}}))
+        Assert.Contains("EngineerName=""Demo DCR Cell"" Designation=""(DCR Cell)""", sSystem)
+        Assert.Contains("Remark=""Scrutiny Rejected""", sSystem)
+        Assert.DoesNotContain("File Submitted", sSystem)
+    End Sub
+    <Fact>
     Public Sub ToolbarCopiesTheRecordsReportsIntoTheProposalFolder()
         Dim b As New Browser(oSite)
         b.Login("ee")
