@@ -1,6 +1,18 @@
 <%@ Page Language="vb" AutoEventWireup="false" CodeBehind="AddResources.aspx.vb" Inherits="BPAMS.Common.AddResources" %>
 <html>
-<head runat="server"><title>Conditions</title></head>
+<head runat="server"><title>Conditions</title><script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
+        Dim aLabels() As String = {"Delete", "Condition", "Condition ID", "Category", "Sub Category", "Sr. No."}
+        For i As Integer = 0 To aLabels.Length - 1
+            fpSelectedResources.ActiveSheetView.Columns(i).Label = aLabels(i)
+        Next
+        ' The delete mark: a tick the Delete command reads as "1".
+        fpSelectedResources.ActiveSheetView.Columns(0).CellType = New FarPoint.Web.Spread.CheckBoxCellType()
+    End Sub
+</script>
+</head>
 <body>
 <form id="frmResourceList" runat="server">
 <ralnetec:ToolBar ID="setb" runat="server">

@@ -9,9 +9,30 @@ function clkDelete(iBuildingId) {
     if (!confirm('Delete this building?')) return;
     document.getElementById('<%= hidBuildingId.ClientID %>').value = iBuildingId; __doPostBack('<%= Delete.UniqueID %>', '');
 }
+var oBuildingUses = {<%= BuildingUses() %>};
 function clkBuildingFloorDetails(iBuildingId, iProposalId) {
-    window.location.href = 'FloorWiseDetails.aspx?iProposalId=' + iProposalId + '&BuildingId=' + iBuildingId + '&databy=' + qs('databy') + '&ischeckedby=' + qs('ischeckedby') + '&flag=' + qs('flag');
+    window.location.href = 'FloorWiseDetails.aspx?iProposalId=' + iProposalId + '&BuildingId=' + iBuildingId + '&BuildingUseId=' + (oBuildingUses[iBuildingId] || 0) + '&databy=' + qs('databy') + '&ischeckedby=' + qs('ischeckedby') + '&flag=' + qs('flag');
 }
+</script>
+<script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
+        Dim aLabels() As String = {"Sr. No.", "Building Name", "Building Type", "Building Height", "Floors", "Delete"}
+        For i As Integer = 0 To aLabels.Length - 1
+            fpNoOfbuilding.ActiveSheetView.Columns(i).Label = aLabels(i)
+        Next
+    End Sub
+
+    ''' <summary>The first use of each building listed, as "BuildingId: BuildingUseId" pairs: the floors the floor link opens are those of that use.</summary>
+    Function BuildingUses() As String
+        Dim oPairs As New System.Collections.Generic.List(Of String)
+        For i As Integer = 0 To fpNoOfbuilding.ActiveSheetView.RowCount - 1
+            Dim dt As System.Data.DataTable = New RALNETEC.BPAMS.B_SanctionBuildingUse().GetSantionBuildingUse(fpNoOfbuilding.ActiveSheetView.Rows(i).Tag).Tables(0)
+            If dt.Rows.Count > 0 Then oPairs.Add(dt.Rows(0)("BuildingId") & ": " & dt.Rows(0)("BuildingUseId"))
+        Next
+        Return String.Join(", ", oPairs)
+    End Function
 </script>
 </head>
 <body>

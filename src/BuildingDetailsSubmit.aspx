@@ -7,6 +7,16 @@ function clkFloorDetails(iNoOfFloor, iBuildingId) {
     window.open('frmBuildingFloor.aspx?BuildingId=' + iBuildingId + '&iNoOfFloor=' + iNoOfFloor, 'Floor', document.getElementById('<%= HidSetPopWidth.ClientID %>').value);
 }
 </script>
+<script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
+        Dim aLabels() As String = {"Sr. No.", "Building Name", "Building Use", "Building Sub Use", "Building Type", "Seating Capacity", "Building Height", "No. of Floors", "Sub Use", "Building ID", "No. of WCs", "Terrace Area", "", "Floor Details"}
+        For i As Integer = 0 To aLabels.Length - 1
+            fpNoOfbuilding.ActiveSheetView.Columns(i).Label = aLabels(i)
+        Next
+    End Sub
+</script>
 </head>
 <body>
 <form id="frmBuildingdetails" runat="server">

@@ -6,7 +6,7 @@ function qs(sName) { var m = new RegExp('[?&]' + sName + '=([^&]*)', 'i').exec(w
 window.onload = function () {
     var iDataBy = qs('databy');
     document.getElementById('ListFrme').src = 'BuildingDetails.aspx?iProposalId=' + document.getElementById('hidProposalID').value +
-        '&databy=' + iDataBy + '&ischeckedby=' + (iDataBy == '3' ? '3' : '') + '&flag=' + (iDataBy == '3' ? '' : '1');
+        '&databy=' + iDataBy + '&ischeckedby=' + (iDataBy == '3' ? '3' : '1') + '&flag=' + (iDataBy == '3' ? '' : '1');
 };
 </script>
 </head>

@@ -12,6 +12,16 @@ function clkUnitDetails(iFloorId) {
     window.location.href = 'UnitDetails.aspx?iProposalId=' + qs('iProposalId') + '&FloorId=' + iFloorId + '&databy=' + qs('databy') + '&ischeckedby=' + qs('ischeckedby') + '&flag=' + qs('flag');
 }
 </script>
+<script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
+        Dim aLabels() As String = {"Sr. No.", "Floor Name", "Slab Area", "Floor Height", "Delete", "Units"}
+        For i As Integer = 0 To aLabels.Length - 1
+            fpFloorDetails.ActiveSheetView.Columns(i).Label = aLabels(i)
+        Next
+    End Sub
+</script>
 </head>
 <body>
 <form id="frmFloorWiseDetails" runat="server">

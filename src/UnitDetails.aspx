@@ -8,6 +8,16 @@ function clkDelete(iUnitId) {
     document.getElementById('<%= hidDelUnit.ClientID %>').value = iUnitId; __doPostBack('<%= Delete.UniqueID %>', '');
 }
 </script>
+<script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
+        Dim aLabels() As String = {"Sr. No.", "Unit Name", "Unit Type", "Carpet Area", "Delete"}
+        For i As Integer = 0 To aLabels.Length - 1
+            fpUnitDetails.ActiveSheetView.Columns(i).Label = aLabels(i)
+        Next
+    End Sub
+</script>
 </head>
 <body>
 <form id="frmUnitWiseDetails" runat="server">

@@ -68,7 +68,7 @@ Namespace RALNETEC.BPAMS
             Return Db.Table(sSql & " ORDER BY PlotID", CLng(Val(If(oProposalId, 0))), CLng(Val(If(sPlotDetails, 0))))
         End Function
 
-        ''' <summary>Copies a plot's data (lPlotId, else the proposal's first plot) as the proposal's data of kind iPlotDetails (the authority's copy).</summary>
+        ''' <summary>Copies a plot's data (lPlotId, else the proposal's first plot) with its buildings, uses, floors and units as the proposal's data of kind iPlotDetails (the authority's copy).</summary>
         Public Sub SaveAuhtorityData(ByVal oProposalId As Object, ByVal oPlotId As Object, ByVal iPlotDetails As Integer)
             Dim lPlotId As Long = CLng(Val(If(oPlotId, 0)))
             If lPlotId <= 0 Then
@@ -79,9 +79,30 @@ Namespace RALNETEC.BPAMS
             Dim oCols As List(Of String) = BP_Rows.Columns("B_SanctionPlots")
             oCols.RemoveAll(Function(s) s = "PlotID" OrElse s = "PlotDetailsType" OrElse s = "ProposalId")
             Dim sCols As String = String.Join(", ", oCols)
-            Db.Execute("INSERT INTO B_SanctionPlots (ProposalId, PlotDetailsType, " & sCols & ") SELECT @p0, @p1, " & sCols & " FROM B_SanctionPlots WHERE PlotID = @p2",
+            Dim lNewPlotId As Long = Db.Insert("INSERT INTO B_SanctionPlots (ProposalId, PlotDetailsType, " & sCols & ") SELECT @p0, @p1, " & sCols & " FROM B_SanctionPlots WHERE PlotID = @p2",
                 CLng(Val(If(oProposalId, 0))), iPlotDetails, lPlotId)
+            For Each oBuilding In CopyRows("B_SanctionBuildings", "BuildingId", "PlotId", lPlotId, lNewPlotId)
+                Dim oUses As Dictionary(Of Long, Long) = CopyRows("B_SanctionBuildingUse", "BuildingUseId", "BuildingId", oBuilding.Key, oBuilding.Value)
+                For Each oFloor In CopyRows("B_SanctionFloors", "FloorId", "BuildingId", oBuilding.Key, oBuilding.Value)
+                    Dim lUseId As Long = CLng(Val(Db.Scalar("SELECT BuildingUseId FROM B_SanctionFloors WHERE FloorId = @p0", oFloor.Value)))
+                    If oUses.ContainsKey(lUseId) Then Db.Execute("UPDATE B_SanctionFloors SET BuildingUseId = @p0 WHERE FloorId = @p1", oUses(lUseId), oFloor.Value)
+                    CopyRows("B_SanctionUnits", "UnitId", "FloorId", oFloor.Key, oFloor.Value)
+                Next
+            Next
         End Sub
+
+        ''' <summary>Copies the rows of sTable under parent lParentId to parent lNewParentId; returns the new keys by the old ones.</summary>
+        Private Shared Function CopyRows(ByVal sTable As String, ByVal sKey As String, ByVal sParent As String, ByVal lParentId As Long, ByVal lNewParentId As Long) As Dictionary(Of Long, Long)
+            Dim oCols As List(Of String) = BP_Rows.Columns(sTable)
+            oCols.RemoveAll(Function(s) s = sKey OrElse s = sParent)
+            Dim sCols As String = String.Join(", ", oCols)
+            Dim oNew As New Dictionary(Of Long, Long)
+            For Each dr As DataRow In Db.Table("SELECT " & sKey & " FROM " & sTable & " WHERE " & sParent & " = @p0 ORDER BY " & sKey, lParentId).Rows
+                oNew(CLng(dr(0))) = Db.Insert("INSERT INTO " & sTable & " (" & sParent & ", " & sCols & ") SELECT @p0, " & sCols & " FROM " & sTable & " WHERE " & sKey & " = @p1",
+                    lNewParentId, CLng(dr(0)))
+            Next
+            Return oNew
+        End Function
 
         ''' <summary>Writes this plot's data.</summary>
         Public Sub UpdatePlotData()

@@ -1,12 +1,15 @@
 Imports System.IO
 Imports System.Xml
+Imports RALNETEC.DataAccess
 
 Namespace RALNETEC.BPAMS
     ''' <summary>
     ''' Stores the scrutiny result of an AutoDCR Data.xml for a proposal: the plot data of
     ''' PLOT_DETAILS as a new LORRETORPreviousSanctionData row (the proposal's earlier rows are
     ''' replaced), the buildings of BLDG_DETAILS and the floors of OCCUPATION_DETAILS as its
-    ''' LORRETORSanctBuildingFloor rows.
+    ''' LORRETORSanctBuildingFloor rows; the plot also as the proposal's drawing plot
+    ''' (B_SanctionPlots, PlotDetailsType 1, replacing the earlier one) with the buildings as its
+    ''' B_SanctionBuildings.
     ''' </summary>
     Public Class StoreDataXML
 
@@ -66,6 +69,8 @@ Namespace RALNETEC.BPAMS
                 End If
             End With
             Dim lPrevSanctionID As Long = oSanction.CreatePreviousSanctionData()
+            Dim lPlotID As Long = 0
+            If bPlot AndAlso oPlot IsNot Nothing Then lPlotID = StorePlot(lProposalID, oPlot)
             If Not bBuildings Then Exit Sub
 
             ' Buildings: the element children of BLDG_DETAILS, numbered from 1 in file order.
@@ -124,6 +129,11 @@ Namespace RALNETEC.BPAMS
                         .CreatedOn = Now
                     End With
                     oRow.CreateSanctionBuildingDetails()
+                    If lPlotID > 0 Then
+                        Db.Execute("INSERT INTO B_SanctionBuildings (PlotId, Name, BuildingType, BuildingHeight, PWorkName, FrontMargin, RearMargin, " &
+                            "Side1Margin, Side2Margin, No_Of_Pworks) VALUES (@p0, @p1, '0', @p2, @p3, @p4, @p5, @p6, @p7, @p8)", lPlotID, oRow.UnitName, oRow.BuildingHeight,
+                            oRow.NameOfPWork, Text(e, "FRONT"), Text(e, "REAR"), Text(e, "SIDE1"), Text(e, "SIDE2"), If(oRow.NoOfPworks > 0, oRow.NoOfPworks, 1))
+                    End If
                 Next
             End If
 
@@ -166,6 +176,18 @@ Namespace RALNETEC.BPAMS
                 Next
             End If
         End Sub
+
+        ''' <summary>Stores PLOT_DETAILS as the proposal's drawing plot (B_SanctionPlots, PlotDetailsType 1) in place of the earlier one with its buildings; returns its PlotID.</summary>
+        Private Shared Function StorePlot(ByVal lProposalID As Long, ByVal oPlot As XmlElement) As Long
+            Dim iDrawing As Integer = clsEnums.enPlotDetails.PD_Drawing
+            Dim oPlots As New B_SanctionPlots
+            oPlots.DeleteplotData(lProposalID, iDrawing)
+            Return Db.Insert("INSERT INTO B_SanctionPlots (ProposalId, PlotDetailsType, PlotUse, PlotSubUse, GrossPlotArea, NetPlotArea, " &
+                "Average_PlotWidth, Average_PlotDepth, TotalCoverage, Excess_Balacony, Perm_FSI, Consume_FSI, PROP_BUA) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12)",
+                lProposalID, iDrawing, Number(oPlot, "PLOT_USECODE"), Number(oPlot, "PLOT_SUBUSECODE"), Number(oPlot, "GROSS_PLOT_AREA"), Number(oPlot, "NET_PLOT_AREA"),
+                Number(oPlot, "AVERAGEPLOTWIDTH"), Number(oPlot, "AVERAGEPLOTDEPTH"), Number(oPlot, "COVERAGE"), Number(oPlot, "EXCESS_BALCONY"), Number(oPlot, "PERM_FSI"),
+                Number(oPlot, "CONSUME_FSI"), Number(oPlot, "PROP_BUP_AREA"))
+        End Function
 
         ''' <summary>The first element of that name (any letter case) at or below oScope.</summary>
         Private Shared Function FirstElement(ByVal oScope As XmlElement, ByVal sName As String) As XmlElement
