@@ -10,12 +10,12 @@ Public Class SanctionDetailsTests
         oSite = site
     End Sub
 
-    ''' <summary>Clicks the tree node of that text on SanctionDetails (the drawing radio is posted, as a browser does).</summary>
-    Private Shared Sub ClickNode(ByVal b As Browser, ByVal sText As String)
+    ''' <summary>Clicks the tree node of that text on SanctionDetails (the checked radio, drawing or authority, is posted, as a browser does).</summary>
+    Private Shared Sub ClickNode(ByVal b As Browser, ByVal sText As String, Optional ByVal sPlotDetails As String = "rdoDrawing")
         Dim m = Regex.Match(b.Html, "__doPostBack\(&#39;tvBuildingDetails&#39;,&#39;(click:[0-9_]+)&#39;\)"">" & Regex.Escape(sText) & "<")
         Assert.True(m.Success, "no node " & sText)
         b.PostBack(New Dictionary(Of String, String) From {
-            {"PlotDetails", "rdoDrawing"}, {"__EVENTTARGET", "tvBuildingDetails"}, {"__EVENTARGUMENT", m.Groups(1).Value}})
+            {"PlotDetails", sPlotDetails}, {"__EVENTTARGET", "tvBuildingDetails"}, {"__EVENTARGUMENT", m.Groups(1).Value}})
     End Sub
 
     ''' <summary>The rows of a list table of the page, cells joined by "|".</summary>
@@ -28,6 +28,74 @@ Public Class SanctionDetailsTests
         Next
         Return oRows
     End Function
+
+    <Fact>
+    Public Sub ScrutinyStoresThePlotAndBuildingsThatTheFeesAndTheSanctionPagesRead()
+        ' A proposal made through the pages, whose Data.xml the AutoDCR runner has written.
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        a.Get("AddProposal1.aspx?iVal=1")
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", "1"}})
+        Dim sId = Regex.Match(a.Location, "iProposalId=(\d+)").Groups(1).Value
+        Dim sFolder = oSite.Query("SELECT FolderPath FROM B_ProjectDetails WHERE ProposalId = " & sId).Replace("\", "/")
+        IO.File.WriteAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles/Proposal", sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USECODE>1</PLOT_USECODE>" &
+            "<GROSS_PLOT_AREA>320</GROSS_PLOT_AREA><NET_PLOT_AREA>300</NET_PLOT_AREA><PROP_BUP_AREA>400</PROP_BUP_AREA></PLOT_DETAILS>" &
+            "<BLDG_DETAILS><BUILDING><NAME>Tower 1</NAME><HEIGHT>15</HEIGHT></BUILDING></BLDG_DETAILS></INWARDINFO>")
+        ' The DCR cell saves the scrutiny's sanction data from its workbench.
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("ViewDcrCell.aspx?iID=" & sId & "&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "SanctionData"}})
+
+        ' The fees are priced from its plot: scrutiny fee 400 x 10.
+        b.Login("ee")
+        b.Get("BudgetHeads.aspx?iID=" & sId & "&iMsgID=" & sId & "&iChallanID=0&iVal=0&challantype=&sType=")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtBudgetHeads", "1"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "savechallan"}})
+        b.Get("Challan.aspx?iChallanID=" & b.ValueOf("hidChallanId") & "&iID=" & sId & "&iVal=1&challanprocesstype=1&challantype=")
+        Assert.Equal("4000", b.ValueOf("fpPaymentDetails_r0c5"))
+        ' The sanction pages show its plot and buildings.
+        b.Get("SanctionDetails.aspx?iProposalId=" & sId)
+        Assert.Equal("Residential", b.ValueOf("txtPLOTSUSE"))
+        Assert.Equal("320", b.ValueOf("txtGROSSPLOTAREA"))
+        ClickNode(b, "Buildings")
+        Assert.Contains("Tower 1|-|15|", String.Join(vbLf, Rows(b, "tblBuildings")))
+    End Sub
+
+    <Fact>
+    Public Sub BuildingFloorDetailsOpensTheDrawingAndTheAuthorityData()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("MainSanctionDetails.aspx?iProposalId=1")
+        For Each sDataBy In {"1", "3"}
+            ' The buildings' frame, at the address the page's script gives it for that data.
+            b.Get("BuildingFloorDetails.aspx?iProposalId=1&iValue=1&databy=" & sDataBy)
+            Dim m = Regex.Match(b.Html, "'&ischeckedby=' \+ \(iDataBy == '3' \? '(\d*)' : '(\d*)'\) \+ '&flag=' \+ \(iDataBy == '3' \? '' : '1'\)")
+            b.Get("BuildingDetails.aspx?iProposalId=1&databy=" & sDataBy & "&ischeckedby=" & m.Groups(If(sDataBy = "3", 1, 2)).Value & "&flag=" & If(sDataBy = "3", "", "1"))
+            Assert.Equal(HttpStatusCode.OK, b.Status)
+            Assert.Contains(">Wing A<", b.Html)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FloorAddedThroughTheBuildingsFloorLinkShowsUnderItsUse()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        oSite.Query("INSERT INTO B_SanctionPlots (PlotID, ProposalId, PlotDetailsType, PlotUse) VALUES (1281, 1281, 1, 1);" &
+            "INSERT INTO B_SanctionBuildings (BuildingId, PlotId, Name, BuildingType, BuildingHeight) VALUES (1281, 1281, 'Wing C', '1', 9);" &
+            "INSERT INTO B_SanctionBuildingUse (BuildingUseId, BuildingId, BuildingUse, BuildingSubUse) VALUES (1282, 1281, 1, 102);")
+        b.Get("MainSanctionDetails.aspx?iProposalId=1281")
+        b.Get("BuildingDetails.aspx?iProposalId=1281&databy=3&ischeckedby=3")
+        ' Wing C's floor link, followed as the page's script does: with the building's use.
+        Assert.Contains("javascript:clkBuildingFloorDetails(1281,1281)", b.Html)
+        Dim sUseId = Regex.Match(b.Html, "var oBuildingUses = \{[^}]*\b1281: (\d+)").Groups(1).Value
+        b.Get("FloorWiseDetails.aspx?iProposalId=1281&BuildingId=1281&BuildingUseId=" & sUseId & "&databy=3&ischeckedby=3&flag=")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtNoofFloors", "1"}, {"__EVENTTARGET", "txtOnTextChanged"}})
+        b.PostBack(New Dictionary(Of String, String) From {{"fpFloorDetails$r0c1", "GROUND FLOOR"}, {"fpFloorDetails$r0c2", "120"}, {"fpFloorDetails$r0c3", "3"}, {"Save", "Save"}})
+        Assert.Equal(" Saved Successfully! ", b.TextOf("ResultMessage"))
+        b.Get("SanctionDetails.aspx?iProposalId=1281")
+        ClickNode(b, "Residential")
+        Assert.Equal({"GROUND FLOOR|120|3"}, Rows(b, "tblFloors"))
+    End Sub
 
     <Fact>
     Public Sub TreeBrowsesThePlotBuildingUseFloorAndUnit()
@@ -126,12 +194,19 @@ Public Class SanctionDetailsTests
         b.PostBack(New Dictionary(Of String, String) From {{"PlotDetails", "rdoDrawing"}, {"__EVENTTARGET", "rdoDrawing"}})
         Assert.Null(b.ValueOf("txtReadyRecknorRate"))
         Assert.Contains(">Wing A<", b.Html)
-        ' The sanction page now opens the authority's data, whose buildings are entered afresh.
+        ' The sanction page now opens the authority's data: the drawing's buildings, uses, floors and units, the deleted ones marked.
         b.Get("MainSanctionDetails.aspx?iProposalId=1")
         Assert.Equal("1", b.ValueOf("hiddata"))
         Assert.DoesNotContain("name=""btnSavetoAuthority""", b.Html)
         b.Get("BuildingDetails.aspx?iProposalId=1&databy=3&ischeckedby=3")
-        Assert.Equal("0", b.ValueOf("txtNoofbuilding"))
+        Assert.Equal("2", b.ValueOf("txtNoofbuilding"))
+        Assert.Contains("Deleted Building", b.Html)
+        b.Get("SanctionDetails.aspx?iProposalId=1&enPlotDetails=2")
+        Assert.Equal("1|1|2", b.TextOf("lblBuildings") & "|" & b.TextOf("lblBuildingUse") & "|" & b.TextOf("lblUnits"))
+        ClickNode(b, "Residential", "rdoAuthority")
+        Assert.Contains("FIRST FLOOR|230|3", Rows(b, "tblFloors"))
+        ClickNode(b, "GROUND FLOOR", "rdoAuthority")
+        Assert.Contains("|Shop 1|40", Rows(b, "tblUnits"))
     End Sub
 
     <Fact>
