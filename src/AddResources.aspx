@@ -1,10 +1,11 @@
 <%@ Page Language="vb" AutoEventWireup="false" CodeBehind="AddResources.aspx.vb" Inherits="BPAMS.Common.AddResources" %>
 <html>
-<head runat="server"><title>Conditions</title><script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+<head runat="server"><title>Conditions</title>
+<script runat="server">
+    ''' <summary>The sheet's column headers, named by what the code puts in each column.</summary>
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
         MyBase.OnInit(e)
-        Dim aLabels() As String = {"Delete", "Condition", "Condition ID", "Category", "Sub Category", "Sr. No."}
+        Dim aLabels() As String = {"Delete", "Condition", "Condition ID", "Heading Type", "Condition Type", "Sr. No."}
         For i As Integer = 0 To aLabels.Length - 1
             fpSelectedResources.ActiveSheetView.Columns(i).Label = aLabels(i)
         Next

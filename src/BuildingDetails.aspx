@@ -15,7 +15,7 @@ function clkBuildingFloorDetails(iBuildingId, iProposalId) {
 }
 </script>
 <script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
+    ''' <summary>The sheet's column headers, named by what the code puts in each column.</summary>
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
         MyBase.OnInit(e)
         Dim aLabels() As String = {"Sr. No.", "Building Name", "Building Type", "Building Height", "Floors", "Delete"}
