@@ -15,7 +15,23 @@ function gridXml() {
 }
 function clkSave() { document.getElementById('<%= hdnGridXML.ClientID %>').value = gridXml(); __doPostBack('<%= save.UniqueID %>', ''); }
 function clkAdd() { window['<%= RadAjaxManager1.ClientID %>'].AjaxRequest('AddBuilding'); }
-function clkAddBuilding() { if (window.Grids && Grids[0]) { Grids[0].Source.setAttribute('Data_Param_isAdding', '1'); Grids[0].Reload(); } }
+// Runs from the Add round trip, before or after the grid has started: the service adds a blank row.
+function clkAddBuilding() { document.getElementsByTagName('bdo')[0].setAttribute('Data_Param_isAdding', '1'); if (window.Grids && Grids[0]) Grids[0].Reload(); }
+// The use and type lists of the page; a row's sub-uses follow its use.
+function fld(s) { return document.getElementById(s).value; }
+window.Grids = window.Grids || [];
+Grids.OnReady = function (G) {
+    G.Cols.USE.Enum = fld('<%= hdnUseEnums.ClientID %>'); G.Cols.USE.EnumKeys = fld('<%= hdnUseEnumKeys.ClientID %>');
+    G.Cols.TYP.Enum = fld('<%= hdnTypeEnum.ClientID %>'); G.Cols.TYP.EnumKeys = fld('<%= hdntypeEnumKeys.ClientID %>');
+};
+Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
+    if (sCol != 'USE') return;
+    var x = new XMLHttpRequest();
+    x.open('GET', 'TG_Bldg.aspx/fillSubUse?parentId=' + encodeURIComponent(sValue) + '&isOne=false', true);
+    x.setRequestHeader('Content-Type', 'application/json; charset=utf-8');
+    x.onload = function () { var a = JSON.parse(x.responseText).d.split('^@^'); Row.SUSEEnum = a[0]; Row.SUSEEnumKeys = a[1]; G.SetValue(Row, 'SUSE', '0'); };
+    x.send();
+};
 function clkDelete(iBuildingId, sName) {
     document.getElementById('<%= hdnBuildingId.ClientID %>').value = iBuildingId;
     document.getElementById('<%= hdnBuildingName.ClientID %>').value = sName;

@@ -19,6 +19,28 @@ function <%= ClientID %>_delete(iBuildingId, sName) {
     __doPostBack('<%= lnkBtnDelet.UniqueID %>', '');
 }
 if (!window.clkDelete) window.clkDelete = <%= ClientID %>_delete;
+// Add: the service gives the saved buildings and a blank row.
+function <%= ClientID %>_add() {
+    var g = document.getElementById('<%= ClientID %>_grid');
+    g.setAttribute('Data_Param_isAdding', '1');
+    Grids.forEach(function (x) { if (x.Source == g) x.Reload(); });
+}
+// The use, type and structure lists of the control; a row's sub-uses follow its use.
+function <%= ClientID %>_fld(s) { return document.getElementById(s).value; }
+window.Grids = window.Grids || [];
+Grids.OnReady = function (G) {
+    if (G.Source.id != '<%= ClientID %>_grid') return;
+    G.Cols.USE.Enum = <%= ClientID %>_fld('<%= hdnUseEnums.ClientID %>'); G.Cols.USE.EnumKeys = <%= ClientID %>_fld('<%= hdnUseEnumKeys.ClientID %>');
+    G.Cols.TYP.Enum = <%= ClientID %>_fld('<%= hdnTypeEnum.ClientID %>'); G.Cols.TYP.EnumKeys = <%= ClientID %>_fld('<%= hdnTypeEnumKeys.ClientID %>');
+};
+Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
+    if (G.Source.id != '<%= ClientID %>_grid' || sCol != 'USE') return;
+    var x = new XMLHttpRequest();
+    x.open('GET', <%= ClientID %>_fld('<%= hidSubUseFuncPath.ClientID %>') + '?parentId=' + encodeURIComponent(sValue) + '&isOne=false', true);
+    x.setRequestHeader('Content-Type', 'application/json; charset=utf-8');
+    x.onload = function () { var a = JSON.parse(x.responseText).d.split('^@^'); Row.SUSEEnum = a[0]; Row.SUSEEnumKeys = a[1]; G.SetValue(Row, 'SUSE', '0'); };
+    x.send();
+};
 function buildingDetSave(el) { <%= ClientID %>_save(); }
 </script>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
@@ -33,6 +55,7 @@ function buildingDetSave(el) { <%= ClientID %>_save(); }
 <asp:Button ID="btnSave" runat="server" Text="Save" />
 <script type="text/javascript">
 (function () { var b = document.getElementById('<%= btnSave.ClientID %>'); if (b) b.onclick = function () { document.getElementById('<%= hidProcessGridXML.ClientID %>').value = <%= ClientID %>_gridXml(); return true; }; })();
+(function () { var b = document.getElementById('<%= btnAdd.ClientID %>'); if (b) b.onclick = <%= ClientID %>_add; })();
 </script>
 <button id="btnSaveNew" runat="server" type="button" visible="false" onclick="buildingDetSave(this);">Save</button>
 <asp:LinkButton ID="lnkBtnDelet" runat="server" />

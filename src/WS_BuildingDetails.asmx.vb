@@ -54,6 +54,11 @@ Public Class WS_BuildingDetails
                 Call OtherCarop(ds, resourceXml, treeInode, mode, iProposalId)
 
             End If
+            ' Add Building: a blank row after the saved ones.
+            If isAdding = 1 Then
+                Call OtherCarop(ds.Clone(), resourceXml, treeInode, mode, iProposalId)
+                CType(treeInode.LastChild, XmlElement).SetAttribute("SN", treeInode.ChildNodes.Count)
+            End If
             Return resourceXml.InnerXml
         Catch ex As Exception
             Return ServiceCommonFunctions.GetTGBlank()

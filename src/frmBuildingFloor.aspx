@@ -17,6 +17,22 @@ function clkSave() { document.getElementById('<%= hidProcessGridXML.ClientID %>'
 function clkDelete() { document.getElementById('<%= hidProcessGridXML.ClientID %>').value = gridXml(); window['<%= RadAjaxManager1.ClientID %>'].AjaxRequest('Delete'); }
 function ReloadDocList() { if (window.Grids && Grids[0]) Grids[0].Reload(); }
 function reloadWin() { window.location.href = window.location.href; }
+// The use list of the page (the use columns only where the settings ask for them); a row's
+// sub-uses follow its use.
+window.Grids = window.Grids || [];
+Grids.OnReady = function (G) {
+    if (document.getElementById('<%= HidBuildFloorColm.ClientID %>').value != '1') G.Cols.Use.Visible = G.Cols.FloorSubUse.Visible = '0';
+    G.Cols.Use.Enum = document.getElementById('<%= hdnUseEnums.ClientID %>').value;
+    G.Cols.Use.EnumKeys = document.getElementById('<%= hdnUseEnumKeys.ClientID %>').value;
+};
+Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
+    if (sCol != 'Use') return;
+    var x = new XMLHttpRequest();
+    x.open('GET', 'frmBuildingFloor.aspx/fillSubUse?parentId=' + encodeURIComponent(sValue) + '&isOne=false', true);
+    x.setRequestHeader('Content-Type', 'application/json; charset=utf-8');
+    x.onload = function () { var a = JSON.parse(x.responseText).d.split('^@^'); Row.FloorSubUseEnum = a[0]; Row.FloorSubUseEnumKeys = a[1]; G.SetValue(Row, 'FloorSubUse', '0'); };
+    x.send();
+};
 </script>
 </head>
 <body>

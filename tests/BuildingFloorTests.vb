@@ -44,6 +44,24 @@ Public Class BuildingFloorTests
     End Function
 
     <Fact>
+    Public Sub GridAddBuildingReloadsWithABlankRowAfterTheSavedOnes()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("TG_Bldg.aspx?iProposalId=1&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {
+            {"hdnGridXML", "<Grid><Body><B><I Name=""Added Block"" USE=""1"" SUSE=""102"" TYP=""1"" BED=""0"" HGT=""9"" FLR=""2"" NWC=""2"" BID=""""/></B></Body></Grid>"},
+            {"__EVENTTARGET", "save"}})
+        Dim n = Regex.Matches(Buildings(), "<I ").Count
+        ' Add Building reloads the grid with isAdding=1: the saved rows, then a blank one.
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "AddBuilding"}})
+        Assert.Contains("clkAddBuilding();", b.Html)
+        Dim sXml = Service(oSite, "WS_BuildingDetails.asmx/GetBuildingDetails", New Dictionary(Of String, String) From {
+            {"iProposalId", "1"}, {"mode", "1"}, {"isAdding", "1"}, {"AddCount", "0"}})
+        Assert.Equal(n + 1, Regex.Matches(sXml, "<I ").Count)
+        Assert.Matches("Name=""Added Block""[^>]*/><I SN=""" & (n + 1) & """ Name="""" ", sXml)
+    End Sub
+
+    <Fact>
     Public Sub SpreadAddsARowFillsTheSubUsesAndSavesTheBuilding()
         Dim b As New Browser(oSite)
         b.Login("arch")
