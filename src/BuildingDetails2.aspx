@@ -16,6 +16,25 @@ function gridXml() {
     return s + '</B></Body></Grid>';
 }
 function clkSave() { document.getElementById('<%= hdnGridXML.ClientID %>').value = gridXml(); __doPostBack('<%= save.UniqueID %>', ''); }
+// The number of buildings: blank rows are added up to it.
+function chgNoOfBuildings() {
+    var G = Grids[0], n = parseInt(document.getElementById('<%= txtNoofbuilding.ClientID %>').value, 10) || 0;
+    while (G.Rows.length < n) G.AddRow(null, null, 1, null, { SRN: String(G.Rows.length + 1), Use: '0', SubUse: '0' });
+}
+// The use list of the page; a row's sub-uses follow its use.
+window.Grids = window.Grids || [];
+Grids.OnReady = function (G) {
+    G.Cols.Use.Enum = document.getElementById('<%= hdnUseEnums.ClientID %>').value;
+    G.Cols.Use.EnumKeys = document.getElementById('<%= hdnUseEnumKeys.ClientID %>').value;
+};
+Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
+    if (sCol != 'Use') return;
+    var x = new XMLHttpRequest();
+    x.open('GET', 'BuildingDetails2.aspx/fillSubUse?parentId=' + encodeURIComponent(sValue) + '&isOne=false', true);
+    x.setRequestHeader('Content-Type', 'application/json; charset=utf-8');
+    x.onload = function () { var a = JSON.parse(x.responseText).d.split('^@^'); Row.SubUseEnum = a[0]; Row.SubUseEnumKeys = a[1]; G.SetValue(Row, 'SubUse', '0'); };
+    x.send();
+};
 </script>
 </head>
 <body>
@@ -23,7 +42,7 @@ function clkSave() { document.getElementById('<%= hdnGridXML.ClientID %>').value
 <uc:header ID="Header1" runat="server" />
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
 <table>
-<tr><td>No. of Buildings</td><td>:</td><td><asp:TextBox ID="txtNoofbuilding" runat="server" /></td>
+<tr><td>No. of Buildings</td><td>:</td><td><asp:TextBox ID="txtNoofbuilding" runat="server" onchange="chgNoOfBuildings();" /></td>
 <td><img id="imgsave" runat="server" src="images/icons/save.gif" alt="Save" onclick="clkSave();" />
 <img id="imgcloseicon" runat="server" src="images/icons/close.gif" alt="Close" onclick="window.close();" />
 <button id="btnSave" runat="server" type="button" visible="false" onclick="clkSave();">Save</button></td></tr>
