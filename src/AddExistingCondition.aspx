@@ -43,18 +43,33 @@
 <asp:HiddenField ID="hidProposalStatus" runat="server" />
 <script type="text/javascript">
 function ajax(a) { window['<%= RadAjaxManager1.ClientID %>'].AjaxRequest(a); }
-// The grid's rows (ConditionID, ChildConditions, ConditionSRNo, AttachmentValue) go to the server as XML.
+function htmlEnc(s) { return s.replace(/&/g, '&amp;').replace(/</g, '&lt;').replace(/>/g, '&gt;').replace(/"/g, '&quot;'); }
+// The grid's rows (ConditionID, ChildConditions, ConditionSRNo, AttachmentValue) go to the server as XML,
+// which the server HTML-decodes before reading it.
 function clkSave() {
-    document.getElementById('<%= hdnGridXML.ClientID %>').value = Grids[0].GetXmlData('Body', 'ConditionID,ChildConditions,ConditionSRNo,AttachmentValue');
+    document.getElementById('<%= hdnGridXML.ClientID %>').value = htmlEnc(Grids[0].GetXmlData('Body', 'ConditionID,ChildConditions,ConditionSRNo,AttachmentValue'));
     ajax('save1');
 }
+// A condition picked in the tree (a node under a heading) joins the grid after its heading's rows.
+document.getElementById('<%= RTView.ClientID %>').onclick = function (e) {
+    var li = e.target.closest('li'), head = li && li.parentNode.closest('li');
+    if (!head || e.target.closest('a')) return;
+    var G = Grids[0], sId = li.getAttribute('data-value'), sSub = head.getAttribute('data-value'), n = 0, next = null;
+    for (var i = 0; i < G.Rows.length; i++) {
+        if (G.Rows[i].ConditionID == sId) return;
+        if (G.Rows[i].SubCategoryType == sSub) { if (G.Rows[i].ConditionID) n++; next = G.Rows[i + 1] || null; }
+    }
+    G.AddRow(null, next, 1, null, { ConditionID: sId, SubCategoryType: sSub, ChildConditions: li.querySelector('td').textContent.trim(),
+        ConditionSRNo: String(n + 1), AttachmentValue: '0', Delete: '|/BPAMS.Common/images/icons/delete.gif|15|15|0|0|||' });
+};
 function clkSearch() { Grids[0].SetFilter('Search', document.getElementById('txtSearch').value, 'ChildConditions'); }
 function clkAddCondition() {
     window.open('AdditionalCondition.aspx' + location.search, 'AddCondition', 'width=600,height=300');
 }
 function clkBack() { location.href = document.getElementById('<%= hideClientPath.ClientID %>').value; }
 function showbtn() { }
-function winReload() { location.reload(); }
+// After the save: the page again, by GET (a reload would post the save once more).
+function winReload() { location.href = location.href; }
 </script>
 </form>
 </body>

@@ -30,11 +30,33 @@
 <asp:LinkButton ID="LinkBtnSave" runat="server" Text="" />
 <radA:RadAjaxManager ID="RadAjaxManager2" runat="server" />
 <script type="text/javascript">
-// The grid's rows (ConditionID, ChildConditions) go to the server as XML.
+function htmlEnc(s) { return s.replace(/&/g, '&amp;').replace(/</g, '&lt;').replace(/>/g, '&gt;').replace(/"/g, '&quot;'); }
+// The grid's rows (ConditionID, ChildConditions) go to the server as XML, which the server HTML-decodes
+// before reading it.
 function clkSave() {
-    document.getElementById('<%= hdnGridXML.ClientID %>').value = Grids[0].GetXmlData('Body', 'ConditionID,ChildConditions');
+    document.getElementById('<%= hdnGridXML.ClientID %>').value = htmlEnc(Grids[0].GetXmlData('Body', 'ConditionID,ChildConditions'));
     __doPostBack('<%= LinkBtnSave.UniqueID %>', '');
 }
+// A ticked condition of the tree joins the grid after its heading's rows, an unticked one leaves it;
+// ticking a heading ticks its conditions.
+function text(li) { var a = li.querySelectorAll(':scope > a'); return a[a.length - 1].textContent; }
+function tickCondition(li, bTicked) {
+    var G = Grids[0], sId = li.getAttribute('data-value'), sHead = text(li.parentNode.closest('li')), sSub = null, next = null;
+    for (var i = 0; i < G.Rows.length; i++) {
+        var r = G.Rows[i];
+        if (r.ConditionID == sId && r.NodeInfo != 'Parent') { if (!bTicked) G.DeleteRow(r); return; }
+        if (r.Conditions == sHead) sSub = r.SubCategoryType;
+        if (sSub != null && r.SubCategoryType == sSub) next = G.Rows[i + 1] || null;
+    }
+    if (bTicked) G.AddRow(null, next, 1, null, { SubCategoryType: sSub || '', NodeInfo: 'Child', ChildConditions: text(li),
+        ConditionID: sId, Delete: '|/BPAMS.Common/images/icons/delete.gif|15|15|0|0|||' });
+}
+document.getElementById('<%= rtvMasterConditions.ClientID %>').onchange = function (e) {
+    var li = e.target.closest('li');
+    if (!li || e.target.type != 'checkbox') return;
+    if (li.parentNode.closest('li')) { tickCondition(li, e.target.checked); return; }
+    li.querySelectorAll('li > input[type=checkbox]').forEach(function (c) { if (c.checked != e.target.checked) { c.checked = e.target.checked; tickCondition(c.parentNode, c.checked); } });
+};
 function clkAddCondition() {
     window.open('AdditionalCondition.aspx?iproposalId=' + document.getElementById('<%= hidProposalID.ClientID %>').value + '&iID=' +
         document.getElementById('<%= hidMessageID.ClientID %>').value + '&ival=' + document.getElementById('<%= hidCategoryType.ClientID %>').value, 'AddCondition', 'width=600,height=300');
