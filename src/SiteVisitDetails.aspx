@@ -11,6 +11,17 @@ function clkSave() {
     __doPostBack('<%= lnkBtnSave.UniqueID %>', '');
 }
 function clkBack() { window.history.back(); }
+// Site Photographs: the upload popup hands back "names##paths" (comma lists); the save takes them
+// as $$$ lists.
+function clkSiteAttachment() { window.open('CommonAttachmentFiles.aspx?ival=10&Modal=1&sBackFuntion=SetAttachment', 'Attach', 'width=500,height=250'); }
+function SetAttachment(sValue) {
+    var a = sValue.split('##'), n = document.getElementById('<%= hidSAllName.ClientID %>'), p = document.getElementById('<%= hidAllSPath.ClientID %>');
+    a[0].split(',').forEach(function (sName, i) {
+        n.value += (n.value ? '$$$' : '') + sName;
+        p.value += (p.value ? '$$$' : '') + a[1].split(',')[i].replace(/\\\\/g, '\\');
+    });
+    document.getElementById('spnPhotos').textContent = n.value.split('$$$').join(', ');
+}
 </script>
 </head>
 <body>
@@ -21,7 +32,7 @@ function clkBack() { window.history.back(); }
 <tr><td>
 <button id="btnSave" runat="server" type="button" onclick="clkSave()">Save</button>
 <button id="Button1" runat="server" type="button" onclick="clkBack()">Back</button>
-<button id="btnSiteAttachment" runat="server" type="button" disabled="disabled">Site Photographs</button>
+<button id="btnSiteAttachment" runat="server" type="button" onclick="clkSiteAttachment()">Site Photographs</button> <span id="spnPhotos"></span>
 </td></tr>
 </table>
 <asp:Label ID="Label1" runat="server" Text="Site Visit Report" />
