@@ -16,8 +16,9 @@
 // Grids.OnAfterValueChanged(Grid, Row, col, value). Grids.OnReady(Grid), when set, runs once the
 // columns are read, before the rows are drawn. <col>Class sets a cell's class; a column's OnClick
 // (script with Row, the row's attributes, and Grid) runs when its cell is clicked.
-// Grid members: Rows, Cols (also by name), Source, GetValue, SetValue, AddRow, DeleteRow,
-// SetFilter, GetXmlData(type "Body" or "Changes", comma list of attributes) and Reload.
+// <Cfg Adding="1"> adds an Add button under the grid. Grid members: Rows, Cols (also by name),
+// Source, GetValue, SetValue, GetFile, AddRow, DeleteRow, SetFilter, GetXmlData(type "Body" or
+// "Changes", comma list of attributes) and Reload.
 // An <IO Result<0 Message=..> or an empty body shows its message (Solid/CI id="NoData" Html).
 // The licence code the services write in <Cfg Code=..> is not read.
 (function () {
@@ -281,6 +282,8 @@
 
     function members(grid) {
         grid.GetValue = function (row, col) { return row[col] == null ? "" : row[col]; };
+        // The file picked in a row's File cell.
+        grid.GetFile = function (row, col) { return row._Files ? row._Files[col] : null; };
         grid.SetValue = function (row, col, value) {
             change(grid, row, col, value == null ? "" : String(value));
             var td = row._Tr && row._Tr.querySelector("td[data-col='" + col + "']");
@@ -376,6 +379,15 @@
         children(first(data, "Body"), "B").forEach(function (b) { addRows(grid, tbody, children(b, "I"), 0); });
         table.appendChild(tbody);
         host.appendChild(table);
+        // <Cfg Adding="1">: a button that adds a blank row.
+        if (grid.Cfg.Adding == "1" && grid.Cfg.Editing != "0") {
+            var add = document.createElement("button");
+            add.type = "button";
+            add.className = "TGAdd";
+            add.textContent = "Add";
+            add.onclick = function () { grid.AddRow(); };
+            host.appendChild(add);
+        }
         filter(grid);
         var io = first(data, "IO"), msg = null;
         if (io && parseInt(io.getAttribute("Result") || "0", 10) < 0) msg = io.getAttribute("Message") || "Error";
