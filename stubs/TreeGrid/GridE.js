@@ -195,7 +195,7 @@
                 sel.onchange = function () { change(grid, row, name, sel.value); };
                 td.appendChild(sel);
             } else {
-                var group = grid.id + "_" + name + "_" + grid.Rows.indexOf(row);
+                var group = grid.id + "_" + name + "_" + (grid.Radios = (grid.Radios || 0) + 1);
                 items.forEach(function (it) {
                     var label = document.createElement("label"), r = document.createElement("input");
                     r.type = "radio";
