@@ -50,6 +50,31 @@ Public Class DcrCellTests
     End Sub
 
     <Fact>
+    Public Sub RegisteredMobilesListsTheMobilesAndNotTheMachines()
+        ' The DCR cell registers a machine; the executive engineer a mobile by its e-mail ID.
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("MachineRegistration.aspx")
+        Ajax(b, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", "Ethernet#00-1A-2B-3C-4D-77#Intel Adapter$"}, {"txtMachineName", "DCR-PC-7"}})
+        Dim m As New Browser(oSite)
+        m.Login("ee")
+        m.Get("MachineRegistration.aspx?iVal=1")
+        Ajax(m, "CreateText", New Dictionary(Of String, String) From {{"hidPersonSecurity", "Wi-Fi#00-1A-2B-3C-4D-78#Phone Adapter$"}, {"txtMachineName", "ee.mobile@example.org"}})
+        Assert.Contains("value=""ee.mobile@example.org""", m.Html)
+        b.Get("MachineRegistration.aspx?iVal=1")
+        Assert.DoesNotContain("value=""DCR-PC-7""", b.Html)
+        ' The administrator's lists: the mobiles on one, the machines on the other.
+        Dim a As New Browser(oSite)
+        a.Login("admin")
+        a.Get("MachineRegistration.aspx?iVal=1")
+        Assert.Contains("value=""ee.mobile@example.org""", a.Html)
+        Assert.DoesNotContain("value=""DCR-PC-7""", a.Html)
+        a.Get("MachineRegistration.aspx")
+        Assert.Contains("value=""DCR-PC-7""", a.Html)
+        Assert.DoesNotContain("value=""ee.mobile@example.org""", a.Html)
+    End Sub
+
+    <Fact>
     Public Sub OperatorRegistersIsActivatedBySmsAndChangesTheCode()
         Dim b As New Browser(oSite)
         b.Login("dcr")

@@ -57,6 +57,32 @@ Public Class SiteVisitTests
     End Function
 
     <Fact>
+    Public Sub CalendarAndScheduleListShowOnlyTheOfficersOwnVisits()
+        Dim iYear = Today.Year + 2
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        Dim sOwn = ScheduleVisit(New Date(iYear, 3, 17))(0)
+        Dim sOther = ScheduleVisit(New Date(iYear, 3, 18))(0)
+        ' The second visit is assigned to the executive engineer's post.
+        oSite.Query("UPDATE VMsgActionItem SET AssignTo = 9 WHERE LeafID = " & sOther)
+        Dim e As New Browser(oSite)
+        e.Login("ee")
+        ' Each officer's calendar links his own visit's day only, and his day's list shows his own visit only.
+        For Each oCase In {(b, sOwn, sOther, 17, 18), (e, sOther, sOwn, 18, 17)}
+            Dim o As Browser = oCase.Item1
+            o.Get("SiteVisitCalendar.aspx?ival=2")
+            o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "cboYear"}, {"cboYear", CStr(iYear)}})
+            o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "CalenderSheet"}, {"__EVENTARGUMENT", "Tab$2"}, {"cboYear", CStr(iYear)}})
+            Assert.Contains("sDate=3/" & oCase.Item4 & "/" & iYear & "&amp;ival=2", o.Html)
+            Assert.DoesNotContain("sDate=3/" & oCase.Item5 & "/" & iYear & "&amp;ival=2", o.Html)
+            o.Get("ScheduleList.aspx?sDate=3/" & oCase.Item4 & "/" & iYear & "&ival=2")
+            Assert.Contains("PostPoneSiteVisit(&#39;" & oCase.Item2 & "&#39;", o.Html)
+            o.Get("ScheduleList.aspx?sDate=3/" & oCase.Item5 & "/" & iYear & "&ival=2")
+            Assert.DoesNotContain("PostPoneSiteVisit(&#39;" & oCase.Item3 & "&#39;", o.Html)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CalendarShowsTheScheduledDaysAndHolidaysOfTheChosenYearAndMonth()
         Dim iYear = Today.Year + 1
         Dim b As New Browser(oSite)

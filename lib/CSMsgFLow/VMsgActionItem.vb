@@ -79,8 +79,10 @@ Namespace CSMsgFLow
         ''' pending, due before today); the last two arguments, when later than 1900, limit the due
         ''' date (from, to). One row per item, with its latest visit: ActionId, Details, ActionStatus,
         ''' ProposalId, DueDate, OwnerName, the architect's Name and FlowId (the item's first flow, 0
-        ''' for none), by due date. The other arguments (the officer, other dates and filters) are
-        ''' accepted for the callers; every officer's items are listed.
+        ''' for none), by due date. lUserId (the login's person; -1 for every officer) keeps the
+        ''' items assigned to his post, and the unassigned ones his office put on file (a report
+        ''' made on SiteVisitDetails without a scheduled visit). The other arguments (other dates and filters: the callers
+        ''' pass none) do not narrow the list.
         ''' </summary>
         Public Shared Function B_GetMessageActionItem(ByVal iActionType As Integer, ByVal iSpanType As Integer,
                 Optional ByVal p3 As Object = Nothing, Optional ByVal p4 As Object = Nothing, Optional ByVal lUserId As Long = -1,
@@ -97,6 +99,8 @@ Namespace CSMsgFLow
                 "JOIN B_ProjectSiteVisits v ON v.ID = (SELECT MAX(x.ID) FROM B_ProjectSiteVisits x WHERE x.ActionId = a.LeafID) " &
                 "LEFT JOIN B_ProjectDetails p ON p.ProposalId = v.ProposalID LEFT JOIN Expert e ON e.ExpertID = p.ApplicantId " &
                 "WHERE a.ActionType = @p0"
+            If lUserId <> -1 Then sSql &= " AND (a.AssignTo IN (SELECT PostID FROM Expert WHERE ExpertID = @p6) OR " &
+                "(a.AssignTo = 0 AND a.ActionByID IN (SELECT OfficeID FROM Expert WHERE ExpertID = @p6)))"
             Select Case iSpanType
                 Case enmSpanActionItemType.Span_Site_Visit_Deferred
                     sSql &= " AND a.ActionStatus = @p1"
@@ -110,7 +114,7 @@ Namespace CSMsgFLow
             If dtTo.Year > 1900 Then sSql &= " AND substr(v.DueDate, 1, 10) <= @p5"
             sSql &= " ORDER BY v.DueDate, a.LeafID"
             Return Db.Table(sSql, iActionType, CInt(Action_Status.Postponed), CInt(Action_Status.Pending), Today.ToString("yyyy-MM-dd"),
-                dtFrom.ToString("yyyy-MM-dd"), dtTo.ToString("yyyy-MM-dd"))
+                dtFrom.ToString("yyyy-MM-dd"), dtTo.ToString("yyyy-MM-dd"), lUserId)
         End Function
     End Class
 End Namespace

@@ -181,7 +181,7 @@ Namespace seConfigBPAMS
             SS_YEAR = 132
             SS_ZONE_ID = 133
             TownPlanningSectionName = 134
-            USER_SEC_SECID = 135
+            USER_SEC_SECID = UserId ' the login's person, whose site visits ScheduleList lists
             YearInContext = 136
         End Enum
 

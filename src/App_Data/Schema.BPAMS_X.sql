@@ -50,9 +50,11 @@ CREATE TABLE NT_DocumentAttachment (AttachID INTEGER PRIMARY KEY, DocumentId INT
     AttachedFileName TEXT DEFAULT '', AttachedOn DATETIME, AttachmentPath TEXT DEFAULT '', Extension TEXT DEFAULT '', Status INTEGER DEFAULT 0);
 CREATE INDEX NT_DocumentAttachment_ProposalID ON NT_DocumentAttachment (ProposalID, DocumentId);
 
--- Machines (network adapters: Caption, MACAddress, Description) registered for DCR-cell operators.
+-- Machines (network adapters: Caption, MACAddress, Description) registered for DCR-cell operators;
+-- DeviceType (Person_Security.enDeviceType): 1 a mobile registered by e-mail ID, 2 a machine.
 CREATE TABLE Person_Security (ID INTEGER PRIMARY KEY, PersonID INTEGER, PersonName TEXT DEFAULT '', MobileNo TEXT DEFAULT '',
-    MachineName TEXT DEFAULT '', Caption TEXT DEFAULT '', MACAddress TEXT DEFAULT '', Description TEXT DEFAULT '', IsActive INTEGER DEFAULT 1);
+    MachineName TEXT DEFAULT '', Caption TEXT DEFAULT '', MACAddress TEXT DEFAULT '', Description TEXT DEFAULT '', IsActive INTEGER DEFAULT 1,
+    DeviceType INTEGER DEFAULT 2);
 
 -- Discretions of a proposal's AutoDCR scrutiny (Status 0 pending) with the authority's handling.
 CREATE TABLE LORRETORDiscretion (DiscretionID INTEGER PRIMARY KEY, ProposalID INTEGER, DiscretionName TEXT DEFAULT '',

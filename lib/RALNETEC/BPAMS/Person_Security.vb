@@ -1,3 +1,4 @@
+Imports System.Web
 Imports RALNETEC.DataAccess
 
 Namespace RALNETEC.BPAMS
@@ -8,7 +9,11 @@ Namespace RALNETEC.BPAMS
     ''' </summary>
     Public Class Person_Security
 
-        ''' <summary>The kind of device a registration list is for (every registration is listed for each).</summary>
+        ''' <summary>
+        ''' The kind of device registered: Email the mobiles registered by e-mail ID (the list of
+        ''' MachineRegistration.aspx?iVal=1, "Registered Mobiles"), Mobile the machines (its other
+        ''' list); All lists both.
+        ''' </summary>
         Public Enum enDeviceType
             All = 0
             Email = 1
@@ -24,19 +29,27 @@ Namespace RALNETEC.BPAMS
         Public Property MACAddress As String = ""
         Public Property Description As String = ""
         Public Property IsActive As Integer
+        ''' <summary>The enDeviceType Save stores: by default the list of the page registering it (iVal 1: Email, else Mobile).</summary>
+        Public Property DeviceType As enDeviceType = PageDeviceType()
 
-        Private Const sColumns As String = "ID, PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive"
+        Private Const sColumns As String = "ID, PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive, DeviceType"
 
-        ''' <summary>The registrations of a person whose IsActive is in the list sIsActive ("0,1").</summary>
-        Public Function GetPerson_Security(ByVal lPersonID As Long, ByVal sIsActive As String, Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As DataSet
-            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE PersonID = @p0 AND IsActive IN (" &
-                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY ID", lPersonID))
+        ''' <summary>The device type of the registration page's list: iVal 1 the mobiles (Email), any other the machines (Mobile).</summary>
+        Private Shared Function PageDeviceType() As enDeviceType
+            If HttpContext.Current IsNot Nothing AndAlso Val(HttpContext.Current.Request.QueryString("iVal")) = 1 Then Return enDeviceType.Email
+            Return enDeviceType.Mobile
         End Function
 
-        ''' <summary>Every registration whose IsActive is in the list sIsActive ("0,1").</summary>
+        ''' <summary>The registrations of a person of that device type (All: every one) whose IsActive is in the list sIsActive ("0,1").</summary>
+        Public Function GetPerson_Security(ByVal lPersonID As Long, ByVal sIsActive As String, Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As DataSet
+            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE PersonID = @p0 AND (@p1 = 0 OR DeviceType = @p1) AND IsActive IN (" &
+                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY ID", lPersonID, CInt(iDeviceType)))
+        End Function
+
+        ''' <summary>Every registration of that device type (All: every one) whose IsActive is in the list sIsActive ("0,1").</summary>
         Public Function GetAllPerson_Security(ByVal sIsActive As String, Optional ByVal iDeviceType As enDeviceType = enDeviceType.All) As DataSet
-            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE IsActive IN (" &
-                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY PersonName, ID"))
+            Return AsDataSet(Db.Table("SELECT " & sColumns & " FROM Person_Security WHERE (@p0 = 0 OR DeviceType = @p0) AND IsActive IN (" &
+                                      clsDataAccessFunctions.IdList(sIsActive) & ") ORDER BY PersonName, ID", CInt(iDeviceType)))
         End Function
 
         ''' <summary>
@@ -60,8 +73,8 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>Adds this registration; sets ID.</summary>
         Public Sub Save()
-            ID = Db.Insert("INSERT INTO Person_Security (PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive) " &
-                           "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7)", PersonID, PersonName, MobileNo, MachineName, Trim(Caption), Trim(MACAddress), Trim(Description), IsActive)
+            ID = Db.Insert("INSERT INTO Person_Security (PersonID, PersonName, MobileNo, MachineName, Caption, MACAddress, Description, IsActive, DeviceType) " &
+                           "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)", PersonID, PersonName, MobileNo, MachineName, Trim(Caption), Trim(MACAddress), Trim(Description), IsActive, CInt(DeviceType))
         End Sub
 
         ''' <summary>Sets IsActive of registration lID.</summary>
