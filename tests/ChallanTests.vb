@@ -37,6 +37,31 @@ Public Class ChallanTests
     End Sub
 
     <Fact>
+    Public Sub ChallansKeepToTheirOfficeAndStatusAndTheOnlinePaymentShows()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sHeadOffice = PublishedChallan(b, 300, 0)
+        ' A published challan of proposal 10, located in Zone 1, whose post serves that zone only.
+        Dim sZone = oSite.Query("INSERT INTO B_ProposalChallans (ProposalID, ChallanNo, ChallanType, ChallanStatus, Challandate, PaymentStatus, FileNo, TotalAmountByAuthority) " &
+                                "VALUES (10, 'DMC/DEV/Z1/10', 3, 1, datetime('now'), 0, 'BP/2025/0010', 400); SELECT last_insert_rowid();")
+        oSite.Query("DELETE FROM MstPostArea WHERE PostID = 14 AND LocationID <> 2")
+        Dim c As New Browser(oSite)
+        c.Login("ce")
+        c.Get("PaymentList.aspx?ival=4")
+        Assert.Equal("1", c.TextOf("lblTotalPraposals"))
+        Assert.Contains("javascript:ShowPaymentDetails(" & sZone & ",", c.Html)
+        ' The challan page edits a draft: the published challan's amounts are not loaded into it.
+        b.Get("Challan.aspx?iChallanID=" & sHeadOffice & "&iID=1&iVal=1&challanprocesstype=1&challantype=")
+        Assert.Equal("0", b.ValueOf("txtTotalOfficerCharges"))
+        ' Paid through the bank's online gateway: the reconciliation shows internet banking.
+        b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sHeadOffice & "&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "0"}, {"hidtxtDate", b.ValueOf("txtDate")}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        oSite.Query("UPDATE B_ProposalChallanReceipt SET PaymentMode = 6 WHERE ChallanId = " & sHeadOffice & "; UPDATE B_ProposalChallans SET IsAttemptedOnline = 1 WHERE ChallanId = " & sHeadOffice)
+        b.Get("Areawindow.aspx?ChallanID=" & sHeadOffice & "&iID=1&iVal=1")
+        Assert.Equal("Internet Banking", b.TextOf("lblPaymentMode"))
+    End Sub
+
+    <Fact>
     Public Sub BudgetHeadsCreateANumberedChallanThatTheHostAndListShow()
         Dim b As New Browser(oSite)
         b.Login("ee")

@@ -66,7 +66,7 @@ CREATE TABLE B_SanctionUnits (UnitId INTEGER PRIMARY KEY, FloorId INTEGER, Name 
     Carpet_Area DOUBLE DEFAULT 0, DeleteStatus INTEGER DEFAULT 0);
 
 -- Challans: master budget heads, challans (ChallanStatus 0 draft, 1 published; PaymentStatus 0 unpaid,
--- 1 paid, 2 partly paid, 3 reconciled), their heads and receipts
+-- 1 paid, 2 partly paid, 3 reconciled; IsAttemptedOnline 1 when paid through the bank's online gateway), their heads and receipts
 CREATE TABLE B_MstBudgetHeads (ID INTEGER PRIMARY KEY, Description TEXT DEFAULT '', BudgetCode TEXT DEFAULT '', BudgetType TEXT DEFAULT '',
     ParentId INTEGER DEFAULT 0, AltText TEXT DEFAULT '', iscalculated BOOLEAN DEFAULT 0, SortID INTEGER DEFAULT 0, Rate DOUBLE DEFAULT 0,
     BudgetHeadFormula TEXT DEFAULT '');
@@ -76,7 +76,7 @@ CREATE TABLE B_ProposalChallans (ChallanId INTEGER PRIMARY KEY, ProposalID INTEG
     Area TEXT DEFAULT '', TotalAmountBySystem DOUBLE DEFAULT 0, TotalAmountByAuthority DOUBLE DEFAULT 0, PrevPaidAmount DOUBLE DEFAULT 0,
     PrevPaymentDate DATETIME DEFAULT '1900-01-01 00:00:00', PrevReceiptNo TEXT DEFAULT '', ReferenceChallanID INTEGER DEFAULT 0,
     ConsultantId INTEGER DEFAULT 0, FirmId INTEGER DEFAULT 0, CreatorClsId INTEGER DEFAULT 0, CreatorId INTEGER DEFAULT 0,
-    CreatedOn DATETIME);
+    CreatedOn DATETIME, IsAttemptedOnline INTEGER DEFAULT 0);
 CREATE TABLE B_ProposalChallanHeads (ID INTEGER PRIMARY KEY, ChallanID INTEGER, BudgetID INTEGER, AmountBySystem DOUBLE DEFAULT 0,
     AmountByAuthority DOUBLE DEFAULT 0, PreviousAmount DOUBLE DEFAULT 0, PaidAmount DOUBLE DEFAULT 0, ChallanFormula TEXT DEFAULT '',
     Remarks TEXT DEFAULT '');

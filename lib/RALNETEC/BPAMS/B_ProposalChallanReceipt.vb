@@ -21,7 +21,7 @@ Namespace RALNETEC.BPAMS
         ''' </summary>
         Public Function getReconcilationChallanByID(ByVal oChallanId As Object, Optional ByVal iReceiptId As Integer = -1) As DataSet
             Dim sSql As String = "SELECT r.*, r.PaymentAmount AS ChallanAmount, c.ChallanNo, c.Challandate AS ChallanDate, c.ProposalID, c.ChallanType, " &
-                "c.PaymentStatus, c.TotalAmountByAuthority, 0 AS IsAttemptedOnline FROM B_ProposalChallanReceipt r JOIN B_ProposalChallans c ON c.ChallanId = r.ChallanId WHERE r.ChallanId = @p0"
+                "c.PaymentStatus, c.TotalAmountByAuthority, c.IsAttemptedOnline FROM B_ProposalChallanReceipt r JOIN B_ProposalChallans c ON c.ChallanId = r.ChallanId WHERE r.ChallanId = @p0"
             If iReceiptId > 0 Then sSql &= " AND r.ID = @p1"
             Dim dt As DataTable = Db.Table(sSql & " ORDER BY r.ID", CLng(Val(If(oChallanId, 0))), iReceiptId)
             If dt.Rows.Count > 0 Then Db.Fill(Me, dt.Rows(0))

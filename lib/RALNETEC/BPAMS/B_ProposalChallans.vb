@@ -35,7 +35,7 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The challan columns with the latest receipt's (ReceiptNo, PaymentAmount, ...) and ChallanAmount/TotalChallanAmount.</summary>
         Private Const sSelect As String = "SELECT c.*, c.TotalAmountByAuthority AS TotalChallanAmount, c.TotalAmountByAuthority AS ChallanAmount, " &
-            "r.ReceiptNo, r.PaymentAmount, r.PaymentMode, r.PaymentDate, r.BankName, r.BranchName, r.PayOrderNo, r.ReconcileDate, 0 AS IsAttemptedOnline " &
+            "r.ReceiptNo, r.PaymentAmount, r.PaymentMode, r.PaymentDate, r.BankName, r.BranchName, r.PayOrderNo, r.ReconcileDate " &
             "FROM B_ProposalChallans c LEFT JOIN B_ProposalChallanReceipt r ON r.ID = (SELECT MAX(r2.ID) FROM B_ProposalChallanReceipt r2 WHERE r2.ChallanId = c.ChallanId) "
 
         ''' <summary>True when a type filter value means "every type".</summary>
@@ -59,7 +59,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Challans by the filters every list shares; values bound as @p0...</summary>
         Private Shared Function List(ByVal lProposalId As Long, ByVal lChallanId As Long, ByVal sTypes As String, ByVal dFrom As Date, ByVal dTo As Date,
                 ByVal oPaymentStatus As Object, ByVal sOrderBy As String, ByVal iSortOrder As Integer, ByVal lApplicantId As Long, ByVal sChallanNo As String,
-                Optional ByVal iChallanStatus As Integer = -1) As DataSet
+                Optional ByVal iChallanStatus As Integer = -1, Optional ByVal sDeptType As String = "ALL", Optional ByVal strChallanID As String = "") As DataSet
             Dim oValues As New List(Of Object)
             Dim sWhere As String = "WHERE 1 = 1"
             If lProposalId > 0 Then
@@ -93,6 +93,19 @@ Namespace RALNETEC.BPAMS
             End If
             Dim sPayments As String = PaymentList(oPaymentStatus)
             If sPayments IsNot Nothing Then sWhere &= " AND COALESCE(c.PaymentStatus, 0) IN (" & sPayments & ")"
+            If Trim(If(sDeptType, "")) <> "" AndAlso UCase(Trim(sDeptType)) <> "ALL" Then
+                sWhere &= " AND c.DeptType = @p" & oValues.Count
+                oValues.Add(Trim(sDeptType))
+            End If
+            ' strChallanID: the office codes of the officer's zone as PaymentList joins them ("HO','Z1"): the challans of proposals located there
+            Dim oCodes As New List(Of String)
+            For Each sCode In Split(Replace(If(strChallanID, ""), "'", ""), ",")
+                If Trim(sCode) <> "" Then
+                    oCodes.Add("@p" & oValues.Count)
+                    oValues.Add(Trim(sCode))
+                End If
+            Next
+            If oCodes.Count > 0 Then sWhere &= " AND c.ProposalID IN (SELECT p.ProposalId FROM B_ProjectDetails p JOIN Location l ON l.ID = p.LocationID WHERE l.OfficeCode IN (" & String.Join(", ", oCodes) & "))"
             If Trim(If(sChallanNo, "")) <> "" AndAlso Trim(sChallanNo) <> "-1" AndAlso UCase(Trim(sChallanNo)) <> "ALL" Then
                 sWhere &= " AND c.ChallanNo LIKE @p" & oValues.Count
                 oValues.Add("%" & Trim(sChallanNo) & "%")
@@ -101,11 +114,14 @@ Namespace RALNETEC.BPAMS
             Return BP_Rows.AsDataSet(Db.Table(sSelect & sWhere & BP_Rows.TableOrderBy(sOrderBy, iSortOrder = 2, "ChallanId", "B_ProposalChallans"), oValues.ToArray()))
         End Function
 
-        ''' <summary>Loads the challan into this object and returns it as a DataSet (no row when there is none).</summary>
+        ''' <summary>
+        ''' Loads the challan into this object and returns it as a DataSet (no row when there is none,
+        ''' or when it is not of that type, department and status: -1, "ALL" and -1 take any).
+        ''' </summary>
         Public Function GetChallanByChallanID(ByVal oChallanId As Object, Optional ByVal iChallanType As Integer = -1, Optional ByVal sDeptType As String = "ALL",
                 Optional ByVal iChallanStatus As Integer = -1, Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0,
                 Optional ByVal iChallanStage As Integer = 0) As DataSet
-            Dim ds As DataSet = List(-1, CLng(Val(If(oChallanId, 0))), "", #1/1/1900#, #1/1/1900#, Nothing, sOrderBy, iSortOrder, -1, "")
+            Dim ds As DataSet = List(-1, CLng(Val(If(oChallanId, 0))), CStr(iChallanType), #1/1/1900#, #1/1/1900#, Nothing, sOrderBy, iSortOrder, -1, "", iChallanStatus, sDeptType)
             If CLng(Val(If(oChallanId, 0))) <= 0 Then ds.Tables(0).Rows.Clear()
             If ds.Tables(0).Rows.Count > 0 Then Db.Fill(Me, ds.Tables(0).Rows(0))
             Return ds
@@ -113,39 +129,27 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>
         ''' The challans of a proposal (0 or -1: of every proposal) by type, date range, challan status
-        ''' (0 draft, 1 published; below 0 any), payment status (a number or a list) and challan number.
+        ''' (0 draft, 1 published; below 0 any), payment status (a number or a list), challan number and
+        ''' the office codes of the proposals' locations (strChallanID, as PaymentList joins them; empty: any).
         ''' </summary>
         Public Function GetChallanRecordByProposalId(ByVal oProposalId As Object, Optional ByVal iChallanId As Integer = -1, Optional ByVal oChallanType As Object = -1,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal iChallanStatus As Integer = -1,
                 Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0, Optional ByVal oPaymentStatus As Object = -1,
                 Optional ByVal s10 As String = "-1", Optional ByVal sChallanNo As String = "", Optional ByVal s12 As String = "-1",
-                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal sChallanIds As String = "") As DataSet
-            Dim ds As DataSet = List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus)
-            Return KeepChallans(ds, sChallanIds)
+                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal strChallanID As String = "") As DataSet
+            Return List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", strChallanID)
         End Function
 
-        ''' <summary>Keeps the rows of the challans listed ("3,5"); all rows when the list is empty.</summary>
-        Private Shared Function KeepChallans(ByVal ds As DataSet, ByVal sChallanIds As String) As DataSet
-            Dim sList As String = BP_Rows.NumberList(sChallanIds)
-            If sList Is Nothing Then Return ds
-            Dim oIds As New List(Of String)(sList.Split(","c))
-            For i As Integer = ds.Tables(0).Rows.Count - 1 To 0 Step -1
-                If Not oIds.Contains(CStr(ds.Tables(0).Rows(i)("ChallanId"))) Then ds.Tables(0).Rows.RemoveAt(i)
-            Next
-            Return ds
-        End Function
-
-        ''' <summary>Challans by proposal, challan, type list, date range and payment-status list ("0,2").</summary>
+        ''' <summary>Challans by proposal, challan, type list, date range, payment-status list ("0,2") and office codes (strChallanID, as GetChallanRecordByProposalId).</summary>
         Public Function GetChallanRecordByType(ByVal oProposalId As Object, ByVal oChallanId As Object, ByVal sChallanTypes As String,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal iChallanStatus As Integer = -1,
                 Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0, Optional ByVal sPaymentStatus As String = "",
                 Optional ByVal s10 As String = "-1", Optional ByVal sChallanNo As String = "", Optional ByVal s12 As String = "-1",
-                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal sChallanIds As String = "",
+                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal strChallanID As String = "",
                 Optional ByVal s16 As String = "", Optional ByVal i17 As Integer = 0, Optional ByVal i18 As Integer = 0,
                 Optional ByVal s19 As String = "", Optional ByVal i20 As Integer = -1, Optional ByVal iChallanStage As Integer = 0,
                 Optional ByVal i22 As Integer = 0) As DataSet
-            Dim ds As DataSet = List(CLng(Val(If(oProposalId, 0))), CLng(Val(If(oChallanId, 0))), sChallanTypes, dFrom, dTo, sPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus)
-            Return KeepChallans(ds, sChallanIds)
+            Return List(CLng(Val(If(oProposalId, 0))), CLng(Val(If(oChallanId, 0))), sChallanTypes, dFrom, dTo, sPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", strChallanID)
         End Function
 
         ''' <summary>The challans of the proposals of an applicant (architect) by type, date range and payment status.</summary>
