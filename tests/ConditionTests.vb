@@ -19,6 +19,23 @@ Public Class ConditionTests
     End Sub
 
     <Fact>
+    Public Sub MasterConditionsOfAVersionAreSavedAndListedApartFromTheOtherVersions()
+        ' Two officers save the conditions of two versions of the proposal.
+        For Each oVersion In {({"ee", "1"}, Occupation, "3"), ({"ce", "2"}, RainWater, "4")}
+            Dim b As New Browser(oSite)
+            b.Login(oVersion.Item1(0))
+            b.Get("AddMasterConditions.aspx?iProposalID=10&iMessageID=10&iCategoryType=1&iVersion=" & oVersion.Item1(1))
+            Dim sXml = "<Grid><Body><B><I ConditionID=""" & oVersion.Item3 & """ ChildConditions=""" & oVersion.Item2 & """/></B></Body></Grid>"
+            b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "LinkBtnSave"}, {"__EVENTARGUMENT", ""}, {"hdnGridXML", WebUtility.HtmlEncode(sXml)}})
+            Assert.Contains("alert('Saved Successfully!')", b.Html)
+        Next
+        Dim v As New Browser(oSite)
+        v.Login("ee")
+        Assert.Equal({"3"}, SavedRows(v, "1").Where(Function(r) r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
+        Assert.Equal({"4"}, SavedRows(v, "2").Where(Function(r) r.ContainsKey("Delete")).Select(Function(r) r("ConditionID")).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ConditionsPickedFromTheTreeAreAttachedAndReadBack()
         Dim b As New Browser(oSite)
         b.Login("ee")
@@ -131,10 +148,10 @@ Public Class ConditionTests
         Assert.Contains("alert('Saved Successfully!')", b.Html)
     End Sub
 
-    ''' <summary>The grid of the conditions saved for the proposal (AddMasterConditions1.asmx), as AddMasterConditions loads it.</summary>
-    Private Function SavedRows(ByVal b As Browser) As List(Of Dictionary(Of String, String))
+    ''' <summary>The grid of the conditions saved for the proposal (AddMasterConditions1.asmx), of a version (-1: every one), as AddMasterConditions loads it.</summary>
+    Private Function SavedRows(ByVal b As Browser, Optional ByVal sVersionID As String = "-1") As List(Of Dictionary(Of String, String))
         Return GridRows(b.Post("AddMasterConditions1.asmx/LoadSavedMasterConditionsToGrid", New Dictionary(Of String, String) From {
-            {"iProposalID", "10"}, {"iCategoryType", "1"}, {"iVersionID", "-1"}, {"iObjectionType", "0"}, {"iFlag", "1"}}))
+            {"iProposalID", "10"}, {"iCategoryType", "1"}, {"iVersionID", sVersionID}, {"iObjectionType", "0"}, {"iFlag", "1"}}))
     End Function
 
     ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>

@@ -27,10 +27,11 @@ CREATE TABLE ProposalAppendixB (ProposalID INTEGER PRIMARY KEY, DocID INTEGER DE
 CREATE TABLE MSTConditions (ConditionID INTEGER PRIMARY KEY, CategoryType INTEGER DEFAULT 0, CategorySubType INTEGER DEFAULT 0,
     Description TEXT DEFAULT '', ParentID INTEGER DEFAULT 0, CONDITIONS_SR_No INTEGER DEFAULT 0);
 
--- Conditions applied to a proposal; CategoryName is the description of the condition's heading.
+-- Conditions applied to a proposal; CategoryName is the description of the condition's heading; IsComplied
+-- (ProposalConditions.IsCompliedEnum) 2 not complied yet; VersionID the version it was added for (AddMasterConditions' iVersion), -1 none.
 CREATE TABLE ProposalConditions (ID INTEGER PRIMARY KEY, ProposalId INTEGER, ConditionId INTEGER, MessageID INTEGER DEFAULT 0,
     Remarks TEXT DEFAULT '', Pro_COND_SR_No INTEGER DEFAULT 0, CreatedOnDate DATETIME, ObjectionType INTEGER DEFAULT 0,
-    condiAttacht TEXT DEFAULT '', CategoryName TEXT DEFAULT '');
+    condiAttacht TEXT DEFAULT '', CategoryName TEXT DEFAULT '', IsComplied INTEGER DEFAULT 2, VersionID INTEGER DEFAULT -1);
 CREATE INDEX ProposalConditions_ProposalId ON ProposalConditions (ProposalId);
 
 -- The document checklist: master documents (DocumentType 1 mandatory, 2 optional, 3 additional, 4 NOC,
