@@ -21,6 +21,24 @@ Public Class ProposalCreationTests
     End Function
 
     <Fact>
+    Public Sub FollowOnApplicationKeepsItsOwnChecklistApartFromTheProposals()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        Dim iId = CreateProposal(b, "DocumentChecklistMandatory$a1")
+        ' The occupancy application (case type 200) of the proposal ticks another document.
+        b.Get("CreateProposalOccupancy.aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
+        Assert.Equal(302, CInt(b.Status))
+        ' The proposal's own checklist is as it was; the application's is its own.
+        b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
+        Assert.Matches("name=""DocumentChecklistMandatory\$a1"" checked", b.Html)
+        Assert.DoesNotMatch("name=""DocumentChecklistMandatory\$a2"" checked", b.Html)
+        b.Get("CreateProposalOccupancy.aspx?iVal=2&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        Assert.Matches("name=""DocumentChecklistMandatory\$a2"" checked", b.Html)
+        Assert.DoesNotMatch("name=""DocumentChecklistMandatory\$a1"" checked", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub ArchitectCreatesAProposalWithItsChecklistAndFolderThenEditsIt()
         Dim b As New Browser(oSite)
         b.Login("arch")
@@ -159,7 +177,7 @@ Public Class ProposalCreationTests
         Assert.Equal(302, CInt(b.Status))
         Assert.Equal("ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/" & Now.Year & "/" & iId.ToString("0000") & " is Created.", b.Location)
         ' The checklist is kept as the application's (its document process), the message is the architect's.
-        Assert.Equal("1|" & sProcess, oSite.Query("SELECT AttachedFlag, CaseType FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 2"))
+        Assert.Equal("1|" & sProcess, oSite.Query("SELECT AttachedFlag, CaseType FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 2 AND CaseType = '" & sProcess & "'"))
         Assert.Equal("5|1", oSite.Query("SELECT MsgSrcClsId, MsgSrcId FROM Message WHERE MsgId = " & iId))
 
         ' Editing shows the ticks and returns to the application's view.
@@ -168,7 +186,7 @@ Public Class ProposalCreationTests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a1", "on"}})
         Assert.StartsWith(sView & "?mode=1&iID=" & iId & "&FlowId=0&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
-        Assert.Equal("1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2) ORDER BY DocumentID)"))
+        Assert.Equal("1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2) AND CaseType = '" & sProcess & "' ORDER BY DocumentID)"))
 
         ' For the page's own case type the creation message is shown by script instead.
         b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")

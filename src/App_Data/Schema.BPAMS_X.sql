@@ -36,15 +36,15 @@ CREATE INDEX ProposalConditions_ProposalId ON ProposalConditions (ProposalId);
 
 -- The document checklist: master documents (DocumentType 1 mandatory, 2 optional, 3 additional, 4 NOC,
 -- 5 affidavit; CaseType a list of case types, '' for all; DeptID 0 for all departments) and the state of
--- each document of a proposal (written by NT_DocumentMaster.SaveDocmentCheckList and
--- NT_DocumentAttachment.UpdateNTDocumentChecklist).
+-- each document of a proposal, per case type: a follow-on application (case types 100-400) has its own rows
+-- (written by NT_DocumentMaster.SaveDocmentCheckList and NT_DocumentAttachment.UpdateNTDocumentChecklist).
 CREATE TABLE NT_DocumentMaster (DocumentID INTEGER PRIMARY KEY, DocumentName TEXT DEFAULT '', OtherLang_Name TEXT DEFAULT '',
     DocumentType INTEGER DEFAULT 1, DocumentGroupID INTEGER DEFAULT 0, SortID INTEGER DEFAULT 0, CaseType TEXT DEFAULT '',
     DeptID INTEGER DEFAULT 0, ObjectionRequire INTEGER DEFAULT 0);
 CREATE TABLE NT_DocumentChecklist (ProposalID INTEGER, DocumentID INTEGER, AttachedFlag INTEGER DEFAULT 0, VerifiedFlag INTEGER DEFAULT 0,
     ValidateFlag INTEGER DEFAULT 0, PageNo INTEGER DEFAULT 0, PageToNo INTEGER DEFAULT 0, DeptID INTEGER DEFAULT 0,
     CaseType TEXT DEFAULT '', Remarks TEXT DEFAULT '', RemarkBy TEXT DEFAULT '', VersionNo TEXT DEFAULT '', RemarkDate DATETIME,
-    PRIMARY KEY (ProposalID, DocumentID));
+    PRIMARY KEY (ProposalID, DocumentID, CaseType));
 -- Files attached to a checklist document (the property ProposaID is the ProposalID column); Status 0
 -- current submission, 1 kept from an earlier one; Type 51 the miscellaneous documents (Misc_DocumentProcess).
 CREATE TABLE NT_DocumentAttachment (AttachID INTEGER PRIMARY KEY, DocumentId INTEGER DEFAULT 0, ProposalID INTEGER, Type INTEGER DEFAULT 0,

@@ -35,7 +35,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>
         ''' The checklist of a case type: one row per master document with DocumentID, DocumentName,
         ''' OtherLang_Name, DocumentType, DocumentGroupID, SortID, ObjectionRequire and, for proposal
-        ''' oProposalID (-1: none), AttachedFlag, VerifiedFlag, ValidateFlag, PageNo, PageToNo, Remarks,
+        ''' oProposalID (-1: none; its row of that case type, else one without or of another case type), AttachedFlag, VerifiedFlag, ValidateFlag, PageNo, PageToNo, Remarks,
         ''' RemarkBy, RemarkDate, VersionNo, Attachment (path of the latest file), AttachmentFileName and
         ''' AttachID. Filters: oDocumentType (DocumentType), iDocumentGroup (&gt; 0), lDocumentID (&gt; 0),
         ''' oDeptID (&gt; 0: documents of that department or of all), sDocumentIDs (a list of IDs).
@@ -88,7 +88,8 @@ Namespace RALNETEC.BPAMS
                 "IFNULL(C.Remarks, '') AS Remarks, IFNULL(C.RemarkBy, '') AS RemarkBy, C.RemarkDate, IFNULL(C.VersionNo, '') AS VersionNo, " &
                 "IFNULL(A.AttachmentPath, '') AS Attachment, IFNULL(A.AttachedFileName, '') AS AttachmentFileName, IFNULL(A.AttachID, 0) AS AttachID " &
                 "FROM NT_DocumentMaster M " &
-                "LEFT JOIN NT_DocumentChecklist C ON C.DocumentID = M.DocumentID AND C.ProposalID = @p2 " &
+                "LEFT JOIN NT_DocumentChecklist C ON C.rowid = (SELECT X.rowid FROM NT_DocumentChecklist X WHERE X.ProposalID = @p2 AND X.DocumentID = M.DocumentID " &
+                "ORDER BY (X.CaseType = @p0) DESC, (X.CaseType = '') DESC, X.rowid LIMIT 1) " &
                 "LEFT JOIN NT_DocumentAttachment A ON A.AttachID = (SELECT MAX(AttachID) FROM NT_DocumentAttachment X WHERE X.ProposalID = @p2 AND X.DocumentId = M.DocumentID) " &
                 "WHERE 1 = 1" & sWhere & ") AS NTDM" & clsDataAccessFunctions.OrderBy(sOrderBy, "SortID", iSortOrder)
             Dim dt As DataTable = Db.Table(sSql, sCase, iType, lProposalID, iFirst, iDocumentGroup, lDocumentID, iDept, If(b14, 1, 0))
@@ -111,9 +112,9 @@ Namespace RALNETEC.BPAMS
         End Function
 
         ''' <summary>
-        ''' Records the state of document oDocumentID for the proposal (NT_DocumentChecklist): attached,
-        ''' verified and validated flags, page range, department, remarks and version. Values that are
-        ''' Nothing or not numbers count as 0.
+        ''' Records the state of document oDocumentID for the proposal and case type (NT_DocumentChecklist:
+        ''' a follow-on application's case type keeps its own rows): attached, verified and validated
+        ''' flags, page range, department, remarks and version. Values that are Nothing or not numbers count as 0.
         ''' </summary>
         Public Sub SaveDocmentCheckList(ByVal oProposalID As Object, ByVal oDocumentID As Object, ByVal oAttachedFlag As Object, ByVal oVerifiedFlag As Object,
                 Optional ByVal oPageNo As Object = 0, Optional ByVal oCaseType As Object = "", Optional ByVal oValidateFlag As Object = 0,
@@ -129,10 +130,11 @@ Namespace RALNETEC.BPAMS
             Dim oValues() As Object = {lProposalID, lDocumentID, CInt(Val(ToText(oAttachedFlag))), CInt(Val(ToText(oVerifiedFlag))),
                 CInt(Val(ToText(oValidateFlag))), CInt(Val(ToText(oPageNo))), CInt(Val(ToText(oPageToNo))), CInt(Val(ToText(oDeptID))),
                 Trim(ToText(oCaseType)), If(sRemarks, ""), If(sRemarkBy, ""), If(sVersionNo, ""), Now}
-            If CLng(Db.Scalar("SELECT COUNT(*) FROM NT_DocumentChecklist WHERE ProposalID = @p0 AND DocumentID = @p1", lProposalID, lDocumentID)) > 0 Then
+            If CLng(Db.Scalar("SELECT COUNT(*) FROM NT_DocumentChecklist WHERE ProposalID = @p0 AND DocumentID = @p1 AND CaseType IN (@p2, '')", lProposalID, lDocumentID, oValues(8))) > 0 Then
+                ' The row of the case type, else the one an attachment made without a case type (NT_DocumentAttachment.UpdateNTDocumentChecklist).
                 Db.Execute("UPDATE NT_DocumentChecklist SET AttachedFlag = @p2, VerifiedFlag = @p3, ValidateFlag = @p4, PageNo = @p5, PageToNo = @p6, " &
                            "DeptID = @p7, CaseType = @p8, Remarks = @p9, RemarkBy = @p10, VersionNo = @p11, RemarkDate = @p12 " &
-                           "WHERE ProposalID = @p0 AND DocumentID = @p1", oValues)
+                           "WHERE rowid = (SELECT rowid FROM NT_DocumentChecklist WHERE ProposalID = @p0 AND DocumentID = @p1 AND CaseType IN (@p8, '') ORDER BY CaseType = @p8 DESC LIMIT 1)", oValues)
             Else
                 Db.Execute("INSERT INTO NT_DocumentChecklist (ProposalID, DocumentID, AttachedFlag, VerifiedFlag, ValidateFlag, PageNo, PageToNo, DeptID, " &
                            "CaseType, Remarks, RemarkBy, VersionNo, RemarkDate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12)", oValues)
