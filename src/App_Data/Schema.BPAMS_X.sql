@@ -27,32 +27,35 @@ CREATE TABLE ProposalAppendixB (ProposalID INTEGER PRIMARY KEY, DocID INTEGER DE
 CREATE TABLE MSTConditions (ConditionID INTEGER PRIMARY KEY, CategoryType INTEGER DEFAULT 0, CategorySubType INTEGER DEFAULT 0,
     Description TEXT DEFAULT '', ParentID INTEGER DEFAULT 0, CONDITIONS_SR_No INTEGER DEFAULT 0);
 
--- Conditions applied to a proposal; CategoryName is the description of the condition's heading.
+-- Conditions applied to a proposal; CategoryName is the description of the condition's heading; IsComplied
+-- (ProposalConditions.IsCompliedEnum) 2 not complied yet; VersionID the version it was added for (AddMasterConditions' iVersion), -1 none.
 CREATE TABLE ProposalConditions (ID INTEGER PRIMARY KEY, ProposalId INTEGER, ConditionId INTEGER, MessageID INTEGER DEFAULT 0,
     Remarks TEXT DEFAULT '', Pro_COND_SR_No INTEGER DEFAULT 0, CreatedOnDate DATETIME, ObjectionType INTEGER DEFAULT 0,
-    condiAttacht TEXT DEFAULT '', CategoryName TEXT DEFAULT '');
+    condiAttacht TEXT DEFAULT '', CategoryName TEXT DEFAULT '', IsComplied INTEGER DEFAULT 2, VersionID INTEGER DEFAULT -1);
 CREATE INDEX ProposalConditions_ProposalId ON ProposalConditions (ProposalId);
 
 -- The document checklist: master documents (DocumentType 1 mandatory, 2 optional, 3 additional, 4 NOC,
 -- 5 affidavit; CaseType a list of case types, '' for all; DeptID 0 for all departments) and the state of
--- each document of a proposal (written by NT_DocumentMaster.SaveDocmentCheckList and
--- NT_DocumentAttachment.UpdateNTDocumentChecklist).
+-- each document of a proposal, per case type: a follow-on application (case types 100-400) has its own rows
+-- (written by NT_DocumentMaster.SaveDocmentCheckList and NT_DocumentAttachment.UpdateNTDocumentChecklist).
 CREATE TABLE NT_DocumentMaster (DocumentID INTEGER PRIMARY KEY, DocumentName TEXT DEFAULT '', OtherLang_Name TEXT DEFAULT '',
     DocumentType INTEGER DEFAULT 1, DocumentGroupID INTEGER DEFAULT 0, SortID INTEGER DEFAULT 0, CaseType TEXT DEFAULT '',
     DeptID INTEGER DEFAULT 0, ObjectionRequire INTEGER DEFAULT 0);
 CREATE TABLE NT_DocumentChecklist (ProposalID INTEGER, DocumentID INTEGER, AttachedFlag INTEGER DEFAULT 0, VerifiedFlag INTEGER DEFAULT 0,
     ValidateFlag INTEGER DEFAULT 0, PageNo INTEGER DEFAULT 0, PageToNo INTEGER DEFAULT 0, DeptID INTEGER DEFAULT 0,
     CaseType TEXT DEFAULT '', Remarks TEXT DEFAULT '', RemarkBy TEXT DEFAULT '', VersionNo TEXT DEFAULT '', RemarkDate DATETIME,
-    PRIMARY KEY (ProposalID, DocumentID));
+    PRIMARY KEY (ProposalID, DocumentID, CaseType));
 -- Files attached to a checklist document (the property ProposaID is the ProposalID column); Status 0
 -- current submission, 1 kept from an earlier one; Type 51 the miscellaneous documents (Misc_DocumentProcess).
 CREATE TABLE NT_DocumentAttachment (AttachID INTEGER PRIMARY KEY, DocumentId INTEGER DEFAULT 0, ProposalID INTEGER, Type INTEGER DEFAULT 0,
     AttachedFileName TEXT DEFAULT '', AttachedOn DATETIME, AttachmentPath TEXT DEFAULT '', Extension TEXT DEFAULT '', Status INTEGER DEFAULT 0);
 CREATE INDEX NT_DocumentAttachment_ProposalID ON NT_DocumentAttachment (ProposalID, DocumentId);
 
--- Machines (network adapters: Caption, MACAddress, Description) registered for DCR-cell operators.
+-- Machines (network adapters: Caption, MACAddress, Description) registered for DCR-cell operators;
+-- DeviceType (Person_Security.enDeviceType): 1 a mobile registered by e-mail ID, 2 a machine.
 CREATE TABLE Person_Security (ID INTEGER PRIMARY KEY, PersonID INTEGER, PersonName TEXT DEFAULT '', MobileNo TEXT DEFAULT '',
-    MachineName TEXT DEFAULT '', Caption TEXT DEFAULT '', MACAddress TEXT DEFAULT '', Description TEXT DEFAULT '', IsActive INTEGER DEFAULT 1);
+    MachineName TEXT DEFAULT '', Caption TEXT DEFAULT '', MACAddress TEXT DEFAULT '', Description TEXT DEFAULT '', IsActive INTEGER DEFAULT 1,
+    DeviceType INTEGER DEFAULT 2);
 
 -- Discretions of a proposal's AutoDCR scrutiny (Status 0 pending) with the authority's handling.
 CREATE TABLE LORRETORDiscretion (DiscretionID INTEGER PRIMARY KEY, ProposalID INTEGER, DiscretionName TEXT DEFAULT '',
