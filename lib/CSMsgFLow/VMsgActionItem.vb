@@ -80,7 +80,7 @@ Namespace CSMsgFLow
         ''' date (from, to). One row per item, with its latest visit: ActionId, Details, ActionStatus,
         ''' ProposalId, DueDate, OwnerName, the architect's Name and FlowId (the item's first flow, 0
         ''' for none), by due date. lUserId (the login's person; -1 for every officer) keeps the
-        ''' items assigned to his post, and the unassigned ones his office put on file (a report
+        ''' items assigned to his post, and the unassigned ones he put on file himself (a report
         ''' made on SiteVisitDetails without a scheduled visit). The other arguments (other dates and filters: the callers
         ''' pass none) do not narrow the list.
         ''' </summary>
@@ -100,7 +100,7 @@ Namespace CSMsgFLow
                 "LEFT JOIN B_ProjectDetails p ON p.ProposalId = v.ProposalID LEFT JOIN Expert e ON e.ExpertID = p.ApplicantId " &
                 "WHERE a.ActionType = @p0"
             If lUserId <> -1 Then sSql &= " AND (a.AssignTo IN (SELECT PostID FROM Expert WHERE ExpertID = @p6) OR " &
-                "(a.AssignTo = 0 AND a.ActionByID IN (SELECT OfficeID FROM Expert WHERE ExpertID = @p6)))"
+                "(a.AssignTo = 0 AND a.ActionByID = @p6))"
             Select Case iSpanType
                 Case enmSpanActionItemType.Span_Site_Visit_Deferred
                     sSql &= " AND a.ActionStatus = @p1"
