@@ -119,7 +119,7 @@ Namespace RALNETEC.BPAMS
         End Enum
 
         ''' <summary>
-        ''' Challan type (the pages note General 3, Reissue 5 and Cancellation 13); All, A and
+        ''' Challan type (the pages note General = 3, Reissue = 5 and Cancellation = 13); All, A and
         ''' NotDefined are -1 (any).
         ''' </summary>
         Public Enum enChallanType
