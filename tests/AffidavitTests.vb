@@ -88,9 +88,9 @@ Public Class AffidavitTests
         o.Get(AttachUrl(3, QuarterRow(a)("iAffidavit")))
         o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "5"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
         Assert.Contains("notValidateandFound.png", QuarterRow(a)("SiteImg"))
-        Dim oRejected = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "2"}}))
+        Dim oRejected = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "2"}}))
         Assert.Contains(oRejected, Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("AttachmentStatus") = "Failed")
-        Dim oVerified = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "4"}}))
+        Dim oVerified = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "4"}}))
         Assert.DoesNotContain(oVerified, Function(r) r("BCPNO") = "BP/2025/0010")
     End Sub
 
@@ -132,7 +132,7 @@ Public Class AffidavitTests
         Assert.Equal("4", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
         Assert.Equal("Demo Architect Architect or Developer login blocked", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.architect@example.org' ORDER BY ID DESC LIMIT 1"))
         Assert.Contains("blocked by CALRERA", oSite.Query("SELECT Body FROM clsNotification WHERE Mode = 1 AND Target = '9000000001' ORDER BY ID DESC LIMIT 1"))
-        Dim oBlocked = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "3"}}))
+        Dim oBlocked = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", "9"}, {"sStatus", "3"}}))
         Assert.Contains(oBlocked, Function(r) r("ARC") = "Demo Architect" AndAlso r("BCPNO") = "BP/2025/0010")
         ' The officer's affidavit page no longer offers block and warning
         o.Get(AttachUrl(1, "0"))
@@ -143,7 +143,7 @@ Public Class AffidavitTests
         o.PostBack(New Dictionary(Of String, String) From {{"txtRemarks", "Affidavits received"}, {"Button1", "Revoke"}})
         Assert.Contains("alert('Revoke successfully')", o.Html)
         Assert.Equal("2", oSite.Query("SELECT Status FROM Expert WHERE ExpertID = 1"))
-        Dim oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "1"}, {"ival", "1"}, {"iCategory", "10"}}))
+        Dim oHistory = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "1"}, {"ival", "1"}, {"iCategory", "10"}}))
         Assert.Equal("Revoked ", oHistory(0)("Status"))
         Assert.Equal("Affidavits received", oHistory(0)("Remarks"))
         Assert.Contains(oHistory, Function(r) r("Status") = "Blocked " AndAlso r("Remarks") = "Quarter affidavits not submitted")
@@ -161,7 +161,7 @@ Public Class AffidavitTests
         o.PostBack(New Dictionary(Of String, String) From {{"CheckBoxList1$1", "on"}, {"btnIssueWarning", "Issue Warning"}})
         Assert.Contains("alert('Issue Warning sent successfully')", o.Html)
         Assert.Contains("Q2", oSite.Query("SELECT Subject FROM clsNotification WHERE Mode = 2 AND Target = 'demo.developer@example.org' ORDER BY ID DESC LIMIT 1"))
-        Dim oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        Dim oHistory = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
         Assert.Equal("Issue Warning", oHistory(0)("Status"))
         Assert.Contains("Q2", oHistory(0)("Remarks"))
 
@@ -171,7 +171,7 @@ Public Class AffidavitTests
         AttachAndSave(a, 2, "developer.pdf")
         o.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
         o.PostBack(New Dictionary(Of String, String) From {{"rdoaffidavitname", "4"}, {"ibtnSubmit.x", "3"}, {"ibtnSubmit.y", "3"}})
-        oHistory = Rows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
+        oHistory = GridRows(o.Post("DataServices/WS_Affidavits.asmx/GetBlockUserHistoryList", New Dictionary(Of String, String) From {{"proposalid", ProposalId}, {"ArchitectID", "110"}, {"ival", "2"}, {"iCategory", "11"}}))
         Assert.Equal("Withdraw Warning ", oHistory(0)("Status"))
         Assert.Equal(Today.ToString("d/M/yyyy"), oHistory(0)("Date"))
     End Sub
@@ -202,26 +202,12 @@ Public Class AffidavitTests
 
     ''' <summary>The current quarter's row of the proposal's affidavit grid (GetAffidavit), as AddAffidavits' grid loads it.</summary>
     Private Function QuarterRow(ByVal b As Browser) As Dictionary(Of String, String)
-        Dim oRows = Rows(b.Post("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
+        Dim oRows = GridRows(b.Post("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", ProposalId}}))
         Return oRows.Last(Function(r) r("QuarterType") = CStr(iQuarter) AndAlso r("AffYear") = CStr(iYear))
     End Function
 
     ''' <summary>The rows of a work list of listAffidavits (GetListAffidavits).</summary>
     Private Function ListRows(ByVal b As Browser, ByVal sSessionId As String, ByVal sStatus As String) As List(Of Dictionary(Of String, String))
-        Return Rows(b.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", sSessionId}, {"sStatus", sStatus}}))
-    End Function
-
-    ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
-    Private Shared Function Rows(ByVal sAnswer As String) As List(Of Dictionary(Of String, String))
-        Dim sGrid = WebUtility.HtmlDecode(Regex.Match(sAnswer, "<anyType[^>]*>(.*)</anyType>", RegexOptions.Singleline).Groups(1).Value)
-        Dim oRows As New List(Of Dictionary(Of String, String))
-        For Each m As Match In Regex.Matches(sGrid, "<I\s([^>]*)/>")
-            Dim oRow As New Dictionary(Of String, String)
-            For Each a As Match In Regex.Matches(m.Groups(1).Value, "(\w+)=""([^""]*)""")
-                oRow(a.Groups(1).Value) = WebUtility.HtmlDecode(a.Groups(2).Value)
-            Next
-            oRows.Add(oRow)
-        Next
-        Return oRows
+        Return GridRows(b.Post("DataServices/WS_Affidavits.asmx/GetListAffidavits", New Dictionary(Of String, String) From {{"SessionId", sSessionId}, {"sStatus", sStatus}}))
     End Function
 End Class

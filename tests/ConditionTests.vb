@@ -154,17 +154,4 @@ Public Class ConditionTests
             {"iProposalID", "10"}, {"iCategoryType", "1"}, {"iVersionID", sVersionID}, {"iObjectionType", "0"}, {"iFlag", "1"}}))
     End Function
 
-    ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
-    Private Shared Function GridRows(ByVal sAnswer As String) As List(Of Dictionary(Of String, String))
-        Dim sGrid = WebUtility.HtmlDecode(Regex.Match(sAnswer, "<string[^>]*>(.*)</string>", RegexOptions.Singleline).Groups(1).Value)
-        Dim oRows As New List(Of Dictionary(Of String, String))
-        For Each m As Match In Regex.Matches(sGrid, "<I\s([^>]*)/>")
-            Dim oRow As New Dictionary(Of String, String)
-            For Each a As Match In Regex.Matches(m.Groups(1).Value, "(\w+)=""([^""]*)""")
-                oRow(a.Groups(1).Value) = WebUtility.HtmlDecode(a.Groups(2).Value)
-            Next
-            oRows.Add(oRow)
-        Next
-        Return oRows
-    End Function
 End Class

@@ -23,11 +23,6 @@ Public Class ProposalListTests
         End If
     End Sub
 
-    ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
-    Private Shared Function GridXml(ByVal sResponse As String) As String
-        Return WebUtility.HtmlDecode(Regex.Replace(sResponse, "<\?xml[^>]*>|<[^>]*xmlns[^>]*>|</\w+>\s*$", ""))
-    End Function
-
     <Fact>
     Public Sub ArchitectListsOwnProposalsWithLinksToTheView()
         Dim b As New Browser(oSite)

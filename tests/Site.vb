@@ -157,3 +157,24 @@ Public Class Browser
             {"Login1$ImageButton1.x", "4"}, {"Login1$ImageButton1.y", "4"}})
     End Sub
 End Class
+
+''' <summary>The answers of the TreeGrid services, as the grid reads them.</summary>
+Public Module ServiceAnswer
+    ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
+    Public Function GridXml(ByVal sResponse As String) As String
+        Return WebUtility.HtmlDecode(Regex.Replace(sResponse, "<\?xml[^>]*>|<[^>]*xmlns[^>]*>|</\w+>\s*$", ""))
+    End Function
+
+    ''' <summary>The rows (I elements) of a TreeGrid service answer, attribute by attribute.</summary>
+    Public Function GridRows(ByVal sAnswer As String) As List(Of Dictionary(Of String, String))
+        Dim oRows As New List(Of Dictionary(Of String, String))
+        For Each m As Match In Regex.Matches(GridXml(sAnswer), "<I\s([^>]*)/>")
+            Dim oRow As New Dictionary(Of String, String)
+            For Each a As Match In Regex.Matches(m.Groups(1).Value, "(\w+)=""([^""]*)""")
+                oRow(a.Groups(1).Value) = WebUtility.HtmlDecode(a.Groups(2).Value)
+            Next
+            oRows.Add(oRow)
+        Next
+        Return oRows
+    End Function
+End Module

@@ -82,11 +82,6 @@ Public Class WorkflowTests
         Assert.Contains("alert('Please Add Work Flow.');", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM VMsgFlow WHERE MsgId = 1515"))
     End Sub
-    ''' <summary>The grid XML a service returns inside its ASMX wrapper.</summary>
-    Private Shared Function GridXml(ByVal sResponse As String) As String
-        Return WebUtility.HtmlDecode(Regex.Replace(sResponse, "<\?xml[^>]*>|<[^>]*xmlns[^>]*>|</\w+>\s*$", ""))
-    End Function
-
     <Fact>
     Public Sub RejectionRemarksListTheHistoryRemarksOfItsOwnSubmissions()
         Dim b As New Browser(oSite)
