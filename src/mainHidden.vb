@@ -337,7 +337,7 @@ Public Class mainHidden
         OrgID = Config_Session.SessionValue(Config_Session.enConfigKeys.OrgID)
         ParentOfficeID = Config_Session.SessionValue(Config_Session.enConfigKeys.ParentOfficeID)
         PostID = Config_Session.SessionValue(Config_Session.enConfigKeys.PostID)
-        ProposalID = Config_Session.SessionValue(Config_Session.enConfigKeys.ProposalID)
+        ProposalID = Val(Config_Session.SessionValue(Config_Session.enConfigKeys.ProposalID))
         RoleId = Config_Session.SessionValue(Config_Session.enConfigKeys.RoleId)
         LoginNm = Config_Session.SessionValue(Config_Session.enConfigKeys.LoginNm)
 

@@ -20,6 +20,17 @@ Public Class SessionTests
     End Sub
 
     <Fact>
+    Public Sub LoginPageOpensAfterTheProgressPageClearsTheProposal()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("ViewProposalProgress.aspx?iID=1&mode=1&FlowId=0")
+        b.Get("Default.aspx")
+        Assert.Equal(HttpStatusCode.OK, b.Status)
+        b.Login("ee")
+        Assert.Equal("/autodcr_cms/MainFram.aspx", b.Location)
+    End Sub
+
+    <Fact>
     Public Sub DcrCellMakesAScrutinyChallanOfItsOwn()
         Dim b As New Browser(oSite)
         b.Login("dcr")
