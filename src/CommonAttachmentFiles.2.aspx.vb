@@ -111,13 +111,19 @@ Partial Public Class CommonAttachmentFiles
         Dim strMsg As String
 
         Dim strSize As String
+        ' A refused file brings the popup back with the caller's other settings (Modal, sBackFuntion, ...),
+        ' so the next file picked goes back to the caller as the first would.
+        Dim qKeep As NameValueCollection = HttpUtility.ParseQueryString(Request.Url.Query)
+        qKeep.Remove("error")
+        qKeep.Remove("ival")
+        Dim sKeep As String = "&" & qKeep.ToString()
         If sExtensionType.ToUpper = ".MP4" Or sExtensionType.ToUpper = ".AVI" Then
             strSize = seConfigBPAMS.Config_Session.GetConfigValue("CheckMP3Size")
             If strSize <> "" And strSize IsNot Nothing Then
                 If Val(strSize) > 0 Then
                     If (dContentLength > Val(strSize) * 1024 * 1024) Then
                         strMsg = "Please Attach only .MP4 or .AVI files less than " & strSize & " MB"
-                        Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=" & iVal)
+                        Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=" & iVal & sKeep)
                     Else
                     End If
                 End If
@@ -127,43 +133,43 @@ Partial Public Class CommonAttachmentFiles
             Case 1
                 If sExtensionType.ToLower <> ".pdf" And sExtensionType.ToUpper <> ".JPG" Then
                     strMsg = "Please Attach only .pdf or .JPG Files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=1")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=1" & sKeep)
                 Else
                 End If
             Case 2
                 If sExtensionType.ToLower <> ".dwg" And sExtensionType.ToLower <> ".pdf" And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".GIF" Then
                     strMsg = "Please Attach .dwg or .pdf or .JPG or .gif Files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=2")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=2" & sKeep)
                 Else
                 End If
             Case 3
                 If sExtensionType <> ".dwg" And sExtensionType <> ".dcr" Then
                     strMsg = "Please Attach only .DWG or .DCR Files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=3")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=3" & sKeep)
                 Else
                 End If
 
             Case 4
                 If sExtensionType.ToUpper <> ".PDF" And sExtensionType.ToUpper <> ".DOC" Then
                     strMsg = "Please Attach only .PDF or .DOC files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=4")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=4" & sKeep)
                 End If
             Case 5
                 If sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".PDF" Then
                     strMsg = "Please Attach only .GIF , .JPG or .PDF files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=5")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=5" & sKeep)
                 Else
                 End If
             Case 6
                 If sExtensionType.ToUpper <> ".PDF" Then
                     strMsg = "Please Attach only .PDF files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=6")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=6" & sKeep)
                 Else
                 End If
             Case 7
                 If sExtensionType.ToUpper <> ".XML" Then
                     strMsg = "Please Attach only .XML files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=7")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=7" & sKeep)
                 Else
                 End If
             Case 8
@@ -172,7 +178,7 @@ Partial Public Class CommonAttachmentFiles
                  And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".BMP" And sExtensionType.ToUpper <> ".PNG" _
                  And sExtensionType.ToUpper <> ".XLS" Then
                     strMsg = "Please Attach only .PDF, .Docx, .Xlsx, .Xls, .Jpg, .Gif, .Bmp, .Png  or .DOC files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=8")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=8" & sKeep)
                 Else
                 End If
             Case 9
@@ -181,26 +187,26 @@ Partial Public Class CommonAttachmentFiles
                   And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".BMP" And sExtensionType.ToUpper <> ".PNG" _
                   And sExtensionType.ToUpper <> ".XLS" And sExtensionType.ToUpper <> ".RAR" And sExtensionType.ToUpper <> ".ZIP" Then
                     strMsg = "Please Attach only .RAR, .ZIP, .PDF, .Docx, .Xlsx, .Xls, .Jpg, .Gif, .Bmp, .Png  or .DOC files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=9")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=9" & sKeep)
                 Else
                 End If
             Case 10
                 If sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".PNG" And sExtensionType.ToUpper <> ".BMP" Then
                     strMsg = "Please Attach only .JPG,.GIF,.PNG or .BMP files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=10")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=10" & sKeep)
                 Else
                 End If
             Case 11
                 If sExtensionType.ToUpper <> ".PDF" And sExtensionType.ToUpper <> ".DOC" _
                   And sExtensionType.ToUpper <> ".DOCX" Then
                     strMsg = "Please Attach only .PDF or .DOC or .DOCX files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=11")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=11" & sKeep)
                 Else
                 End If
             Case 12
                 If sExtensionType.ToUpper <> ".RAR" And sExtensionType.ToUpper <> ".ZIP" Then
                     strMsg = "Please Attach only .RAR or .ZIP files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=12")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=12" & sKeep)
                 Else
                 End If
             Case 13
@@ -208,51 +214,51 @@ Partial Public Class CommonAttachmentFiles
                   And sExtensionType.ToUpper <> ".DOCX" And sExtensionType.ToUpper <> ".JPG" _
                   And sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".BMP" And sExtensionType.ToUpper <> ".PNG" Then
                     strMsg = "Please Attach only .PDF, .Docx, .Xlsx, .Xls, .Jpg, .Gif, .Bmp, .Png  or .DOC files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=13")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=13" & sKeep)
                 Else
                 End If
             Case 14
                 If sExtensionType.ToUpper <> ".GIF" And sExtensionType.ToUpper <> ".JPG" And sExtensionType.ToUpper <> ".PNG" _
                 And sExtensionType.ToUpper <> ".BMP" And sExtensionType.ToUpper <> ".PDF" Then
                     strMsg = "Please Attach only .JPG,.GIF,.PNG,.BMP or .PDF files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=14")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=14" & sKeep)
                 Else
                 End If
             Case 15
                 If sExtensionType.ToUpper <> ".PDF" And sExtensionType.ToUpper <> ".RAR" And sExtensionType.ToUpper <> ".ZIP" Then
                     strMsg = "Please Attach only .RAR, .ZIP, .PDF files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=15")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=15" & sKeep)
                 Else
                 End If
             Case 16
                 If sExtensionType.ToUpper <> ".MP4" And sExtensionType.ToUpper <> ".AVI" Then
                     strMsg = "Please Attach only  .MP4 or .AVI files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=16")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=16" & sKeep)
                 Else
                 End If
             Case 17
                 If sExtensionType.ToUpper <> ".png" And sExtensionType.ToUpper <> ".PNG" Then
                     strMsg = "Please Attach only .PNG files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=17")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=17" & sKeep)
                 Else
                 End If
             Case 18
                 If sExtensionType <> ".html" And sExtensionType.ToUpper <> ".HTML" And sExtensionType <> ".htm" And sExtensionType.ToUpper <> ".HTM" Then
                     strMsg = "Please Attach only .HTML files"
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=18")
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=18" & sKeep)
                 Else
                 End If
             Case Else
                 If sExtensionType.ToLower <> ".dwg" Then
                     strMsg = "Please Attach .DWG files only."
-                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg)
+                    Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & sKeep)
                 End If
         End Select
 
         If sExtensionType.ToLower = ".dwg" Then
             If sCotentType <> "application/octet-stream" Then
                 strMsg = "Content Type Of file Is Not Proper."
-                Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg)
+                Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & sKeep)
             End If
         End If
     End Sub

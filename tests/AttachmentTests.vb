@@ -60,6 +60,19 @@ Public Class AttachmentTests
     End Sub
 
     <Fact>
+    Public Sub AfterARefusedFileTheNextUploadOfThePopupGoesBackToTheOpener()
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        b.Get("CommonAttachmentFiles.aspx?ival=10&Modal=1&sBackFuntion=SetAttachment")
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "site.pdf", Encoding.ASCII.GetBytes("%PDF"))
+        b.Get(b.Location.TrimStart("/"c))
+        Assert.Equal("Please Attach only .JPG,.GIF,.PNG or .BMP files", b.TextOf("lblError"))
+        ' The next file picked in the same popup reaches the opener's function.
+        b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "site.jpg", Encoding.ASCII.GetBytes("JFIF site"))
+        Assert.Contains("'SetAttachment'.split('.'),'site.jpg##\\Doc\\DocDepo\\", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub ArchitectAttachesADrawingSavesItAndTheGridListsDownloadsAndRemovesIt()
         Dim b As New Browser(oSite)
         b.Login("arch")
