@@ -5,7 +5,8 @@
 // the captions (<Header <col>="caption"/>) and <Cfg Editing="0"> for a grid that is only shown; the
 // data (the Data_Param_* values posted as form fields, or in the query string when Data_Method is
 // Get; raw <Grid> XML or inside an ASMX <string>/<anyType> wrapper) gives the rows
-// (<Body><B><I <col>=".."/></B></Body>, nested I for children). A row's <col>Type, <col>Enum,
+// (<Body><B><I <col>=".."/></B></Body>, nested I for children; a row with Visible="0" stays in
+// Rows and in GetXmlData, hidden from view). A row's <col>Type, <col>Enum,
 // <col>EnumKeys and <col>CanEdit (and CanEdit of the whole row) override the column's.
 // Link and Html columns render as HTML; Icon values (|url|width|height|...) and <col>Icon as images; Enum and
 // Radio cells show the text of their value (keys from EnumKeys, else the item's index); Bool cells
@@ -269,7 +270,6 @@
     function addRows(grid, tbody, items, level) {
         items.forEach(function (i) {
             var row = attrs(i);
-            if (row.Visible == "0") return;
             grid.Rows.push(row);
             tbody.appendChild(drawRow(grid, row, level));
             addRows(grid, tbody, children(i, "I"), level + 1);
@@ -339,7 +339,7 @@
                 cols.forEach(function (c) { if (String(row[c] == null ? "" : row[c]).toLowerCase().indexOf(f.text) >= 0) hit = true; });
                 if (!hit) shown = false;
             }
-            if (row._Tr) row._Tr.style.display = shown ? "" : "none";
+            if (row._Tr) row._Tr.style.display = shown && row.Visible != "0" ? "" : "none";
         });
     }
 
