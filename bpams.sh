@@ -44,7 +44,7 @@ http {
         index Default.aspx;
         location /UploadedFiles/ { alias $data/UploadedFiles/; }
         # A proposal's drawing reports (the views' Reports link): the folder lists its files.
-        location ~ ^/UploadedFiles/Proposal/[^/]+/Report/ { root $data; autoindex on; }
+        location ~ ^/UploadedFiles/Proposal/.+/Report/ { root $data; autoindex on; }
         location /TreeGrid/ { alias $ROOT/stubs/TreeGrid/; }
         location / {
             fastcgi_pass 127.0.0.1:$fport;

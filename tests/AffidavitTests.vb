@@ -100,7 +100,7 @@ Public Class AffidavitTests
         a.Login("arch")
         Dim sFile = AttachAndSave(a, 2, "developer.pdf")
         Assert.Equal(" View | Download ", QuarterRow(a)("Developer"))
-        Dim sPath = "Proposal\DMC_TMP_2025_0010\" & sFile
+        Dim sPath = "Proposal\DMC\2025\FEB\TMP_2025_0010\NEW0\" & sFile
 
         a.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
         Assert.Contains("clkRemove(", a.Html)
@@ -184,7 +184,7 @@ Public Class AffidavitTests
         b.Get(AttachUrl(iCategory, QuarterRow(b)("iAffidavit")))
         ' The upload popup hands the stored file back to the page, which adds it to the grid
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
-                                                            {"hidFileName", sName}, {"hidFilePath", "Proposal\DMC_TMP_2025_0010\" & sFile}})
+                                                            {"hidFileName", sName}, {"hidFilePath", "Proposal\DMC\2025\FEB\TMP_2025_0010\NEW0\" & sFile}})
         Assert.Contains(sFile, b.ValueOf("hidAllPath"))
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}})
         Assert.Contains("window.opener.location.href = 'AddAffidavits.aspx?iProposalid=" & ProposalId, b.Html)
@@ -197,7 +197,7 @@ Public Class AffidavitTests
     End Function
 
     Private Function UploadPath(ByVal sFile As String) As String
-        Return Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2025_0010", sFile)
+        Return Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2025", "FEB", "TMP_2025_0010", "NEW0", sFile)
     End Function
 
     ''' <summary>The current quarter's row of the proposal's affidavit grid (GetAffidavit), as AddAffidavits' grid loads it.</summary>

@@ -89,14 +89,14 @@ Public Class AttachmentTests
         b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
             {"iResubmit", "0"}, {"sDwgType", "structural"}, {"sRecordType", "6"}, {"sRecordSubType", "1"}, {"iCondID", ""}})
         Assert.Contains("AttachedFileName=""beams.dwg"" AON=""", Unescape(b.Html))
-        Assert.Contains("Path=""\Proposal\DMC_TMP_2024_0001\StructuralDrawing\", Unescape(b.Html))
+        Assert.Contains("Path=""\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\StructuralDrawing\", Unescape(b.Html))
         ' The grid's service reads it back, moved into the proposal's folder.
         b.Post("DataServices/AttachFile.asmx/GetFileName", New Dictionary(Of String, String) From {{"MessageID", "1"}, {"Extension", ""},
             {"iResubmit", "0"}, {"sDwgType", ""}, {"sRecordType", ""}, {"sRecordSubType", ""}, {"iCondID", ""}})
         Dim m = Regex.Match(Unescape(b.Html), "<I AttachID=""(\d+)"" AttachedFileName=""elevation.dwg"" AON=""[^""]+"" Path=""([^""]+)""")
         Assert.True(m.Success, b.Html)
         Dim sSaved = m.Groups(2).Value
-        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\", sSaved)
+        Assert.StartsWith("\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\", sSaved)
         ' Download and remove from the frame.
         b.Get(sFrame)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Download"}, {"hisRemove", sSaved.Replace("\", "##")}})
@@ -179,7 +179,7 @@ Public Class AttachmentTests
         Assert.Equal("1", oSite.Query("SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = 1 AND DocumentID = 1"))
         b.Post("DataServices/AttachFile.asmx/GetNTFile", New Dictionary(Of String, String) From {{"ProposalID", "1"}, {"DocumentId", "1"}, {"DocumentType", "1"}})
         Dim sSaved = Regex.Match(Unescape(b.Html), "AttachedFileName=""deed.pdf"" Path=""([^""]+)""").Groups(1).Value
-        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\Documents\", sSaved)
+        Assert.StartsWith("\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\Documents\", sSaved)
         ' The architect's checklist shows it attached and submits it.
         Const sList As String = "DocChklst.aspx?iProposalID=1&iCaseType=1&mode=1"
         b.Get(sList)
@@ -332,7 +332,7 @@ Public Class AttachmentTests
         Dim iRow = Regex.Match(b.Html, "value=""section.dwg"" name=""fpAttachmentFile\$r(\d+)c3""").Groups(1).Value
         Assert.NotEqual("", iRow)
         Dim sSaved = b.ValueOf("fpAttachmentFile_r" & iRow & "c4")
-        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\", sSaved)
+        Assert.StartsWith("\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\", sSaved)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached12"}, {"hisRemove", sSaved.Replace("\", "##")}})
         Assert.Equal("AC1018 section", b.Html)
         b.Get(sPanel)
@@ -356,7 +356,7 @@ Public Class AttachmentTests
             {"iRecordType", "4"}, {"iRecordSubType", "3"}, {"lsForBRAVELIN", "0"}})
         Dim m = Regex.Match(Unescape(b.Html), "<I AttachID=""(\d+)"" AttachedFileName=""east.jpg"" Path=""([^""]+)""")
         Assert.True(m.Success, b.Html)
-        Assert.StartsWith("\Proposal\DMC_TMP_2024_0001\SitePhoto\", m.Groups(2).Value)
+        Assert.StartsWith("\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\SitePhoto\", m.Groups(2).Value)
         b.Get(sPage)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Remove"},
             {"hisRemove", m.Groups(2).Value.Replace("\", "##")}, {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
@@ -377,7 +377,7 @@ Public Class AttachmentTests
         ' The first name is refused; the second is recorded and copied under the proposal's file number.
         Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE RecordType = 7 AND ReferenceId = 1"))
         Assert.Equal("TMP_2024_0001.pdf", oSite.Query("SELECT AttachedFileName FROM Record_Attachments WHERE RecordType = 7 AND ReferenceId = 1"))
-        Assert.Equal("%PDF-1.4 drawing", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2024_0001", "TMP_2024_0001.pdf")))
+        Assert.Equal("%PDF-1.4 drawing", File.ReadAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2024", "JAN", "TMP_2024_0001", "NEW0", "TMP_2024_0001.pdf")))
         b.Get(sPanel)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
             {"hdnGridXML", "<Grid><Body><B><I AttachID=""0"" AttachedFileName=""drawing.pdf"" Path=""" & sPath & """/></B></Body></Grid>"}})

@@ -132,7 +132,7 @@ Public Class ConditionTests
         Assert.Equal("3", oSite.Query("SELECT State FROM Message WHERE MsgId = 10"))
 
         Dim oDoc As New XmlDocument
-        oDoc.Load(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2025_0010", "Data.xml"))
+        oDoc.Load(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2025", "FEB", "TMP_2025_0010", "NEW0", "Data.xml"))
         Assert.Equal("CC/2025/0010", oDoc.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/APPROVALDETAILS/APPROVAL_NO").InnerText)
         ' Only the drawing conditions (sub-category General) go into the drawing
         Dim oConditions = oDoc.SelectNodes("/INWARDINFO/PROPOSAL_DETAILS/APPROVALDETAILS/CONDITIONS/CONDITION")

@@ -310,6 +310,15 @@ Public Class DcrCellTests
     End Function
 
     <Fact>
+    Public Sub WorkbenchOpensTheSeededProposal()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("ViewDcrCell.aspx?iID=1&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Equal("No User Remarks", b.TextOf("lblRemarks"))
+    End Sub
+
+    <Fact>
     Public Sub WorkbenchChecksTheMachineThenHandsOffToTheRunnerWithDataXml()
         Dim b As New Browser(oSite)
         b.Login("dcr")

@@ -30,7 +30,7 @@ Public Class SessionTests
 
     <Fact>
     Public Sub DcrCellNeitherAttachesNorRemovesDrawings()
-        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachOrder) VALUES (1, 'plan.dwg', '\Proposal\DMC_TMP_2024_0001\plan.dwg', 1, 1)")
+        oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, AttachedBy, AttachOrder) VALUES (1, 'plan.dwg', '\Proposal\DMC\2024\JAN\TMP_2024_0001\NEW0\plan.dwg', 1, 1)")
         Const sPanel As String = "AttachFile.aspx?iMessageID=1&iAttachCount=9&iVal=0"
         Dim b As New Browser(oSite)
         b.Login("arch")

@@ -209,7 +209,7 @@ Public Class SiteVisitTests
 
         ' The visit with its photo, the notices to the applicant and the owner.
         Dim sVisit = oSite.Query("SELECT ID FROM B_ProjectSiteVisits WHERE ProposalID = 1 AND Status = 3")
-        Assert.True(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC_TMP_2024_0001", "SitePhoto", "site1.jpg")))
+        Assert.True(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "DMC", "2024", "JAN", "TMP_2024_0001", "NEW0", "SitePhoto", "site1.jpg")))
         Dim s As New Browser(oSite)
         s.Post("DataServices/Common.asmx/LoadAttachedFiles", New Dictionary(Of String, String) From {
             {"sMessageID", sVisit}, {"sRecordType", "4"}, {"sRecordSubType", "1"}, {"sNotesheetRemarkID", "0"}})

@@ -19,7 +19,7 @@ INSERT INTO B_ProjectDetails (ProposalId, DocId, ParentProposalId, FileNo, TempN
     ApplicationType, CaseType, CaseTrack, CaseDept, Category, ProjectType, RevisionNo, NoofSubmission, CreatedOfficeId, LocationID,
     Title, OwnerName, OwnerAddress, Address1, City, OwnerPincode, DependentName, Owner_ContactNo, Owner_EmailId, LandlineNumber,
     DeveloperName, Developer_LicenceNo, Self_Selluse, ApprovedByID, ApprovedOn) VALUES
-    (1, 1, 0, '', 'TMP/2024/0001', '', 'DMC_TMP_2024_0001', '2024-01-15 10:00:00', 1, 1, 1, 0, 'BP', 1, 1, 0, 0, 1, 1, '',
+    (1, 1, 0, '', 'TMP/2024/0001', '', 'DMC\2024\JAN\TMP_2024_0001\NEW0', '2024-01-15 10:00:00', 1, 1, 1, 0, 'BP', 1, 1, 0, 0, 1, 1, '',
     'Demo Owner', '12 Demo Street, Demo City', '12 Demo Street, Demo City', 'Demo City', '400001', 'Demo Parent', '9000000001',
     'owner@example.com', '0', '', '', 1, 0, '1900-01-01 00:00:00');
 INSERT INTO B_Colony_Plots (PlotID, ProposalId, ColonyID, PlotName, PlotArea, PlotStatus, LandUse, LandSubUse, LocationType, AreaZone,

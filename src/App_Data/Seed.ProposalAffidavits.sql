@@ -6,8 +6,8 @@ INSERT INTO Expert (ExpertID, Name, DesignationID, DepartmentID, OfficeID, OrgId
 INSERT INTO B_FirmDetails (FirmId, FirmName, PersonId) VALUES (10, 'Demo Developers Pvt Ltd', 110);
 INSERT INTO Message (MsgId, State, MessageMode, MsgSrcClsId, MsgSrcId) VALUES (10, 3, 0, 5, 1);
 INSERT INTO B_ProjectDetails (ProposalId, DocId, FileNo, TempNo, FolderPath, ProposalDate, ApplicantId, ApplicationType, CaseType,
-    CaseDept, Category, LocationID, OwnerName, OwnerAddress, DeveloperName, ApprovedByID, ApprovedOn) VALUES
-    (10, 10, 'BP/2025/0010', 'TMP/2025/0010', 'DMC_TMP_2025_0010', '2025-02-10 10:00:00', 1, 1, 1, 'BP', 1, 2,
+    CaseDept, Category, ProjectType, LocationID, OwnerName, OwnerAddress, DeveloperName, ApprovedByID, ApprovedOn) VALUES
+    (10, 10, 'BP/2025/0010', 'TMP/2025/0010', 'DMC\2025\FEB\TMP_2025_0010\NEW0', '2025-02-10 10:00:00', 1, 1, 1, 'BP', 1, 1, 2,
     'Demo Owner Two', '14 Demo Street, Demo City', '10', 10, '2025-06-10 00:00:00');
 INSERT INTO ProposalAppendixA (ProposalID, DocID, ProposalStatus, ProposalType, PlotNo, CTSNo, TikaNo) VALUES
     (10, 10, '3', 'Residential', '14', 'CTS 45', 'S 12');
