@@ -1,18 +1,6 @@
 <%@ Page Language="vb" AutoEventWireup="false" CodeBehind="AddResources.aspx.vb" Inherits="BPAMS.Common.AddResources" %>
 <html>
 <head runat="server"><title>Conditions</title>
-<script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column.</summary>
-    Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        MyBase.OnInit(e)
-        Dim aLabels() As String = {"Delete", "Condition", "Condition ID", "Heading Type", "Condition Type", "Sr. No."}
-        For i As Integer = 0 To aLabels.Length - 1
-            fpSelectedResources.ActiveSheetView.Columns(i).Label = aLabels(i)
-        Next
-        ' The delete mark: a tick the Delete command reads as "1".
-        fpSelectedResources.ActiveSheetView.Columns(0).CellType = New FarPoint.Web.Spread.CheckBoxCellType()
-    End Sub
-</script>
 </head>
 <body>
 <form id="frmResourceList" runat="server">
@@ -31,7 +19,14 @@
 <a href="javascript:clkAdd()">Add selected</a> <a href="javascript:ajax('ApprovedIOD')">Approve IOD</a>
 </td>
 <td valign="top">
-<FarPoint:FpSpread ID="fpSelectedResources" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpSelectedResources" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Delete&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Condition&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Condition ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Heading Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Condition Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 </td>
 </tr></table>
 <asp:TextBox ID="txthidSelResID" runat="server" style="display:none" />

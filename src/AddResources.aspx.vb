@@ -78,6 +78,8 @@ Public Class AddResources
             setb.Items(1).Visible = False
         End If
 
+        ' The delete mark: a tick the Delete command reads as "1".
+        fpSelectedResources.ActiveSheetView.Columns(0).CellType = ChkCell
         If Not IsPostBack Then
             fnCommon.InitSpreadHeaders(fpSelectedResources.ActiveSheetView)
 

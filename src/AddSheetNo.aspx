@@ -17,7 +17,12 @@ function SaveSheets() {
 <table>
 <tr id="trSheettxt" runat="server"><td>No. of Sheets</td><td><asp:TextBox ID="txtSheet" runat="server" /></td></tr>
 <tr id="trAddSheettxt" runat="server"><td>Additional Sheets</td><td><asp:TextBox ID="txtAddSheet" runat="server" /></td></tr>
-<tr id="trshtSpread" runat="server"><td colspan="2"><FarPoint:FpSpread ID="fpPDFAttachment" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" /></Sheets></FarPoint:FpSpread></td></tr>
+<tr id="trshtSpread" runat="server"><td colspan="2"><FarPoint:FpSpread ID="fpPDFAttachment" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='4'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Attach ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;File Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;No. of Sheets&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Added Sheets&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr>
 <tr><td colspan="2"><input type="submit" id="btnSave" runat="server" value="Save" onclick="return SaveSheets();" /></td></tr>
 </table>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />

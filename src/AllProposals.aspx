@@ -23,7 +23,14 @@ function ShowDetails(iChallanId, iProposalId) {
 </table>
 <asp:Label ID="lblerror" runat="server" ForeColor="Red" />
 Proposals <asp:Label ID="lblPending" runat="server" />
-<FarPoint:FpSpread ID="fpPendingProposals" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpPendingProposals" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;File No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;File No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Case Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Proposal Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Remarks&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />
 <asp:TextBox ID="hidImagePath" runat="server" style="display:none" />
 <asp:TextBox ID="hidProposalStatusFlow" runat="server" style="display:none" />

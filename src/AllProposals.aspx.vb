@@ -60,7 +60,9 @@ Public Class AllProposals
                 With fpPendingProposals.ActiveSheetView.ColumnHeader
                     .Columns(0).Label = "File No."
                     .Columns(1).Label = seConfigBPAMS.Config_Session.GetConfigValue("ChallanNo")
+                    .Columns(2).Label = "Challan Date"
                     .Columns(3).Label = "Amount"
+                    .Columns(5).Label = "Challan Status"
                 End With
                 With fpPendingProposals.ActiveSheetView
                     .Columns(0).Visible = True

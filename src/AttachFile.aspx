@@ -29,7 +29,13 @@ function clkRemove(sPath, iRow) {
 <table id="Table4" runat="server" class="tblBorder" width="100%">
 <tr><td><asp:Label ID="lblGroupName" runat="server" /></td></tr>
 <tr><td><asp:Label ID="lblError" runat="server" ForeColor="Red" /><asp:Label ID="lblShowtext" runat="server" Text="Attach the drawing file." /></td></tr>
-<tr><td><FarPoint:FpSpread ID="fpAttachmentFile" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" /></Sheets></FarPoint:FpSpread></td></tr>
+<tr><td><FarPoint:FpSpread ID="fpAttachmentFile" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='5'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Attach ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Download&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Remove&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;File Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;File Path&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr>
 <tr id="trBtmAttach" runat="server"><td><a href="javascript:clkAttach();"><asp:Label ID="lblAttach" runat="server" Text="Attach" /></a></td></tr>
 </table>
 <asp:HiddenField ID="hidCount" runat="server" />

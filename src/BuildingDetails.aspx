@@ -14,26 +14,6 @@ function clkBuildingFloorDetails(iBuildingId, iProposalId) {
     window.location.href = 'FloorWiseDetails.aspx?iProposalId=' + iProposalId + '&BuildingId=' + iBuildingId + '&BuildingUseId=' + (oBuildingUses[iBuildingId] || 0) + '&databy=' + qs('databy') + '&ischeckedby=' + qs('ischeckedby') + '&flag=' + qs('flag');
 }
 </script>
-<script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column.</summary>
-    Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        MyBase.OnInit(e)
-        Dim aLabels() As String = {"Sr. No.", "Building Name", "Building Type", "Building Height", "Floors", "Delete"}
-        For i As Integer = 0 To aLabels.Length - 1
-            fpNoOfbuilding.ActiveSheetView.Columns(i).Label = aLabels(i)
-        Next
-    End Sub
-
-    ''' <summary>The first use of each building listed, as "BuildingId: BuildingUseId" pairs: the floors the floor link opens are those of that use.</summary>
-    Function BuildingUses() As String
-        Dim oPairs As New System.Collections.Generic.List(Of String)
-        For i As Integer = 0 To fpNoOfbuilding.ActiveSheetView.RowCount - 1
-            Dim dt As System.Data.DataTable = New RALNETEC.BPAMS.B_SanctionBuildingUse().GetSantionBuildingUse(fpNoOfbuilding.ActiveSheetView.Rows(i).Tag).Tables(0)
-            If dt.Rows.Count > 0 Then oPairs.Add(dt.Rows(0)("BuildingId") & ": " & dt.Rows(0)("BuildingUseId"))
-        Next
-        Return String.Join(", ", oPairs)
-    End Function
-</script>
 </head>
 <body>
 <form id="frmBuildingdetails" runat="server">
@@ -43,7 +23,14 @@ function clkBuildingFloorDetails(iBuildingId, iProposalId) {
 <tr><td><asp:Label ID="lblWings" runat="server" /><asp:Label ID="lblOfBuildings" runat="server" /></td><td>:</td><td><asp:TextBox ID="txtNoofbuilding" runat="server" Enabled="false" /></td></tr>
 </table>
 <FarPoint:FpSpread ID="fpNoOfbuilding" runat="server">
-<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets>
+<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Building Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Building Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Building Height&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Floors&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Delete&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets>
 </FarPoint:FpSpread>
 <fieldset id="fldDetails" runat="server">
 <table>

@@ -271,5 +271,13 @@ Partial Public Class BuildingDetails
     End Sub
 #End Region
 
-
+    ''' <summary>The first use of each building listed, as "BuildingId: BuildingUseId" pairs: the floors the floor link opens are those of that use.</summary>
+    Protected Function BuildingUses() As String
+        Dim oPairs As New System.Collections.Generic.List(Of String)
+        For i As Integer = 0 To fpNoOfbuilding.ActiveSheetView.RowCount - 1
+            Dim dt As System.Data.DataTable = New RALNETEC.BPAMS.B_SanctionBuildingUse().GetSantionBuildingUse(fpNoOfbuilding.ActiveSheetView.Rows(i).Tag).Tables(0)
+            If dt.Rows.Count > 0 Then oPairs.Add(dt.Rows(0)("BuildingId") & ": " & dt.Rows(0)("BuildingUseId"))
+        Next
+        Return String.Join(", ", oPairs)
+    End Function
 End Class

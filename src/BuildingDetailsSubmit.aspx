@@ -7,16 +7,6 @@ function clkFloorDetails(iNoOfFloor, iBuildingId) {
     window.open('frmBuildingFloor.aspx?BuildingId=' + iBuildingId + '&iNoOfFloor=' + iNoOfFloor, 'Floor', document.getElementById('<%= HidSetPopWidth.ClientID %>').value);
 }
 </script>
-<script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
-    Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        MyBase.OnInit(e)
-        Dim aLabels() As String = {"Sr. No.", "Building Name", "Building Use", "Building Sub Use", "Building Type", "Seating Capacity", "Building Height", "No. of Floors", "Sub Use", "Building ID", "No. of WCs", "Terrace Area", "", "Floor Details"}
-        For i As Integer = 0 To aLabels.Length - 1
-            fpNoOfbuilding.ActiveSheetView.Columns(i).Label = aLabels(i)
-        Next
-    End Sub
-</script>
 </head>
 <body>
 <form id="frmBuildingdetails" runat="server">
@@ -28,7 +18,22 @@ function clkFloorDetails(iNoOfFloor, iBuildingId) {
 <td id="tdTotalbuiltup" runat="server" style="display:none"><asp:Label ID="lblTotalBuiltup" runat="server" /></td></tr>
 </table>
 <FarPoint:FpSpread ID="fpNoOfbuilding" runat="server">
-<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="14" /></Sheets>
+<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="14" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='14'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Building Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Building Use&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Building Sub Use&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Building Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Seating Capacity&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;Building Height&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='7'&gt;&lt;Data type='System.String'&gt;No. of Floors&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='8'&gt;&lt;Data type='System.String'&gt;Sub Use&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='9'&gt;&lt;Data type='System.String'&gt;Building ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='10'&gt;&lt;Data type='System.String'&gt;No. of WCs&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='11'&gt;&lt;Data type='System.String'&gt;Terrace Area&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='12'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='13'&gt;&lt;Data type='System.String'&gt;Floor Details&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets>
 </FarPoint:FpSpread>
 <asp:Label ID="lblerror" runat="server" />
 <asp:LinkButton ID="txtOnTextChanged" runat="server" />

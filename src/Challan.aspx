@@ -34,7 +34,15 @@ function PublishChallan() { TotalAmount(); if (confirm('Publish the challan? It 
 <td><asp:Label ID="lblPaymentDate" runat="server" Text="Challan Date" /></td><td><asp:TextBox ID="txtPaymentDate" runat="server" /><img id="imgPaymentDate" runat="server" src="images/calendar.gif" alt="" /></td></tr>
 <tr><td>Owner</td><td><asp:Label ID="lblOwner" runat="server" /></td><td>Architect</td><td><asp:Label ID="lblArchitect" runat="server" /></td></tr>
 <tr><td>Property</td><td colspan="3"><asp:Label ID="lblpropertyAdd" runat="server" /></td></tr>
-<tr><td colspan="4"><FarPoint:FpSpread ID="fpPaymentDetails" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="7" /></Sheets></FarPoint:FpSpread></td></tr>
+<tr><td colspan="4"><FarPoint:FpSpread ID="fpPaymentDetails" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="7" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='7'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Budget Head&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Amount by System&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Head ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Previous Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Amount by Authority&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;Formula&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr>
 <tr><td id="tdTotalSystemCharges" runat="server"><asp:Label ID="lblSystemAmount" runat="server" Text="Total Amount By System" /></td><td><asp:TextBox ID="txtTotalSystemCharges" runat="server" ReadOnly="true" /></td>
 <td><asp:Label ID="LblAutorityAmount" runat="server" Text="Total Amount By Authority" /></td><td><asp:TextBox ID="txtTotalOfficerCharges" runat="server" /></td></tr>
 <tr><td colspan="4"><a id="lnkFinalize" href="javascript:void(0)" onclick="Finalize();return false;">Total and finalize</a></td></tr>

@@ -21,7 +21,14 @@ function clkBack() { location.href = document.getElementById('hidPath').value; }
 <ralnetec:ButtonItem ID="btnCreate" runat="server" Text="Create Challan" Icons="new.gif" OnClickCall="javascript:CreateChallan()" />
 <ralnetec:ButtonItem ID="btnBack" runat="server" Text="Back" Icons="back.gif" OnClickCall="javascript:clkBack()" />
 </ralnetec:ToolBar>
-<FarPoint:FpSpread ID="fpChallanList" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpChallanList" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Challan Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Challan No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Payment Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Challan Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:TextBox ID="hidDraftCountScrutiny" runat="server" style="display:none" />
 <asp:TextBox ID="hidDraftCountradaroda" runat="server" style="display:none" />
 <asp:TextBox ID="hidPath" runat="server" style="display:none" />

@@ -25,7 +25,12 @@ function clkChange() { if (confirm('Move this proposal back to In Process?')) Ra
 <tr><td>Permission Type</td><td><asp:Label ID="lblPermissiontype" runat="server" /></td><td>Proposed Project</td><td><asp:Label ID="lblProposedProject" runat="server" /></td></tr>
 <tr><td>Tenancy</td><td><asp:Label ID="lblTenancy" runat="server" /></td><td></td><td></td></tr>
 </table>
-<FarPoint:FpSpread ID="fpChallanInfo" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpChallanInfo" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='4'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Challan No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Payment Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Description&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:HiddenField ID="hiddenChallanStatus" runat="server" />
 <asp:HiddenField ID="hiddenProposalStage" runat="server" />
 <uc:footer ID="Footer1" runat="server" />

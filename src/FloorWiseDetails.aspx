@@ -12,16 +12,6 @@ function clkUnitDetails(iFloorId) {
     window.location.href = 'UnitDetails.aspx?iProposalId=' + qs('iProposalId') + '&FloorId=' + iFloorId + '&databy=' + qs('databy') + '&ischeckedby=' + qs('ischeckedby') + '&flag=' + qs('flag');
 }
 </script>
-<script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
-    Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        MyBase.OnInit(e)
-        Dim aLabels() As String = {"Sr. No.", "Floor Name", "Slab Area", "Floor Height", "Delete", "Units"}
-        For i As Integer = 0 To aLabels.Length - 1
-            fpFloorDetails.ActiveSheetView.Columns(i).Label = aLabels(i)
-        Next
-    End Sub
-</script>
 </head>
 <body>
 <form id="frmFloorWiseDetails" runat="server">
@@ -29,7 +19,14 @@ function clkUnitDetails(iFloorId) {
 <asp:Label ID="lblError" runat="server" />
 <table><tr><td>No. of Floors</td><td>:</td><td><asp:TextBox ID="txtNoofFloors" runat="server" /></td></tr></table>
 <FarPoint:FpSpread ID="fpFloorDetails" runat="server">
-<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets>
+<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Floor Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Slab Area&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Floor Height&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Delete&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Units&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets>
 </FarPoint:FpSpread>
 <asp:Button ID="Save" runat="server" Text="Save" />
 <asp:LinkButton ID="txtOnTextChanged" runat="server" />

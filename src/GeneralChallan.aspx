@@ -34,7 +34,12 @@ function PublishChallan() { TotalAmount(); if (el('hidTotal').value == '0') { al
 <td><asp:Label ID="lblArchitect" runat="server" Text="Architect" /></td><td><asp:TextBox ID="txtArchitect" runat="server" /></td></tr>
 <tr><td><asp:Label ID="lblProperty" runat="server" Text="Property" /></td><td colspan="3"><asp:TextBox ID="txtProperty" runat="server" /></td></tr>
 <tr><td><asp:Label ID="lblCasetype" runat="server" /></td><td><asp:Label ID="lblRevNo" runat="server" /></td></tr>
-<tr><td colspan="4"><FarPoint:FpSpread ID="fpChallanDetails" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" /></Sheets></FarPoint:FpSpread></td></tr>
+<tr><td colspan="4"><FarPoint:FpSpread ID="fpChallanDetails" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='4'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Budget Head&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Challan ID&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr>
 <tr><td>Total</td><td><asp:TextBox ID="txtTotal" runat="server" ReadOnly="true" /></td></tr>
 </table>
 <asp:HiddenField ID="hidTotal" runat="server" />

@@ -23,7 +23,16 @@ function SetDates() { el('hidfromDate').value = el('txtFromDate').value; el('hid
 <td><asp:Button ID="btnGo" runat="server" Text="Go" OnClientClick="return SetDates();" /></td></tr>
 <tr><td colspan="7">Total challans: <asp:Label ID="lblTotChallan" runat="server" /></td></tr>
 </table>
-<FarPoint:FpSpread ID="fpsChallanList" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="8" /></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpsChallanList" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="8" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='8'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Challan Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Challan No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;File No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Owner Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Sub Area&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='7'&gt;&lt;Data type='System.String'&gt;Challan Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:TextBox ID="hidPaymentmode" runat="server" style="display:none" />
 <asp:Label ID="lblErrorMsg" runat="server" ForeColor="Red" />
 <uc:footer ID="Footer1" runat="server" />

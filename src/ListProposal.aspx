@@ -25,7 +25,17 @@ function clkGO() {
 <asp:LinkButton ID="btnGO" runat="server" Text="Go" /></td></tr>
 </table>
 Total Proposals: <asp:Label ID="lblTotalPraposals" runat="server" />
-<FarPoint:FpSpread ID="fplistProposal" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="9"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fplistProposal" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="9" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='9'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Legend&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Proposal No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Consultant Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Proposed Project&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;Case Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='7'&gt;&lt;Data type='System.String'&gt;Inward Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='8'&gt;&lt;Data type='System.String'&gt;Start Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <table>
 <tr id="trProposalStatus" runat="server"><td>Proposal Status</td></tr>
 <tr id="trother" runat="server"><td><asp:Label ID="lblApproved" runat="server" Text="Approved" /> <asp:Label ID="lblObjectionSent" runat="server" Text="Objection Sent" /> <asp:Label ID="lblUnderReview" runat="server" Text="Under Review" /></td></tr>

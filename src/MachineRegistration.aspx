@@ -27,7 +27,13 @@ function clkDeactivate(iId) { document.getElementById('<%= hidId.ClientID %>').v
 <tr id="trAdmin" runat="server"><td>Activate or deactivate the registered machines.</td></tr>
 </table>
 <ralnetec:CaptionBar ID="Captionbar2" runat="server" Text="Registered Machines" />
-<FarPoint:FpSpread ID="fpMachine" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpMachine" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='5'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Machine Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Person Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Mobile No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Action&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:HiddenField ID="hidPersonSecurity" runat="server" />
 <script type="text/javascript" src="MachineIdentity.js"></script>
 <script type="text/javascript">fillMachineIdentity('<%= hidPersonSecurity.ClientID %>');</script>

@@ -25,7 +25,13 @@ function keepOpen() { }
 <tr><td colspan="7">Total: <asp:Label ID="lblTotalPraposals" runat="server" /></td></tr>
 </table>
 <ralnetec:CaptionBar ID="CaptionBar1" runat="server" Text="Challans" />
-<FarPoint:FpSpread ID="fplistMemo" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" /></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fplistMemo" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='5'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;File No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Challan No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Payment&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:TextBox ID="hidRecieptPath" runat="server" style="display:none" />
 <asp:TextBox ID="hidDemandNotePath" runat="server" style="display:none" />
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />

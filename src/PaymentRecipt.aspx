@@ -57,7 +57,12 @@ function AttachScanCopy() { window.open('CommonAttachmentFiles.aspx?iRecordID=' 
 <td>Branch</td><td><asp:TextBox ID="txtChequeBranch" runat="server" /></td></tr>
 <tr><td><asp:Label ID="lblChallanScanCopy" runat="server" Text="Scan Copy" /></td><td><input type="button" id="btnScanCopy" runat="server" value="Attach" onclick="AttachScanCopy()" /></td></tr>
 <tr id="trPaymentHistory" runat="server"><td colspan="6"><asp:Label ID="lblRemarks" runat="server" Text="No payment yet." />
-<FarPoint:FpSpread ID="fpsPaymentHistory" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" /></Sheets></FarPoint:FpSpread></td></tr>
+<FarPoint:FpSpread ID="fpsPaymentHistory" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="4" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='4'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Receipt No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Reconcile Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Payment Mode&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr>
 </table>
 <input type="hidden" id="hidPaymentMode" runat="server" />
 <radA:RadAjaxManager ID="RadAjaxManager1" runat="server" />

@@ -78,9 +78,23 @@ function SetAttachment(sValue) {
 </table>
 <iframe id="ifrmAttachment" runat="server" frameborder="0" width="100%"></iframe>
 <asp:Label ID="lblManditory" runat="server" Text="Mandatory Documents" />
-<FarPoint:FpSpread ID="fpMandatoryDocuments" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpMandatoryDocuments" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Attached&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Document Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Page From&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Page To&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Validate&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Attach&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <asp:Label ID="lbloption" runat="server" Text="Optional Documents" />
-<FarPoint:FpSpread ID="fpOptionalDocuments" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6"/></Sheets></FarPoint:FpSpread>
+<FarPoint:FpSpread ID="fpOptionalDocuments" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Attached&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Document Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Page From&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Page To&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Validate&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Attach&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
 <input type="button" id="btnSave" runat="server" value="Save" onclick="clkSave();" />
 <asp:LinkButton ID="lnkSave" runat="server" style="display:none" />
 <asp:LinkButton ID="EditPage" runat="server" style="display:none" />

@@ -8,16 +8,6 @@ function clkDelete(iUnitId) {
     document.getElementById('<%= hidDelUnit.ClientID %>').value = iUnitId; __doPostBack('<%= Delete.UniqueID %>', '');
 }
 </script>
-<script runat="server">
-    ''' <summary>The sheet's column headers, named by what the code puts in each column (the code renames some).</summary>
-    Protected Overrides Sub OnInit(ByVal e As EventArgs)
-        MyBase.OnInit(e)
-        Dim aLabels() As String = {"Sr. No.", "Unit Name", "Unit Type", "Carpet Area", "Delete"}
-        For i As Integer = 0 To aLabels.Length - 1
-            fpUnitDetails.ActiveSheetView.Columns(i).Label = aLabels(i)
-        Next
-    End Sub
-</script>
 </head>
 <body>
 <form id="frmUnitWiseDetails" runat="server">
@@ -25,7 +15,13 @@ function clkDelete(iUnitId) {
 <asp:Label ID="lblError" runat="server" />
 <table><tr><td>No. of Units</td><td>:</td><td><asp:TextBox ID="txtNoofUnits" runat="server" /></td></tr></table>
 <FarPoint:FpSpread ID="fpUnitDetails" runat="server">
-<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets>
+<Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Sr. No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Unit Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Unit Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Carpet Area&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Delete&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets>
 </FarPoint:FpSpread>
 <asp:Button ID="Save" runat="server" Text="Save" />
 <asp:LinkButton ID="txtOnTextChanged" runat="server" />

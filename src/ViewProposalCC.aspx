@@ -60,7 +60,18 @@ function clkClose() { window.close(); }
     <input type="button" id="btnSaveAttachDwg" runat="server" value="Save Drawings" onclick="SaveDrawings()" />
     <iframe id="ifrmAttachment" runat="server" width="100%" height="300" frameborder="0"></iframe>
     <table id="tabAutoDcrFile" runat="server" width="100%"><tr><td>
-      <FarPoint:FpSpread ID="fpAttachment" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="10" /></Sheets></FarPoint:FpSpread>
+      <FarPoint:FpSpread ID="fpAttachment" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="10" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='10'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Type&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;File Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Added By&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='7'&gt;&lt;Data type='System.String'&gt;Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='8'&gt;&lt;Data type='System.String'&gt;File Path&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='9'&gt;&lt;Data type='System.String'&gt;Reports&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
     </td></tr></table>
   </radA:PageView>
   <radA:PageView ID="PageViewDocuments" runat="server">
@@ -87,13 +98,30 @@ function clkClose() { window.close(); }
   </radA:PageView>
   <radA:PageView ID="PageViewFlow" runat="server">
     <iframe id="ifrmFlow" runat="server" width="100%" height="300" frameborder="0"></iframe>
-    <table width="100%"><tr><td>User Remarks <asp:Label ID="lblRemarks" runat="server" /></td></tr><tr><td><FarPoint:FpSpread ID="fpsUserRemarks" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="9" /></Sheets></FarPoint:FpSpread></td></tr></table>
+    <table width="100%"><tr><td>User Remarks <asp:Label ID="lblRemarks" runat="server" /></td></tr><tr><td><FarPoint:FpSpread ID="fpsUserRemarks" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="9" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='9'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Designation&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Date&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Remarks&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='6'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='7'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='8'&gt;&lt;Data type='System.String'&gt;&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread></td></tr></table>
     <table width="100%"><tr id="tr_Head" runat="server"><td>
     <table width="100%"><tr><td>Rejection Remarks <asp:Label ID="lblRRemarks" runat="server" /></td></tr><tr><td><FarPoint:FpSpread ID="FpRejectionRemarks" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="8" /></Sheets></FarPoint:FpSpread></td></tr></table>
     </td></tr><tr id="tr6" runat="server"><td></td></tr></table>
   </radA:PageView>
   <radA:PageView ID="PageViewPayment" runat="server">
-    <FarPoint:FpSpread ID="fpChallanInformation" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" /></Sheets></FarPoint:FpSpread>
+    <FarPoint:FpSpread ID="fpChallanInformation" runat="server"><Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="6" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='6'&gt;&lt;Cells&gt;
+&lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;View&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Challan No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Receipt No.&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Payment Status&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Amount&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='5'&gt;&lt;Data type='System.String'&gt;Receipt&lt;/Data&gt;&lt;/Cell&gt;
+&lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets></FarPoint:FpSpread>
   </radA:PageView>
   <radA:PageView ID="PageViewBuilding" runat="server">
     <iframe id="IframeBuilding" runat="server" width="100%" height="400" frameborder="0"></iframe>

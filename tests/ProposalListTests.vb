@@ -44,6 +44,17 @@ Public Class ProposalListTests
     End Sub
 
     <Fact>
+    Public Sub ListNamesItsColumnsAsTheMarkupDeclaresThem()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("ListProposal.aspx?mode=1")
+        Dim sHeader As String = Regex.Match(b.Html, "data-fpid=""fplistProposal"".*?</tr>", RegexOptions.Singleline).Value
+        Dim aNames As String() = Regex.Matches(sHeader, "<th[^>]*>([^<]*)</th>").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray()
+        ' The corner, the unfilled first column, then the markup's labels; the number's and the consultant's are the code's own.
+        Assert.Equal(New String() {"&nbsp;", "&nbsp;", "Legend", "Status", "File No.", "Consultant Name", "Proposed Project", "Case Type", "Inward Date", "Start Date"}, aNames)
+    End Sub
+
+    <Fact>
     Public Sub OfficerInboxGoFiltersByNumberAndDate()
         Dim b As New Browser(oSite)
         b.Login("ee")

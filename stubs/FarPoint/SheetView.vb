@@ -12,6 +12,7 @@ Namespace FarPoint.Web.Spread
     <Serializable()> Public Class SheetView
         <NonSerialized()> Private mModel As New SheetModel
         <NonSerialized()> Private mSpread As FpSpread
+        <NonSerialized()> Private mDesignString As String
         Private Shared ReadOnly DefaultCellType As New GeneralCellType
 
         ''' <summary>Child sheets of rows, kept by subclasses that relate sheets to rows (the grid
@@ -52,6 +53,26 @@ Namespace FarPoint.Web.Spread
             End Get
             Set(ByVal value As String)
                 mModel.SheetName = value
+            End Set
+        End Property
+
+        ''' <summary>The sheet as the spread's designer keeps it in markup: an XML string. The column
+        ''' header's cells are read from it (Sheet/Data/ColumnHeader/Cells/Cell, with row, column and
+        ''' the Data text), the column labels of the bottom header row among them.</summary>
+        Public Property DesignString() As String
+            Get
+                Return mDesignString
+            End Get
+            Set(ByVal value As String)
+                mDesignString = value
+                If String.IsNullOrEmpty(value) Then Return
+                Dim doc As New System.Xml.XmlDocument
+                doc.LoadXml(value)
+                For Each cell As System.Xml.XmlElement In doc.SelectNodes("/Sheet/Data/ColumnHeader/Cells/Cell")
+                    Dim data As System.Xml.XmlNode = cell.SelectSingleNode("Data")
+                    If data Is Nothing Then Continue For
+                    mModel.ColumnHeader.GetCell(CInt(cell.GetAttribute("row")), CInt(cell.GetAttribute("column")), True).Value = data.InnerText
+                Next
             End Set
         End Property
 
