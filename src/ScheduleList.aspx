@@ -24,7 +24,7 @@ function ReloadAfterPostpone(sDate, iVal) { window.location = 'ScheduleList.aspx
 <Sheets><FarPoint:SheetView SheetName="Sheet1" ColumnCount="5" DesignString="&lt;Sheet&gt;&lt;Data&gt;&lt;ColumnHeader class='FarPoint.Web.Spread.Model.DefaultSheetDataModel' rows='1' columns='5'&gt;&lt;Cells&gt;
 &lt;Cell row='0' column='0'&gt;&lt;Data type='System.String'&gt;Details&lt;/Data&gt;&lt;/Cell&gt;
 &lt;Cell row='0' column='1'&gt;&lt;Data type='System.String'&gt;Property Address&lt;/Data&gt;&lt;/Cell&gt;
-&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Name&lt;/Data&gt;&lt;/Cell&gt;
+&lt;Cell row='0' column='2'&gt;&lt;Data type='System.String'&gt;Architect Name&lt;/Data&gt;&lt;/Cell&gt;
 &lt;Cell row='0' column='3'&gt;&lt;Data type='System.String'&gt;Owner Name&lt;/Data&gt;&lt;/Cell&gt;
 &lt;Cell row='0' column='4'&gt;&lt;Data type='System.String'&gt;Site Visit&lt;/Data&gt;&lt;/Cell&gt;
 &lt;/Cells&gt;&lt;/ColumnHeader&gt;&lt;/Data&gt;&lt;/Sheet&gt;" /></Sheets>
