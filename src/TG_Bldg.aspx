@@ -17,12 +17,15 @@ function clkSave() { document.getElementById('<%= hdnGridXML.ClientID %>').value
 function clkAdd() { window['<%= RadAjaxManager1.ClientID %>'].AjaxRequest('AddBuilding'); }
 // Runs from the Add round trip, before or after the grid has started: the service adds a blank row.
 function clkAddBuilding() { document.getElementsByTagName('bdo')[0].setAttribute('Data_Param_isAdding', '1'); if (window.Grids && Grids[0]) Grids[0].Reload(); }
-// The use and type lists of the page; a row's sub-uses follow its use.
+// The use and type lists of the page; a row's sub-uses follow its use. Type and built-up area are
+// shown only where the save stores them (hidBuildingType, hidBUAForBuilding).
 function fld(s) { return document.getElementById(s).value; }
 window.Grids = window.Grids || [];
 Grids.OnReady = function (G) {
     G.Cols.USE.Enum = fld('<%= hdnUseEnums.ClientID %>'); G.Cols.USE.EnumKeys = fld('<%= hdnUseEnumKeys.ClientID %>');
     G.Cols.TYP.Enum = fld('<%= hdnTypeEnum.ClientID %>'); G.Cols.TYP.EnumKeys = fld('<%= hdntypeEnumKeys.ClientID %>');
+    if (fld('<%= hidBuildingType.ClientID %>') != '1') G.Cols.TYP.Visible = '0';
+    if (fld('<%= hidBUAForBuilding.ClientID %>') != '1') G.Cols.BUA.Visible = '0';
 };
 Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
     if (sCol != 'USE') return;

@@ -25,13 +25,15 @@ function <%= ClientID %>_add() {
     g.setAttribute('Data_Param_isAdding', '1');
     Grids.forEach(function (x) { if (x.Source == g) x.Reload(); });
 }
-// The use, type and structure lists of the control; a row's sub-uses follow its use.
+// The use, type and structure lists of the control; a row's sub-uses follow its use. The save reads
+// no built-up area or margins: those columns are not offered.
 function <%= ClientID %>_fld(s) { return document.getElementById(s).value; }
 window.Grids = window.Grids || [];
 Grids.OnReady = function (G) {
     if (G.Source.id != '<%= ClientID %>_grid') return;
     G.Cols.USE.Enum = <%= ClientID %>_fld('<%= hdnUseEnums.ClientID %>'); G.Cols.USE.EnumKeys = <%= ClientID %>_fld('<%= hdnUseEnumKeys.ClientID %>');
     G.Cols.TYP.Enum = <%= ClientID %>_fld('<%= hdnTypeEnum.ClientID %>'); G.Cols.TYP.EnumKeys = <%= ClientID %>_fld('<%= hdnTypeEnumKeys.ClientID %>');
+    ['BUA', 'MF', 'MR', 'MS1', 'MS2'].forEach(function (c) { G.Cols[c].Visible = '0'; });
 };
 Grids.OnAfterValueChanged = function (G, Row, sCol, sValue) {
     if (G.Source.id != '<%= ClientID %>_grid' || sCol != 'USE') return;

@@ -230,6 +230,31 @@ Public Class BuildingFloorTests
     End Sub
 
     <Fact>
+    Public Sub ABuildingAddedAfterADeletedOneShowsNoFloors()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("TG_Bldg.aspx?iProposalId=1&mode=1")
+        Dim sRow = "<Grid><Body><B><I Name=""{0}"" USE=""1"" SUSE=""102"" TYP=""1"" HGT=""9"" FLR=""1"" NWC=""2"" BID=""""/></B></Body></Grid>"
+        b.PostBack(New Dictionary(Of String, String) From {{"hdnGridXML", String.Format(sRow, "Gone Block")}, {"__EVENTTARGET", "save"}})
+        Dim sGone = Regex.Match(Buildings(), "Name=""Gone Block""[^>]*BID=""(\d+)""").Groups(1).Value
+        Dim f As New Browser(oSite)
+        f.Login("arch")
+        f.Get("frmBuildingFloor.aspx?BuildingId=" & sGone & "&iNoOfFloor=1")
+        f.PostBack(New Dictionary(Of String, String) From {
+            {"hidProcessGridXML", "<Grid><Body><B><I FloorName=""GONE FLOOR"" FloorHeight=""3"" SlabArea=""90"" BuildingId=""" & sGone & """ FloorId=""0"" Use=""1"" FloorSubUse=""102""/></B></Body></Grid>"},
+            {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        Assert.Contains("alert('Building floor save successfully.')", f.Html)
+        b.PostBack(New Dictionary(Of String, String) From {
+            {"hdnBuildingId", sGone}, {"hdnBuildingName", "Gone Block"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "DeleteBuilding"}})
+        b.PostBack(New Dictionary(Of String, String) From {{"hdnGridXML", String.Format(sRow, "New Block")}, {"__EVENTTARGET", "save"}})
+        Dim sNew = Regex.Match(Buildings(), "Name=""New Block""[^>]*BID=""(\d+)""").Groups(1).Value
+        Assert.DoesNotContain("GONE FLOOR", Service(oSite, "WS_BuildingFloor.asmx/GetBuildingFloor",
+            New Dictionary(Of String, String) From {{"BuildingID", sNew}, {"Buildingfloor", "1"}}))
+        b.PostBack(New Dictionary(Of String, String) From {
+            {"hdnBuildingId", sNew}, {"hdnBuildingName", "New Block"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "DeleteBuilding"}})
+    End Sub
+
+    <Fact>
     Public Sub BuildingHeadIsSavedAndReadBack()
         Dim b As New Browser(oSite)
         b.Login("arch")

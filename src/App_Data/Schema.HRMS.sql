@@ -18,6 +18,6 @@ ALTER TABLE Expert ADD COLUMN Status INTEGER DEFAULT 1;
 -- End of a consultant's registration with the corporation
 ALTER TABLE Exp_ServiceDetails ADD COLUMN RelievingDate DATETIME;
 
-CREATE TABLE Person_LoginDetails (ID INTEGER PRIMARY KEY, OrgID INTEGER, PersonID INTEGER, LoginName TEXT, IPaddress TEXT, LoginDate DATETIME);
-CREATE TABLE Advocate (PersonID INTEGER PRIMARY KEY, OrgID INTEGER, Name TEXT, Address TEXT, City TEXT, Mobile TEXT, Phone TEXT, Email TEXT, CourtNameId INTEGER);
-CREATE TABLE CourtName (CourtNameId INTEGER PRIMARY KEY, CourtName TEXT, CourtType TEXT);
+CREATE TABLE Person_LoginDetails (ID INTEGER PRIMARY KEY AUTOINCREMENT, OrgID INTEGER, PersonID INTEGER, LoginName TEXT, IPaddress TEXT, LoginDate DATETIME);
+CREATE TABLE Advocate (PersonID INTEGER PRIMARY KEY AUTOINCREMENT, OrgID INTEGER, Name TEXT, Address TEXT, City TEXT, Mobile TEXT, Phone TEXT, Email TEXT, CourtNameId INTEGER);
+CREATE TABLE CourtName (CourtNameId INTEGER PRIMARY KEY AUTOINCREMENT, CourtName TEXT, CourtType TEXT);
