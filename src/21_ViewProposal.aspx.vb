@@ -157,8 +157,8 @@ Partial Class ViewProposal
 
                 ' The format is "TabText#DepartmentId|TabText#DepartmentId". For example, "Payment
                 ' Details#4|NOC#7" hides "Payment Details" for department 4 and "NOC" for
-                ' department 7. Entries without "#" are skipped. Each tab text must match an
-                ' existing tab exactly.
+                ' department 7. Entries without "#" are skipped, and so is a tab text that matches
+                ' no tab exactly.
                 If Trim(Config_Session.GetConfigValue("HideTabsByDept")) <> "" Then
                     Dim sHideTabsByDept As String = Config_Session.GetConfigValue("HideTabsByDept")
                     Dim arrHideTabsByDept = sHideTabsByDept.Split("|")
@@ -166,7 +166,7 @@ Partial Class ViewProposal
                         For i = 0 To arrHideTabsByDept.Length - 1
                             Dim arrHideTabsByDeptDetails = arrHideTabsByDept(i).Split("#")
                             If arrHideTabsByDeptDetails.Length > 1 Then
-                                If (Config_Session.SessionValue(Config_Session.enConfigKeys.DeapertmentID) = arrHideTabsByDeptDetails(1)) Then
+                                If (Config_Session.SessionValue(Config_Session.enConfigKeys.DeapertmentID) = arrHideTabsByDeptDetails(1)) AndAlso RadTabStrip1.FindTabByText(arrHideTabsByDeptDetails(0)) IsNot Nothing Then
                                     RadTabStrip1.FindTabByText(arrHideTabsByDeptDetails(0)).Visible = False
                                 End If
                             End If
