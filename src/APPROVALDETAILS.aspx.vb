@@ -101,15 +101,15 @@ Partial Class APPROVALDETAILS
             If Not dsAreaCategory Is Nothing Then
 
                 For iCnt = 0 To dsAreaCategory.Rows.Count - 1
-                    ' A DBNull Remarks value cannot be assigned to a String. It throws, and the
-                    ' conditions are then not saved.
-                    Dim strData As String = dsAreaCategory.Rows(iCnt).Item("Remarks")
+                    ' A DBNull Remarks value is written as an empty string.
+                    Dim strData As String = Convert.ToString(dsAreaCategory.Rows(iCnt).Item("Remarks"))
                     objctChild = CreateNode(xmlDoc, "CONDITIONS", "CONDITION", strData, "ID", iCnt + 1)
                 Next
             End If
             dsAreaCategory = Nothing
             xmlDoc.Save(XMLFilePath)
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("setAreaNodesValueByNew failed for proposal " & iProposalId & ": " & ex.ToString())
         Finally
             objcond = Nothing
             dsAreaCategory = Nothing
@@ -151,7 +151,9 @@ Partial Class APPROVALDETAILS
         Dim node As System.Xml.XmlNode
         Try
             objNode = xmlDoc.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/" & ParentNode & "/" & NodeName)
-            For Each node In xmlDoc.SelectNodes("/INWARDINFO/PROPOSAL_DETAILS/" & ParentNode & "/" & NodeName)
+            Dim nodeList As System.Xml.XmlNodeList = xmlDoc.SelectNodes("/INWARDINFO/PROPOSAL_DETAILS/" & ParentNode & "/" & NodeName)
+            For iIdx As Integer = nodeList.Count - 1 To 0 Step -1
+                node = nodeList.Item(iIdx)
                 If node.Name = NodeName Then
                     node.ParentNode.RemoveChild(node)
                 End If
