@@ -16,8 +16,8 @@ Partial Public Class AddAffidavits
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         seConfigBPAMS.Web.Config.IniPage(Page, "")
-        getProposalDetails()
         getCCdetails()
+        getProposalDetails()
         hidStatus.Value = iStatus
         hidProposalid.Value = ProposalID
 
