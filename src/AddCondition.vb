@@ -87,7 +87,8 @@ Public Class AddCondition
                                     End If
                                     CAI.SetAttribute("ConditionID", myListOfAppPropConditions.Rows(j)("ConditionID"))
 
-                                    CAI.SetAttribute("ID", n + 1)
+                                    n = n + 1
+                                    CAI.SetAttribute("ID", n)
                                     CAI.SetAttribute("SubCategoryType", iID.ToString)
 
                                     ' A condiAttacht of "0" means no attachment. Any other
@@ -157,7 +158,8 @@ Public Class AddCondition
                                                 CAI.SetAttribute("AttachmentValue", "0")
                                                 CAI.SetAttribute("IsAttachment", "0")
                                                 CAI.SetAttribute("ConditionID", myListOfMstSubConditions.Rows(j)("ConditionID"))
-                                                CAI.SetAttribute("ID", n + 1)
+                                                n = n + 1
+                                                CAI.SetAttribute("ID", n)
                                                 ' SubCategoryType is taken from the parameter text
                                                 ' here, not from iID.
                                                 CAI.SetAttribute("SubCategoryType", CommonConditionSubCategory)
