@@ -137,7 +137,7 @@ Partial Public Class AddExistingCondition
         End If
 
 
-        If ((Not (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) Is Nothing)) And (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) <> "") And (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1).ToString.Trim.ToLower() = "no")) Then
+        If ((Not (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) Is Nothing)) AndAlso (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) <> "") AndAlso (BPAMSCommon.getClientPath("AddResources.aspx", 9, 1).ToString.Trim.ToLower() = "no")) Then
             setb.Items(1).Visible = True
 
         Else
@@ -313,7 +313,12 @@ Partial Public Class AddExistingCondition
             Dim menucheck As Telerik.WebControls.RadTreeNode = New Telerik.WebControls.RadTreeNode
 
             If (dr.Item("ProposalId") > 0) Then
-                menucheck = RTView.FindNodeByValue(dr.Item("ConditionID"))
+                menucheck = Nothing
+                For Each childNode As Telerik.WebControls.RadTreeNode In e.NodeClicked.Nodes
+                    If childNode.Value = dr.Item("ConditionID").ToString() Then
+                        menucheck = childNode
+                    End If
+                Next
             End If
 
             If Not menucheck Is Nothing Then
