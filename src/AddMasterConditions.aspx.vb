@@ -95,7 +95,7 @@ Public Class AddMasterConditions
                 Next
             End If
         Catch ex As Exception
-
+            lblerror.Text = ex.Message
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Public Class AddMasterConditions
                 Next
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
