@@ -41,6 +41,7 @@ Public Class AddMasterConditions1
                     xmlOutPutElem.SetAttribute("ConditionID", drRow("ConditionID"))
 
                     Dim dataTblProConditions As DataTable
+                    bCheck = False
 
                     ' An empty version or objection type is passed as -1, not 0. A Nothing
                     ' argument compares equal to "" in VB, so it also becomes -1.
