@@ -41,7 +41,7 @@ Public Class AddProposal
             seConfigBPAMS.Web.Config.IniPage(Me.Page, "")
             SeTb1.ImagePath = seConfigBPAMS.Config_Session.ImagePath & "/icons"
             seTB2.ImagePath = seConfigBPAMS.Config_Session.ImagePath & "/icons"
-            If Not Trim(sError) = "" Then lblerror.Text = sError Else lblerror.Text = ""
+            If Not Trim(sError) = "" Then lblerror.Text = Server.HtmlEncode(sError) Else lblerror.Text = ""
             hidCleintProposalPath.Text = BPAMSCommon.getClientPath("AddProposal.aspx", 5, 1)
             hidCleintPath.Text = BPAMSCommon.getClientPath("AddProposal.aspx", 5, 2)
 
@@ -196,6 +196,7 @@ Public Class AddProposal
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
@@ -291,7 +292,7 @@ Public Class AddProposal
             Response.AddHeader("Content-Length", objFile.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(objFile.FullName)
-
+            Response.End()
         Else
             lblerror.Text = "File Does not Exit!"
         End If
@@ -396,8 +397,9 @@ Public Class AddProposal
         If arrNames.Length > 0 And arrPaths.Length > 0 Then
             If arrNames.Length = arrPaths.Length Then
                 For iCounter = 0 To arrNames.Length - 1
-                    If arrNames(iCounter).ToString.Length > 2 And arrPaths(iCounter).ToString.Length > 2 Then
+                    If arrNames(iCounter).ToString.Length > 2 And arrPaths(iCounter).ToString.Length > 2 And Not ("\" & arrPaths(iCounter).Replace("/", "\") & "\").Contains("\..\") Then
                         If arrAttachId(iCounter).ToString.Trim = "0" Then 'New attachments 
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = arrNames(iCounter)
                             objAttachment.Attachment = arrPaths(iCounter)
                             objAttachment.AttachedBy = CLng(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.SessionID))

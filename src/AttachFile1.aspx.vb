@@ -315,6 +315,7 @@ Partial Public Class AttachFile1
                     Response.AddHeader("Content-Length", objFileInfo.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFileInfo.FullName)
+                    Response.End()
 
                 Else
                     lblError.Text = "File Does not Exist!"

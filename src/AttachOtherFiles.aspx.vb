@@ -212,6 +212,7 @@ Partial Public Class AttachOtherFiles
                     Response.AddHeader("Content-Length", objFile.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFile.FullName)
+                    Response.End()
                 Else
                     Me.lblError.Text = "File Does not Exist!"
                 End If
@@ -315,6 +316,7 @@ Partial Public Class AttachOtherFiles
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 Me.lblError.Text = "File Does not Exist!"
             End If
@@ -540,6 +542,7 @@ Partial Public Class AttachOtherFiles
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 Me.lblError.Text = "File Does not Exist!"
             End If

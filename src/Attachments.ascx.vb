@@ -172,6 +172,7 @@ Partial Class Attachments
             Response.AddHeader("Content-Length", wfile.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(wfile.FullName)
+            Response.End()
         End If
         objExpert = Nothing
     End Sub

@@ -499,6 +499,7 @@ Partial Class AttchAffidavitFiles
                     Response.AddHeader("Content-Length", FileObj.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(FileObj.FullName)
+                    Response.End()
                 Else
                     lblError.Text = "File Does not Exist!"
                 End If
@@ -597,6 +598,7 @@ Partial Class AttchAffidavitFiles
                 Response.AddHeader("Content-Length", FileObj.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(FileObj.FullName)
+                Response.End()
             Else
                 lblError.Text = "File Does not Exist!"
             End If

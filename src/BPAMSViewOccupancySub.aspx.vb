@@ -845,6 +845,7 @@ Partial Public Class ViewProposalOccupancy
                 Response.AddHeader("Content-Length", drawInfo.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(drawInfo.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If

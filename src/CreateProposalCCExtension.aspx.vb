@@ -256,6 +256,7 @@ Public Class CreateProposalCCExtension
                 Response.AddHeader("Content-Length", FileDetails.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(FileDetails.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
@@ -325,6 +326,7 @@ Public Class CreateProposalCCExtension
             Response.AddHeader("Content-Length", FileDetails.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(FileDetails.FullName)
+            Response.End()
         Else
             lblerror.Text = "File Does not Exit!"
         End If

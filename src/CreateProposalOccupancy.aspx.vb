@@ -316,6 +316,7 @@ Partial Public Class CreateProposalOccupancy
                 Response.ContentType = "application/octet-stream"
 
                 Response.WriteFile(objFile.FullName)
+                Response.End()
 
             Else
                 lblerror.Text = "File Does not Exist!"
@@ -397,6 +398,7 @@ Partial Public Class CreateProposalOccupancy
             Response.ContentType = "application/octet-stream"
 
             Response.WriteFile(objFile.FullName)
+            Response.End()
 
         Else
 

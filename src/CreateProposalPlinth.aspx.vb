@@ -200,6 +200,7 @@ Partial Public Class CreateProposalPlinth
                 Response.AddHeader("Content-Length", fInfo.Length.ToString)
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(fInfo.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
@@ -269,6 +270,7 @@ Partial Public Class CreateProposalPlinth
             Response.AddHeader("Content-Length", fInfo.Length.ToString)
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(fInfo.FullName)
+            Response.End()
         Else
             lblerror.Text = "File Does not Exit!"
         End If

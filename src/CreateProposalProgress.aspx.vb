@@ -273,6 +273,7 @@ Public Class CreateProposalProgress
                 Response.AddHeader("Content-Length", fi.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(fi.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
@@ -350,6 +351,7 @@ Public Class CreateProposalProgress
             Response.AddHeader("Content-Length", f1.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(f1.FullName)
+            Response.End()
         Else
             lblerror.Text = "File Does not Exit!"
         End If

@@ -651,6 +651,7 @@ Partial Public Class DocChklst
             Response.AddHeader("Content-Length", download.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(download.FullName)
+            Response.End()
         Else
             RadAjaxManager1.ResponseScripts.Add("radalert('File Does not Exist!', 200, 100, 'Alert', null, null)")
         End If

@@ -426,6 +426,7 @@ Public Class RecordAttachFiles
                     Response.AddHeader("Content-Length", objFile.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFile.FullName)
+                    Response.End()
                 Else
                     lblError.Text = "File Does not Exist!"
                 End If
@@ -536,6 +537,7 @@ Public Class RecordAttachFiles
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 lblError.Text = "File Does not Exist!"
             End If

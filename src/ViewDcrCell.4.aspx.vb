@@ -304,6 +304,7 @@ Partial Public Class ViewDcrCell
                 Response.AddHeader("Content-Length", objFileInfo.Length.ToString)
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFileInfo.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If

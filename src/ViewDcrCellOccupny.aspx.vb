@@ -891,6 +891,7 @@ Partial Public Class ViewDcrCellOccupny
                 Response.ContentType = "application/octet-stream"
 
                 Response.WriteFile(fileToDownload.FullName)
+                Response.End()
 
             Else
 
@@ -1243,6 +1244,7 @@ Partial Public Class ViewDcrCellOccupny
                 Response.AddHeader("Content-Length", fileToDownload.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(fileToDownload.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
