@@ -315,7 +315,9 @@ Public Class Addproposal1
                     Dim values As String()
                     values = GetConfigValue("HideTabs").Split("#")
                     For i As Integer = 0 To values.Length - 1
-                        RadTabStrip1.FindTabByText(values(i)).Visible = False
+                        If Not RadTabStrip1.FindTabByText(values(i)) Is Nothing Then
+                            RadTabStrip1.FindTabByText(values(i)).Visible = False
+                        End If
                     Next
                 End If
 
@@ -748,6 +750,7 @@ Public Class Addproposal1
                 Response.AddHeader("Content-Length", uploadedfile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(uploadedfile.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
@@ -818,6 +821,7 @@ Public Class Addproposal1
             Response.AddHeader("Content-Length", uploadedfile.Length.ToString())
             Response.ContentType = "application/octet-stream"
             Response.WriteFile(uploadedfile.FullName)
+            Response.End()
         Else
             lblerror.Text = "File Does not Exit!"
         End If
@@ -1082,8 +1086,9 @@ Public Class Addproposal1
             If FileName.Length = FilePath.Length Then
                 For iCount = 0 To FileName.Length - 1
 
-                    If FileName(iCount).ToString.Length > 2 And FilePath(iCount).ToString.Length > 2 Then
+                    If FileName(iCount).ToString.Length > 2 And FilePath(iCount).ToString.Length > 2 And Not ("\" & FilePath(iCount).Replace("/", "\") & "\").Contains("\..\") Then
                         If arrAttachId(iCount).ToString.Trim = "0" Then
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = FileName(iCount)
                             objAttachment.Attachment = FilePath(iCount)
                             objAttachment.AttachedBy = CType(config_session.SessionValue(config_session.enConfigKeys.iSessionID), Long)
@@ -1304,6 +1309,7 @@ Public Class Addproposal1
 
             End Select
         Catch ex As Exception
+            lblerror.Text = ex.Message
         End Try
 
     End Sub
