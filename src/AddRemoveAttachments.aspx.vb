@@ -52,7 +52,7 @@ Partial Class AddRemoveAttachments
         ' initiate the page
         seConfigBPAMS.Web.Config.IniPage(Page, "")
         Dim strMsg As String
-        lblError.Text = Request.QueryString("error")
+        lblError.Text = Server.HtmlEncode(Request.QueryString("error"))
 
         txtIval.Text = iVal
         If IsPostBack = False Then
@@ -207,10 +207,11 @@ Partial Class AddRemoveAttachments
         Dim str As String
         Dim FType As Boolean
         str = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.MC)
+        sExtensionType = sExtensionType.ToLower
         Select Case str
 
             Case "PMC"
-                If sExtensionType = ".dwg" Or sExtensionType = ".dcr" Or sExtensionType.ToLower = ".pdf" Then
+                If sExtensionType.ToLower = ".dwg" Or sExtensionType.ToLower = ".dcr" Or sExtensionType.ToLower = ".pdf" Then
                 Else
                     FileName = "Please Attach only .DWG or .DCR Files"
                     Response.Redirect("AttachmentFiles.aspx" & "?error=" & FileName)
@@ -280,11 +281,16 @@ Partial Class AddRemoveAttachments
     End Sub
     Protected Overrides Sub SavePageStateToPersistenceMedium( _
      ByVal viewState As Object)
-        Session("AttachmentFiles") = viewState
+        Dim sKey As String = Request.Form("__ATTACHSTATEKEY")
+        If String.IsNullOrEmpty(sKey) OrElse Not sKey.StartsWith("AttachmentFiles") Then sKey = "AttachmentFiles" & Guid.NewGuid().ToString()
+        Session(sKey) = viewState
+        ClientScript.RegisterHiddenField("__ATTACHSTATEKEY", sKey)
     End Sub
 
     Protected Overrides Function LoadPageStateFromPersistenceMedium() As Object
-        LoadPageStateFromPersistenceMedium = Session("AttachmentFiles")
+        Dim sKey As String = Request.Form("__ATTACHSTATEKEY")
+        If String.IsNullOrEmpty(sKey) Then sKey = "AttachmentFiles"
+        LoadPageStateFromPersistenceMedium = Session(sKey)
     End Function
 
     Private Sub fillAttachmentDetails()
