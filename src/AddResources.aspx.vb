@@ -71,8 +71,8 @@ Public Class AddResources
             setb.Items(3).Visible = False
         End If
         If Not BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) Is Nothing _
-        And BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) <> "" _
-        And BPAMSCommon.getClientPath("AddResources.aspx", 9, 1).ToString.Trim.ToLower = "no" Then
+        AndAlso BPAMSCommon.getClientPath("AddResources.aspx", 9, 1) <> "" _
+        AndAlso BPAMSCommon.getClientPath("AddResources.aspx", 9, 1).ToString.Trim.ToLower = "no" Then
             setb.Items(1).Visible = True
         Else
             setb.Items(1).Visible = False
@@ -156,7 +156,7 @@ Public Class AddResources
                         sh.Rows.Add(sh.RowCount, dtDiscretion.Rows.Count)
 
                         For k = 0 To dtDiscretion.Rows.Count - 1
-                            sh.Rows(sh.RowCount - 1).BackColor = Color.LightBlue
+                            sh.Rows(intConditionsRows).BackColor = Color.LightBlue
                             sh.Cells(intConditionsRows, 1).Value = dtDiscretion.Rows(k)("Remarks")
                             sh.Cells(intConditionsRows, 3).Value = ""
                             sh.Cells(intConditionsRows, 4).Value = dtDiscretion.Rows(k)("ConditionSubType")
