@@ -220,17 +220,16 @@ Partial Class AddSheetNo
 
     Private Sub RadAjaxManager1_AjaxRequest(ByVal sender As Object, ByVal e As Telerik.WebControls.AjaxRequestEventArgs) Handles RadAjaxManager1.AjaxRequest
         Try
-            ' Only "Save" is handled. Exceptions from saving are swallowed, so the success message
-            ' is set only when SaveSheetNo returns normally.
+            ' Only "Save" is handled. Exceptions from saving are shown in lblError, and the success
+            ' message is set by CreateChallan once a challan is saved.
             Select Case e.Argument
                 Case "Save"
                     SaveSheetNo()
-                    lblError.Text = "Demand Note Generated Successfully."
                 Case Else
 
             End Select
         Catch ex As Exception
-
+            Me.lblError.Text = ex.Message
         End Try
     End Sub
     Public Function CheckChallanConditions() As Boolean
@@ -250,7 +249,7 @@ Partial Class AddSheetNo
                             If osd.Tables(0).Rows.Count > 0 Then
                                 ' Each pass overwrites the result, so only the last NoSheet
                                 ' challan decides. True means it already has a printing-charges
-                                ' head, and SaveSheetNo then creates nothing. If an exception is
+                                ' head, and SaveSheetNo then creates nothing outside add mode. If an exception is
                                 ' thrown, the function returns False.
                                 CheckChallanConditions = True
                             Else
@@ -282,13 +281,12 @@ Partial Class AddSheetNo
         If Not Trim(hidSaveSpreadVal.Value) = "1" Then
             If AddSheet = 1 Then
                 ' The rate is a fixed 150 per sheet, so 4 sheets give 600. Non-numeric text throws
-                ' here, and RadAjaxManager1_AjaxRequest swallows the exception without setting its
-                ' message.
+                ' here, and RadAjaxManager1_AjaxRequest shows the exception message in lblError.
                 Dim dTotal As Double = CDbl(Me.txtAddSheet.Text * 150)
 
                 If dTotal <= 0 Then
                     CType(RadAjaxManager1, RadAjaxUtils.RadAJAXControl).Alert("No. of Sheet(s) can not be blank or zero.")
-                ElseIf Not CheckChallanConditions() Then
+                Else
                     Call CreateChallan(CDbl(dTotal), txtAddSheet.Text)
                 End If
             Else
@@ -418,7 +416,7 @@ Partial Class AddSheetNo
                     End If
                 End With
             Catch ex As Exception
-
+                Throw
             End Try
         Else
             Dim oS_Budget As New RALNETEC.BPAMS.CALRERABudgetChallanDetails()
@@ -471,11 +469,12 @@ Partial Class AddSheetNo
                     End If
                 End With
             Catch ex As Exception
-
+                Throw
             End Try
         End If
-        ' This runs after either branch whether or not the saves succeeded, since both branches
-        ' catch their exceptions. It closes this window and reloads the caller.
+        ' This runs only when the saves succeeded, since both branches rethrow their
+        ' exceptions. It closes this window and reloads the caller.
+        lblError.Text = "Demand Note Generated Successfully."
         Dim ofn As New fnCommon
         ofn.CloseWindowWithParentRelaod(Me.Page)
     End Sub

@@ -249,6 +249,18 @@ Public Class ChallanTests
     End Sub
 
     <Fact>
+    Public Sub AddModeBillsTheExtraSheetsOfARecordedCount()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("AddSheetNo.aspx?iProposalId=10&DataBaseUsed=NEW")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtSheet", "2"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        b.Get("AddSheetNo.aspx?iProposalId=10&DataBaseUsed=NEW&AddSheet=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtAddSheet", "3"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        Assert.Equal("Demand Note Generated Successfully.", b.TextOf("lblError"))
+        Assert.Equal("2,3", oSite.Query("SELECT group_concat(Remarks) FROM (SELECT H.Remarks FROM B_ProposalChallanHeads H JOIN B_ProposalChallans C ON C.ChallanId = H.ChallanID WHERE C.ProposalID = 10 AND C.ChallanType = 14 AND H.BudgetID = 6 ORDER BY C.ChallanId)"))
+    End Sub
+
+    <Fact>
     Public Sub PaymentListsShowTheChallanUntilPaidThenTheReceiptIsVerified()
         Dim b As New Browser(oSite)
         b.Login("ee")
