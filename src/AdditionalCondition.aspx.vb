@@ -122,23 +122,36 @@ Partial Public Class AdditionalCondition
                         .CategorySubType = 5
                     End If
                 End If
-                ' When no parent condition was found, this call creates the "Additional" parent
-                ' heading itself, with ParentID 0, instead of a condition holding the entered
-                ' text.
+                ' When no parent condition was found, the "Additional" parent heading is created
+                ' first, with ParentID 0, and the condition holding the entered text is then
+                ' created beneath it.
                 If ConditionID = 0 Then
                     If Trim(HIDiMultiCategoryType.Value) <> "" Then
                         .Description = "Additional " & drpCatrgoryType.SelectedItem.Text
                     Else
                         .Description = "Additional/Other"
                     End If
-
-                Else
-                    .Description = txtCondition.Text
+                    .ParentID = 0
+                    .CreateConditions()
+                    If SubcategoryClient = 1 Then
+                        dt1 = objCond.GetLstOfConditions(iCategoryType, 0, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+                    Else
+                        If Trim(HIDiMultiCategoryType.Value) <> "" Then
+                            dt1 = objCond.GetLstOfConditions(iCategoryType, drpCatrgoryType.SelectedValue, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+                        Else
+                            dt1 = objCond.GetLstOfConditions(iCategoryType, 5, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+                        End If
+                    End If
+                    If dt1.Rows.Count > 0 Then
+                        ConditionID = CInt(dt1.Rows(0)("ConditionID"))
+                    End If
                 End If
+                .Description = txtCondition.Text
                 .ParentID = ConditionID
                 .CreateConditions()
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Private Sub SaveCondition()
@@ -158,8 +171,8 @@ Partial Public Class AdditionalCondition
         If dt.Rows.Count > 0 Then
             ConditionID = CStr(dt.Rows(0)("ConditionID"))
         End If
-        ' When no condition matches the text, nothing is linked, yet the message below still
-        ' reports a save.
+        ' When no condition matches the text, nothing is linked and an error is raised instead
+        ' of the message below.
         If Trim(ConditionID) <> "" Then
             With objProCond
                 .ConditionId = Val(ConditionID)
@@ -171,6 +184,8 @@ Partial Public Class AdditionalCondition
                 .CreateProposalConditions()
                 .UpdateCategoryName(Val(ProposalID), Val(ConditionID))
             End With
+        Else
+            Throw New Exception("The condition could not be saved.")
         End If
         lblError.Text = "Saved !!"
     End Sub

@@ -107,6 +107,17 @@ Public Class ConditionTests
     End Sub
 
     <Fact>
+    Public Sub TheFirstAdditionalConditionOfACategoryIsSavedUnderANewHeading()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        b.Get("AdditionalCondition.aspx?iproposalId=10&iID=10&ival=2")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"txtCondition", "The gate shall open inwards."}})
+        Assert.Equal("Saved !!", b.TextOf("lblError"))
+        Assert.Equal("Additional/Other", oSite.Query("SELECT P.Description FROM MSTConditions C JOIN MSTConditions P ON P.ConditionID = C.ParentID WHERE C.CategoryType = 2 AND C.Description = 'The gate shall open inwards.'"))
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM ProposalConditions WHERE ProposalId = 10 AND Remarks = 'The gate shall open inwards.'"))
+    End Sub
+
+    <Fact>
     Public Sub MasterConditionsSaveOnlyRowsWithText()
         Dim b As New Browser(oSite)
         b.Login("ee")
