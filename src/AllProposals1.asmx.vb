@@ -218,7 +218,7 @@ Public Class AllProposals1
             objMg = Nothing
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
