@@ -55,8 +55,8 @@ Public Class ApplicationFrm
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
         Try
-            ' Any exception in this block is swallowed, so the page still renders with whatever
-            ' was set before the failure.
+            ' Any exception in this block is shown in lblApprovalTimeLimit, so a page left with
+            ' only part of its setup done says so.
             If Not IsPostBack Then
                 HdnArchDsgId.Value = 0
                 ' The query-string text is HTML-encoded because Label.Text is written to the page
@@ -197,7 +197,8 @@ Public Class ApplicationFrm
                 ucPaymentList.PayOnlineColmShowHide = HdnArchDsgId.Value
             End If
         Catch ex As Exception
-
+            dvApprovalTimeLimit.Visible = True
+            lblApprovalTimeLimit.Text = Server.HtmlEncode(ex.Message)
         Finally
 
         End Try
