@@ -127,9 +127,10 @@ Public Class ReconsileVerification
 
             End Select
         Catch ex As Exception
-            ' Errors are logged and not rethrown, so the window stays open and nothing reports the
+            ' Errors are logged and not rethrown, so the window stays open and an alert reports the
             ' failure to the user.
             RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "ReconsileVerification", "RadAjaxManager1", "Save", ex.Message)
+            RadAjaxManager1.ResponseScripts.Add("alert('The reconcile verification could not be saved completely. Please check the challan and try again.');")
         End Try
     End Sub
 
