@@ -116,6 +116,7 @@ Public Class AttachFile
                 Return objDom.InnerXml
 
             End If
+            Return ServiceCommonFunctions.GetTGBlank()
 
         Catch ex As Exception
             Return ServiceCommonFunctions.GetTGBlank()
@@ -167,6 +168,7 @@ Public Class AttachFile
                 Return objDom.InnerXml
 
             End If
+            Return ServiceCommonFunctions.GetTGBlank()
 
         Catch ex As Exception
             Return ServiceCommonFunctions.GetTGBlank()
