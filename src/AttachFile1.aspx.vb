@@ -90,7 +90,7 @@ Partial Public Class AttachFile1
                         fpAttachmentFile.ActiveSheetView.Columns(2).Visible = False
                         If Not (sError Is Nothing) Then
                             If sError.Trim() <> "" Then
-                                lblError.Text = sError
+                                lblError.Text = Server.HtmlEncode(sError)
                             Else
                                 lblError.Text = "You can not Attach and Remove."
                             End If
@@ -177,11 +177,11 @@ Partial Public Class AttachFile1
 
                     objSheetView.Cells(intLoop, 3).Value = dt.Rows(intLoop)("AttachedFileName")
                     objSheetView.Cells(intLoop, 4).Value = dt.Rows(intLoop)("Attachment")
-                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & (dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##") & "')", "", """_self""")
+                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
                     objSheetView.Cells(intLoop, 1).Text = "Download |"
                     If Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.CurrentActivityID) = seConfigBPAMS.Config_Session.GetConfigValue("DCRCellID") Then
                     Else
-                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & (dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##") & "','" & intLoop & "')", "", """_self""")
+                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                         objSheetView.Cells(intLoop, 2).Text = "Remove |"
 
                     End If
@@ -193,8 +193,10 @@ Partial Public Class AttachFile1
                 objSheetView = Nothing
             End If
         Catch ex As Exception
-
-            Response.Write(ex.Message)
+            fpAttachmentFile.ActiveSheetView.Rows.Count = 0
+            hidCount.Value = 0
+            hidAttachFPCount.Value = 0
+            lblError.Text = "Unable to load attachment(s)."
         End Try
     End Sub
 
@@ -227,6 +229,7 @@ Partial Public Class AttachFile1
                 Dim objSheetView As SheetView
                 objSheetView = fpAttachmentFile.ActiveSheetView
 
+                If ViewState("NoteSheetCols") Is Nothing Then
                 objSheetView.Columns.Add(5, 1)
 
                 objSheetView.Columns(5).Font.Size = "8.5"
@@ -237,6 +240,8 @@ Partial Public Class AttachFile1
                 objSheetView.Columns(6).Font.Size = "8.5"
                 objSheetView.Columns(6).Font.Name = "Verdana"
                 objSheetView.Columns(6).Width = "170"
+                    ViewState("NoteSheetCols") = True
+                End If
 
 
                 objSheetView.Columns(4).Width = "1"
@@ -252,10 +257,10 @@ Partial Public Class AttachFile1
 
                     objSheetView.Cells(intLoop, 3).Value = dt.Rows(intLoop)("AttachedFileName")
                     objSheetView.Cells(intLoop, 4).Value = dt.Rows(intLoop)("Attachment")
-                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & (dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##") & "')", "", """_self""")
+                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
                     objSheetView.Cells(intLoop, 1).Text = "Download |"
                     If dt.Rows(intLoop)("ATTACHEDBY") = Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.Login_ExpertID) Then
-                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & (dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##") & "','" & intLoop & "')", "", """_self""")
+                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                         objSheetView.Cells(intLoop, 2).Text = "Remove |"
 
                     End If
@@ -271,8 +276,7 @@ Partial Public Class AttachFile1
                 lblError.Text = "No Attachment(s) found!!"
             End If
         Catch ex As Exception
-
-            Response.Write(ex.Message)
+            lblError.Text = "Unable to load attachment(s)."
         End Try
     End Sub
 
@@ -297,8 +301,8 @@ Partial Public Class AttachFile1
                     End If
                 End If
                 fpAttachmentFile.ActiveSheetView.Rows.Remove(hidRemoveIndex.Value, 1)
-                ChangeRemoveButton()
                 hidCount.Value = CInt(hidCount.Value) - 1
+                ChangeRemoveButton()
             End If
             fillHidPath()
         End If
@@ -311,7 +315,7 @@ Partial Public Class AttachFile1
                 Dim objFileInfo As New System.IO.FileInfo(strActualPath)
                 If objFileInfo.Exists Then
                     Response.Clear()
-                    Response.AddHeader("Content-Disposition", "attachment; filename=")
+                    Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(Path.GetFileName(strActualPath), "$_$")(1).ToString)
                     Response.AddHeader("Content-Length", objFileInfo.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFileInfo.FullName)
@@ -379,7 +383,7 @@ Partial Public Class AttachFile1
 
             Dim intLoop As Integer
             For intLoop = 0 To intRecords - 1
-                objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & objSheetView.Cells(intLoop, 4).Value.ToString.Replace("\", "##") & "','" & intLoop & "')", "", """_self""")
+                objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText(objSheetView.Cells(intLoop, 4).Value.ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                 objSheetView.Cells(intLoop, 2).Text = "Remove |"
             Next
             objSheetView = Nothing
@@ -422,6 +426,18 @@ Partial Public Class AttachFile1
         End Try
     End Function
 
+    Private Function JsText(ByVal strValue As String) As String
+        Dim sb As New System.Text.StringBuilder()
+        For Each ch As Char In strValue
+            If (ch >= "a"c AndAlso ch <= "z"c) OrElse (ch >= "A"c AndAlso ch <= "Z"c) OrElse (ch >= "0"c AndAlso ch <= "9"c) Then
+                sb.Append(ch)
+            Else
+                sb.Append("\u").Append(Convert.ToInt32(ch).ToString("X4"))
+            End If
+        Next
+        Return sb.ToString()
+    End Function
+
     Sub Attached12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attached12.Click
 
         Dim strRemovePath As String = hisRemove.Value.Replace("##", "\")
@@ -435,6 +451,7 @@ Partial Public Class AttachFile1
                 Response.AddHeader("Content-Length", objFileInfo.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFileInfo.FullName)
+                Response.End()
             Else
                 lblError.Text = "File Does not Exist!"
             End If
