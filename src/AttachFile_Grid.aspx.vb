@@ -141,7 +141,7 @@ Partial Class AttachFile_Grid
                             fillAttachmentDetails()
                         ElseIf sType = "DWGPDF" Then
                             lblGroupName.Text = "Drawing PDF Attachment"
-                            fillAttachmentDetails()
+                            fillAttachmentDetails("pdf")
                         Else
                             lblGroupName.Text = "Notesheet Files"
                             fillAttachmentDetails()
@@ -169,7 +169,7 @@ Partial Class AttachFile_Grid
 
                         If Not sError Is Nothing Then
                             If sError.Trim <> "" Then
-                                lblError.Text = sError
+                                lblError.Text = System.Web.HttpUtility.HtmlEncode(sError)
                             Else
                                 lblError.Text = "You cannot Attach and Remove."
                             End If
@@ -190,7 +190,7 @@ Partial Class AttachFile_Grid
             End If
             If iShowMessage = "0" Then lblError.Visible = False
 
-            If GroupName <> String.Empty Then lblGroupName.Text = GroupName
+            If GroupName <> String.Empty Then lblGroupName.Text = System.Web.HttpUtility.HtmlEncode(GroupName)
         End If
     End Sub
 
@@ -234,7 +234,7 @@ Partial Class AttachFile_Grid
                     strFilename = elem.GetAttribute("Path")
                     If sType = "DWGPDF" Then
                         If UCase(strXMLDocName) <> UCase(CheckName) Then
-                            lblError.Text = "Your File Name should be : " + CheckName + " Only."
+                            lblError.Text = "Your File Name should be : " + System.Web.HttpUtility.HtmlEncode(CheckName) + " Only."
                             RadAjaxManager12.ResponseScripts.Add("Javascript:clkReloadGrid()")
                             Exit Sub
                         End If
@@ -313,6 +313,7 @@ Partial Class AttachFile_Grid
                     Response.AddHeader("Content-Length", objStreamReader.Length.ToString)
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objStreamReader.FullName)
+                    Response.End()
                 Else
 
                     Response.Clear()
@@ -320,6 +321,7 @@ Partial Class AttachFile_Grid
                     Response.AddHeader("Content-Length", objStreamReader.Length.ToString)
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objStreamReader.FullName)
+                    Response.End()
                 End If
             Else
                 lblError.Text = "File Does not Exist!"
