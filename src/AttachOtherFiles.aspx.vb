@@ -160,7 +160,7 @@ Partial Public Class AttachOtherFiles
                         trBtmAttach.Visible = False
                         If Not sError Is Nothing Then
                             If sError <> "" Then
-                                lblError.Text = sError
+                                lblError.Text = HttpUtility.HtmlEncode(sError)
                             Else
                                 lblError.Text = "You can not Attach and Remove."
                             End If
@@ -208,7 +208,7 @@ Partial Public Class AttachOtherFiles
                 Dim objFile As System.IO.FileInfo = New System.IO.FileInfo(lPhysicalFilePath)
                 If objFile.Exists Then
                     Response.Clear()
-                    Response.AddHeader("Content-Disposition", "attachment; filename=")
+                    Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(System.IO.Path.GetFileName(lPhysicalFilePath), "$_$")(1).ToString())
                     Response.AddHeader("Content-Length", objFile.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFile.FullName)
@@ -284,6 +284,7 @@ Partial Public Class AttachOtherFiles
                     End If
 
                     SaveRecordAttachment()
+                    If lblError.Text <> "" Then Exit Sub
 
                 End If
 
@@ -515,7 +516,7 @@ Partial Public Class AttachOtherFiles
 
 
         Catch exp As Exception
-
+            lblError.Text = exp.Message
         End Try
     End Sub
 
