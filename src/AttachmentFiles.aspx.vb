@@ -62,6 +62,8 @@ Partial Public Class AttachmentFiles
             End If
 
         Catch ex As Exception
+            lblError.Text = ex.Message
+            Exit Sub
         End Try
         Dim strfile As String
         For Each uploadedFile As UploadedFile In Radupload1.UploadedFiles
@@ -114,6 +116,7 @@ Partial Public Class AttachmentFiles
     Private Sub CheckFileExtension(ByVal sExtensionType As String)
         Dim strError, sProjectName As String
         sProjectName = Config_Session.SessionValue(Config_Session.enConfigKeys.ProjectName)
+        sExtensionType = LCase(sExtensionType)
         Select Case sProjectName
             Case "LORRETOR"
                 If iVal = "1" Then
@@ -216,7 +219,7 @@ Partial Public Class AttachmentFiles
                     Response.Redirect("AttachmentFiles.aspx?error=" & strError)
                 End If
             Case "PCMC"
-                If (txtIval.Text = 1) Then
+                If (txtIval.Text = "1") Then
                     Select Case sExtensionType.ToLower()
                         Case ".doc", ".pdf", ".docx"
 
@@ -224,9 +227,9 @@ Partial Public Class AttachmentFiles
                             strError = "Please Attach only .doc or .docx or .pdf files."
                             Response.Redirect("AttachmentFiles.aspx?error=" & strError & "&ival=" & txtIval.Text)
                     End Select
-                ElseIf (txtIval.Text = 3) Then
+                ElseIf (txtIval.Text = "3") Then
 
-                ElseIf (txtIval.Text = 2) Then
+                ElseIf (txtIval.Text = "2") Then
                     Select Case sExtensionType.ToUpper()
                         Case ".DWG", ".DCR"
 
