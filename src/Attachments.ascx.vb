@@ -151,11 +151,15 @@ Partial Class Attachments
                         End If
                     End If
                 Else
-                    dir.CopyFile(stFilePath, stFileName)
+                    If Not String.IsNullOrEmpty(stFileName) Then
+                        dir.CopyFile(stFilePath, stFileName)
+                    End If
                 End If
             Else
                 fname = "File Does not Exit!"
                 objcommon.CloseWindow(Me.Page, fname)
+                objExpert = Nothing
+                Exit Sub
             End If
         End If
 
