@@ -287,8 +287,13 @@ Partial Public Class AttachFile1
         If e.Argument = "Remove" Then
             Dim strRemovePath As String = hisRemove.Value.Replace("##", "\")
             Dim strActualPath As String = Config_Session.UploadedFilePhysicalPath & "\" & strRemovePath
-
-            If IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
+            ' Only a file that a row of this grid lists is removed, from the row that lists it.
+            Dim iRow As Integer = -1
+            For j As Integer = 0 To fpAttachmentFile.ActiveSheetView.Rows.Count - 1
+                If strRemovePath = Convert.ToString(fpAttachmentFile.ActiveSheetView.Cells(j, 4).Value) Then iRow = j
+            Next
+            If iRow >= 0 AndAlso IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
+                hidRemoveIndex.Value = iRow
                 File.Delete(strActualPath)
                 If fpAttachmentFile.ActiveSheetView.Cells(hidRemoveIndex.Value, 0).Value <> 0 Then
                     Dim iAttachID As Integer = CInt(fpAttachmentFile.ActiveSheetView.Cells(hidRemoveIndex.Value, 0).Value)

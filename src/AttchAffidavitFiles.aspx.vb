@@ -264,11 +264,15 @@ Partial Class AttchAffidavitFiles
                 fpAttachmentFile.ActiveSheetView.Rows.Count = 0
                 hidCount.Value = rowcount
                 With fpAttachmentFile.ActiveSheetView
-                    .Columns.Add(5, 1)
+                    If .ColumnCount < 7 Then
+                        .Columns.Add(5, 1)
+                    End If
                     .Columns(5).Font.Size = "8.5"
                     .Columns(5).Font.Name = "Verdana"
                     .Columns(5).Width = "120"
-                    .Columns.Add(6, 1)
+                    If .ColumnCount < 7 Then
+                        .Columns.Add(6, 1)
+                    End If
                     .Columns(6).Font.Size = "8.5"
                     .Columns(6).Font.Name = "Verdana"
                     .Columns(6).Width = "170"
@@ -281,10 +285,10 @@ Partial Class AttchAffidavitFiles
                         .Cells(i, 0).Value = dt.Rows(i).Item("AttachID")
                         .Cells(i, 3).Value = dt.Rows(i).Item("AttachedFileName")
                         .Cells(i, 4).Value = dt.Rows(i).Item("Attachment")
-                        .Cells(i, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & dt.Rows(i).Item("Attachment").ToString.Replace("\", "##") & "')", "", """_self""")
+                        .Cells(i, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & JsText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "')", "", """_self""")
                         .Cells(i, 1).Text = "Download |"
                         If sFileRemove = 0 Then
-                            .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & dt.Rows(i).Item("Attachment").ToString.Replace("\", "##") & "','" & i & "')", "", """_self""")
+                            .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "','" & i & "')", "", """_self""")
 
                             .Cells(i, 2).Text = "Remove |"
                         End If
@@ -438,7 +442,9 @@ Partial Class AttchAffidavitFiles
         If e.Argument = "Remove" Then
             Dim filePath As String = hisRemove.Value.Replace("##", "\")
             Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
-            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
+            Dim iRow As Integer = RowOfPath(filePath)
+            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
+                hidRemoveIndex.Value = iRow
                 File.Delete(physicalfileName)
                 If fpAttachmentFile.ActiveSheetView.Cells(CInt(hidRemoveIndex.Value), 0).Value <> 0 Then
                     Dim iAttachID As Integer = CInt(fpAttachmentFile.ActiveSheetView.Cells(CInt(hidRemoveIndex.Value), 0).Value)
@@ -448,7 +454,7 @@ Partial Class AttchAffidavitFiles
                 End If
                 fpAttachmentFile.ActiveSheetView.Rows.Remove(hidRemoveIndex.Value, 1)
                 Call ChangeRemoveButton()
-                hidCount.Value = CInt(hidCount.Value) - 1
+                hidCount.Value = fpAttachmentFile.ActiveSheetView.Rows.Count
             End If
             Call fillHidPath()
             Dim objProjectAffidavits As New B_ProjectAffidavits()
@@ -478,9 +484,10 @@ Partial Class AttchAffidavitFiles
         If e.Argument = "TempRemove" Then
             Dim filePath As String = hisRemove.Value.Replace("##", "\")
             Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
-            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
+            Dim iRow As Integer = RowOfPath(filePath)
+            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
                 File.Delete(physicalfileName)
-                fpAttachmentFile.ActiveSheetView.Rows.Remove(hidRemoveIndex.Value, 1)
+                fpAttachmentFile.ActiveSheetView.Rows.Remove(iRow, 1)
             End If
 
             RadAjaxManager12.ResponseScripts.Add("javascript:clkWinClosed();")
@@ -495,7 +502,7 @@ Partial Class AttchAffidavitFiles
                 Dim FileObj As New FileInfo(physicalfileName)
                 If FileObj.Exists Then
                     Response.Clear()
-                    Response.AddHeader("Content-Disposition", "attachment; filename=")
+                    Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(Path.GetFileName(physicalfileName), "$_$")(1).ToString())
                     Response.AddHeader("Content-Length", FileObj.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(FileObj.FullName)
@@ -523,9 +530,9 @@ Partial Class AttchAffidavitFiles
                         .Cells(iRowcount - 1, 0).Value = 0
                         .Cells(iRowcount - 1, 3).Value = hidFileName.Text
                         .Cells(iRowcount - 1, 4).Value = hidFilePath.Text
-                        .Cells(iRowcount - 1, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & hidFilePath.Text.ToString.Replace("\", "##") & "')", "", """_self""")
+                        .Cells(iRowcount - 1, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & JsText(hidFilePath.Text.ToString.Replace("\", "##")) & "')", "", """_self""")
                         .Cells(iRowcount - 1, 1).Text = "Download |"
-                        .Cells(iRowcount - 1, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & hidFilePath.Text.ToString.Replace("\", "##") & "','" & iRowcount - 1 & "')", "", """_self""")
+                        .Cells(iRowcount - 1, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(hidFilePath.Text.ToString.Replace("\", "##")) & "','" & iRowcount - 1 & "')", "", """_self""")
                         .Cells(iRowcount - 1, 2).Text = "Remove |"
                         hidCount.Value = iRowcount
                         Call fillHidPath()
@@ -544,12 +551,11 @@ Partial Class AttchAffidavitFiles
             With fpAttachmentFile.ActiveSheetView
                 Dim j As Integer
                 For j = 0 To (.Rows.Count - 1)
-                    .Cells(j, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & .Cells(j, 4).Value.ToString.Replace("\", "##") & "','" & j & "')", "", """_self""")
+                    .Cells(j, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(.Cells(j, 4).Value.ToString.Replace("\", "##")) & "','" & j & "')", "", """_self""")
                     .Cells(j, 2).Text = "Remove |"
                 Next
             End With
         End If
-        fillNoteSheetAttachment()
     End Sub
     Private Sub fillHidPath()
         hidAllPath.Value = ""
@@ -584,6 +590,18 @@ Partial Class AttchAffidavitFiles
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ' The grid row that holds this file, or -1 when the file is none of this affidavit's.
+    Private Function RowOfPath(ByVal filePath As String) As Integer
+        For j As Integer = 0 To fpAttachmentFile.ActiveSheetView.Rows.Count - 1
+            If filePath = Convert.ToString(fpAttachmentFile.ActiveSheetView.Cells(j, 4).Value) Then Return j
+        Next
+        Return -1
+    End Function
+
+    Private Function JsText(ByVal value As String) As String
+        Return value.Replace("'", "\x27").Replace("""", "\x22").Replace("<", "\x3C").Replace(">", "\x3E").Replace("&", "\x26")
     End Function
 
     Sub Attached12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attached12.Click

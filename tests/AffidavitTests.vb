@@ -116,6 +116,23 @@ Public Class AffidavitTests
     End Sub
 
     <Fact>
+    Public Sub RemovingASavedFileKeepsAFileAttachedButNotYetSaved()
+        Dim a As New Browser(oSite)
+        a.Login("arch")
+        AttachAndSave(a, 2, "kept.pdf")
+        Dim sSaved = AttachAndSave(a, 2, "old.pdf")
+        Dim sNew = Guid.NewGuid().ToString("N") & "$_$new.pdf"
+        File.WriteAllText(UploadPath(sNew), "developer affidavit")
+        a.Get(AttachUrl(2, QuarterRow(a)("iAffidavit")))
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Attachment"},
+                                                            {"hidFileName", "new.pdf"}, {"hidFilePath", "Proposal\DMC\2025\FEB\TMP_2025_0010\NEW0\" & sNew}})
+        a.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Remove"},
+                                                            {"hisRemove", "Proposal##DMC##2025##FEB##TMP_2025_0010##NEW0##" & sSaved}, {"hidRemoveIndex", "0"}})
+        Assert.False(File.Exists(UploadPath(sSaved)))
+        Assert.Contains(sNew, a.ValueOf("hidAllPath"))
+    End Sub
+
+    <Fact>
     Public Sub BlockNeedsRemarksThenBlocksTheArchitectAndRevokeActivatesHim()
         Dim o As New Browser(oSite)
         o.Login("ee")
