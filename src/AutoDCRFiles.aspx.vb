@@ -130,6 +130,8 @@ Partial Public Class AutoDCRFiles
                 Response.AddHeader("Content-Length", dwgDownFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(dwgDownFile.FullName)
+                Response.Flush()
+                Response.End()
             Else
                 RadAjaxManager1.ResponseScripts.Add("JavaScript:ShowLabel();")
                 lblerror.Text = "File Does not Exist!"
