@@ -388,7 +388,8 @@ Public Class PlotDetails_XML
     End Property
 
     Sub setNodeValues(ByVal objProposal As ProposalAppendixA)
-        ' Any exception is swallowed, and fields filled before it stay set.
+        ' Any exception from the proposal fields is swallowed, and fields filled before it stay set.
+        Dim bPlotLookupStarted As Boolean = False
         Try
             ' Each field is filled only while it is still empty, so values set on the properties
             ' beforehand win over the proposal data. In Visual Basic, Nothing compares equal to an
@@ -412,9 +413,11 @@ Public Class PlotDetails_XML
             End If
             ' This runs after the proposal fields, so boundaries and use are filled only where
             ' still empty.
-            setPlotDetailsValues(objProposal.ProposalID)
+            Dim iProposalId As Integer = objProposal.ProposalID
+            bPlotLookupStarted = True
+            setPlotDetailsValues(iProposalId)
         Catch ex As Exception
-
+            If bPlotLookupStarted Then Throw
         End Try
     End Sub
 #End Region
@@ -460,6 +463,7 @@ Public Class PlotDetails_XML
                 End With
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #Region "Use Details"
