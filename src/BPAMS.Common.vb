@@ -60,6 +60,7 @@ Public Class HiddenValues
             hidsinglewin.Value = CStr(mainHidden.Singlewin)
             hidZBCID.Value = CStr(mainHidden.ZBCID)
             hidBIID.Value = CStr(mainHidden.BIID)
+            hidBOID.Value = CStr(mainHidden.BOID)
             hidArchitectID.Value = CStr(mainHidden.ArchitectID)
             hidLicenseEngineer.Value = CStr(mainHidden.LicenseEngineer)
             hidStructuralEngineer.Value = CStr(mainHidden.StructuralEngineer)
