@@ -59,7 +59,7 @@ Partial Public Class BPAMSCommon
                         strLocationOfFile = .AutoDCRRunKey
                     End If
 
-                    If (Not Trim(.RevNo) = "") And (.RevNo > 0) Then
+                    If (Not Trim(.RevNo) = "") AndAlso (.RevNo > 0) Then
                         strAutoDCRCaseRevNo = .RevNo
                     End If
                 End With
@@ -179,11 +179,11 @@ Partial Public Class BPAMSCommon
 
                     If dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows.Count > 0 Then
 
-                        ' One object is reused for every building row. Fields in the inner Try
-                        ' that fail for a row, and PlinthId when the setting is off, keep the
-                        ' previous row's value.
+                        ' A new object is used for each building row, so a field in the inner
+                        ' Try that fails for a row stays at its default value.
                         Dim objSanctBuildingFloor As New LORRETORSanctBuildingFloor
                         For i = 0 To dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows.Count - 1
+                            objSanctBuildingFloor = New LORRETORSanctBuildingFloor
 
                             With objSanctBuildingFloor
                                 .UnitNo = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("ID"))
@@ -238,7 +238,7 @@ Partial Public Class BPAMSCommon
                                     .Existing_Floors = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("Existing_Floors"))
                                     .ProposedProfOffice = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("PROF_OFF"))
 
-                                    .ExistingResi = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("RESI_FSI"))
+                                    .ExistingResi = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("EXISTING_RESI_FSI"))
                                     .ExistingCommercial = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("EXISTING_COMM_FSI"))
                                     .ExistingIndustrial = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("EXISTING_IND_FSI"))
                                     .ExistingSpecialUse = Val(dsrevisecaseAutodcr.Tables("BUILDINGDETAILS").Rows(i).Item("EXISTING_SPECIAL_FSI"))
@@ -266,8 +266,9 @@ Partial Public Class BPAMSCommon
                     Dim objSanctBuildingFloor As New LORRETORSanctBuildingFloor
                     If listOfFlatDetails.Tables("BUILDINGFLOORDETAILS").Rows.Count > 0 Then
                         For i = 0 To listOfFlatDetails.Tables("BUILDINGFLOORDETAILS").Rows.Count - 1
-                            ' This object is also reused across rows. A column that fails in
-                            ' the inner Try leaves the previous floor's value in place.
+                            ' A new object is used for each row, so a column that fails in
+                            ' the inner Try leaves that field at its default value.
+                            objSanctBuildingFloor = New LORRETORSanctBuildingFloor
                             With objSanctBuildingFloor
 
                                 .UnitNo = Val(listOfFlatDetails.Tables("BUILDINGFLOORDETAILS").Rows(i).Item("BUILDINGNO"))
@@ -333,10 +334,8 @@ Partial Public Class BPAMSCommon
                                 .CarpetArea = Val(listOfFlatDetails.Tables("OCCUPATIONDETAILS").Rows(i).Item("CARPET_AREA"))
                                 .BuildUpArea = Val(listOfFlatDetails.Tables("OCCUPATIONDETAILS").Rows(i).Item("BUA"))
                                 .BalconyArea = Val(listOfFlatDetails.Tables("OCCUPATIONDETAILS").Rows(i).Item("BalconyArea"))
-                                ' A null TYPE cannot become a String. It ends the whole import
-                                ' in the outer handler, after the earlier flats are already
-                                ' saved.
-                                Dim strFlatType As String = Trim(listOfFlatDetails.Tables("OCCUPATIONDETAILS").Rows(i).Item("TYPE"))
+                                ' A null TYPE becomes a blank string and maps to enOthers.
+                                Dim strFlatType As String = Trim(listOfFlatDetails.Tables("OCCUPATIONDETAILS").Rows(i).Item("TYPE").ToString())
                                 If Not strFlatType = "" Then
                                     strFlatType = strFlatType.ToUpper
                                     ' Matching ignores case and surrounding spaces. For
