@@ -32,10 +32,15 @@ Partial Public Class BPAMSCommon
                 Dim myFilesarr() As String = Directory.GetFiles((sFilePath))
 
                 ' Moves the uploaded temp file into the target folder under its own file name,
-                ' e.g. "Temp\a.dwg" lands as "<folder>\a.dwg". File.Move throws if that name
-                ' already exists there, and the outer Catch then skips every folder step below as
-                ' well.
-                File.Move(Config_Session.UploadedFilePhysicalPath & sTempFilePath, sFilePath & "\" & System.IO.Path.GetFileName(sTempFilePath))
+                ' e.g. "Temp\a.dwg" lands as "<folder>\a.dwg". Another file of that name already
+                ' there is replaced; a file already in its place (saved before) stays. If the
+                ' move throws, the outer Catch then skips every folder step below as well.
+                Dim sSourceFilePath As String = Config_Session.UploadedFilePhysicalPath & sTempFilePath
+                Dim sTargetFilePath As String = sFilePath & "\" & System.IO.Path.GetFileName(sTempFilePath)
+                If File.Exists(sSourceFilePath) AndAlso File.Exists(sTargetFilePath) AndAlso String.Compare(sSourceFilePath.Replace("/", "\").Replace("\\", "\"), sTargetFilePath.Replace("/", "\").Replace("\\", "\"), True) <> 0 Then
+                    File.Delete(sTargetFilePath)
+                End If
+                File.Move(sSourceFilePath, sTargetFilePath)
             End If
 
             If CreateCompleteDirectory Then
@@ -277,11 +282,12 @@ Partial Public Class BPAMSCommon
                         Dim oContractor As HRMS.PersonContractor = New HRMS.PersonContractor
                         Dim oLocation As New CoServer.VRecordLocation
 
-                        oContractor = oContractor.GetContractorByID(dt.Rows(0).Item(1))
+                        Dim oLoginUserID As Object = dt.Rows(0).Item(1)
+                        oContractor = oContractor.GetContractorByID(oLoginUserID)
                         Dim oRole As New CoServer.Role
                         If Not oContractor Is Nothing Then
                             ' GetConsoleInfo replaces dt, so from here dt.Rows(0) is the console
-                            ' row, not the login row; Item(1), Item(10) and Item(15) below are
+                            ' row, not the login row; Item(10) and Item(15) below are
                             ' read from it. If the contractor is not found, dt still holds the
                             ' login row.
                             dt = oRole.GetConsoleInfo(oContractor.RoleID, "ConsoleID", True)
@@ -291,10 +297,10 @@ Partial Public Class BPAMSCommon
 
 
                             Config_Session.SessionValue(Config_Session.enConfigKeys.UserType) = BPAMSUserTypes.Contractor
-                            ' UserId and PersonID both take Item(1) of dt, which here is the
-                            ' console row.
-                            Config_Session.SessionValue(Config_Session.enConfigKeys.UserId) = dt.Rows(0).Item(1)
-                            Config_Session.SessionValue(Config_Session.enConfigKeys.PersonID) = dt.Rows(0).Item(1)
+                            ' UserId and PersonID both take Item(1) of the login row, saved
+                            ' before dt was replaced.
+                            Config_Session.SessionValue(Config_Session.enConfigKeys.UserId) = oLoginUserID
+                            Config_Session.SessionValue(Config_Session.enConfigKeys.PersonID) = oLoginUserID
                             Config_Session.SessionValue(Config_Session.enConfigKeys.RoleID) = oContractor.RoleID
                             Config_Session.SessionValue(Config_Session.enConfigKeys.OfficeID) = oContractor.OfficeID
                             Config_Session.SessionValue(Config_Session.enConfigKeys.OrgId) = oContractor.OrgId
