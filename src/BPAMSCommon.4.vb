@@ -55,6 +55,7 @@ Partial Public Class BPAMSCommon
                             'Contractor
                             objPC = New HRMS.PersonContractor
                             oLoc = New CoServer.VRecordLocation
+                            Dim oContractorID As Object = dt.Rows(0)(1)
                             objPC = objPC.GetContractorByID(dt.Rows(0)(1))
                             objRole = New CoServer.Role
                             If Not objPC Is Nothing Then
@@ -63,8 +64,8 @@ Partial Public Class BPAMSCommon
                             objRole.Dispose()
                             If Not dt Is Nothing Then
                                 Config_Session.SessionValue(enConfigKeys.SS_Login_UserType) = enUserType.MSWID
-                                Config_Session.SessionValue(enConfigKeys.SS_ExpertID) = dt.Rows(0)(1)
-                                Config_Session.SessionValue(enConfigKeys.SS_EmployeeID) = dt.Rows(0)(1)
+                                Config_Session.SessionValue(enConfigKeys.SS_ExpertID) = oContractorID
+                                Config_Session.SessionValue(enConfigKeys.SS_EmployeeID) = oContractorID
                                 Config_Session.SessionValue(enConfigKeys.SS_RoleID) = objPC.RoleID
                                 Config_Session.SessionValue(enConfigKeys.SS_POSTID) = objPC.OfficeID
                                 Config_Session.SessionValue(enConfigKeys.SS_ORGID) = objPC.OrgId
@@ -242,7 +243,7 @@ Partial Public Class BPAMSCommon
                     Dim Subject As String
                     Subject = "Password Changed"
                     strMailBody = "Dear " & Replace(.Name, "$", " ") & ",<p> You have successfully changed your password."
-                    If Trim(.Email) <> "" And Trim(Subject) <> "" And Trim(strMailBody) <> "" Then
+                    If iChangePwdFlag = 1 AndAlso .VErr Is Nothing AndAlso Trim(.Email) <> "" And Trim(Subject) <> "" And Trim(strMailBody) <> "" Then
                         objfn.SentNotification("", "", .Email, Subject, strMailBody, 2, "", "", "", 0L)
                     End If
                     'End Send Mail
@@ -250,6 +251,7 @@ Partial Public Class BPAMSCommon
                 objEx = Nothing
             End If
         Catch ex As Exception
+            strMsid = ex.Message
         End Try
         Return strMsid
     End Function
