@@ -54,7 +54,7 @@ Partial Public Class BPAMSCommon
                                       Optional ByVal iFlowType As Integer = CSWorkFlow.VFlow.enFlowType.Normal)
 
 
-        ' Any exception is caught and dropped with no signal to the caller. Nothing here rolls
+        ' Any exception is passed on to the caller. Nothing here rolls
         ' back, so if a later step fails, updates already written (current flow, old target) stay
         ' written.
         Try
@@ -204,7 +204,7 @@ Partial Public Class BPAMSCommon
             mVrfTarget = Nothing
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
@@ -239,7 +239,7 @@ Partial Public Class BPAMSCommon
 
         ' Records one send or return step in the DCR cell flow. It closes the current flow and its
         ' latest target, then creates a new DCRCellFlow record and one target for it. Errors are
-        ' swallowed by the Catch below.
+        ' passed on to the caller by the Catch below.
         Dim tempArr() As String
         Try
             Dim vRecordFlow As New VRecordFlow()
@@ -298,7 +298,7 @@ Partial Public Class BPAMSCommon
 
             ' psPostExpertId must be "post-user", e.g. "12-345" gives mPostId 12 and mUserId 345.
             ' Without a dash, tempArr(1) throws after the old flow and target are already updated,
-            ' and the Catch drops it.
+            ' and the Catch passes it on.
             tempArr = Split(psPostExpertId, "-")
             mPostId = CInt(tempArr(0))
             mUserId = CInt(tempArr(1)) 'here tempArr(1)= eperson ID
@@ -417,7 +417,7 @@ Partial Public Class BPAMSCommon
             mVrfTarget = Nothing
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -632,10 +632,9 @@ Partial Public Class BPAMSCommon
 
                             If bSendToOther Then
                                 If (sOtherMobile <> "") And Val(sOtherMobile) > 99999 Then
-                                    ' In the per-recipient path the other-recipient SMS passes
-                                    ' proposal id 0. The combined path passes iProposalID for all
-                                    ' numbers.
-                                    mFnCom.SentNotification(sOtherMobile, sSMSMsg, "", "", "", 1, "", "", sNotificationCode, 0)
+                                    ' Both the per-recipient and combined paths pass iProposalID
+                                    ' for all numbers.
+                                    mFnCom.SentNotification(sOtherMobile, sSMSMsg, "", "", "", 1, "", "", sNotificationCode, iProposalID)
                                 End If
                             End If
 
