@@ -234,6 +234,8 @@ Public Class BlockUser
             
         Catch ex As Exception
             lblerror.Text = ex.Message
+            Button1.Visible = True
+            Exit Sub
         End Try
         If ival = 3 Then
             sendMail()
@@ -267,6 +269,9 @@ Public Class BlockUser
                         Email = Trim(objexpert.Email)
                         Mobile = Trim(objexpert.Mobile)
                     End If
+                End If
+                If objexpert Is Nothing Then
+                    Exit Sub
                 End If
                 If ival = 3 Then
                     subject = Replace(objexpert.Name, "$", " ") & " Architect or Developer login activated."
