@@ -71,6 +71,7 @@ Public Class BudgetHeads
                     idbVal = 0
                 End If
             Catch ex As Exception
+                lblError.Text = ex.Message
             End Try
 
             If Not IsPostBack Then
@@ -94,7 +95,7 @@ Public Class BudgetHeads
                     Dim objProposalChallanHeads As New RALNETEC.BPAMS.B_ProposalChallanHeads
                     Dim dsBudgetHead As New DataSet
                     dsBudgetHead = objProposalChallanHeads.GetUnpaidChallanBudgetHead(PropopsalID, "")
-                    If Not dsBudgetHead Is Nothing And dsBudgetHead.Tables(0).Rows.Count > 0 Then
+                    If Not dsBudgetHead Is Nothing AndAlso dsBudgetHead.Tables(0).Rows.Count > 0 Then
                         GetChallanBudgetHead(dsBudgetHead)
                     End If
                 End If
@@ -382,6 +383,7 @@ Public Class BudgetHeads
                 End If
             End If
         Catch ex As Exception
+            lblError.Text = ex.Message
         End Try
         objProposalChallan = Nothing
         objProposalChallanHeads = Nothing
