@@ -127,7 +127,7 @@ Partial Public Class BuildingDetails
             Catch ex As Exception
                 oassets.GetOrgEnums(1, GetType(clsEnums.enBuildingType), "")
             End Try
-            Dim aListItems(oassets.Count + 1) As FarPoint.Web.Spread.ListItem
+            Dim aListItems(oassets.Count) As FarPoint.Web.Spread.ListItem
 
             item = New FarPoint.Web.Spread.ListItem
             item.Text = "--Select--"
@@ -166,6 +166,13 @@ Partial Public Class BuildingDetails
         Try
             fpNoOfbuilding.SaveChanges()
             With fpNoOfbuilding.ActiveSheetView
+
+                For i As Integer = 0 To .Rows.Count - 1
+                    If Not (Val(Val(.Cells(i, 3).Value)) > 0) Then
+                        ResultMessage.Text = "Please enter numeric value in Building Height,Building Height Can Not Be Blank and Zero."
+                        Exit Sub
+                    End If
+                Next
 
                 For i As Integer = 0 To .Rows.Count - 1
                     ioSB = New B_SanctionBuildings
@@ -233,7 +240,7 @@ Partial Public Class BuildingDetails
                 getBuildingDetails()
             End With
         Catch ex As Exception
-
+            ResultMessage.Text = ex.Message
         End Try
         ioSB = Nothing
     End Sub
