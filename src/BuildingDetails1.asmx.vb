@@ -85,7 +85,7 @@ Public Class BuildingDetails1
 
             End If
         Catch ex As Exception
-            Return ServiceCommonFunctions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGError("")
 
         End Try
     End Function
