@@ -161,6 +161,7 @@ Partial Public Class BuildingDetails2
             RadAjaxManager1.Alert("Record Saved Successfully..!!!")
             CloseWindowWithParentRelaod(Me.Page)
         Catch ex As Exception
+            RadAjaxManager1.Alert("Record could not be saved. Please check the entered details and try again.")
 
         End Try
     End Sub
