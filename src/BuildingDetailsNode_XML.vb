@@ -203,9 +203,9 @@ Public Class BuildingDetailsNode_XML
         End Set
     End Property
     Public Sub setBuildingNodeValues(ByVal XMLFilePath As String, ByVal dtProjectBuildings As DataTable)
-        ' Any failure, such as a missing column or a null in a CInt column, ends the loop without
-        ' notice. Buildings appended earlier stay in the file, because each one is saved on its
-        ' own.
+        ' Any failure, such as a missing column or a null in a CInt column, ends the loop and is
+        ' passed to the caller. Buildings appended earlier stay in the file, because each one is
+        ' saved on its own.
         Try
             ' The section is cleared first so that the buildings appended below do not sit next to
             ' the previous set.
@@ -213,9 +213,10 @@ Public Class BuildingDetailsNode_XML
 
             If (Not dtProjectBuildings Is Nothing) Then
                 For i As Integer = 0 To dtProjectBuildings.Rows.Count - 1
+                    BUILDINGID = dtProjectBuildings.Rows(i).Item("BuildingId").ToString
                     BUILDINGNAME = dtProjectBuildings.Rows(i).Item("BuildingName").ToString
                     getUse_SubUse(CInt(dtProjectBuildings.Rows(i).Item("BuildingUse")), CInt(dtProjectBuildings.Rows(i).Item("BuildingSubUse")))
-                    ' The raw cell is assigned to a string, so a null here throws and is swallowed
+                    ' The raw cell is assigned to a string, so a null here throws and is passed on
                     ' by the Catch below. BuildingName uses ToString and gives "" instead.
                     BUILDINGTYPE = (dtProjectBuildings.Rows(i).Item("BuildingType"))
                     BEDSSEATINGCAPACITY = (dtProjectBuildings.Rows(i).Item("SeatingCapacity"))
@@ -230,6 +231,7 @@ Public Class BuildingDetailsNode_XML
                 Next
             End If
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -245,6 +247,7 @@ Public Class BuildingDetailsNode_XML
             If Not objBuildingHead Is Nothing Then
                 For i As Integer = 0 To objBuildingHead.objBuildingDetails.Count - 1
                     objCALRERABuildingDetails = objBuildingHead.objBuildingDetails.Item(i)
+                    BUILDINGID = ""
                     BUILDINGNAME = objCALRERABuildingDetails.BuildingName
                     getUse_SubUse(CInt(objCALRERABuildingDetails.BuildingUse), CInt(objCALRERABuildingDetails.BuildingSubUse)) ' using common getUse_SubUse function
                     ' The building type is resolved for the organisation held in session, so
@@ -264,6 +267,7 @@ Public Class BuildingDetailsNode_XML
                 Next
             End If
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -272,6 +276,8 @@ Public Class BuildingDetailsNode_XML
         Try
             ' Each variable declared As New gets its own BP_Misc instance.
             Dim bpmisc, bpmiscBuildingSubUse As New BP_Misc
+            If msFlag = "1" Then BUILDINGUSE = ""
+            If msFlag1 = "1" Then BUILDINGSUBUSE = ""
 
             If Not bpmisc Is Nothing Then
                 bpmisc.GetMyDetail(iBuildUse, "TCDataSource")
@@ -338,8 +344,8 @@ Public Class BuildingDetailsNode_XML
         CreateChildNode(xmldoc, parentNODE, "FLOORNO", (FLOORNO))
         CreateChildNode(xmldoc, parentNODE, "BUILDINGSTRU", (BUILDINGSTRU))
 
-        ' Floor details are added only for a positive id. The setBuildingNodeValues overloads
-        ' never assign BUILDINGID, so they depend on whatever value the instance already holds.
+        ' Floor details are added only for a positive id. The table overload of
+        ' setBuildingNodeValues takes BUILDINGID from each row; the proposal overload clears it.
         If BUILDINGID > 0 Then
             Dim objBuildingFloors As New B_ProjectBuildingFloors
             Dim dtBuildingFloors As New DataTable
@@ -401,11 +407,12 @@ Public Class BuildingDetailsNode_XML
 
         dtBuildingFloors = objBuildingFloors.GetBuildingFloorsByBuildingId(BuildingId).Tables(0)
         If dtBuildingFloors.Rows.Count > 0 Then
+            Dim parentFloorNODE As XmlNode = xmldoc.SelectSingleNode("//BUILDING_DETAIL[@BUILDINGID='" & BuildingId & "']/FLOORDETAILS")
             For iFCount = 0 To dtBuildingFloors.Rows.Count - 1
-                ' The floors go under the first FLOORDETAILS in the document, not under a
-                ' particular building. This method does not clear anything first, so calling it
-                ' again adds the floors a second time.
-                Dim FnewFloorNode As XmlNode = CreateNode(xmldoc, "FLOORDETAILS", "FLOOR_DETAILS", "", "FLOOR_DETAILID", dtBuildingFloors.Rows(iFCount).Item("FloorId").ToString)
+                ' The floors go under the FLOORDETAILS of the building with this id. This method
+                ' does not clear anything first, so calling it again adds the floors a second
+                ' time.
+                Dim FnewFloorNode As XmlNode = CreateNodeByParentNode(xmldoc, parentFloorNODE, "FLOORDETAILS", "FLOOR_DETAIL", "", "FLOOR_DETAILID", dtBuildingFloors.Rows(iFCount).Item("FloorId").ToString)
                 CreateChildNode(xmldoc, FnewFloorNode, "FLOORNAME", dtBuildingFloors.Rows(iFCount).Item("FloorName").ToString)
                 CreateChildNode(xmldoc, FnewFloorNode, "FLOORUSE", dtBuildingFloors.Rows(iFCount).Item("FloorUse").ToString)
                 CreateChildNode(xmldoc, FnewFloorNode, "FLOORSUBUSE", dtBuildingFloors.Rows(iFCount).Item("FloorSubUse").ToString)
