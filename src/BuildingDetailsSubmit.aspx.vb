@@ -643,7 +643,8 @@ Partial Public Class BuildingDetailsSubmit
                         Exit Sub
                     End If
                     If Not .Cells(i, 5).Value Is Nothing Then
-                        Dim iCapacity As Integer = CInt(.Cells(i, 5).Value)
+                        Dim iCapacity As Integer
+                        Integer.TryParse(Convert.ToString(.Cells(i, 5).Value), iCapacity)
 
                         Dim cc As Boolean
                         cc = IsNumeric(.Cells(i, 5).Value)
@@ -750,7 +751,8 @@ Partial Public Class BuildingDetailsSubmit
             lblerror.Text = strMsg
 
         Catch ex As Exception
-
+            lblerror.Text = "Building details could not be saved completely. Please check the details and try again."
+            RadAjaxManager1.Alert("Building details could not be saved completely. Please check the details and try again.")
         End Try
 
     End Sub

@@ -113,7 +113,8 @@ Public Class BuildingFloorTests
             {r & "6=ten", "Height Can Not Be Blank or character(s) for Check Block building."},
             {r & "7=", "No Of Floor Can Not Be Blank or character(s) for Check Block building."},
             {r & "10=0", "No Of WC's Can Not Be Zero Or negative value for Check Block building."},
-            {r & "11=0", "Terrace Area Can not be zero Or negative value for Check Block building."}}
+            {r & "11=0", "Terrace Area Can not be zero Or negative value for Check Block building."},
+            {r & "5=ten", "Capacity Can Not Be character(s) for Check Block building."}}
         For Each kv In oCases
             Dim oPost = Selects(b)
             For Each g In oGood
