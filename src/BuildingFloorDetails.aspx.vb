@@ -8,8 +8,8 @@ Partial Public Class BuildingFloorDetails
     Inherits System.Web.UI.Page
     Public ReadOnly Property ProposalId() As Integer
         Get
-            ' A non-numeric value throws here; Page_Load's handler absorbs it, leaving the fields
-            ' after the failing step unset.
+            ' A non-numeric value throws here; Page_Load's handler passes the error on rather
+            ' than rendering the page with the fields after the failing step unset.
             Return CInt(Request.QueryString("iProposalId"))
         End Get
     End Property
@@ -47,6 +47,7 @@ Partial Public Class BuildingFloorDetails
                 hidiValue.Text = iValue
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
