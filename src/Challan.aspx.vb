@@ -105,7 +105,7 @@ Partial Public Class Challan
                         hidTotalOfficerCharges.Text = Total - Val(txtPrevPaidAmount.Text)
                     Else
                         txtTotalOfficerCharges.Text = CDbl(txtTotalOfficerCharges.Text) - Val(txtPrevPaidAmount.Text)
-                        hidTotalOfficerCharges.Text = CDbl(txtTotalOfficerCharges.Text) - Val(txtPrevPaidAmount.Text)
+                        hidTotalOfficerCharges.Text = txtTotalOfficerCharges.Text
                     End If
                 Else
                     If Val(seConfigBPAMS.Config_Session.GetConfigValue("chkPartialPaymentByBudget")) = 1 Then
@@ -115,7 +115,7 @@ Partial Public Class Challan
                             hidTotalOfficerCharges.Text = Total - Val(txtPrevPaidAmount.Text)
                         Else
                             txtTotalOfficerCharges.Text = CDbl(txtTotalOfficerCharges.Text) - Val(txtPrevPaidAmount.Text)
-                            hidTotalOfficerCharges.Text = CDbl(txtTotalOfficerCharges.Text) - Val(txtPrevPaidAmount.Text)
+                            hidTotalOfficerCharges.Text = txtTotalOfficerCharges.Text
                         End If
                     Else
                         If Val(txtTotalOfficerCharges.Text) = 0 Then
