@@ -213,7 +213,8 @@ Public Class Challan1
                 B.AppendChild(Row)
             Next
         Catch ex As Exception
-
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "Challan1", "fillMemo", ex.Message)
+            Throw
         End Try
 
     End Sub
@@ -346,7 +347,8 @@ Public Class Challan1
                 B.AppendChild(Row)
             Next
         Catch ex As Exception
-
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "Challan1", "fillMemoGrid", ex.Message)
+            Throw
         End Try
 
     End Sub
