@@ -76,7 +76,7 @@ Partial Class ChallanList
 
 #Region "page load"
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Any exception ends the load silently, so steps after the failing one, including the grid
+        ' Any exception ends the load and is logged, so steps after the failing one, including the grid
         ' bind, do not run. A non-numeric iProposalID or btnBack fails this way.
         Try
             seConfigBPAMS.Web.Config.IniPage(Page, "")
@@ -154,6 +154,7 @@ Partial Class ChallanList
                 GetChallanlist()      'Bind All Challans in Grid 
             End If
         Catch ex As Exception
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "ChallanList", "Page_Load", ex.Message)
         End Try
     End Sub
 
