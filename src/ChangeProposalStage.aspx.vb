@@ -22,6 +22,7 @@ Partial Public Class ChangeProposalStage
 
             End If
         Catch ex As Exception
+            lblError.Text = ex.Message
         End Try
 
 
@@ -79,8 +80,6 @@ Partial Public Class ChangeProposalStage
                             End If
                             lblDate.Text = oCommon.convertdate(.ProposalDate)
                             lblPinNo.Text = .PropUniqueID
-                            ' These Select blocks have no Case Else, so an unmatched code leaves
-                            ' the label holding the text from the previous lookup.
                             Select Case Trim(.CaseType)
                                 Case 1 : lblCasetype.Text = "New Construction"
                                 Case 2 : lblCasetype.Text = "Addition/Alteration"
@@ -90,6 +89,7 @@ Partial Public Class ChangeProposalStage
                                 Case 6 : lblCasetype.Text = "Re-construction"
                                 Case 7 : lblCasetype.Text = "Sub-division of Land"
                                 Case 8 : lblCasetype.Text = "Other"
+                                Case Else : lblCasetype.Text = "--"
                             End Select
 
                             Select Case Trim(.ProposalType)
@@ -100,6 +100,7 @@ Partial Public Class ChangeProposalStage
                                 Case 5 : lblProposaltype.Text = "Industrial"
                                 Case 6 : lblProposaltype.Text = "Public/Semi Public (Institutional)"
                                 Case 7 : lblProposaltype.Text = "Utility Services"
+                                Case Else : lblProposaltype.Text = "--"
                             End Select
                             If Trim(.CaseDept) <> "" Then
                                 lblPermissiontype.Text = Trim(.CaseDept)
@@ -148,6 +149,7 @@ Partial Public Class ChangeProposalStage
                                 Case 6
                                     lblProposalstatus.Text = "Rejected (Initial Scrutiny Failed)"
                             End Select
+                            hiddenProposalStage.Value = ""
                             Call GetMessageMode(.DocID)
                             ' Status is checked before the final-letter mode, so an unapproved
                             ' proposal always gets the not-approved message.
@@ -166,6 +168,8 @@ Partial Public Class ChangeProposalStage
                 btnChangeStage.Disabled = True
             End If
         Catch ex As Exception
+            lblError.Text = ex.Message
+            btnChangeStage.Disabled = True
         End Try
         ' Returns 0 when no proposal is found, so the caller skips loading demand notes.
         Return ProposalId
@@ -180,7 +184,8 @@ Partial Public Class ChangeProposalStage
         Dim oChallan As RALNETEC.BPAMS.CALRERAChallan
         Dim sHeads As String = seConfigBPAMS.Config_Session.GetConfigValue("BudgetHeadsforproposalstage")
         ' Reset on every call so the flag reflects only this lookup. Any paid row among the
-        ' configured budget heads sets it to "1", and that blocks the change.
+        ' configured budget heads, or a failure while reading them, sets it to "1", and that
+        ' blocks the change.
         hiddenChallanStatus.Value = "0"
         Try
             oChallan = New RALNETEC.BPAMS.CALRERAChallan
@@ -209,13 +214,13 @@ Partial Public Class ChangeProposalStage
                                     .Rows(i).ForeColor = Drawing.Color.Red
                                 Else
                                     .Cells(i, 2).Text = "UnPaid"
-                                    lblError.Text = ""
+                                    If Not btnChangeStage.Disabled Then lblError.Text = ""
                                 End If
                                 .Cells(i, 3).Text = GetDescription(dsSearchData.Tables(0).Rows(i)("challanid"))
                             Next
                         End With
                     Else
-
+                        fpChallanInfo.Rows.Count = 0
                     End If
                 End If
             End If
@@ -226,7 +231,8 @@ Partial Public Class ChangeProposalStage
             End If
         Catch ex As Exception
             lblError.Text = ex.Message
-
+            hiddenChallanStatus.Value = "1"
+            btnChangeStage.Disabled = True
         End Try
         ' References are released after the try block, whether or not it failed.
         oChallan = Nothing
@@ -297,6 +303,7 @@ Partial Public Class ChangeProposalStage
                     sDescription = sDescription & dsbudgetmasterfilter.Tables(0).Rows(i)("ParentID") & ","
                 End If
             Next
+            If String.IsNullOrEmpty(sDescription) Then Return sast
             ' Drops the trailing comma left by the loop.
             sDescription = sDescription.TrimEnd(","c)
             If Trim(sDescription) = "0" Then
@@ -428,20 +435,23 @@ Partial Public Class ChangeProposalStage
                     If Not dsSearchData Is Nothing Then
                         If dsSearchData.Tables.Count > 0 Then
                             If dsSearchData.Tables(0).Rows.Count > 0 Then
-                                ' Only the first returned row is checked and deleted, by its
+                                ' Each returned row is checked and deleted, by its
                                 ' challan number.
-                                If dsSearchData.Tables(0).Rows(0)("ChallanStatus") = 1 Then
+                                For i As Integer = 0 To dsSearchData.Tables(0).Rows.Count - 1
+                                If dsSearchData.Tables(0).Rows(i)("ChallanStatus") = 1 Then
                                     lblError.Text = "This Demand Note(s) is Paid, You Can not Delete this."
                                     ' Exit Function leaves the result at its default False, so
                                     ' ChangeStage stops.
                                     Exit Function
                                 Else
-                                    If oChallan.DeleteUnPaidChallan(dsSearchData.Tables(0).Rows(0)("challanno")) = True Then
+                                    If oChallan.DeleteUnPaidChallan(dsSearchData.Tables(0).Rows(i)("challanno")) = True Then
                                         DisplayChallanInfo(iProposalid)
                                     Else
                                         lblError.Text = "Demand Note(s) Not Deleted!!!"
+                                        Return False
                                     End If
                                 End If
+                                Next
                             Else
 
 
@@ -450,7 +460,7 @@ Partial Public Class ChangeProposalStage
                     End If
 
                     ' True is returned for any mode "1" pass that throws no exception, including
-                    ' when no rows are found or the delete reports failure.
+                    ' when no rows are found.
                     Return True
                 Case Else
                     lblError.Text = "Demand Note(s) created for this proposal, change stage is allowed only after deleting the demand note(s)."

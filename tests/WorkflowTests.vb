@@ -217,6 +217,20 @@ Public Class WorkflowTests
         Assert.Equal("4|1|0", oSite.Query("SELECT a.ProposalStatus || '|' || m.State || '|' || (SELECT COUNT(*) FROM CALRERAChallan WHERE ProposalID = 1508) FROM ProposalAppendixA a JOIN Message m ON m.MsgId = a.DocID WHERE a.ProposalID = 1508"))
     End Sub
     <Fact>
+    Public Sub MovingBackToInProcessDeletesEveryUnpaidDemandNote()
+        Dim b As New Browser(oSite)
+        b.Login("comm")
+        AddProposal(1517)
+        oSite.Query("UPDATE B_ProjectDetails SET FileNo = 'BP/1517' WHERE ProposalId = 1517; UPDATE Message SET State = 3 WHERE MsgId = 1517;" &
+            "INSERT INTO ProposalAppendixA (ProposalID, DocID, VPNo, ProposalStatus, ArchitectID, CaseType) VALUES (1517, 1517, 'BP/1517', '3', 1, '1');" &
+            "INSERT INTO CALRERAChallan (ProposalID, ChallanNo, ChallanType, TotalChallanAmount, ChallanStatus) VALUES (1517, 'DN/1517/1', '1', 5000, 0), (1517, 'DN/1517/2', '1', 700, 0);")
+        b.Get("ChangeProposalStage.aspx")
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", "BP/1517"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "get"}})
+        b.PostBack(New Dictionary(Of String, String) From {{"txtFileNo", "BP/1517"}, {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "change"}})
+        Assert.Equal("Proposal moved to In Process/ Complied by Architect list.", b.TextOf("lblError"))
+        Assert.Equal("4|0", oSite.Query("SELECT ProposalStatus || '|' || (SELECT COUNT(*) FROM CALRERAChallan WHERE ProposalID = 1517) FROM ProposalAppendixA WHERE ProposalID = 1517"))
+    End Sub
+    <Fact>
     Public Sub ArchitectResubmitsOnlyWhatWasFaulted()
         Dim b As New Browser(oSite)
         b.Login("arch")
