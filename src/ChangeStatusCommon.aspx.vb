@@ -65,6 +65,13 @@ Partial Public Class ChangeStatusCommon
             End If
         End Get
     End Property
+    Private Function DrawingStateHas(ByVal iStatus As Integer) As Boolean
+        If DrawingState Is Nothing Then Return False
+        For Each sState As String In DrawingState.Split(","c)
+            If sState.Trim = CStr(iStatus) Then Return True
+        Next
+        Return False
+    End Function
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             seConfigBPAMS.Web.Config.IniPage(Me.Page, "")
@@ -83,7 +90,7 @@ Partial Public Class ChangeStatusCommon
                 iDwgStatus = objProposalStatus.DwgSubStatus
 
                 If Val(Config_Session.GetConfigValue("RemoveTheDwgStatusCheck")) <> 1 Then
-                    If Not DrawingState.Contains(iDwgStatus) Then
+                    If Not DrawingStateHas(iDwgStatus) Then
                         lblerror.Text = "The work is in process on this file, kindly try after some time."
                         CloseWindowWithParentRelaodDCR(objProposalStatus.DwgSubStatus, objProposalStatus.MsgID, Me.Page, "The work is in process on this file, kindly try after some time.")
                         Exit Sub
@@ -656,7 +663,7 @@ Partial Public Class ChangeStatusCommon
             objProposalStatus = New BP_Proposal_Status
             objProposalStatus.GetByProcessID(Me.ProposalID, "TCDataSource")
             If Not Val(Config_Session.GetConfigValue("RemoveTheDwgStatusCheck")) = 1 Then
-                If Not DrawingState.Contains(objProposalStatus.DwgSubStatus) Then
+                If Not DrawingStateHas(objProposalStatus.DwgSubStatus) Then
                     lblerror.Text = "The work is in process on this file, kindly try after some time."
                     CloseWindowWithParentRelaodDCR(objProposalStatus.DwgSubStatus, objProposalStatus.MsgID, Me.Page, "The work is in process on this file, kindly try after some time.")
                     Exit Sub
@@ -694,7 +701,7 @@ Partial Public Class ChangeStatusCommon
                 iTempDocID = objProposalId.DocId
                 If Not Config_Session.GetConfigValue("sOfficeCode") = "" Then
                     Try
-                        iOfficeCode = CObj(objProposalId).seConfigBPAMS.Config_Session.GetConfigValue("sOfficeCode")
+                        iOfficeCode = Val(CallByName(objProposalId, Config_Session.GetConfigValue("sOfficeCode"), CallType.Get))
                     Catch ex As Exception
                     End Try
                 End If
@@ -715,7 +722,7 @@ Partial Public Class ChangeStatusCommon
                 iTempDocID = objProposal1.DocID
                 If Not Config_Session.GetConfigValue("sOfficeCode") = "" Then
                     Try
-                        iOfficeCode = CObj(objProposal1).seConfigBPAMS.Config_Session.GetConfigValue("sOfficeCode")
+                        iOfficeCode = Val(CallByName(objProposal1, Config_Session.GetConfigValue("sOfficeCode"), CallType.Get))
                     Catch ex As Exception
                     End Try
                 End If
@@ -902,8 +909,8 @@ Partial Public Class ChangeStatusCommon
                                         Else
                                             CreateFlow(iTempDocID, iMaxID, iArchitectID, ProposalID, "Drawing Scrutiny Done", iFlowGroup, iPreDocSubStatus, iCurrentStatus, iPreSiteSubStatus, System.Enum.GetName(GetType(BP_Proposal_Status.enDrawingState), (CInt(Val(Trim(cboStatus.SelectedValue))))), BP_Proposal_StatusHistory.enEventType.DraftsmanInfo, BP_Proposal_StatusHistory.enProcessType.DraftsmanEngineer)
                                             Dim objMsg As New VMsgDocument
-                                            objMsg.MsgSrcClsId = 5
                                             objMsg = objMsg.GetDocumentById(iTempDocID, 0)
+                                            objMsg.MsgSrcClsId = 5
                                             objMsg.MessageManagementChanged = True
                                             objMsg.State = clsMsgCommon.MsgState.TPstName
                                             objMsg.Update()
@@ -921,8 +928,8 @@ Partial Public Class ChangeStatusCommon
 
                                 If iMsgStatus = 50 Then
                                     Dim objMsg As New VMsgDocument
-                                    objMsg.MsgSrcClsId = 5
                                     objMsg = objMsg.GetDocumentById(iTempDocID, 0)
+                                    objMsg.MsgSrcClsId = 5
                                     objMsg.MessageManagementChanged = True
                                     objMsg.State = clsMsgCommon.MsgState.TPstName
                                     objMsg.Update()
@@ -1433,7 +1440,7 @@ Partial Public Class ChangeStatusCommon
                 iTempDocID = objProposalId.DocId
                 If Not Config_Session.GetConfigValue("sOfficeCode") = "" Then
                     Try
-                        iOfficeCode = CObj(objProposalId).seConfigBPAMS.Config_Session.GetConfigValue("sOfficeCode")
+                        iOfficeCode = Val(CallByName(objProposalId, Config_Session.GetConfigValue("sOfficeCode"), CallType.Get))
                     Catch ex As Exception
                     End Try
                 End If
@@ -1454,7 +1461,7 @@ Partial Public Class ChangeStatusCommon
                 iTempDocID = objProposal1.DocID
                 If Not Config_Session.GetConfigValue("sOfficeCode") = "" Then
                     Try
-                        iOfficeCode = CObj(objProposal1).seConfigBPAMS.Config_Session.GetConfigValue("sOfficeCode")
+                        iOfficeCode = Val(CallByName(objProposal1, Config_Session.GetConfigValue("sOfficeCode"), CallType.Get))
                     Catch ex As Exception
                     End Try
                 End If
@@ -1513,8 +1520,8 @@ Partial Public Class ChangeStatusCommon
         Dim strh() As String
         strh = strSanctionData.Split("#")
         If strh.Length > 2 Then
-            iplineSanct = Val(strh(0).ToString)
-            iplineArea = Val(strh(1).ToString)
+            iplineSanct = Val(strh(1).ToString)
+            iplineArea = Val(strh(0).ToString)
             sBuildingUse = strh(2).ToString
             iNewplineArea = Val(strh(3).ToString)
             iNewplineSanct = Val(strh(4).ToString)
@@ -1774,7 +1781,7 @@ Partial Public Class ChangeStatusCommon
                     If sBuildingUse = "" Then
                         sBuildingUse = strFloorUseType
                     ElseIf Not strFloorUseType = "" Then
-                        If Not strFloorUseType = "Residential" Or Not strFloorUseType = "Commercial" Then
+                        If Not strFloorUseType = "Residential" AndAlso Not strFloorUseType = "Commercial" Then
                             sBuildingUse = strFloorUseType
                         End If
                     End If
