@@ -34,7 +34,12 @@ Public Class CitizenSearch
                     DownloadPDF(.FolderName, .VPNo, .TempNo, iProposalID)
                 ElseIf CDbl(iType) = 2 Then 'For Demarcation
                     Dim sDocPath As String = "Proposal\" & .FolderName & "\Report\PlotArea.html"
-                    ValidateFilPath(sDocPath)
+                    If ValidateFilPath(sDocPath) Then
+                        RadAjaxManager1.ResponseScripts.Add("javascript:clkDownload(" & hidType.Value & _
+                            ",'" & hidFilePath.Value & "');")
+                    Else
+                        lblErr.Text = "File Does not Exist!"
+                    End If
                 End If
             End With
         End If
@@ -205,7 +210,7 @@ Public Class CitizenSearch
             End If
             objProposal = Nothing
         Catch ex As Exception
-
+            lblErr.Text = "Unable to download the drawing."
         End Try
     End Sub
 
@@ -218,7 +223,7 @@ Public Class CitizenSearch
                     DownloadDrawingPDF(objProposal)
             End Select
         Catch ex As Exception
-
+            lblErr.Text = "Unable to download the drawing."
         End Try
     End Sub
 End Class

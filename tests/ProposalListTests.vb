@@ -323,4 +323,16 @@ Public Class ProposalListTests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7183"}, {"hidType", "1"}})
         Assert.Equal("File Does not Exist!", b.TextOf("lblErr"))
     End Sub
+    <Fact>
+    Public Sub CitizenSearchDownloadsTheDemarcationReport()
+        Dim b As New Browser(oSite)
+        b.Get("CitizenSearch.aspx")
+        AddProposal(7184, "I7/CIT/7184", 1, 3)
+        Dim sReport As String = Path.Combine(oSite.DataFolder, "UploadedFiles", "Proposal", "I7_7184", "Report")
+        Directory.CreateDirectory(sReport)
+        File.WriteAllText(Path.Combine(sReport, "PlotArea.html"), "<p>plot area</p>")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidProposalID", "7184"}, {"hidType", "2"}})
+        Assert.Contains("clkDownload(2,'http://127.0.0.1:" & oSite.Port & "/UploadedFiles/Proposal/I7_7184/Report/PlotArea.html')", b.Html)
+        Assert.Equal("", b.TextOf("lblErr"))
+    End Sub
 End Class
