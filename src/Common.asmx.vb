@@ -225,6 +225,7 @@ Public Class CommonService
             Return xmlAttachedList.InnerXml
 
         Catch ex As Exception
+            Return ServiceCommonFunctions.GetTGBlank
         End Try
     End Function
 
@@ -298,7 +299,7 @@ Public Class CommonService
             Return xmlSiteVisitList.InnerXml
 
         Catch ex As Exception
-
+            Return ServiceCommonFunctions.GetTGBlank
         End Try
     End Function
 
