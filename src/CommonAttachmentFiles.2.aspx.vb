@@ -143,7 +143,7 @@ Partial Public Class CommonAttachmentFiles
                 Else
                 End If
             Case 3
-                If sExtensionType <> ".dwg" And sExtensionType <> ".dcr" Then
+                If sExtensionType.ToLower <> ".dwg" And sExtensionType.ToLower <> ".dcr" Then
                     strMsg = "Please Attach only .DWG or .DCR Files"
                     Response.Redirect("CommonAttachmentFiles.aspx?error=" & strMsg & "&ival=3" & sKeep)
                 Else
@@ -305,11 +305,14 @@ Partial Public Class CommonAttachmentFiles
         objUploadedFile.SaveAs(newPath)
     End Sub
     Protected Overrides Sub SavePageStateToPersistenceMedium(ByVal viewState As Object)
-        Session("AttachmentFiles") = viewState
+        Dim sKey As String = Request.Form("__AttachmentStateKey")
+        If String.IsNullOrEmpty(sKey) Then sKey = System.Guid.NewGuid().ToString("N")
+        Session("AttachmentFiles" & sKey) = viewState
+        ClientScript.RegisterHiddenField("__AttachmentStateKey", sKey)
     End Sub
 
     Protected Overrides Function LoadPageStateFromPersistenceMedium() As Object
-        Return Session("AttachmentFiles")
+        Return Session("AttachmentFiles" & Request.Form("__AttachmentStateKey"))
     End Function
     Private Sub lnkSubmitID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkSubmitID.Click
         Dim objRadUploadContext As RadUploadContext = RadUploadContext.Current
@@ -334,6 +337,9 @@ Partial Public Class CommonAttachmentFiles
             End If
         Catch ex As Exception
         End Try
+        For Each objFile As UploadedFile In Radupload1.UploadedFiles
+            CheckFileExtension(objFile.GetExtension, objFile.FileName, objFile.ContentType, objFile.ContentLength)
+        Next
         For Each objFile As UploadedFile In Radupload1.UploadedFiles
             Dim sContentType As String = objFile.ContentType
             CheckFileExtension(objFile.GetExtension, objFile.FileName, objFile.ContentType, objFile.ContentLength)
