@@ -138,7 +138,7 @@ Partial Public Class TG_Athmt
                         GetRemove()
                         If sError IsNot Nothing Then
                             If (Not sError.Trim = "") Then
-                                lblError.Text = sError
+                                lblError.Text = HttpUtility.HtmlEncode(sError)
                             Else
                                 lblError.Text = "You cannot Attach and Remove."
                             End If
@@ -156,7 +156,7 @@ Partial Public Class TG_Athmt
                 lblError.Visible = False
             End If
             If GroupName <> String.Empty Then
-                lblGroupName.Text = GroupName
+                lblGroupName.Text = HttpUtility.HtmlEncode(GroupName)
                 Me.HidGroupLabel.Value = GroupName
             End If
             If iVal = 3 Then
@@ -227,6 +227,7 @@ Partial Public Class TG_Athmt
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 lblError.Text = "File Does not Exist!"
             End If
