@@ -121,11 +121,12 @@ Public Class CommonDetails
                                 fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                                 Dim iRowPos As Integer = fpsUserRemarks.Rows.Count - 1
 
-                                objIExpert = DirectCast(objIExpert.GetExpertByID(.MsgFlowSrcId, "DataSource"), HRMS.Expert)
+                                objIExpert = DirectCast((New HRMS.Expert).GetExpertByID(.MsgFlowSrcId, "DataSource"), HRMS.Expert)
 
 
                                 If Not objIExpert Is Nothing Then
-                                    oDesg = DirectCast(oDesg.GetDesignationByID(objIExpert.DesignationID), CoServer.Designation)
+                                    oDesg = DirectCast((New CoServer.Designation).GetDesignationByID(objIExpert.DesignationID), CoServer.Designation)
+                                    sDesg = ""
 
 
                                     If Not oDesg Is Nothing Then
@@ -355,15 +356,15 @@ Public Class CommonDetails
                             sArr_SmallSplit = Split(sArr_SplitRemarks(iRow).ToString, "$#$")
 
                             sDwgRname = sArr_SmallSplit(0).ToString
-                            sArr_SmallSplit = Split(sArr_SmallSplit(1).ToString, "$:$")
+                            sArr_SmallSplit = Split(fnSplitPart(sArr_SmallSplit, 1), "$:$")
 
                             sDwgNo = sArr_SmallSplit(0).ToString
-                            sArr_SmallSplit = Split(sArr_SmallSplit(1).ToString, "$($")
+                            sArr_SmallSplit = Split(fnSplitPart(sArr_SmallSplit, 1), "$($")
 
                             sLineNo = sArr_SmallSplit(0).ToString
 
 
-                            sArr_SmallSplit = Split(sArr_SmallSplit(1).ToString, "$)$")
+                            sArr_SmallSplit = Split(fnSplitPart(sArr_SmallSplit, 1), "$)$")
 
                             sRemarks = sArr_SmallSplit(0).ToString
 
@@ -386,6 +387,11 @@ Public Class CommonDetails
         End Try
 
     End Sub
+
+    Private Function fnSplitPart(ByVal sArr() As String, ByVal iIdx As Integer) As String
+        If sArr.Length > iIdx Then Return sArr(iIdx)
+        Return ""
+    End Function
 #End Region
 
 
