@@ -521,6 +521,7 @@ Partial Public Class CreateProposalOccupancy
                 For iCount = 0 To strAttachedFileNamesArray.Length - 1
                     If strAttachedFileNamesArray(iCount).ToString.Length > 2 And strFilePathArray(iCount).ToString.Length > 2 Then
                         If strAttachedIDArray(iCount).ToString.Trim = "0" Then
+                            objAttachment = New Attachment
                             objAttachment.AttachedFileName = strAttachedFileNamesArray(iCount)
                             objAttachment.Attachment = strFilePathArray(iCount)
                             objAttachment.AttachedBy = CType(Config_Session.SessionValue(Config_Session.enConfigKeys.AppSessionID), Long)
