@@ -475,6 +475,7 @@ Public Class CreateProposalProgress
                     If strAttacmentNames(i).ToString.Length > 2 And strAttacmentPaths(i).ToString.Length > 2 Then
                         If strAllAttachIds(i).ToString.Trim = "0" Then
                             'Save Attachments
+                            objAttachment = New CSMsgFLow.Attachment
                             objAttachment.AttachedFileName = strAttacmentNames(i)
                             objAttachment.Attachment = strAttacmentPaths(i)
                             objAttachment.AttachedBy = Config_Session.SessionValue(Config_Session.enConfigKeys.ExpertID)
