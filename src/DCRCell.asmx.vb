@@ -45,6 +45,7 @@ Public Class DCRCell
             fillDCRCellRemarks(ds, xmlDoc, BElement)
             Return xmlDoc.InnerXml
         Catch ex As Exception
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "DCRCell", "GetDCRCellDetails", ex.Message)
             Return ServiceCommonFunctions.GetTGBlank()
         End Try
     End Function
@@ -83,10 +84,13 @@ Public Class DCRCell
                     Dim date1 As String
 
                     aryelement = Split(aryRemarks(iLoop).ToString, "$#$")
+                    If aryelement.Length < 2 Then Continue For
                     workflow = aryelement(0).ToString
                     aryspltele = Split(aryelement(1).ToString, "$:$")
+                    If aryspltele.Length < 2 Then Continue For
                     remarks = aryspltele(0).ToString
                     aryspltele = Split(aryspltele(1).ToString, "$($")
+                    If aryspltele.Length < 2 Then Continue For
                     date1 = aryspltele(0).ToString
                     aryspltele = Split(aryspltele(1).ToString, "$)$")
                     Dim workflow1 As String = aryspltele(0).ToString
@@ -108,6 +112,7 @@ Public Class DCRCell
 
         Dim astrSt() As String = sDrawingStatus.Split(",")
         sDrawingStatus = astrSt(0)
+        If Trim(sDrawingStatus) = "" Then Return "-"
         Select Case sDrawingStatus
             Case 0
                 sDrawingStatus = "Drawing not attached "
@@ -222,7 +227,7 @@ Public Class DCRCell
 
                                         Dim arySplitQues() As String
                                         arySplitQues = Split(arySplit(0), ":")
-                                        If arySplitQues.Length > 0 Then
+                                        If arySplitQues.Length > 1 Then
                                             alToOccure.Add(arySplitQues(1))
                                             alToOccure.Add(arySplitQues(0))
 
@@ -267,6 +272,7 @@ Public Class DCRCell
 
             Return resourceXml.InnerXml
         Catch ex As Exception
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "DCRCell", "LoadDiscretions", ex.Message)
             Return BPAMSCommon.GetTGBlank
         End Try
 
