@@ -329,7 +329,7 @@ Partial Public Class DocChklst
                             End If
 
                         Next
-                        remarks = remarks & "<a class='3DHeader' onclick='CollapsePanel(" & dr("DocumentID") & ");' href='#'><td style='color:Red'>" & dr("DocumentName") & " &nbsp;&nbsp;<img src='img/remarks.png' style='cursor:hand' title='" & drimages & "'</td></a>"
+                        remarks = remarks & "<a class='3DHeader' onclick='CollapsePanel(" & dr("DocumentID") & ");' href='#'><td style='color:Red'>" & dr("DocumentName") & " &nbsp;&nbsp;<img src='img/remarks.png' style='cursor:hand' title='" & Server.HtmlEncode(drimages) & "' /></td></a>"
                     Else
                         remarks = remarks & "<a class='3DHeader' onclick='CollapsePanel(" & dr("DocumentID") & ");' href='#'><td>" & dr("DocumentName") & "</td></a>"
                     End If
@@ -501,7 +501,7 @@ Partial Public Class DocChklst
                         remarks = remarks & "<i>" & GetPerson(dtRemarks.Rows(drow).Item("RemarkBy"))
                         remarks = remarks & ":  on " & dtRemarks.Rows(drow).Item("RemarkDate")
                         remarks = remarks & " </i><ul class='post_body'><li class='desc lighter blend_links'>"
-                        remarks = remarks & dtRemarks.Rows(drow).Item("Remarks") & "</li>"
+                        remarks = remarks & Server.HtmlEncode(Convert.ToString(dtRemarks.Rows(drow).Item("Remarks"))) & "</li>"
                         remarks = remarks & "</ul></td></tr>"
                     Next
                 End If
@@ -514,11 +514,11 @@ Partial Public Class DocChklst
                     For i = 0 To dt.Rows.Count - 1
                         iDocumentId = dr("DocumentID") & i
                         remarks = remarks + "<tr><td width='15%'></td><td width='80%'></td><td width='5%'></td></tr><tr><td></td>"
-                        remarks = remarks + "<td valign='top' align='left'><input id='hidDocFileName" & CStr(iDocumentId) & "' type='hidden' runat='server' value='" & dt.Rows(i).Item("AttachedFileName") & "' />"
-                        remarks = remarks + "<input id='hidDocFilePath" & CStr(iDocumentId) & "' type='hidden' runat='server' value='" & dt.Rows(i).Item("AttachmentPath") & "'/>"
+                        remarks = remarks + "<td valign='top' align='left'><input id='hidDocFileName" & CStr(iDocumentId) & "' type='hidden' runat='server' value='" & Server.HtmlEncode(Convert.ToString(dt.Rows(i).Item("AttachedFileName"))) & "' />"
+                        remarks = remarks + "<input id='hidDocFilePath" & CStr(iDocumentId) & "' type='hidden' runat='server' value='" & Server.HtmlEncode(Convert.ToString(dt.Rows(i).Item("AttachmentPath"))) & "'/>"
                         remarks = remarks + "<img src='img/attach.gif'/><a href='#' class='post_content' "
                         remarks = remarks + "onclick='javascript:clkDownload(" + CStr(iDocumentId) + ");'>"
-                        remarks = remarks & dt.Rows(i).Item("AttachedFileName")
+                        remarks = remarks & Server.HtmlEncode(Convert.ToString(dt.Rows(i).Item("AttachedFileName")))
                         remarks = remarks & "</a></td></tr><tr><td height='15px'></td></tr>"
                     Next
                 End If
@@ -722,6 +722,7 @@ Partial Public Class DocChklst
             DocumentDetails(ObjBPStatus)
             btnSave1.Disabled = False
         Catch ex As Exception
+            lblerror.Text = ex.Message
         End Try
     End Sub
 #End Region
@@ -843,7 +844,7 @@ Partial Public Class DocChklst
                                 If DocSplitTemp.Length > 0 Then
                                     For DocRemark As Integer = 0 To DocSplitTemp.Length - 1
                                         If DocSplitTemp(DocRemark) <> String.Empty Then
-                                            Dim DocSplitInner() As String = DocSplitTemp(DocRemark).Split("-")
+                                            Dim DocSplitInner() As String = DocSplitTemp(DocRemark).Split(New Char() {"-"c}, 2)
                                             If DocSplitInner.Length > 0 Then
                                                 If Val(DocSplitChild(0)) = DocSplitInner(0) Then
                                                     sComment = DocSplitInner(1)
@@ -964,7 +965,7 @@ Partial Public Class DocChklst
                                             sMessage = "Document(s) Saved Successfully!"
                                             bChkflag = True
                                         Else
-                                            If DocSplitChild.Length > 2 Then
+                                            If DocSplitChild.Length > 4 Then
                                                 objDocument.SaveDocmentCheckList(ProposalId, Val(DocSplitChild(0)), Val(DocSplitChild(1)), Val(DocSplitChild(3)), 0, iCaseType, _
                                                         Val(DocSplitChild(2)), Val(hidDocumentDeptid.Value), 0, "", "", "", "", 0, 0, Val(DocSplitChild(4)), 0, 0, 0, "", #1/1/1900#, "")
 
@@ -972,8 +973,8 @@ Partial Public Class DocChklst
                                                 sMessage = "Document(s) Saved Successfully!"
                                             Else
                                                 'updated 09/04/2013 Non architect layers 
-                                                objDocument.SaveDocmentCheckList(ProposalId, Val(DocSplitChild(0)), Val(DocSplitChild(1)), Val(DocSplitChild(3)), 0, iCaseType, _
-                                                      Val(DocSplitChild(2)), Val(hidDocumentDeptid.Value), 0, "", "", "", "", 0, 0, 0, 0, 0, 0, "", #1/1/1900#, "")
+                                                objDocument.SaveDocmentCheckList(ProposalId, Val(DocSplitChild(0)), Val(DocSplitChild(1)), Val(If(DocSplitChild.Length > 3, DocSplitChild(3), "")), 0, iCaseType, _
+                                                      Val(If(DocSplitChild.Length > 2, DocSplitChild(2), "")), Val(hidDocumentDeptid.Value), 0, "", "", "", "", 0, 0, 0, 0, 0, 0, "", #1/1/1900#, "")
                                                 bChkflag = True
                                                 sMessage = "Document(s) Saved Successfully!"
 

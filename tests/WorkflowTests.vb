@@ -169,6 +169,19 @@ Public Class WorkflowTests
         Assert.Equal(sFileNo, b.ValueOf("ToolbarControl_hidFileNo"))
     End Sub
     <Fact>
+    Public Sub ArchitectSavesTheChecklistWithTheWholePathOfTheAttachedFile()
+        AddProposal(1518)
+        Const sPath As String = "\Proposal\I15_1518\Documents\2-17-12-2024 10-00-00$_$site-plan.pdf"
+        oSite.Query("INSERT INTO NT_DocumentChecklist (ProposalID, DocumentID, AttachedFlag) VALUES (1518, 2, 1);" &
+            "INSERT INTO NT_DocumentAttachment (DocumentId, ProposalID, Type, AttachedFileName, AttachedOn, AttachmentPath, Extension) VALUES (2, 1518, 1, 'site-plan.pdf', '2024-12-17 10:00:00', '" & sPath & "', '.pdf');")
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("DocChklst.aspx?iProposalID=1518&iCaseType=1&mode=1")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}, {"HidSaveDocData", "2,1,0,0,0"}})
+        Assert.Contains("radalert('Document(s) Saved Successfully!'", b.Html)
+        Assert.Equal(sPath, oSite.Query("SELECT group_concat(Remarks, '|') FROM NT_DocumentChecklist WHERE ProposalID = 1518 AND DocumentID = 2"))
+    End Sub
+    <Fact>
     Public Sub OnlyTheAuthorityOverridesTheStatuses()
         Dim b As New Browser(oSite)
         b.Login("ee")
