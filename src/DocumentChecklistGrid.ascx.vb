@@ -70,10 +70,11 @@ Public Class DocumentChecklistGrid
 
             If FileSource.Exists AndAlso IsInsideFolder(strRootOrConfFolderPath, FileSource.FullName) Then
                 Response.Clear()
-                Response.AddHeader("Content-Disposition", "attachment; filename=" & strDocAttachedID)
+                Response.AddHeader("Content-Disposition", "attachment; filename=" & strFileName)
                 Response.AddHeader("Content-Length", FileSource.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(FileSource.FullName)
+                Response.End()
             End If
         End If
         clsProposalAppendixA = Nothing
