@@ -42,9 +42,9 @@ Partial Public Class Drawings
         iDesignationID = CType(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.iDesignationID), Integer)
 
         Try
+            objMsg.GetMessageById(MessageID)
+            iStateval = objMsg.State
             If Not IsPostBack Then
-                objMsg.GetMessageById(MessageID)
-                iStateval = objMsg.State
                 If LCase(FlowType) = "occupancy" Then
                     dvArcView.Visible = False
                     ifrmStrucDrawing.Visible = False
@@ -123,8 +123,7 @@ Partial Public Class Drawings
 
             If (FlowType = "plinth") Or (FlowType = "occupancy") Then
                 btnSave.Visible = False
-            End If
-            If iVal = 3 Then
+            ElseIf iVal = 3 Then
                 btnSave.Visible = False
             ElseIf Val(seConfigBPAMS.Config_Session.GetConfigValue("ChkProposalState")) > 0 Then
                 If iStateval = 0 Then
@@ -138,7 +137,7 @@ Partial Public Class Drawings
 
 
         Catch ex As Exception
-
+            lblerr.InnerText = ex.Message
         End Try
     End Sub
     Protected Sub lnkBtnSave_Click(sender As Object, e As EventArgs) Handles lnkBtnSave.Click

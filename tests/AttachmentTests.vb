@@ -398,6 +398,16 @@ Public Class AttachmentTests
     End Sub
 
     <Fact>
+    Public Sub DrawingsOfThePlinthFlowHaveNoSave()
+        Dim b As New Browser(oSite)
+        b.Login("arch")
+        b.Get("Drawings.aspx?iMessageID=1")
+        Assert.Equal("btnSave", b.ValueOf("btnSave", "id"))
+        b.Get("Drawings.aspx?iMessageID=1&FlowType=plinth")
+        Assert.Null(b.ValueOf("btnSave", "id"))
+    End Sub
+
+    <Fact>
     Public Sub DrawingsAreReadOnlyForAnOfficer()
         Dim b As New Browser(oSite)
         b.Login("ee")
