@@ -264,6 +264,7 @@ Partial Class EditFlow
             sDiv5Content = Nothing
 
             tsTotalSpan = Nothing
+            sTotalTime = ""
 
             iCount = 0
             dt_FlowGroupData = objFlow.GetFlowGroup(MessageId, CShort(iSubmissionNo), True, -1)
@@ -353,7 +354,7 @@ Partial Class EditFlow
                 Else
                     If iStopNumber = dt_FlowGroupData.Rows.Count Then
                         sImage = "<img src='" + Config_Session.ImagePath() + "Icons/FlowStop.gif' alt='' class='ImageClass' align='right'/>"
-                        sDiv4Content = "<div class='portlet' style='border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w: -" + CStr(IIf(objDr("OutwardDate") = "1900-01-01 12:00:00", "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div></div>"
+                        sDiv4Content = "<div class='portlet' style='border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w:" + CStr(IIf(objDr("OutwardDate") = "1900-01-01 12:00:00", "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div></div>"
 
                     Else
                         sImage = "<img src='" + sStartImage + "' alt='' class='ImageClass' align='right' /> "
