@@ -193,7 +193,7 @@ Partial Public Class FloorWiseDetails
             GetFloorsDetails()
             ResultMessage.Text = "Floor Deleted!!!"
         Catch ex As Exception
-
+            ResultMessage.Text = "Floor could not be deleted! " & ex.Message
         End Try
         objF = Nothing
     End Sub
@@ -211,6 +211,7 @@ Partial Public Class FloorWiseDetails
             Dim filename As String = System.IO.Path.Combine(Config_Session.ORGConfigPhysicalPath() + "\", Config_Session.SessionValue(14) + "\SanctionDetails.xml")
             Dim xtr As New XmlTextReader(filename)
             xtr.XmlResolver = Nothing
+            Try
             Do While xtr.Read()
                 Select Case xtr.NodeType
                     ' Obtains the type of the current node.
@@ -219,6 +220,13 @@ Partial Public Class FloorWiseDetails
                         strType = XmlNodeType.Text
 
                         If xtr.AttributeCount > 0 Then ' Display attributes and their values.
+                            iPropertyId = 0
+                            dbname = ""
+                            tovisible = ""
+                            Text = ""
+                            isMandatory = ""
+                            sWidth = ""
+                            sHeight = ""
                             xtr.MoveToFirstAttribute()
                             For i As Integer = 0 To (xtr.AttributeCount - 1)
                                 If xtr.Name = "ID" Then iPropertyId = xtr.Value
@@ -242,7 +250,9 @@ Partial Public Class FloorWiseDetails
                     Case XmlNodeType.Text
                 End Select
             Loop
-            xtr.Close()
+            Finally
+                xtr.Close()
+            End Try
         Catch ex As Exception
 
         End Try
@@ -255,32 +265,32 @@ Partial Public Class FloorWiseDetails
                 Case "CssClass"
                 Case "Floors0"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(0).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(0).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(0).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(0).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(0).Visible = tovisible
                 Case "Floors1"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(1).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(1).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(1).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(1).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(1).Visible = tovisible
                 Case "Floors2"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(2).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(2).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(2).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(2).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(2).Visible = tovisible
                 Case "Floors3"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(3).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(3).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(3).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(3).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(3).Visible = tovisible
                 Case "Floors4"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(4).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(4).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(4).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(4).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(4).Visible = tovisible
                 Case "Floors5"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(5).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(5).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(5).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(5).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(5).Visible = tovisible
                 Case "Floors6"
                     If Trim(strValue) <> "" Then fpFloorDetails.ActiveSheetView.Columns(6).Label = strValue
-                    fpFloorDetails.ActiveSheetView.Columns(6).Width = sWidth
-                    fpFloorDetails.ActiveSheetView.Columns(6).Visible = tovisible
+                    If IsNumeric(sWidth) Then fpFloorDetails.ActiveSheetView.Columns(6).Width = sWidth
+                    If Trim(tovisible) <> "" Then fpFloorDetails.ActiveSheetView.Columns(6).Visible = tovisible
 
 
                 Case Else
@@ -298,7 +308,7 @@ Partial Public Class FloorWiseDetails
         objBuilding.GetBuildingById(BuildingId, enBuildStatus.All)
         If Not objBuilding Is Nothing Then intNo = objBuilding.NoOfBasement
         objBuilding = New B_SanctionBuildings
-        objBuilding.UpdateBasement(BuildingId, intNo - 1)
+        If intNo > 0 Then objBuilding.UpdateBasement(BuildingId, intNo - 1)
         objBuilding = Nothing
     End Sub
 
