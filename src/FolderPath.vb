@@ -80,10 +80,10 @@ Public Class FolderPath
                         For i = 0 To (oAttachment.Count - 1)
                             s = oAttachment(i).Attachment
                             strFilePath = PhysicalPath & s
-                            ' File.Copy does not overwrite. A name that already exists throws,
-                            ' which skips the remaining attachments and the Drawings folder
-                            ' because they share this Try.
-                            File.Copy(strFilePath, Path & "\" & System.IO.Path.GetFileName(s))
+                            ' A name that already exists is overwritten, so a repeated setup
+                            ' still reaches the remaining attachments and the Drawings folder,
+                            ' which share this Try.
+                            File.Copy(strFilePath, Path & "\" & System.IO.Path.GetFileName(s), True)
                         Next
                     End With
 
