@@ -34,7 +34,7 @@ Partial Class GeneralChallan
             If iVal = 1 Then
                 Call fillSrutinyChallanDetails()
             End If
-            If ChallanID > 1 Then
+            If ChallanID > 0 Then
                 txtChallan.ReadOnly = True
             End If
         End If
@@ -72,7 +72,9 @@ Partial Class GeneralChallan
             If Challan <> "0" Then
                 With ChallanDetails
                     .ProposalID = HeadID
-                    .ChallanNo = BPAMSCommon.GenerateNumber(seConfigBPAMS.clsDocNumber.enDocumentList.StateChallan)
+                    If ChallanID <= 0 Then
+                        .ChallanNo = BPAMSCommon.GenerateNumber(seConfigBPAMS.clsDocNumber.enDocumentList.StateChallan)
+                    End If
                     .Challandate = fnCommon.convertdate(txtdate.Text)
                     .TotalAmountByAuthority = Val(Challan)
                     .TotalAmountBySystem = Val(Challan)

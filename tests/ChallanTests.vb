@@ -226,6 +226,19 @@ Public Class ChallanTests
     End Sub
 
     <Fact>
+    Public Sub GeneralChallanSavedAgainKeepsItsNumber()
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("GeneralChallan.aspx?pFormat=1&ChallanID=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"fpChallanDetails$r0c2", "200"}, {"txtBCPNo", "GEN/15"}, {"txtOwner", "Second Owner"}, {"hidTotal", "200"}, {"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}})
+        Dim sParts = oSite.Query("SELECT ChallanId || '|' || ChallanNo FROM B_ProposalChallans WHERE FileNo = 'GEN/15'").Split("|"c)
+        ' Reopened and saved again, the draft keeps its number.
+        b.Get("GeneralChallan.aspx?pFormat=1&ChallanID=" & sParts(0))
+        b.PostBack(New Dictionary(Of String, String) From {{"fpChallanDetails$r0c2", "250"}, {"hidTotal", "250"}, {"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}})
+        Assert.Equal(sParts(1) & "|250.0", oSite.Query("SELECT ChallanNo || '|' || TotalAmountByAuthority FROM B_ProposalChallans WHERE ChallanId = " & sParts(0)))
+    End Sub
+
+    <Fact>
     Public Sub SheetCountMakesThePrintingChargesChallanOnce()
         Dim b As New Browser(oSite)
         b.Login("dcr")
