@@ -152,11 +152,11 @@ Partial Public Class GeneralChallanList
         ' An empty challan number is sent as "ALL".
         If txtChallanNo.Text = "" Then strchallan = "ALL" Else strchallan = txtChallanNo.Text
         Dim objSubArea As New CoServer.VRecordLocation()
-        ' The challan type is -1 here, unlike the GeneralChallan type used on first load.
-        ds = objChallans.GetChallanRecordByProposalId(-1, -1, -1, fromdate, todate, -1, "", System.Windows.Forms.SortOrder.Ascending, -1, "-1", strchallan, "-1", "-1", False, "")
+        ' The challan type is the one GeneralChallan.aspx saves (Scrutiny).
+        ds = objChallans.GetChallanRecordByProposalId(-1, -1, enChallanType.Scrutiny, fromdate, todate, -1, "", System.Windows.Forms.SortOrder.Ascending, -1, "-1", strchallan, "-1", "-1", False, "")
         With fpsChallanList
             If Not ds Is Nothing Then
-                ' When nothing matches, the grid and the total keep what they showed before.
+                ' When nothing matches, the grid and the total are cleared.
                 If ds.Tables(0).Rows.Count > 0 Then
                     lblTotChallan.Text = ds.Tables(0).Rows.Count
                     .Rows.Count = ds.Tables(0).Rows.Count
@@ -174,17 +174,22 @@ Partial Public Class GeneralChallanList
                             ElseIf b1 = 1 Then
                                 hidPaymentmode.Text = 1
                             End If
-                            ' Here every row gets the edit link, whatever its status, and column 1
-                            ' is not written.
-                            .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:EditChallanDetails(" & tasktype & "," & .Rows(i).Tag & "," & hidPaymentmode.Text & ")", "", "_self")
+                            ' Only draft rows get the edit link, and column 1 shows the status.
+                            If b1 = 0 Then
+                                .Cells(i, 1).Value = "Draft"
+                                .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:EditChallanDetails(" & tasktype & "," & .Rows(i).Tag & "," & hidPaymentmode.Text & ")", "", "_self")
+                            Else
+                                .Cells(i, 1).Value = IIf(b1 = 1, "Published", "")
+                                .Cells(i, 2).CellType = Nothing
+                            End If
                             .Cells(i, 2).Text = IIf((ds.Tables(0).Rows(i)("ChallanNo").trim.length = 0), "-", ds.Tables(0).Rows(i)("ChallanNo"))
                             .Cells(i, 3).Text = ds.Tables(0).Rows(i)("fileno")
                             .Cells(i, 4).Text = ds.Tables(0).Rows(i)("OwnerName")
                             Dim strarea As String
                             Dim strSubArea As String
                             strarea = ds.Tables(0).Rows(i)("Area")
-                            ' A blank area becomes 0 and is then skipped, so column 5 is not
-                            ' written.
+                            ' A blank area becomes 0 and is then skipped, so column 5 is
+                            ' cleared.
                             If Trim(strarea) = "" Then
                                 strarea = 0
                             End If
@@ -192,11 +197,16 @@ Partial Public Class GeneralChallanList
                                 objSubArea.GetLocationById(strarea, "DataSource")
                                 strSubArea = objSubArea.LocationName
                                 .Cells(i, 5).Text = strSubArea
+                            Else
+                                .Cells(i, 5).Text = ""
                             End If
                             .Cells(i, 6).Text = ds.Tables(0).Rows(i)("TotalAmountByAuthority")
 
                         Next
                     End If
+                Else
+                    lblTotChallan.Text = 0
+                    .Rows.Count = 0
                 End If
             End If
         End With
@@ -262,8 +272,8 @@ Partial Public Class GeneralChallanList
         Response.Charset = ""
         Response.ContentEncoding = System.Text.Encoding.UTF8
         Response.Charset = ""
-        ' The suggested file name is built from the server's physical application path.
-        Response.AddHeader("content-disposition", "attachment;filename=" & SavePath)
+        ' The suggested file name is the file name part of the save path.
+        Response.AddHeader("content-disposition", "attachment;filename=" & System.IO.Path.GetFileName(SavePath))
         fpsChallanList.SaveExcel(Response.OutputStream, CType(6, FarPoint.Excel.ExcelSaveFlags))
         Response.ContentType = "application/vnd.ms-excel"
         ' Response.End stops the page here so that only the workbook is sent. It does this by

@@ -218,7 +218,7 @@ Public Class ChallanTests
         Dim sToday = b.ValueOf("txtFromDate")
         b.PostBack(New Dictionary(Of String, String) From {{"hidfromDate", sToday}, {"hidToDate", sToday}, {"txtChallanNo", sParts(1)}, {"btnGo", "Go"}})
         Assert.Equal("1", b.TextOf("lblTotChallan"))
-        Assert.Contains("EditChallanDetails(1," & sParts(0) & ",1)", b.Html)
+        Assert.DoesNotContain("EditChallanDetails(1," & sParts(0) & ",", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "fpsChallanList"}, {"__EVENTARGUMENT", "my command"}})
         Assert.Contains("urn:schemas-microsoft-com:office:excel", b.Html)
         Assert.Contains(">" & sParts(1) & "<", b.Html)
