@@ -407,8 +407,8 @@ Public Class GeneralDetails_XML
 
     ''' <summary>
     ''' Fills only the properties that are still "", so any value a caller set beforehand is
-    ''' kept. The whole body is one Try whose Catch is empty. A failing lookup therefore leaves
-    ''' that property and every later one unfilled, and no error reaches the caller.
+    ''' kept. The whole body is one Try whose Catch rethrows. A failing lookup therefore reaches
+    ''' the caller, and AddGeneralDetailsNode then saves nothing.
     ''' </summary>
     Public Sub setNodeValues(ByVal objProposal As ProposalAppendixA)
         Try
@@ -426,7 +426,7 @@ Public Class GeneralDetails_XML
 
                 Dim objArch As New HRMS.Expert()
                 objArch.GetExpertByID(objProposal.ArchitectID, "DataSource")
-                ARCHITECT = Replace(objArch.Name, "$$", " ")
+                ARCHITECT = If(Replace(objArch.Name, "$$", " "), "")
                 ARCHITECTLICNO = objArch.RegistrationNo
                 If objArch.Address <> String.Empty Then
 
@@ -573,7 +573,7 @@ Public Class GeneralDetails_XML
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -784,7 +784,7 @@ Public Class GeneralDetails_XML
 
     ''' <summary>
     ''' Fills only the properties that are still "", using the project details record. Any
-    ''' exception is swallowed, which leaves the remaining properties as they were.
+    ''' exception is rethrown, so AddGeneralDetailsNode then saves nothing.
     ''' </summary>
     Public Sub setNodeValues(ByVal objProjectDetails As B_ProjectDetails)
         Try
@@ -802,7 +802,7 @@ Public Class GeneralDetails_XML
 
                     Dim objArch As New HRMS.Expert()
                     objArch.GetExpertByID(objProjectDetails.ApplicantId, "DataSource")
-                    ARCHITECT = Replace(objArch.Name, "$", " ")
+                    ARCHITECT = If(Replace(objArch.Name, "$", " "), "")
                     ARCHITECTLICNO = objArch.RegistrationNo
                     If objArch.Address <> String.Empty Then
                         ARCHITECTAdd = Replace(objArch.Address, "$", " ")
@@ -913,7 +913,7 @@ Public Class GeneralDetails_XML
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
@@ -921,8 +921,7 @@ Public Class GeneralDetails_XML
     ''' <summary>
     ''' Appends a new NodeName element with NodeValue as its text under the first ParentNode
     ''' element, then saves the file. An existing element is removed only when it sits at the
-    ''' fixed path /INWARDINFO/PROPOSAL_DETAILS/GENERALDETALS/NodeName and has child nodes. An
-    ''' existing empty element is kept, so the file then holds two elements of that name.
+    ''' fixed path /INWARDINFO/PROPOSAL_DETAILS/GENERALDETALS/NodeName.
     ''' </summary>
     Public Sub CreateNode(ByVal XMLFilePath As String, ByVal ParentNode As String, ByVal NodeName As String, ByVal NodeValue As String)
         Dim objXML As New XmlDocument
@@ -936,9 +935,9 @@ Public Class GeneralDetails_XML
             text1 = objXML.CreateElement(NodeName)
             Dim XMLnodeep As XmlNode = objXML.SelectSingleNode("/INWARDINFO/PROPOSAL_DETAILS/GENERALDETALS/" & NodeName)
 
-            ' If the lookup found no node, or the node is not a direct child of ParentNode,
-            ' the exception is swallowed and the new element is still appended.
-            If XMLnodeep.HasChildNodes Then
+            ' If the node is not a direct child of ParentNode, the exception is swallowed
+            ' and the new element is still appended.
+            If XMLnodeep IsNot Nothing Then
 
                 xdocparent.RemoveChild(XMLnodeep)
 
@@ -1047,6 +1046,7 @@ Public Class GeneralDetails_XML
 
         ' Only the clsXML copy is saved. objXML is loaded above but never written back.
         objclsXML.SaveXML()
+        Return True
 
     End Function
     Public Function GetApproveNoAndCommNo(ByVal psApproveNo As String, ByVal piProposalID As Integer)
