@@ -303,7 +303,7 @@ Public Class ListProposal
     ''' </summary>
     Private Function GetPostIdList() As String
         Dim dtPostIdList As New DataTable
-        Dim sPostID As String
+        Dim sPostID As String = ""
         Dim sDesignationIDs As String
         Dim exp As New HRMS.Expert
 
@@ -317,8 +317,10 @@ Public Class ListProposal
                 Next
             End If
         End If
-        Dim length As Integer = sPostID.Length
-        sPostID = sPostID.Remove(length - 1, 1)
+        If sPostID.Length > 0 Then
+            Dim length As Integer = sPostID.Length
+            sPostID = sPostID.Remove(length - 1, 1)
+        End If
         Return sPostID
     End Function
 #End Region
@@ -423,6 +425,7 @@ Public Class ListProposal
                 dtTable = VMsgDocument.GetMessageDocument(3, 0, -1, -1, -1, -1, , MessageState, , "1,2", , , " ProposalInwardDate ", , , , Date5, Date5, , , , , , , , , , , sBCP, "ALL", sBCP)
             End If
 
+            hfSearch.Value = ""
             ' An empty result clears the grid and shows a count of 0. A query-string error,
             ' HTML-encoded, replaces the "not found" text.
             If dtTable.Rows.Count = 0 Then
@@ -436,6 +439,7 @@ Public Class ListProposal
                 fillProposalData(dtTable)
             End If
         Catch ex As Exception
+            lblerror.Text = ex.Message
         End Try
     End Sub
     ''' <summary>
