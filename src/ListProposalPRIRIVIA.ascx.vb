@@ -231,8 +231,10 @@ Partial Class ListProposalPRIRIVIA
                             fplistProposal.ActiveSheetView.Rows(i).Font.Name = "Verdana"
                         End If
                     End If
-                    fplistProposal.ActiveSheetView.Cells(i, 2).CellType = New FarPoint.Web.Spread.ImageCellType("..\images\icons\sent_doc.gif")
-                    fplistProposal.ActiveSheetView.Cells(i, 2).Note = "Sent"
+                    If IsDBNull(dt.Rows(i).Item("FlowStatus")) OrElse Not (dt.Rows(i).Item("FlowStatus") = 0 OrElse dt.Rows(i).Item("FlowStatus") = 1 OrElse dt.Rows(i).Item("FlowStatus") = 4) Then
+                        fplistProposal.ActiveSheetView.Cells(i, 2).CellType = New FarPoint.Web.Spread.ImageCellType("..\images\icons\sent_doc.gif")
+                        fplistProposal.ActiveSheetView.Cells(i, 2).Note = "Sent"
+                    End If
 
                     If Not IsDBNull(dt.Rows(i).Item("CaseTrack")) Then
                         ' Trim lets codes stored with trailing spaces still match.
@@ -277,7 +279,7 @@ Partial Class ListProposalPRIRIVIA
                     ' A flow status of 4 prefixes the number with "Rej:". BCPNO is used when it is
                     ' not blank, otherwise TempNO. For example, BCPNO "  " with TempNO "T12" shows
                     ' "Rej:T12". When BCPNO is DBNull no number is written at all.
-                    If dt.Rows(i).Item("FlowStatus") = 4 Then
+                    If Not IsDBNull(dt.Rows(i).Item("FlowStatus")) AndAlso dt.Rows(i).Item("FlowStatus") = 4 Then
                         If Not IsDBNull(dt.Rows(i).Item("BCPNO")) Then
                             If Not Trim(dt.Rows(i).Item("BCPNO")) = "" Then
                                 fplistProposal.ActiveSheetView.Cells(i, 3).Value = "Rej:" & dt.Rows(i).Item("BCPNO")
@@ -633,12 +635,12 @@ Partial Class ListProposalPRIRIVIA
                     strChildFolder = strDest & strParentFolder & "\Drawings"
                     If Not objFso.FolderExists(strChildFolder) Then
                         objFso.CreateFolder(strChildFolder)
-                        objFso = Nothing
                     End If
-                    If Not objFso.FileExists(strChildFolder & "\*.dwg") Then
+                    If objFso.FileExists(strChildFolder & "\" & Mid(sSourceFile, InStrRev(sSourceFile, "\") + 1)) Then
                     Else
                         objFso.Copyfile(strDest & sSourceFile, strChildFolder & "\")
                     End If
+                    objFso = Nothing
                 Catch Ex As Exception
 
                 End Try
