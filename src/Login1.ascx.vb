@@ -52,6 +52,7 @@ Partial Class Login1
         Else
             Dim DtLogin As New DataTable
             Dim clLogin As New CoServer.CoLogin
+            Try
 
             clLogin.LoginName = Trim(txtLogin.Text)
             Config_Session.SessionValue(Config_Session.enConfigKeys.LoginIdent) = txtLogin.Text
@@ -61,6 +62,8 @@ Partial Class Login1
             ' When the credential check reports an error, no session values are set and no
             ' redirect happens.
             If clLogin.VErr IsNot Nothing Then
+                lblError.Text = "Login failed. Check Login Name & Password."
+                SetFocus(txtLogin)
             Else
                 ' Stores the first two login columns joined by a comma; row values 1 and 42 give
                 ' "1,42".
@@ -83,7 +86,7 @@ Partial Class Login1
                                 DtLogin = objRole.GetConsoleInfo(usr.RoleID, "ConsoleID", True)
                             End If
                             objRole.Dispose()
-                            If DtLogin IsNot Nothing Then
+                            If usr IsNot Nothing AndAlso DtLogin IsNot Nothing Then
                                 Config_Session.SessionValue(Config_Session.enConfigKeys.UserType) = CInt(enModule.Master)
                                 ' For contractors the user ID comes from the console row, while
                                 ' experts use ExpertID.
@@ -121,7 +124,7 @@ Partial Class Login1
                                 DtLogin = objRole.GetConsoleInfo(usr.RoleID, "ConsoleID", True)
                             End If
                             objRole.Dispose()
-                            If DtLogin IsNot Nothing Then
+                            If usr IsNot Nothing AndAlso DtLogin IsNot Nothing Then
                                 Config_Session.SessionValue(Config_Session.enConfigKeys.UserType) = CInt(enModule.Master)
                                 Config_Session.SessionValue(Config_Session.enConfigKeys.UserID) = usr.ExpertID
                                 Config_Session.SessionValue(Config_Session.enConfigKeys.RoleID) = usr.RoleID
@@ -195,7 +198,9 @@ Partial Class Login1
                 ' disposed below.
                 Response.Redirect("../../autodcr_cms/MainFram.aspx", False)
             End If
-            clLogin.Dispose()
+            Finally
+                clLogin.Dispose()
+            End Try
         End If
     End Sub
 
