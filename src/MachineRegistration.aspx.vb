@@ -125,6 +125,7 @@ Partial Public Class MachineRegistration
     End Function
     Private Sub RadAjaxManager1_AjaxRequest(ByVal sender As Object, ByVal e As Telerik.WebControls.AjaxRequestEventArgs) Handles RadAjaxManager1.AjaxRequest
         Dim objValue As String = e.Argument
+        If (objValue = "clkActive" OrElse objValue = "clkDeactivate") AndAlso seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserType) <> 4 Then Exit Sub
         Select Case objValue
             Case "CreateText"
                 If Not checkPerson() Then
