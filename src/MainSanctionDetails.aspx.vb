@@ -134,7 +134,7 @@ Partial Public Class MainSanctionDetails
             End If
             objSanctionsPlots.UpdatePlotData()
         Catch ex As Exception
-
+            lblAuthorityData.Text = "Plot data could not be fully converted to authority data!!!"
         End Try
         objSanctionsPlots = Nothing
     End Sub
