@@ -39,27 +39,28 @@ Public Class Messages
                 If Not IsDBNull(dtrNotification("Subject")) Then
                     If Not IsDBNull(dtrNotification("Target")) And Not dtrNotification("Target").ToString().Trim() = "" Then
                         If dtrNotification("TargetClsID").ToString().Trim() = "2" Then
-                            strValue = strValue & "<tr" & " style='font-size:14pt;font-family:SHREE-DEV-0708;color:" & dtrNotification("Target").ToString() & "'><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                            strValue = strValue & "<tr" & " style='font-size:14pt;font-family:SHREE-DEV-0708;color:" & Server.HtmlEncode(dtrNotification("Target").ToString()) & "'><td>" & Server.HtmlEncode(dtrNotification("Subject").ToString()) & " : " & Server.HtmlEncode(dtrNotification("Body").ToString()) & "</td></tr>"
                         Else
-                            strValue = strValue & "<tr" & " style='font-size:8pt;font-family:Verdana;color:" & dtrNotification("Target").ToString() & "'><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body")
+                            strValue = strValue & "<tr" & " style='font-size:8pt;font-family:Verdana;color:" & Server.HtmlEncode(dtrNotification("Target").ToString()) & "'><td>" & Server.HtmlEncode(dtrNotification("Subject").ToString()) & " : " & Server.HtmlEncode(dtrNotification("Body").ToString())
 
                             dt = obj_att.GetRecordAttachment(dtrNotification("ID"), Types.Inboxfiles, "1", "", 0, -1, "", "", Record_Attachments.SortOrd.Ascending).Tables(0)
                             If dt.Rows.Count > 0 Then
                                 For i As Integer = 0 To dt.Rows.Count - 1
-                                    strValue = strValue & "<a class='smallfont' style='color:Blue;' href='#' onclick='clkDownload(""" & dt.Rows(i)("Attachment").ToString().Replace("\", "##") & """,""" & dt.Rows(i)("VirtualPath").ToString().Replace("\", "##") & """)'><u>click here <br/></u></a></td></tr>"
+                                    strValue = strValue & "<a class='smallfont' style='color:Blue;' href='#' onclick='clkDownload(""" & dt.Rows(i)("Attachment").ToString().Replace("\", "##") & """,""" & dt.Rows(i)("VirtualPath").ToString().Replace("\", "##") & """)'><u>click here <br/></u></a>"
 
                                 Next
                             End If
+                            strValue = strValue & "</td></tr>"
                         End If
                     Else
                         If dtrNotification("TargetClsID").ToString().Trim() = "2" Then
-                            strValue = strValue & "<tr style='font-size:14pt;font-family:SHREE-DEV-0708;' class=" & strcls(Index).ToString() & "><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                            strValue = strValue & "<tr style='font-size:14pt;font-family:SHREE-DEV-0708;' class=" & strcls(Index).ToString() & "><td>" & Server.HtmlEncode(dtrNotification("Subject").ToString()) & " : " & Server.HtmlEncode(dtrNotification("Body").ToString()) & "</td></tr>"
                         Else
-                            strValue = strValue & "<tr style='font-size:8pt;font-family:Verdana;' class=" & strcls(Index).ToString() & "><td>" & dtrNotification("Subject") & " : " & dtrNotification("Body") & "</td></tr>"
+                            strValue = strValue & "<tr style='font-size:8pt;font-family:Verdana;' class=" & strcls(Index).ToString() & "><td>" & Server.HtmlEncode(dtrNotification("Subject").ToString()) & " : " & Server.HtmlEncode(dtrNotification("Body").ToString()) & "</td></tr>"
                         End If
                     End If
                 Else
-                    strValue = "<tr class=headingMain><td>You have no new message.</td></tr>"
+                    If strValue = "" Then strValue = "<tr class=headingMain><td>You have no new message.</td></tr>"
                 End If
                 Index = Index + 1
                 If Index > 4 Then
@@ -95,6 +96,7 @@ Public Class Messages
                 Response.ContentType = "application/octet-stream"
 
                 Response.WriteFile(CHecklist.FullName)
+                Response.End()
 
             Else
 
