@@ -68,6 +68,7 @@ Partial Public Class PaymentList
             End If
 
         Catch ex As Exception
+            lblerror.Text = "Unable to load the payment list."
         End Try
     End Sub
 #End Region
