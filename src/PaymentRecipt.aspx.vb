@@ -200,7 +200,7 @@ Partial Class PaymentRecipt
                     objMsgDoc.GetDocumentById(objAppendixA.DocID, 0)
 
                     objPrevAppendix.getTMCProposalAppendixA(2, objMsgDoc.PrvMsgId)
-                    If Not objPrevAppendix Is Nothing Then
+                    If objPrevAppendix.ProposalID > 0 Then
                         Return objPrevAppendix.ProposalID
                     End If
                     If Trim(objAppendixA.VPNo) = "" Then
@@ -224,7 +224,7 @@ Partial Class PaymentRecipt
                     objMsgDoc.GetDocumentById(objProjDtls.DocId, 0)
 
                     objPrevProjDtls.GetDetailById(B_ProjectDetails.enGetByID.msgid, objMsgDoc.PrvMsgId, "TCDataSource")
-                    If Not objPrevProjDtls Is Nothing Then
+                    If objPrevProjDtls.ProposalId > 0 Then
                         Return objPrevProjDtls.ProposalId
                     End If
                     If Trim(objProjDtls.FileNo) = "" Then
@@ -582,6 +582,7 @@ Partial Class PaymentRecipt
         Dim sPaymentMode As String
         Dim objChallanRecpt As New B_ProposalChallanReceipt
         hidTotalAmtPaid.Value = 0
+        lblPaidAmt.Text = "0"
 
         Dim ChArr() As Object
         Dim intchlngId As Integer
@@ -599,6 +600,8 @@ Partial Class PaymentRecipt
             fpsPaymentHistory.ActiveSheetView.Rows.Count = dsChallans.Tables(0).Rows.Count
 
             If dsChallans.Tables(0).Rows.Count > 0 Then
+                fpsPaymentHistory.Visible = True
+                trPaymentHistory.Visible = True
 
                 For i = 0 To dsChallans.Tables(0).Rows.Count - 1
                     With fpsPaymentHistory.ActiveSheetView
@@ -812,8 +815,16 @@ Partial Class PaymentRecipt
                 .PrevPaymentDate = fnCommon.convertdate(hidtxtDate.Value)
                 .PrevPaidAmount = Val(hidPaymentAmount.Value)
                 Dim dblTotalAmt, dblTotalAmtpaid, dblPaymentAmt As Double
-                dblTotalAmt = Val(hidTotalAmount.Value)
-                dblTotalAmtpaid = Val(hidTotalAmtPaid.Value)
+                dblTotalAmt = .TotalAmountByAuthority
+                dblTotalAmtpaid = 0
+                Dim objPaidRecpt As New B_ProposalChallanReceipt
+                Dim dsPaid As DataSet
+                dsPaid = objPaidRecpt.getReconcilationChallanByID(intchlngId, -1)
+                If Not dsPaid Is Nothing Then
+                    For Each drPaid As DataRow In dsPaid.Tables(0).Rows
+                        dblTotalAmtpaid += drPaid.Item("PaymentAmount")
+                    Next
+                End If
                 dblPaymentAmt = Val(hidPaymentAmount.Value)
                 If dblTotalAmt = dblTotalAmtpaid + dblPaymentAmt Then
                     .PaymentStatus = clsEnums.enPaymentStatus.Paid
@@ -998,9 +1009,9 @@ Partial Class PaymentRecipt
 
                 If ProposalId() <> 0 Then
 
-                    sOnclick = getClientPath("PaymentRecipt.aspx", 10, 0) & "?iChallanID=" & objPropChnalnDB.ChallanId & "&iProposalID=" & objPropChnalnDB.ProposalID & "&sModule=" & sModule
+                    sOnclick = getClientPath("PaymentRecipt.aspx", 10, 0) & "?iChallanID=" & objPropChnalnDB.ChallanId & "&iProposalID=" & objPropChnalnDB.ProposalID & "&sModule=" & Replace(UrlEncode(sModule), "'", "%27")
                 Else
-                    sOnclick = getClientPath("PaymentRecipt.aspx", 10, 0) & "?Enablevwstate=1&iChallanID=" & objPropChnalnDB.ChallanId & "&iFirmId=" & objPropChnalnDB.FirmId & "&sModule=" & sModule
+                    sOnclick = getClientPath("PaymentRecipt.aspx", 10, 0) & "?Enablevwstate=1&iChallanID=" & objPropChnalnDB.ChallanId & "&iFirmId=" & objPropChnalnDB.FirmId & "&sModule=" & Replace(UrlEncode(sModule), "'", "%27")
 
                 End If
                 Me.RadAjaxManager1.ResponseScripts.Add("RefreshParentWindow('" & sOnclick & "')")

@@ -180,6 +180,24 @@ Public Class ChallanTests
     End Sub
 
     <Fact>
+    Public Sub PaymentPageShowsThePaidAmountOfTheChallanSelected()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        Dim sPaid = PublishedChallan(b, 200, 100)
+        Dim sOther = PublishedChallan(b, 400, 0)
+        b.Get("PaymentRecipt.aspx?iID=1&ChallanID=" & sPaid & "&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"rdoModeofpayment", "0"}, {"hidPaymentAmount", "100"}, {"hidtxtDate", b.ValueOf("txtDate")},
+                   {"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "Save"}})
+        ' All the proposal's challans: the partly paid one, then the other.
+        b.Get("PaymentRecipt.aspx?iID=1&ChallanID=0&iVal=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"cboSelectChallan", sPaid & "#1"}, {"__EVENTTARGET", "cboSelectChallan"}})
+        Assert.Equal("100", b.TextOf("lblPaidAmt"))
+        b.PostBack(New Dictionary(Of String, String) From {{"cboSelectChallan", sOther & "#1"}, {"__EVENTTARGET", "cboSelectChallan"}})
+        Assert.Equal("0", b.TextOf("lblPaidAmt"))
+        Assert.Equal("400", b.ValueOf("txtPayableAmount"))
+    End Sub
+
+    <Fact>
     Public Sub TreeGridChallanHostAndDataServicePriceTheHeads()
         EnsureSanctionedPlot()
         Dim b As New Browser(oSite)
