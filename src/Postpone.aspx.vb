@@ -63,7 +63,7 @@ Partial Class Postpone
                 objExpert = New HRMS.Expert
                 objExpert = objExpert.GetExpertByID(.ApplicantId, "DataSource")
                 lblSiteAddress.Text = BPAMSCommon.getPropoertyAddress(.ProposalId)
-                lblArchitectName.Text = Replace(objExpert.Name, "$", " ")
+                If Not objExpert Is Nothing Then lblArchitectName.Text = Replace(objExpert.Name, "$", " ")
 
                 lblSiteNo.Text = .FileNo
             End With
@@ -112,7 +112,7 @@ Partial Class Postpone
         End With
 
         Dim objProjectSiteVisits As New B_ProjectSiteVisits
-        objProjectSiteVisits.ActionId = objActionItem.LeafID
+        If Not objActionItem Is Nothing Then objProjectSiteVisits.ActionId = objActionItem.LeafID
         If hidDate.Value.Trim() <> "" Then
             If (CDate(fnCommon.convertdate(hidDate.Value)).Year <> 1900) Then
                 objProjectSiteVisits.DueDate = fnCommon.convertdate(hidDate.Value)
