@@ -45,7 +45,7 @@ Public Class ProposalDetailsPRIRIVIA
         Dim lsWardName, lsZoneName As String
         Dim foCommon As fnCommon
 
-        ocProposalAppendixA.getCALRERAProposalAppendixA(1, ProposalID)
+        ocProposalAppendixA.getCALRERAProposalAppendixA(1, piProposalID)
         loLocationMaster = New VRecordLocation
         foCommon = New fnCommon
         loLocationMaster.GetLocationById(ocProposalAppendixA.AreaCode, "DataSource")
