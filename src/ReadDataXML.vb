@@ -192,6 +192,7 @@ Public Class ReadDataXML
             CreatersCommonDetails(myAL)
             fnTable = rsCommonDetails
         Catch Exp As Exception
+            Throw
         End Try
     End Sub
     '---- Create Common Details Table Create ----
@@ -216,6 +217,7 @@ Public Class ReadDataXML
         Next
 
         For Each info In m_node
+            If info.Attributes Is Nothing Then Continue For
             I = info.Attributes.Count
             For Jc = 0 To I - 1
                 myAL.Add(info.Name & info.Attributes(Jc).Name)
@@ -263,9 +265,7 @@ Public Class ReadDataXML
                 For Each m_node In info
                     rowData = .NewRow()
                     rowData.BeginEdit()
-                    ' Levels 2 to 4 are nested inside this block. They are filled only when
-                    ' level 1 is enabled, even though the column step checks each level on its
-                    ' own.
+                    ' Each level is checked on its own, as in the column step.
                     If piParentNodeCount <> -1 Then
                         If bExtraInnerText = True Or bExtraAttributes = True Then
                             iParentNode = m_node.ParentNode
@@ -300,6 +300,9 @@ Public Class ReadDataXML
                         Else
                             SetCommonValues(m_node, rowData)
                         End If
+                    Else
+                        SetCommonValues(m_node, rowData)
+                    End If
                         If pi2ParentNodeCount <> -1 Then
                             If b2ExtraInnerText = True Or b2ExtraAttributes = True Then
                                 iParentNode2 = m_node.ParentNode
@@ -393,9 +396,6 @@ Public Class ReadDataXML
                                 SetCommonValues(m_node, rowData)
                             End If
                         End If
-                    Else
-                        SetCommonValues(m_node, rowData)
-                    End If
                     .Rows.Add(rowData)
                     ' Marks the new row Unchanged, so the returned table shows no pending
                     ' changes.
@@ -405,9 +405,8 @@ Public Class ReadDataXML
             rsCommonDetails.TableName = "CommonDetails"
             Return rsCommonDetails
         Catch Exp As Exception
-            ' On error, the partly filled table is returned. Rows added before the failure are
-            ' kept.
-            Return rsCommonDetails
+            ' On error, the exception goes to the caller.
+            Throw
         End Try
     End Function
     ' getting all Node aratiburte values
@@ -433,10 +432,11 @@ Public Class ReadDataXML
                 ayRow(sTagName & m_node.Attributes(Jk).Name) = ""
             End If
         Next
-        Try
             ' A child whose name or attribute has no column throws ArgumentException. That
-            ' ends this loop, so the remaining children of this record stay unset in the row.
+            ' skips the rest of that child only, and the remaining children are still set.
             For Each info In m_node
+                If info.Attributes Is Nothing Then Continue For
+                Try
                 sNodeName = info.Name
                 I = info.Attributes.Count
                 For Jc = 0 To I - 1
@@ -449,9 +449,9 @@ Public Class ReadDataXML
                 ' The child's InnerText goes into the column named after the child. This
                 ' includes the text of its own descendants.
                 ayRow(sNodeName) = info.InnerText
+                Catch ex As ArgumentException
+                End Try
             Next
-        Catch ex As ArgumentException
-        End Try
     End Sub
     '---- Create Common Details Table Assign Values ---
 #End Region
