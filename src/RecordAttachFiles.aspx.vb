@@ -265,7 +265,7 @@ Public Class RecordAttachFiles
             End If
             If Not sError Is Nothing Then
                 If sError <> "" Then
-                    lblMsg.Text = sError
+                    lblMsg.Text = HttpUtility.HtmlEncode(sError)
                 Else
                     lblMsg.Text = ""
                 End If
@@ -317,12 +317,12 @@ Public Class RecordAttachFiles
                         .Cells(i, 3).Value = idsrows.Rows(i).Item("AttachedFileName")
                         .Cells(i, 4).Value = idsrows.Rows(i).Item("Attachment")
 
-                        .Cells(i, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & idsrows.Rows(i).Item("Attachment").ToString().Replace("\", "##") & "','" & idsrows.Rows(i).Item("VirtualPath").ToString().Replace("\", "##") & "')", "", Chr(34) & "_self" & Chr(34))
+                        .Cells(i, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsArg(idsrows.Rows(i).Item("Attachment").ToString()) & "','" & JsArg(idsrows.Rows(i).Item("VirtualPath").ToString()) & "')", "", Chr(34) & "_self" & Chr(34))
                         .Cells(i, 1).Text = "Download |"
 
                         If isOnlyNewPlotDelete <> 1 Then  'If isOnlyNewPlotDelete<>1 then remove button is visible
                             If iHideRemove <> 3 Then
-                                .Cells(i, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & idsrows.Rows(i).Item("Attachment").ToString().Replace("\", "##") & "','" & i & "','" & idsrows.Rows(i).Item("VirtualPath").ToString().Replace("\", "##") & "')", "", Chr(34) & "_self" & Chr(34))
+                                .Cells(i, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsArg(idsrows.Rows(i).Item("Attachment").ToString()) & "','" & i & "','" & JsArg(idsrows.Rows(i).Item("VirtualPath").ToString()) & "')", "", Chr(34) & "_self" & Chr(34))
                                 .Cells(i, 2).Text = "Remove |"
                             End If
                         End If
@@ -354,11 +354,11 @@ Public Class RecordAttachFiles
                                 .Cells(rowIndex, 3).Value = objRecord_Attachments.AttachedFileName.ToString()
                                 .Cells(rowIndex, 4).Value = objRecord_Attachments.Attachment.ToString()
 
-                                .Cells(rowIndex, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & objRecord_Attachments.Attachment.ToString().Replace("\", "##") & "','" & objRecord_Attachments.VirtualPath.ToString().Replace("\", "##") & "')", "", Chr(34) & "_self" & Chr(34))
+                                .Cells(rowIndex, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsArg(objRecord_Attachments.Attachment.ToString()) & "','" & JsArg(objRecord_Attachments.VirtualPath.ToString()) & "')", "", Chr(34) & "_self" & Chr(34))
                                 .Cells(rowIndex, 1).Text = "Download |"
 
                                 If isOnlyNewPlotDelete <> 1 Then 'If isOnlyNewPlotDelete<>1 then remove button is visible
-                                    .Cells(rowIndex, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & objRecord_Attachments.Attachment.ToString().Replace("\", "##") & "','" & i & "','" & objRecord_Attachments.VirtualPath.ToString().Replace("\", "##") & "')", "", Chr(34) & "_self" & Chr(34))
+                                    .Cells(rowIndex, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsArg(objRecord_Attachments.Attachment.ToString()) & "','" & rowIndex & "','" & JsArg(objRecord_Attachments.VirtualPath.ToString()) & "')", "", Chr(34) & "_self" & Chr(34))
                                     .Cells(rowIndex, 2).Text = "Remove |"
                                 End If
                             End With
@@ -380,14 +380,15 @@ Public Class RecordAttachFiles
             'Remove attachment process when Link Remove is clicked
             Dim sFilePath As String = GetUploadFilePath(hisRemove.Value)
             Dim sRemoveSFilePath As String = GetUploadFilePath(hidVirtualPath.Value)
-            If File.Exists(sRemoveSFilePath) Then
+            Dim bVirtualFileExists As Boolean = File.Exists(sRemoveSFilePath)
+            If bVirtualFileExists Then
                 If PhysicalFileNotDelete <> 1 Then
                     File.Delete(sRemoveSFilePath)
                 End If
             End If
 
-            If File.Exists(sFilePath) Then
-                If PhysicalFileNotDelete <> 1 Then
+            If File.Exists(sFilePath) OrElse bVirtualFileExists Then
+                If PhysicalFileNotDelete <> 1 AndAlso File.Exists(sFilePath) Then
                     Dim sLdbPath As String
                     sLdbPath = System.IO.Path.ChangeExtension(sFilePath, "ldb")
                     System.Threading.Thread.Sleep(1000)
@@ -422,7 +423,8 @@ Public Class RecordAttachFiles
                 Dim objFile As System.IO.FileInfo = New System.IO.FileInfo(sDfilepath)
                 If objFile.Exists() Then
                     Response.Clear()
-                    Response.AddHeader("Content-Disposition", "attachment; filename=")
+                    Dim sNameParts() As String = Split(System.IO.Path.GetFileName(sDfilepath), "$_$")
+                    Response.AddHeader("Content-Disposition", "attachment; filename=" & sNameParts(sNameParts.Length - 1))
                     Response.AddHeader("Content-Length", objFile.Length.ToString())
                     Response.ContentType = "application/octet-stream"
                     Response.WriteFile(objFile.FullName)
@@ -441,7 +443,7 @@ Public Class RecordAttachFiles
             If iAttachCount = 1 Then
                 If sCheckName.Trim() <> "" Then
                     If UCase(hidFileName.Value) <> UCase(sCheckName) Then
-                        lblError.Text = "Your File Name should be : " & sCheckName & " Only."
+                        lblError.Text = "Your File Name should be : " & HttpUtility.HtmlEncode(sCheckName) & " Only."
                         Exit Sub
                     End If
                 End If
@@ -466,9 +468,9 @@ Public Class RecordAttachFiles
                         .Cells(iRowRsult - 1, 0).Value = 0
                         .Cells(iRowRsult - 1, 3).Value = hidFileName.Value
                         .Cells(iRowRsult - 1, 4).Value = hidFilePath.Value
-                        .Cells(iRowRsult - 1, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & hidFilePath.Value.ToString().Replace("\", "##") & "','')", "", Chr(34) & "_self" & Chr(34))
+                        .Cells(iRowRsult - 1, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsArg(hidFilePath.Value.ToString()) & "','')", "", Chr(34) & "_self" & Chr(34))
                         .Cells(iRowRsult - 1, 1).Text = "Download |"
-                        .Cells(iRowRsult - 1, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & hidFilePath.Value.ToString().Replace("\", "##") & "','" & iRowRsult - 1 & "','')", "", Chr(34) & "_self" & Chr(34))
+                        .Cells(iRowRsult - 1, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsArg(hidFilePath.Value.ToString()) & "','" & iRowRsult - 1 & "','')", "", Chr(34) & "_self" & Chr(34))
                         .Cells(iRowRsult - 1, 2).Text = "Remove |"
                         hidCount.Value = iRowRsult
                         ''Save the attachment and return its AttachId to the grid
@@ -493,7 +495,7 @@ Public Class RecordAttachFiles
             If iRowRsult > 0 Then
                 With fpOtherAttachmentFile.ActiveSheetView
                     For i = 0 To iRowRsult - 1
-                        .Cells(i, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & .Cells(i, 4).Value.ToString().Replace("\", "##") & "','" & i & "','')", "", Chr(34) & "_self" & Chr(34))
+                        .Cells(i, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsArg(.Cells(i, 4).Value.ToString()) & "','" & i & "','')", "", Chr(34) & "_self" & Chr(34))
                         .Cells(i, 2).Text = "Remove |"
                     Next
                 End With
@@ -561,6 +563,11 @@ Public Class RecordAttachFiles
         Return ""
     End Function
 
+    'Escape a grid value for use inside a quoted javascript string argument
+    Private Function JsArg(ByVal sValue As String) As String
+        Return sValue.Replace("\", "##").Replace("'", "\x27").Replace("""", "\x22").Replace("<", "\x3c").Replace(">", "\x3e").Replace("&", "\x26").Replace("%", "\x25")
+    End Function
+
     'on click of ADD button
     Private Sub saveall(ByVal i As Integer)
         Try
@@ -607,7 +614,9 @@ Public Class RecordAttachFiles
                 End With
             End If
         Catch ex As Exception
-
+            fpOtherAttachmentFile.ActiveSheetView.Rows.Remove(i, 1)
+            hidCount.Value = fpOtherAttachmentFile.ActiveSheetView.Rows.Count
+            lblError.Text = HttpUtility.HtmlEncode(ex.Message)
         End Try
 
     End Sub
