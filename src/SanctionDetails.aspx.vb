@@ -102,7 +102,7 @@ Public Class SanctionDetails
                 Dim sUseImage As String
                 For Each BuildingRow In pdtBuildings.Tables(0).Rows
                     If BuildingRow("No_Of_Pworks") <> 0 Then
-                        sBuild.Append(" <Node Text='" & Replace(BuildingRow("Name"), "&", " ") & "' Expanded='True' Value='" & BuildingRow("BuildingId") & "' ImageUrl='../../BPAMS.Common/images/Building/building.jpg'>")
+                        sBuild.Append(" <Node Text='" & System.Security.SecurityElement.Escape(Replace(BuildingRow("Name"), "&", " ")) & "' Expanded='True' Value='" & BuildingRow("BuildingId") & "' ImageUrl='../../BPAMS.Common/images/Building/building.jpg'>")
 
                         'Fetching BuildingUse from DB and populating In Tree
 
@@ -111,7 +111,7 @@ Public Class SanctionDetails
                         For Each BuildingUseRow In pdtBuildingUses.Tables(0).Rows
                             sUse = getNameUSe(BuildingUseRow("BuildingUse"), BP_Misc.enUseType.Use)
                             sUseImage = getUseImagePath(sUse)
-                            sBuild.Append("<Node Text='" & sUse & "' Value='" & BuildingUseRow("BuildingUseId") & "' ImageUrl='" & sUseImage & "'>")
+                            sBuild.Append("<Node Text='" & System.Security.SecurityElement.Escape(sUse) & "' Value='" & BuildingUseRow("BuildingUseId") & "' ImageUrl='" & System.Security.SecurityElement.Escape(sUseImage) & "'>")
                             If ePlotEnum = clsEnums.enPlotDetails.PD_Authority Then
                                 pdtFloors = poSanctionFloors.GetBuildingFloors(BuildingUseRow("BuildingId"), B_SanctionBuildings.enBuildStatus.Final, BuildingUseRow("BuildingUseId"), "Asc")
                             Else
@@ -119,7 +119,7 @@ Public Class SanctionDetails
                             End If
                             Dim FloorRow As DataRow
                             For Each FloorRow In pdtFloors.Tables(0).Rows
-                                sBuild.Append(" <Node Text='" & FloorRow("FloorName") & "' Value='" & FloorRow("FloorID") & "' ImageUrl='../../BPAMS.Common/images/Building/Flats/icon_corporate.gif'/>")
+                                sBuild.Append(" <Node Text='" & System.Security.SecurityElement.Escape(Convert.ToString(FloorRow("FloorName"))) & "' Value='" & FloorRow("FloorID") & "' ImageUrl='../../BPAMS.Common/images/Building/Flats/icon_corporate.gif'/>")
 
                                 NoOfFlats = NoOfFlats + 1
 
@@ -222,7 +222,11 @@ Public Class SanctionDetails
         Dim poSanctionPlots As B_SanctionPlots
 
         poSanctionPlots = New B_SanctionPlots()
-        poSanctionPlots.GetSanctionPlots(ProposalId, -1)
+        Dim ePlotEnum As clsEnums.enPlotDetails = clsEnums.enPlotDetails.PD_Drawing
+        If rdoAuthority.Checked Then
+            ePlotEnum = clsEnums.enPlotDetails.PD_Authority
+        End If
+        poSanctionPlots.GetSanctionPlots(ProposalId, ePlotEnum)
 
         Dim plotID As Integer = poSanctionPlots.PlotID
         Dim oSanctionUnits As B_SanctionUnits
@@ -243,7 +247,11 @@ Public Class SanctionDetails
             hidFloorId.Value = ""
             Dim pdtSanctionBuilding As DataSet
             pdtSanctionBuilding = New DataSet()
-            pdtSanctionBuilding = oSanctionBuildings.GetSantionBuildings(plotID, , , "Desc")
+            If ePlotEnum = clsEnums.enPlotDetails.PD_Authority Then
+                pdtSanctionBuilding = oSanctionBuildings.GetSantionBuildings(plotID, B_SanctionBuildings.enBuildStatus.Final, , "Desc")
+            Else
+                pdtSanctionBuilding = oSanctionBuildings.GetSantionBuildings(plotID, , , "Desc")
+            End If
             If Not (pdtSanctionBuilding Is Nothing) Then
                 Dim col As DataColumn
                 col = New DataColumn("BuildingTypeName")
@@ -452,9 +460,9 @@ Public Class SanctionDetails
         Dim selectedPath As String = ""
         For Each path As String In nodepath.Split("/"c)
             If path = e.NodeClicked.Text Then
-                selectedPath = selectedPath + "<span style ='color:#FF8000'>" + path + " </span> "
+                selectedPath = selectedPath + "<span style ='color:#FF8000'>" + Server.HtmlEncode(path) + " </span> "
             Else
-                selectedPath = selectedPath + "<span style ='color:#990000'>" + path + " </span><span style ='color:#990000;font-size:7px;'>>></span> "
+                selectedPath = selectedPath + "<span style ='color:#990000'>" + Server.HtmlEncode(path) + " </span><span style ='color:#990000;font-size:7px;'>>></span> "
             End If
         Next
 
@@ -496,9 +504,9 @@ Public Class SanctionDetails
     End Sub
     Public Function TruncateString(ByVal source As String) As String
         If source.Length > 20 Then
-            source = source.Substring(0, 20)
+            source = source.Substring(0, 20) + "..."
         End If
-        Return source + "..."
+        Return source
     End Function
 
     Private Sub rdoDrawing_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoDrawing.CheckedChanged

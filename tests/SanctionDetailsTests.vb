@@ -98,6 +98,18 @@ Public Class SanctionDetailsTests
     End Sub
 
     <Fact>
+    Public Sub TreeShowsABuildingWhoseNameHasAnApostrophe()
+        Dim b As New Browser(oSite)
+        b.Login("ee")
+        oSite.Query("INSERT INTO B_SanctionPlots (PlotID, ProposalId, PlotDetailsType, PlotUse) VALUES (1291, 1291, 1, 1);" &
+            "INSERT INTO B_SanctionBuildings (BuildingId, PlotId, Name, BuildingType, BuildingHeight) VALUES (1291, 1291, 'D''Souza Wing', '1', 9);" &
+            "INSERT INTO B_SanctionBuildingUse (BuildingUseId, BuildingId, BuildingUse, BuildingSubUse) VALUES (1292, 1291, 1, 102);")
+        b.Get("SanctionDetails.aspx?iProposalId=1291")
+        ClickNode(b, "D&#39;Souza Wing")
+        Assert.Equal({"Residential|Apartment / Group Housing"}, Rows(b, "tblBuildingUses"))
+    End Sub
+
+    <Fact>
     Public Sub TreeBrowsesThePlotBuildingUseFloorAndUnit()
         Dim b As New Browser(oSite)
         b.Login("ee")
