@@ -98,7 +98,7 @@ Public Class SaveAttachments
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
