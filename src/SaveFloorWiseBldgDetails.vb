@@ -17,8 +17,6 @@ Public Class SaveFloorWiseBldgDetails
         Try
             Dim oDB As New ReadDataXML
             Dim obj As New RALNETEC.BPAMS.B_FloorWiseBuildDetails
-            'Delete all data and insert once again for a particular prposal ID
-            obj.Delete(iProposalId)
             SaveDetails(iProposalId, sDataXMLPath)
         Catch ex As Exception
             RALNETEC.DataAccess.clsFunctions.ErrorLog(Today(), "BPAMS.Common", "SaveFloorWiseBldgDetails", "GetData", ex.Message)
@@ -33,6 +31,8 @@ Public Class SaveFloorWiseBldgDetails
         ' immediate parent) with attribute columns on. For example, a FLOOR attribute Name gives
         ' column FLOORName.
         dtFloorWiseBuildDtls = CType(ReturnFloorWiseBuildDatatable(sDataXMLPath, "SANCTIONS_DETAILS/FLOORWISEBLDGDETAILS/FLOOR/BUILDING", 0, False, True), DataTable)
+        'Delete all data and insert once again for a particular prposal ID
+        objFloorWiseBuildDtls.Delete(iProposalId)
         iCount = 0
         If dtFloorWiseBuildDtls.Rows.Count > 0 Then
             For Each rowFloorWiseBuildDtls In dtFloorWiseBuildDtls.Rows
@@ -172,6 +172,7 @@ Public Class SaveFloorWiseBldgDetails
             Call Details(tmpAL)
             dtDetails = rsCommonDetails
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Private Function dtDetailsData(ByVal m_xmld As System.Xml.XmlDocument, ByVal sConnectedNode As String, Optional ByVal piParentNodeCount As Integer = -1,
@@ -308,9 +309,10 @@ Public Class SaveFloorWiseBldgDetails
             rsCommonDetails.TableName = "CommonDetails"
             dtDetailsData = rsCommonDetails
         Catch ex As Exception
-            ' If a node hits a column that does not exist, filling stops there. The table is
-            ' returned holding the rows added up to that point.
+            ' If a node hits a column that does not exist, filling stops there and the error
+            ' goes to the caller.
             dtDetailsData = rsCommonDetails
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -370,8 +372,8 @@ Public Class SaveFloorWiseBldgDetails
                 ayRow.Item(strPTag & m_node.Attributes(i).Name) = ""
             End If
         Next
-        Try
-            For Each node1 As Object In m_node
+        For Each node1 As Object In m_node
+            Try
                 strVal = node1.Name
                 Dim iAttributesCount1 As Integer = node1.Attributes.Count
                 For j As Integer = 0 To iAttributesCount1 - 1
@@ -382,10 +384,10 @@ Public Class SaveFloorWiseBldgDetails
                     End If
                 Next
                 ' When a child name repeats, the last one's text wins. An unknown child column
-                ' ends the loop quietly, and the node's remaining children are not read.
+                ' skips the rest of that child only; the remaining children are still set.
                 ayRow.Item(strVal) = node1.InnerText
-            Next
-        Catch Exp As ArgumentException
-        End Try
+            Catch Exp As ArgumentException
+            End Try
+        Next
     End Sub
 End Class
