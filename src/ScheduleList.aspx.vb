@@ -92,14 +92,14 @@ Partial Public Class ScheduleList
 #Region "SPREAD Subs"
     ''' <summary>
     ''' Rows are filled only on the first request, so postbacks such as the export get the sheet
-    ''' back from this session entry. The entry is shared by every page in the session that uses the
-    ''' same key.
+    ''' back from this session entry. The entry is keyed by the list's date and category, so another
+    ''' list open in the same session keeps its own rows.
     ''' </summary>
     Private Sub fplistProposal_SaveOrLoadSheetState(sender As Object, e As SheetViewStateEventArgs) Handles fpsProposals.SaveOrLoadSheetState
         If e.IsSave Then
-            Session("fpsListProposal") = e.SheetView.SaveViewState
+            Session("fpsListProposal" & SiteVisitDate & "_" & ival) = e.SheetView.SaveViewState
         Else
-            e.SheetView.LoadViewState(Session("fpsListProposal"))
+            e.SheetView.LoadViewState(Session("fpsListProposal" & SiteVisitDate & "_" & ival))
         End If
 
         ' Stops the spread from also keeping its own copy of the state.
@@ -184,7 +184,7 @@ Partial Public Class ScheduleList
         Response.Charset = ""
         Response.ContentEncoding = System.Text.Encoding.UTF8
         Response.Charset = ""
-        Response.AddHeader("content-disposition", "attachment;filename=" & filepath) 'Assign the dialog box name here
+        Response.AddHeader("content-disposition", "attachment;filename=" & System.IO.Path.GetFileName(filepath)) 'Assign the dialog box name here
         fpsProposals.SaveExcel(Response.OutputStream, FarPoint.Excel.ExcelSaveFlags.SaveCustomColumnHeaders Or FarPoint.Excel.ExcelSaveFlags.SaveAsFiltered)
         Response.ContentType = "application/vnd.ms-excel"
         ' Ends the response so that no page HTML is added after the workbook.

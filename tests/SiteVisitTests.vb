@@ -134,6 +134,23 @@ Public Class SiteVisitTests
     End Sub
 
     <Fact>
+    Public Sub ScheduleListExportsItsOwnDayWhileAnotherDaysListIsOpen()
+        Dim dtDue = Today.AddDays(30)
+        Dim b As New Browser(oSite)
+        b.Login("bi")
+        ScheduleVisit(dtDue)
+        Dim sPage = "ScheduleList.aspx?sDate=" & Mdy(dtDue) & "&ival=2"
+        b.Get(sPage)
+        Dim sList = b.Html
+        ' The next day's list, opened in another window of the same session.
+        b.Get("ScheduleList.aspx?sDate=" & Mdy(dtDue.AddDays(1)) & "&ival=2")
+        b.Html = sList
+        b.Url = sPage
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "fpsProposals"}, {"__EVENTARGUMENT", "my command"}})
+        Assert.Contains(">TMP/2024/0001</td>", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub ScheduleListListsOnlyTheVisitsOfItsCategory()
         Dim dtLate = Today.AddDays(-3)
         Dim b As New Browser(oSite)
