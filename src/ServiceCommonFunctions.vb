@@ -26,6 +26,7 @@ Public Class ServiceCommonFunctions
             orgpath = ORGConfigPhysicalPath() & "\" & GetConfigAPPValue("OrgShortName") & "\AddProposal.xml"
             rd1 = New XmlTextReader(orgpath)
             rd1.XmlResolver = Nothing
+            Try
             While rd1.Read
                 Select Case rd1.NodeType
                     Case XmlNodeType.Element
@@ -75,7 +76,9 @@ Public Class ServiceCommonFunctions
 
 
             End While
-            rd1.Close()
+            Finally
+                rd1.Close()
+            End Try
 
         Catch ex As Exception
             Return ""
