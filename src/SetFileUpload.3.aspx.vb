@@ -287,8 +287,8 @@ Partial Class SetFileUpload
                         Dim strfoldername As String = objProposal.FolderName
                         ' Slashes in the run key are replaced because they would otherwise split
                         ' the path. Example: FolderName "F", key "a/b", short name "R", RevNo "2"
-                        ' gives "Proposal\F\a_b\R2".
-                        hidPath.Value = "Proposal\" & strfoldername & "\" & Replace(strSubmisiionDate, "/", "_") & "\" & strcasetypeshortname & strrevno
+                        ' gives "F\a_b\R2".
+                        hidPath.Value = strfoldername & "\" & Replace(strSubmisiionDate, "/", "_") & "\" & strcasetypeshortname & strrevno
 
                         If Trim(.OwnerFName) <> "" Then
                             lblOwnerName.Text = Replace(Trim(.OwnerFName), "$", " ")
@@ -354,11 +354,13 @@ Partial Class SetFileUpload
 
 
         ' The data file is expected at UploadedFilePhysicalPath\Proposal\<hidPath>\Data.xml. The
-        ' flag is only ever set to "1" here and never cleared.
+        ' flag is set to "1" when the file exists and to "0" otherwise.
         strfile = "Proposal\" & hidPath.Value + "\" + "Data.xml"
         strFolder = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath() + "\" & strfile
         If File.Exists(strFolder) Then
             hidXMLFileExits.Value = "1"
+        Else
+            hidXMLFileExits.Value = "0"
         End If
 
         'Added for checking for drawing file is present or not
@@ -373,6 +375,8 @@ Partial Class SetFileUpload
 
         If File.Exists(strCertificatefile) Then
             hidDrawingFileExits.Value = "1"
+        Else
+            hidDrawingFileExits.Value = "0"
         End If
 
 
@@ -394,6 +398,7 @@ Partial Class SetFileUpload
             Else
                 trdevelopmentcerti.Visible = False
                 tr2.Visible = False
+                hidCertificateFileExits.Value = "0"
                 Exit Sub
             End If
         End If
@@ -406,6 +411,8 @@ Partial Class SetFileUpload
 
         If File.Exists(strCertificateFolder) Then
             hidCertificateFileExits.Value = "1"
+        Else
+            hidCertificateFileExits.Value = "0"
         End If
 
     End Sub

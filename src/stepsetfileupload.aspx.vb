@@ -207,7 +207,7 @@ Partial Public Class SetFileUpload
 
                 Dim sCaseS As String = XMLRead.xmlreadShortName("CaseType", objAppA.CaseType)
                 Dim sFolderNo As String = objAppA.FolderName
-                hidPath.Value = "Proposal\" & sFolderNo & "\" & Replace(sProNO, "/", "_") & "\" & sCaseS & sRevNo
+                hidPath.Value = sFolderNo & "\" & Replace(sProNO, "/", "_") & "\" & sCaseS & sRevNo
             End If
         End If
 
