@@ -160,7 +160,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If Trim(hidReportFilePath.Value) <> "" Then
+            If Trim(hidReportFilePath.Value) <> "" AndAlso IsInsideUploadFolder(hidReportFilePath.Value) Then
                 PreviousCheck = ""
                 PreviousCheck = CheckAutoDCRReportsString(hidPath.Value)
                 strParentFolderName = hidPath.Value
@@ -207,6 +207,7 @@ Partial Class SetFileUpload
         Catch ex As Exception
             hidReportFilePath.Value = ""
             ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "lnkbtnUpload_Click", ex.Message + " Trace : " + ex.StackTrace)
+            RadAjaxManager1.Alert("Report Upload Failed")
         End Try
     End Sub
 
@@ -248,7 +249,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If hidXMLFilePath.Value <> "" Then
+            If hidXMLFilePath.Value <> "" AndAlso IsInsideUploadFolder(hidXMLFilePath.Value) Then
                 If CheckAutoDCRReports(hidPath.Value) = False Then
                     RadAjaxManager1.Alert("Please Run AutoDCR.")
                 Else
@@ -263,8 +264,10 @@ Partial Class SetFileUpload
                         Dim objstore As New StoreDataXML
                         objstore.GetAllDataXML(hidProposalId.Value, Config_Session.UploadedFilePhysicalPath & "Proposal\" & hidPath.Value & "\Data.xml", True, True, 1)
                         objstore = Nothing
+                        RadAjaxManager1.Alert("XML file Uploaded Successfully")
+                    Else
+                        RadAjaxManager1.Alert("XML file not Uploaded")
                     End If
-                    RadAjaxManager1.Alert("XML file Uploaded Successfully")
                 End If
             Else
                 RadAjaxManager1.Alert("Please Upload XML File")
@@ -314,7 +317,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If hidCertificateFilePath.Value <> "" Then
+            If hidCertificateFilePath.Value <> "" AndAlso IsInsideUploadFolder(hidCertificateFilePath.Value) Then
                 If blnApproved Then
                     strParentFolderName = hidPath.Value
                     ParentPhyPath = ""
@@ -409,6 +412,8 @@ Partial Class SetFileUpload
             Else
                 lblError.Text = "File Does not Exist!"
             End If
+        Catch exAbort As System.Threading.ThreadAbortException
+            Throw
         Catch ex As Exception
             ErrorLog(Now, "BPAMSCommon", "SetUploadPage", "lnkbtnDownloadCertificate_Click", ex.Message + " Trace : " + ex.StackTrace)
         End Try
@@ -465,5 +470,12 @@ Partial Class SetFileUpload
         End If
         Return strResult
 
+    End Function
+
+    Private Function IsInsideUploadFolder(ByVal strRelPath As String) As Boolean
+        Dim strRoot As String = System.IO.Path.GetFullPath(Config_Session.UploadedFilePhysicalPath())
+        Dim strFull As String = System.IO.Path.GetFullPath(Config_Session.UploadedFilePhysicalPath() & strRelPath)
+        If Not strRoot.EndsWith(System.IO.Path.DirectorySeparatorChar) Then strRoot &= System.IO.Path.DirectorySeparatorChar
+        Return strFull.StartsWith(strRoot, StringComparison.OrdinalIgnoreCase)
     End Function
 End Class
