@@ -288,6 +288,8 @@ Partial Class SiteAddress
             xNodereader.Close()
         Catch ex As Exception
 
+        Finally
+            If xNodereader IsNot Nothing Then xNodereader.Close()
         End Try
     End Sub
     Private Sub setLabelValue(ByVal dbname As String, ByVal tovisible As String, ByVal strValue As String, ByVal isMandatory As String)
