@@ -399,7 +399,7 @@ Public Class SiteVisitDetails
             End If
             GetSiteAttachments()
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
