@@ -65,10 +65,10 @@ Partial Public Class TG_Bldg
         seConfigBPAMS.Web.Config.IniPage(Me.Page, "")
         iDesignationID = CInt(Config_Session.SessionValue(Config_Session.enConfigKeys.DesignationId))
         Dim objCALRERABuildingHead As New RALNETEC.BPAMS.CALRERABuildingHead
+        Dim objMessage As New CSMsgFLow.Message
+        objMessage.GetMessageById(Me.MessageID)
+        iState = objMessage.State
         If Not IsPostBack Then
-            Dim objMessage As New CSMsgFLow.Message
-            objMessage.GetMessageById(Me.MessageID)
-            iState = objMessage.State
 
             hidmode.Value = Me.mode
             If Val(Config_Session.GetConfigValue("HideBuildingType")) = 1 Then
@@ -112,8 +112,7 @@ Partial Public Class TG_Bldg
                 Dim objPropA As New ProposalAppendixA
                 Dim dtInfo As DataTable = objPropA.getProposalDetail(Me.ProposalId)
                 Dim marginReq As String = Config_Session.GetConfigValue("MarginalOpenSpaceRequiredFor")
-                Dim CaseID As String = dtInfo.Rows(0)("CaseType")
-                If BPAMSCommon.checkIDAvailable(CaseID, marginReq) = True Then
+                If dtInfo IsNot Nothing AndAlso dtInfo.Rows.Count > 0 AndAlso BPAMSCommon.checkIDAvailable(CStr(dtInfo.Rows(0)("CaseType")), marginReq) = True Then
                     Me.hidShowHide.Value = 1
                 Else
                     Me.hidShowHide.Value = 0
@@ -302,8 +301,8 @@ Partial Public Class TG_Bldg
                     Dim buildingNodes As XmlNodeList = XmlDoc.GetElementsByTagName("B")
                     If buildingNodes.Count > 0 Then
                         For Each buildingNode As XmlElement In buildingNodes.Item(0)
-                            BuildingID = Trim(buildingNode.GetAttribute("BID"))
-                            NoOfFloors = Trim(buildingNode.GetAttribute("FLR"))
+                            BuildingID = Val(Trim(buildingNode.GetAttribute("BID")))
+                            NoOfFloors = Val(Trim(buildingNode.GetAttribute("FLR")))
                             Dim BuildingFloorDetail As New DataTable
                             Dim objProjBuildFloor As New B_ProjectBuildingFloors
                             BuildingFloorDetail = objProjBuildFloor.GetBuildingFloorsByBuildingId(BuildingID).Tables(0)
@@ -334,7 +333,7 @@ Partial Public Class TG_Bldg
         If sAction = "AddBuilding" Then
             RadAjaxManager1.ResponseScripts.Add("javascript:clkAddBuilding();")
         ElseIf sAction = "DeleteBuilding" Then
-            If Val(hdnBuildingId.Value) > 0 Then
+            If Val(hdnBuildingId.Value) > 0 AndAlso Me.btnAdd.Visible AndAlso Me.btnSave.Visible Then
                 Dim objProjBuilds As New B_ProjectBuildings
                 objProjBuilds.DeleteByID(Val(hdnBuildingId.Value))
                 RadAjaxManager1.Alert("'" & hdnBuildingName.Value & "' building details deleted.")
