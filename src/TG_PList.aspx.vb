@@ -11,7 +11,7 @@ Partial Class TG_PLst
 
     Public ReadOnly Property Mode() As Integer
         Get
-            Return Request.QueryString("mode")
+            Return Val(Request.QueryString("mode"))
         End Get
     End Property
 
