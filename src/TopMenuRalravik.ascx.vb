@@ -68,6 +68,7 @@ Partial Public Class TopMenuRalravik
             menuSub3 = New RadMenuItem
             menuSub3.Text = "Services"
             menuTimeSheet.Items.Add(menuSub3)
+            RadMenu1.Items.Add(menuTimeSheet)
         End If
     End Sub
 
