@@ -271,7 +271,7 @@ Public Class UC_Tg_BldgDet
 
             hidProcessGridXML.Value = ""
         Catch ex As Exception
-
+            RadAjaxManager1.Alert("Building details could not be saved.")
         End Try
     End Sub
     Public Function chkBuildingFloors() As Boolean
@@ -287,8 +287,8 @@ Public Class UC_Tg_BldgDet
                     Dim vNodeList As XmlNodeList = vXML.GetElementsByTagName("B")
                     If vNodeList.Count > 0 Then
                         For Each xmlRow As XmlElement In vNodeList(0)
-                            BuildingiD = Trim(xmlRow.GetAttribute("BID"))
-                            intFloors = Trim(xmlRow.GetAttribute("FLR"))
+                            BuildingiD = Val(Trim(xmlRow.GetAttribute("BID")))
+                            intFloors = Val(Trim(xmlRow.GetAttribute("FLR")))
                             Dim dtbl As New DataTable
                             Dim objFloors As New B_ProjectBuildingFloors
                             dtbl = objFloors.GetBuildingFloorsByBuildingId(BuildingiD).Tables(0)
@@ -304,7 +304,7 @@ Public Class UC_Tg_BldgDet
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
