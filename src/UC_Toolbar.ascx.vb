@@ -95,11 +95,12 @@ Public Class UC_Toolbar
                 ArchitectID.Value = Config_Session.GetConfigValue("ArchitectID")
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub BindToolbar()
         Try
+            If Trim(sPath) = "" Then Exit Sub
             Dim xmlDoc As New System.Xml.XmlDocument()
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(sPath)
@@ -160,7 +161,7 @@ Public Class UC_Toolbar
                 Next
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -555,6 +556,10 @@ Public Class UC_Toolbar
                                 dtPostEmp = objBpostEmp.getListOfEmp(Val(hidCreatedOfficeId.Value),
                                                                      iNTPId).Tables(0)
                             End If
+                            If dtPostEmp.Rows.Count = 0 Then
+                                RadAjaxManager1.Alert("No employee is mapped to the next level of work flow.")
+                                Exit Select
+                            End If
                             BPAMSCommon.sendProposal(BPAMSCommon.enSendProposal.iSend,
                                              Val(MessageID), FlowId,
                                         dtPostEmp.Rows(0).Item("PostID") & "-" & dtPostEmp.Rows(0).Item("PersonID"),
@@ -595,7 +600,8 @@ Public Class UC_Toolbar
                             End If
                         End If
                     Catch ex As Exception
-
+                        RadAjaxManager1.Alert("Attachments could not be copied.")
+                        Exit Select
                     End Try
 
                     RadAjaxManager1.ResponseScripts.Add("window.location.reload();")
@@ -653,7 +659,7 @@ Public Class UC_Toolbar
             System.IO.File.Copy(sSourcePath, sDestPath, True)
             objRecord_Attachments.UpdateRecordVitualPath(iAttachID, sShortName)
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -665,6 +671,12 @@ Public Class UC_Toolbar
         Catch ex As Exception
             Return False
         End Try
+    End Function
+    Private Function IsOwnerShipDoc(ByVal ArrDesigId() As String, ByVal oDocId As Object) As Boolean
+        For j As Integer = 0 To Math.Min(ArrDesigId.Length, 10) - 1
+            If ArrDesigId(j) = oDocId Then Return True
+        Next
+        Return False
     End Function
     Private Sub sendSMS(ByVal iProposalId As Integer, Optional ByVal app As Integer = 0)
         Try
@@ -881,7 +893,7 @@ Public Class UC_Toolbar
                                     Dim ArrDesigId() As String = Split(Config_Session.GetConfigValue("OwnerShipDocChkId"), "#")
 
                                     For i As Integer = 0 To dtLorretor.Rows.Count - 1
-                                        If ArrDesigId(0) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(1) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(2) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(3) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(4) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(5) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(6) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(7) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(8) = dtLorretor.Rows(i).Item("DocumentID") Or ArrDesigId(9) = dtLorretor.Rows(i).Item("DocumentID") Then
+                                        If IsOwnerShipDoc(ArrDesigId, dtLorretor.Rows(i).Item("DocumentID")) Then
                                             If dtLorretor.Rows(i).Item("AttachedFlag") = 1 Then
                                                 iaccept = 1
                                             End If
@@ -951,6 +963,7 @@ Public Class UC_Toolbar
                                 Else
                                     ChkSendCondition = False
                                     Msg = "Please add Any one area details value"
+                                    Exit For
                                 End If
                             Next
                         End If
@@ -1272,9 +1285,7 @@ Public Class UC_Toolbar
                                     RadAjaxManager1.ResponseScripts.Add("clkMsgDescrition();")
                                     Return ChkSendCondition
                                 Else
-                                    RadAjaxManager1.ResponseScripts.Add("ClkSendProposal();")
                                     ChkSendCondition = True
-                                    Return ChkSendCondition
                                 End If
                             Next
                         End If
