@@ -118,7 +118,7 @@ Partial Public Class UnitDetails
                 objorgenums.GetOrgEnums(1, GetType(RALNETEC.BPAMS.clsEnums.FlatTypeEnum))
             End Try
 
-            Dim objLI(objorgenums.Count + 1) As FarPoint.Web.Spread.ListItem
+            Dim objLI(objorgenums.Count) As FarPoint.Web.Spread.ListItem
             li = New FarPoint.Web.Spread.ListItem
             li.Text = "--Select--"
             li.Value = 0
@@ -200,7 +200,7 @@ Partial Public Class UnitDetails
             GetUnitsDetails()
             ResultMessage.Text = "Unit Deleted!!!"
         Catch ex As Exception
-
+            ResultMessage.Text = "Unit could not be deleted!"
         End Try
         objUnits = Nothing
     End Sub
