@@ -37,6 +37,7 @@ Public Class UserRemark
             If Alremark.Count > 0 Then
                 For i As Integer = Alremark.Count - 1 To 0 Step -1
                     FlowObj = New VMsgFlow(Alremark(i).FlowId)
+                    strDesignation = "-"
                     If Not FlowObj Is Nothing Then
                         With FlowObj
                             If Val(Trim(rdoSelection)) > 0 Then
@@ -114,6 +115,7 @@ Public Class UserRemark
             End If
             GetUserRemarkDetails = xmlDoc.InnerXml
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
