@@ -230,7 +230,7 @@ Partial Public Class ViewDcrCell
                     Dim srevision As String = ""
                     Dim sTemp() As String
 
-                    Dim ConfigFolderPathAdd As String = Val(seConfigBPAMS.Config_Session.GetConfigValue("IncludeFolderPath"))
+                    Dim ConfigFolderPathAdd As String = seConfigBPAMS.Config_Session.GetConfigValue("IncludeFolderPath")
                     If Trim(ConfigFolderPathAdd) = "" Then
                         If Trim(.VPNo) <> "" Then
                             hidVPNo.Value = .VPNo
@@ -375,7 +375,7 @@ Partial Public Class ViewDcrCell
                         hidDocProcessID.Value = 301
                     ElseIf objLORRETORCer.ApplicationType = 2 Then
                         n = 302
-                        hidDocProcessID.Value = 301
+                        hidDocProcessID.Value = 302
                     End If
                 ElseIf iMsgSubTypeID = 1 Then '100 for work Assignment
                     n = 100
