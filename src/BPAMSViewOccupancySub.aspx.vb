@@ -612,6 +612,7 @@ Partial Public Class ViewProposalOccupancy
                             cntR = fpsUserRemarks.Rows.Count - 1
                             objHrmsExpert = objHrmsExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
                             If Not objHrmsExpert Is Nothing Then
+                                sDesignation = ""
                                 objDesignation = objDesignation.GetDesignationByID(objHrmsExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then
                                     sDesignation = objDesignation.DesignationName

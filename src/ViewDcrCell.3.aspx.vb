@@ -355,6 +355,7 @@ Partial Public Class ViewDcrCell
                             ' When no expert is found, the name, designation and date cells stay
                             ' empty, but the remark in column 5 is still written.
                             If Not (oExpert Is Nothing) Then
+                                sDesignation = ""
                                 oDesignation = oDesignation.GetDesignationByID(oExpert.DesignationID)
                                 If Not oDesignation Is Nothing Then
                                     sDesignation = oDesignation.DesignationName

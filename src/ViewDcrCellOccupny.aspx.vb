@@ -459,7 +459,7 @@ Partial Public Class ViewDcrCellOccupny
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             Dim iIndex As Integer = fpsUserRemarks.Rows.Count - 1
                             objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
-                            Dim strDesignation As String
+                            Dim strDesignation As String = ""
                             If Not objExpert Is Nothing Then
                                 objDesignation = objDesignation.GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then

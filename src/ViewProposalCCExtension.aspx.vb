@@ -506,6 +506,7 @@ Partial Class ViewProposalCCExtension
                             vFlowId = fpsUserRemarks.Rows.Count - 1
                             objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
                             If Not objExpert Is Nothing Then
+                                strUserDesignation = ""
                                 objDesig = objDesig.GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesig Is Nothing Then
                                     strUserDesignation = objDesig.DesignationName

@@ -545,6 +545,7 @@ Public Class ViewProposalPlinth
                             l = (Me.fpsUserRemarks.Rows.Count - 1)
                             objExpert = objExpert.GetExpertByID(.MsgFlowSrcId)
                             If Not objExpert Is Nothing Then
+                                strDesignation = ""
                                 objDesignation = objDesignation.GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then
                                     strDesignation = objDesignation.DesignationName

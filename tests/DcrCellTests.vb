@@ -562,4 +562,18 @@ Public Class DcrCellTests
         Assert.Equal("1", oSite.Query("SELECT CheckList1 FROM B_Project_AnnexureA2 WHERE ProposalID = 1361"))
         Assert.DoesNotContain("SANCTIONS_DETAILS", File.ReadAllText(Path.Combine(sFolder, "Data.xml")))
     End Sub
+
+    <Fact>
+    Public Sub WorkbenchShowsEachRemarkWithItsOwnSendersDesignation()
+        AddProposal(1381, 2)
+        oSite.Query("INSERT INTO Expert (ExpertID, Name, DesignationID, OfficeID, OrgId) VALUES (1381, 'Former$Officer', 999, 1, 1);" &
+            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-06 10:00:00', 5, 7, 'Site plan unclear');" &
+            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-07 10:00:00', 5, 1381, 'Checked again');")
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("ViewDcrCell.aspx?iID=1381&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Equal("(Zonal Building Clerk)", b.ValueOf("fpsUserRemarks_r0c2"))
+        Assert.Equal("Former Officer", b.ValueOf("fpsUserRemarks_r1c0"))
+        Assert.Equal("()", b.ValueOf("fpsUserRemarks_r1c2"))
+    End Sub
 End Class
