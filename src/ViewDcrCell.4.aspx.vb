@@ -178,7 +178,7 @@ Partial Public Class ViewDcrCell
                     .Cells(j, 0).Value = dtConditionalDocumentList.Rows(j)("AttachedFlag")
                     .Cells(j, 1).Value = dtConditionalDocumentList.Rows(j)("DocumentName")
                     If dtConditionalDocumentList.Rows(j)("PageNo") > 0 Then .Cells(j, 2).Value = dtConditionalDocumentList.Rows(j)("PageNo")
-                    If dtConditionalDocumentList.Rows(j)("PageNo") > 0 Then .Cells(j, 3).Value = dtConditionalDocumentList.Rows(j)("PageToNo")
+                    If dtConditionalDocumentList.Rows(j)("PageToNo") > 0 Then .Cells(j, 3).Value = dtConditionalDocumentList.Rows(j)("PageToNo")
                     If bMultiAttach Then
                         If Not Trim(dtConditionalDocumentList.Rows(j)("Attachment")) = "" Then
                             .Cells(j, 5).Value = dtConditionalDocumentList.Rows(j)("Attachment")
@@ -214,7 +214,7 @@ Partial Public Class ViewDcrCell
                     .Cells(k, 0).Value = dtAllDocumentList.Rows(k)("AttachedFlag")
                     .Cells(k, 1).Value = dtAllDocumentList.Rows(k)("DocumentName")
                     If dtAllDocumentList.Rows(k)("PageNo") > 0 Then .Cells(k, 2).Value = dtAllDocumentList.Rows(k)("PageNo")
-                    If dtAllDocumentList.Rows(k)("PageNo") > 0 Then .Cells(k, 3).Value = dtAllDocumentList.Rows(k)("PageToNo")
+                    If dtAllDocumentList.Rows(k)("PageToNo") > 0 Then .Cells(k, 3).Value = dtAllDocumentList.Rows(k)("PageToNo")
                     If bMultiAttach Then
                         If Not Trim(dtAllDocumentList.Rows(k)("Attachment")) = "" Then
                             .Cells(k, 5).Value = dtAllDocumentList.Rows(k)("Attachment")
