@@ -793,7 +793,7 @@ Partial Public Class ViewProposalOccupancy
                         objChallanReceipt = New RALNETEC.BPAMS.B_ProposalChallanReceipt
                         Dim ds As New DataSet
                         ds = objChallanReceipt.getReconcilationChallanByID(sheet.Rows(i).Tag)
-                        If Not objChallanReceipt Is Nothing Then
+                        If ds.Tables(0).Rows.Count > 0 Then
                             sheet.Cells(i, 2).Text = ds.Tables(0).Rows(0)("ReceiptNo")
                         End If
                     Else

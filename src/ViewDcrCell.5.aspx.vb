@@ -88,7 +88,7 @@ Partial Public Class ViewDcrCell
                                 Next
                                 TotalAmount = dsChallanInfo.Tables(0).Rows(j).Item("TotalChallanAmount")
 
-                                If (TotalAmount = i) Then
+                                If (CDec(TotalAmount) = CDec(i)) Then
                                     .Cells(j, 3).Text = "Yes"
                                     Me.hidPaymentStatus.Value = "paid"
                                     .Cells(j, 5).CellType = New HyperLinkCellType("javascript:ShowReceiptDetails(" & .Rows(j).Tag & "," & Me.hidProposalID.Value & ")", seConfigBPAMS.Config_Session.ImagePath & "..\images\icons\print.gif", """_self""")
@@ -103,7 +103,7 @@ Partial Public Class ViewDcrCell
                                 End If
 
                                 .Cells(j, 4).Text = dsChallanInfo.Tables(0).Rows(j).Item("TotalChallanAmount")
-                                .Cells(j, 6).CellType = New HyperLinkCellType("javascript:ShowLogic(" & .Cells(j, 0).Tag & ")", seConfigBPAMS.Config_Session.ImagePath & "..\images\icons\edit.gif", """_self""")
+                                .Cells(j, 6).CellType = New HyperLinkCellType("javascript:ShowLogic(" & .Rows(j).Tag & ")", seConfigBPAMS.Config_Session.ImagePath & "..\images\icons\edit.gif", """_self""")
 
                                 ChallanAmount = 0
                                 TotalAmount = 0
@@ -140,7 +140,7 @@ Partial Public Class ViewDcrCell
                                     Dim objProposalchallanReceipt As New RALNETEC.BPAMS.B_ProposalChallanReceipt
                                     Dim dsReceiptRcd As New DataSet
                                     dsReceiptRcd = objProposalchallanReceipt.getReconcilationChallanByID(.Rows(j).Tag, -1)
-                                    If Not objProposalchallanReceipt Is Nothing Then
+                                    If Not dsReceiptRcd Is Nothing AndAlso dsReceiptRcd.Tables(0).Rows.Count > 0 Then
                                         .Cells(j, 2).Text = dsReceiptRcd.Tables(0).Rows(0).Item("ReceiptNo")
                                     End If
                                 Else
@@ -149,7 +149,7 @@ Partial Public Class ViewDcrCell
                                 End If
 
                                 .Cells(j, 4).Text = dsChallanInfo.Tables(0).Rows(j).Item("TotalAmountByAuthority")
-                                .Cells(j, 6).CellType = New HyperLinkCellType("javascript:ShowLogic(" & .Cells(j, 0).Tag & ")", seConfigBPAMS.Config_Session.ImagePath & "..\images\icons\edit.gif", """_self""")
+                                .Cells(j, 6).CellType = New HyperLinkCellType("javascript:ShowLogic(" & .Rows(j).Tag & ")", seConfigBPAMS.Config_Session.ImagePath & "..\images\icons\edit.gif", """_self""")
 
                             Next
                         Else

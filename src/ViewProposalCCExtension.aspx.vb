@@ -669,7 +669,7 @@ Partial Class ViewProposalCCExtension
                             Dim objReceipt As New B_ProposalChallanReceipt
                             Dim ds1 As New DataSet
                             ds1 = objReceipt.getReconcilationChallanByID(.Rows(rowCount).Tag, -1)
-                            If Not objReceipt Is Nothing Then
+                            If ds1.Tables(0).Rows.Count > 0 Then
                                 .Cells(rowCount, 2).Text = ds1.Tables(0).Rows(0)("ReceiptNo")
                             End If
                         Else

@@ -625,7 +625,7 @@ Public Class ViewProposalPlinth
                                 dtsPayDet = New DataSet
 
                                 dtsPayDet = objProChallanRT.getReconcilationChallanByID(.Rows(k).Tag)
-                                If Not objProChallanRT Is Nothing Then
+                                If dtsPayDet.Tables(0).Rows.Count > 0 Then
                                     .Cells(k, 2).Text = dtsPayDet.Tables(0).Rows(0).Item("ReceiptNo")
                                 End If
 

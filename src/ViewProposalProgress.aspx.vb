@@ -680,7 +680,7 @@ Public Class ViewProposalProgress
                             Dim objpaymentDetail As New B_ProposalChallanReceipt()
                             Dim OnlinePayDetail As New DataSet()
                             OnlinePayDetail = objpaymentDetail.getReconcilationChallanByID(.Rows(i).Tag, -1)
-                            If Not objpaymentDetail Is Nothing Then
+                            If OnlinePayDetail.Tables(0).Rows.Count > 0 Then
                                 .Cells(i, 2).Text = OnlinePayDetail.Tables(0).Rows(0).Item("ReceiptNo")
                             End If
                         Else

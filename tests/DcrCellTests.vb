@@ -576,4 +576,18 @@ Public Class DcrCellTests
         Assert.Equal("Former Officer", b.ValueOf("fpsUserRemarks_r1c0"))
         Assert.Equal("()", b.ValueOf("fpsUserRemarks_r1c2"))
     End Sub
+
+    <Fact>
+    Public Sub WorkbenchListsAPaidChallanThatHasNoReceiptAndTheChallansAfterIt()
+        AddProposal(1391, 2)
+        oSite.Query("INSERT INTO B_ProposalChallans (ProposalID, ChallanNo, ChallanType, ChallanStatus, PaymentStatus, TotalAmountByAuthority) VALUES (1391, 'CH/1391/1', 3, 1, 1, 2500);" &
+            "INSERT INTO B_ProposalChallans (ProposalID, ChallanNo, ChallanType, ChallanStatus, PaymentStatus, TotalAmountByAuthority) VALUES (1391, 'CH/1391/2', 3, 1, 0, 700);")
+        Dim b As New Browser(oSite)
+        b.Login("dcr")
+        b.Get("ViewDcrCell.aspx?iID=1391&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
+        Assert.Equal("", b.TextOf("lblerror"))
+        Assert.Equal("paid", b.ValueOf("fpChallanInformation_r0c3"))
+        Assert.Equal("Unpaid", b.ValueOf("fpChallanInformation_r1c3"))
+        Assert.Equal("700", b.ValueOf("fpChallanInformation_r1c4"))
+    End Sub
 End Class
