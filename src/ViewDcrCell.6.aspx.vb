@@ -59,7 +59,11 @@ Partial Public Class ViewDcrCell
                         Me.RadAjaxManager1.ResponseScripts.Add("clkRunCheckedPrint('You can not run AutoDCR without permission, please contact to administrator.');")
                     End If
                 Case "AutoDCR"
-                    runAutoDCR()
+                    If checkPerson() = True Then
+                        runAutoDCR()
+                    Else
+                        Me.lblerror.Text = "You can not run AutoDCR without permission, please contact to administrator."
+                    End If
                 Case "CreateText"
                     Dim bok As Boolean = checkPerson(True)
                 Case "PrintDrawing"
@@ -213,6 +217,7 @@ Partial Public Class ViewDcrCell
                             If dsAllChallanDetails IsNot Nothing Then
                                 If dsAllChallanDetails.Tables(0).Rows.Count > 0 Then
                                     bok = True
+                                    Exit For
                                 Else
                                     bok = False
                                 End If
@@ -228,6 +233,8 @@ Partial Public Class ViewDcrCell
                 End If
 
             Catch ex As Exception
+                bok = False
+                Me.lblerror.Text = ex.Message
             End Try
             dsAllChallan = Nothing
             dsAllChallanDetails = Nothing
@@ -247,6 +254,7 @@ Partial Public Class ViewDcrCell
                             If dsAllChallanDetails IsNot Nothing Then
                                 If dsAllChallanDetails.Tables(0).Rows.Count > 0 Then
                                     bok = True
+                                    Exit For
                                 Else
                                     bok = False
                                 End If
@@ -262,6 +270,8 @@ Partial Public Class ViewDcrCell
                 End If
 
             Catch ex As Exception
+                bok = False
+                Me.lblerror.Text = ex.Message
             End Try
             dsAllChallan = Nothing
             dsAllChallanDetails = Nothing
@@ -273,6 +283,10 @@ Partial Public Class ViewDcrCell
     End Function
     Private Sub lnkRunAutoDCR_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lnkRunAutoDCR.Click
 
-        runAutoDCR()
+        If checkPerson() = True Then
+            runAutoDCR()
+        Else
+            Me.lblerror.Text = "You can not run AutoDCR without permission, please contact to administrator."
+        End If
     End Sub
 End Class

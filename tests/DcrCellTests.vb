@@ -363,7 +363,7 @@ Public Class DcrCellTests
 
         ' The hand-off writes Data.xml from the template, keeps a backup-history row and redirects to the runner.
         b.Html = sForm
-        Ajax(b, "AutoDCR")
+        Ajax(b, "AutoDCR", New Dictionary(Of String, String) From {{"hidPersonSecurity", sAdapters}})
         Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Assert.Equal("http://127.0.0.1/AutoDCR/Run.aspx?MessageId=1311&Exe=AUTODCR&mode=1&DrawingState=2&FlowId=0&iBack=0&Scrutiny=1&iPriorityFlag=", b.Location)
         Assert.True(File.Exists(Path.Combine(sFolder, "Data.xml")))
