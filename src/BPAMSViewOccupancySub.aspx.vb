@@ -503,7 +503,7 @@ Partial Public Class ViewProposalOccupancy
                     sheet.Columns(8).Visible = False
 
                     If dt.Rows(i)("FolderName").ToString.Trim <> "" Then
-                        sheet.Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dt.Rows(i)("FolderName") & ")", "", "_self")
+                        sheet.Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dt.Rows(i)("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                         sheet.Cells(i, 9).Value = "Reports"
                     End If
                 Next

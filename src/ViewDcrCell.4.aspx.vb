@@ -72,7 +72,7 @@ Partial Public Class ViewDcrCell
                         .Columns(8).Visible = False
 
                         If Not dtGetAttachedDoc.Rows(i)("FolderName").ToString.Trim = "" Then
-                            .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dtGetAttachedDoc.Rows(i)("FolderName") & ")", "", "_self")
+                            .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dtGetAttachedDoc.Rows(i)("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                             .Cells(i, 9).Value = "Reports"
                         End If
 

@@ -711,7 +711,7 @@ Partial Public Class ViewDcrCellOccupny
 
                     If dtblAttachment.Rows(iIndex).Item("FolderName").ToString.Trim <> "" Then
 
-                        ssAttachment.Cells(iIndex, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dtblAttachment.Rows(iIndex).Item("FolderName") & ")", "", "_self")
+                        ssAttachment.Cells(iIndex, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dtblAttachment.Rows(iIndex).Item("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                         ssAttachment.Cells(iIndex, 9).Value = "Reports"
 
                     End If
@@ -789,7 +789,7 @@ Partial Public Class ViewDcrCellOccupny
                 If dtblOptDocList.Rows(iRepeat).Item("PageNo") > 0 Then
                     ssOptDoc.Cells(iRepeat, 2).Value = dtblOptDocList.Rows(iRepeat).Item("PageNo")
                 End If
-                If dtblOptDocList.Rows(iRepeat).Item("PageNo") > 0 Then
+                If dtblOptDocList.Rows(iRepeat).Item("PageToNo") > 0 Then
                     ssOptDoc.Cells(iRepeat, 3).Value = dtblOptDocList.Rows(iRepeat).Item("PageToNo")
                 End If
                 If Trim(dtblOptDocList.Rows(iRepeat).Item("Attachment")) <> "" Then
@@ -814,7 +814,7 @@ Partial Public Class ViewDcrCellOccupny
                 If dtblDocList.Rows(iRepeat).Item("PageNo") > 0 Then
                     ssAllDoc.Cells(iRepeat, 2).Value = dtblDocList.Rows(iRepeat).Item("PageNo")
                 End If
-                If dtblDocList.Rows(iRepeat).Item("PageNo") > 0 Then
+                If dtblDocList.Rows(iRepeat).Item("PageToNo") > 0 Then
                     ssAllDoc.Cells(iRepeat, 3).Value = dtblDocList.Rows(iRepeat).Item("PageToNo")
                 End If
                 If Trim(dtblDocList.Rows(iRepeat).Item("Attachment")) <> "" Then
@@ -988,7 +988,7 @@ Partial Public Class ViewDcrCellOccupny
                                 End If
                             End If
                             ssChallan.Cells(iChIndex, 4).Text = dsBudget.Tables(0).Rows(iChIndex).Item("TotalChallanAmount")
-                            ssChallan.Cells(iChIndex, 6).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:ShowLogic(" & ssChallan.Cells(iChIndex, 0).Tag & ")", Config_Session.ImagePath() & "..\images\icons\edit.gif", """_self""")
+                            ssChallan.Cells(iChIndex, 6).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:ShowLogic(" & ssChallan.Rows(iChIndex).Tag & ")", Config_Session.ImagePath() & "..\images\icons\edit.gif", """_self""")
                             dblHeadsAmount = 0
                             dblTotalAmount = 0
                             dblSumChallanAmount = 0
@@ -1019,7 +1019,7 @@ Partial Public Class ViewDcrCellOccupny
                                 Dim objBReceipt As New RALNETEC.BPAMS.B_ProposalChallanReceipt
                                 Dim dsReceiptPPNo As New DataSet()
                                 dsReceiptPPNo = objBReceipt.getReconcilationChallanByID(ssChallan.Rows(iChIndex).Tag, -1)
-                                If Not objBReceipt Is Nothing Then
+                                If Not dsReceiptPPNo Is Nothing AndAlso dsReceiptPPNo.Tables.Count > 0 AndAlso dsReceiptPPNo.Tables(0).Rows.Count > 0 Then
                                     ssChallan.Cells(iChIndex, 2).Text = dsReceiptPPNo.Tables(0).Rows(0).Item("ReceiptNo")
                                 End If
 
@@ -1028,7 +1028,7 @@ Partial Public Class ViewDcrCellOccupny
                                 ssChallan.Cells(iChIndex, 3).Text = "Unpaid"
                             End If
                             ssChallan.Cells(iChIndex, 4).Text = dsBudget.Tables(0).Rows(iChIndex).Item("TotalAmountByAuthority")
-                            ssChallan.Cells(iChIndex, 6).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:ShowLogic(" & ssChallan.Cells(iChIndex, 0).Tag & ")", Config_Session.ImagePath() & "..\images\icons\edit.gif", """_self""")
+                            ssChallan.Cells(iChIndex, 6).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:ShowLogic(" & ssChallan.Rows(iChIndex).Tag & ")", Config_Session.ImagePath() & "..\images\icons\edit.gif", """_self""")
                         Next
                     Else
                         hidPaymentStatus.Text = "No"
@@ -1203,7 +1203,7 @@ Partial Public Class ViewDcrCellOccupny
         Dim dtblAttachment As New DataTable
         Dim iSelectedFile As Integer
         Dim lstrFilePath As String = BPAMSCommon.getFilePath(hidProposalID.Text)
-        dtblAttachment = CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageId, -1, 0, "AttachedOn", False, ".DWG").Tables(0)
+        dtblAttachment = CSMsgFLow.VMsgDocument.GetApprovedDrawing(hidMsgID.Text, -1, 0, "AttachedOn", False, ".DWG").Tables(0)
         Dim sFileDetlPath As String
         If dtblAttachment.Rows.Count > 0 Then
             iSelectedFile = hidFileNo.Text
@@ -1381,6 +1381,7 @@ Partial Public Class ViewDcrCellOccupny
                             If Not dsBudgetHead Is Nothing Then
                                 If dsBudgetHead.Tables(0).Rows.Count > 0 Then
                                     chkPrintingFees = True
+                                    Exit For
                                 Else
                                     chkPrintingFees = False
                                 End If
@@ -1395,8 +1396,7 @@ Partial Public Class ViewDcrCellOccupny
                     chkPrintingFees = False
                 End If
             Catch ex As Exception
-
-
+                lblerror.Text = ex.Message
             End Try
             dsBudget = Nothing
             dsBudgetHead = Nothing
@@ -1414,6 +1414,7 @@ Partial Public Class ViewDcrCellOccupny
                             If Not dsBudgetHead Is Nothing Then
                                 If dsBudgetHead.Tables(0).Rows.Count > 0 Then
                                     chkPrintingFees = True
+                                    Exit For
                                 Else
                                     chkPrintingFees = False
                                 End If
@@ -1428,7 +1429,7 @@ Partial Public Class ViewDcrCellOccupny
                     chkPrintingFees = False
                 End If
             Catch ex As Exception
-
+                lblerror.Text = ex.Message
             End Try
             dsBudget = Nothing
             dsBudgetHead = Nothing

@@ -424,7 +424,7 @@ Partial Public Class ViewProposal
 
 
                     If dtAtt.Rows(i).Item("FolderName").ToString.Trim <> "" Then
-                        fpsheet.Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dtAtt.Rows(i).Item("FolderName") & ")", "", "_self")
+                        fpsheet.Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dtAtt.Rows(i).Item("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                         fpsheet.Cells(i, 9).Value = "Reports"
                     End If
                 Next i

@@ -403,7 +403,7 @@ Partial Class ViewProposalCCExtension
                         .Cells(iFileNo, 8).Value = dt.Rows(iFileNo)("Attachment")
                         .Columns(8).Visible = False
                         If dt.Rows(iFileNo)("FolderName").ToString.Trim <> "" Then
-                            .Cells(iFileNo, 9).CellType = New HyperLinkCellType("javascript:Reports(" & dt.Rows(iFileNo)("FolderName") & ")", "", "_self")
+                            .Cells(iFileNo, 9).CellType = New HyperLinkCellType("javascript:Reports('" & dt.Rows(iFileNo)("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                             .Cells(iFileNo, 9).Value = "Reports"
                         End If
                     Next

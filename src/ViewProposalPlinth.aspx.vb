@@ -416,7 +416,7 @@ Public Class ViewProposalPlinth
                             .Cells(i, 8).Value = dtAttach.Rows(i).Item("Attachment")
                             .Columns(8).Visible = False
                             If Not dtAttach.Rows(i).Item("FolderName").ToString.Trim = "" Then
-                                .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dtAttach.Rows(i).Item("FolderName") & ")", "", "_self")
+                                .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dtAttach.Rows(i).Item("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                                 .Cells(i, 9).Value = "Reports"
 
                             End If

@@ -432,7 +432,7 @@ Public Class ViewProposalProgress
                         .Cells(i, 8).Value = dt.Rows(i)("Attachment")
                         .Columns(8).Visible = False
                         If Not dt.Rows(i)("FolderName").ToString.Trim = "" Then
-                            .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports(" & dt.Rows(i)("FolderName") & ")", "", "_self")
+                            .Cells(i, 9).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:Reports('" & dt.Rows(i)("FolderName").ToString.Replace("\", "\\").Replace("'", "\'") & "')", "", "_self")
                             .Cells(i, 9).Value = "Reports"
                         End If
 
