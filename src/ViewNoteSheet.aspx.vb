@@ -332,9 +332,11 @@ Public Class ViewNoteSheet
                     lblnote.Text = "There is no notesheet available !!!"
                 End If
             Catch ex As Exception
+                lblnote.Text = "Unable to display the complete notesheet."
             End Try
 
         Catch ex As Exception
+            lblnote.Text = "Unable to load the notesheet remarks."
         Finally
         End Try
     End Sub
