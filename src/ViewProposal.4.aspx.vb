@@ -243,6 +243,7 @@ Partial Public Class ViewProposal
                             '-----Getting Remarks Sender Information----
                             oExpert = oExpert.GetExpertByID(vFlow.MsgFlowSrcId, "DataSource")
                             If Not oExpert Is Nothing Then
+                                expertDesignation = ""
                                 Try
                                     oDesignation = oDesignation.GetDesignationByID(oExpert.DesignationID)
                                     If Not oDesignation Is Nothing Then
