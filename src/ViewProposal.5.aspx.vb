@@ -216,6 +216,7 @@ Partial Public Class ViewProposal
             DocumentDetails(objBPS)
             btnSave1.Visible = True
         Catch ex As Exception
+            lblerror.Text = ex.Message
 
         End Try
 
@@ -408,7 +409,7 @@ Partial Public Class ViewProposal
     Private Function getFlowID() As Integer
         Dim objBProject As RALNETEC.BPAMS.B_ProjectDetails = New RALNETEC.BPAMS.B_ProjectDetails
         Dim dtProp As DataTable = New DataTable()
-        Dim dtProposal As DataTable
+        Dim dtProposal As DataTable = New DataTable()
         Dim iflowId As Integer
         If seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.DesignationId) = ServiceCommonFunctions.GetConfigValue("ArchitectID") Then
             dtProposal = objBProject.GetProposalList(BP_Proposal_Status.DashboardListType.PendingDocuments, 0, seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserID), -1, "", "6", clsEnums.enProposalScrutiny.All, "", "1,2", "ProposalId", False, #1/1/1900#, #1/1/1900#, "", "", -1, #1/1/1900#, #1/1/1900#, "", "", -1, "RT", Me.iProposalID, -1, "", "", "", RALNETEC.BPAMS.B_ProjectDetails.enFilterType.Equal, -1, RALNETEC.BPAMS.B_ProjectDetails.enFilterType.Equal, -1, -1, "", "", "", "", False, False, -1, "", "")
