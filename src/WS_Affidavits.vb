@@ -418,6 +418,7 @@ Public Class WS_Affidavits
 
                     aI.SetAttribute("PROPID", iPID)
 
+                    ID = "-"
                     If Not IsDBNull(dtProposal.Rows(i)("BCPNO")) Then
 
                         If Not Trim(dtProposal.Rows(i)("BCPNO")) = "" Then
@@ -598,7 +599,7 @@ Public Class WS_Affidavits
             For i As Integer = 0 To dtProposal.Rows.Count - 1
                 aI = resourceXml.CreateElement("I")
                 aI.SetAttribute("PROPID", iProposalID)
-                aI.SetAttribute("QuarterType", dtProposal.Rows(i)("QuarterType"))
+                aI.SetAttribute("QuarterType", dtProposal.Rows(i)("QuarterType").ToString())
 
                 If Not IsDBNull(dtProposal.Rows(i)("QuarterType")) Then
                     sCaseName = dtProposal.Rows(i)("Years") & " | Quarter - " & dtProposal.Rows(i)("QuarterType")
@@ -1128,8 +1129,8 @@ Public Class WS_Affidavits
                 iYear = iValue
             Next
             If Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("ArchitectID") OrElse Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("StructuralEngineer") OrElse Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("LicenseEngineer") Then
-                If iYear < iValue Then
-                    For iCounter = 1 To 1
+                If iYear < sMonth Then
+                    For iCounter = dtLease.Rows.Count To dtLease.Rows.Count
                         strCell = strCell & ",Y" & Convert.ToString(iCounter)
                         Tabber.SetAttribute("Y" & Convert.ToString(iCounter), "1")
                         iValue = Today.Year

@@ -133,6 +133,21 @@ Public Class AffidavitTests
     End Sub
 
     <Fact>
+    Public Sub ArchitectGetsTheCurrentYearTabWhenTheAffidavitsAreOfAnEarlierYear()
+        ' A file whose only affidavit is of last year's fourth quarter
+        oSite.Query("INSERT INTO B_ProjectAffidavits (ProposalId, Years, QuarterType) VALUES (1030, " & (iYear - 1) & ", 4)")
+        Try
+            Dim a As New Browser(oSite)
+            a.Login("arch")
+            Dim sGrid = GridXml(a.Post("DataServices/WS_Affidavits.asmx/GetAffidavit", New Dictionary(Of String, String) From {{"proposalid", "1030"}}))
+            Assert.Contains("Cells=""All,Y0,Y1""", sGrid)
+            Assert.Contains("Y1ButtonText=""  " & iYear & "  """, sGrid)
+        Finally
+            oSite.Query("DELETE FROM B_ProjectAffidavits WHERE ProposalId = 1030")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BlockNeedsRemarksThenBlocksTheArchitectAndRevokeActivatesHim()
         Dim o As New Browser(oSite)
         o.Login("ee")
