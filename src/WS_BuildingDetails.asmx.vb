@@ -61,7 +61,7 @@ Public Class WS_BuildingDetails
             End If
             Return resourceXml.InnerXml
         Catch ex As Exception
-            Return ServiceCommonFunctions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGError("")
         End Try
 
 
@@ -106,7 +106,7 @@ Public Class WS_BuildingDetails
             Next
             Return xmldoc.InnerXml
         Catch ex As Exception
-            Return ServiceCommonFunctions.GetTGBlank()
+            Return ServiceCommonFunctions.GetTGError("")
         End Try
     End Function
     Private Function GetRejectionType(ByVal iRejectionTypeValue As Integer)
