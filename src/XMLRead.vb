@@ -11,6 +11,7 @@ Public Class XMLRead
 	''' returns Nothing. On any error it returns "".
 	''' </summary>
 	Public Shared Function xmlread(optiondbname As string, optionvalue As String) as String
+        Dim optionreader As XmlTextReader = Nothing
         Try
 
             Dim Strarray() As String
@@ -25,7 +26,7 @@ Public Class XMLRead
 
 
             keycatession = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
-            Dim optionreader As New XmlTextReader(keycatession)
+            optionreader = New XmlTextReader(keycatession)
             ' With no resolver, DTDs and external entities are not fetched while scanning.
             optionreader.XmlResolver = Nothing
             While optionreader.Read()
@@ -72,7 +73,7 @@ Public Class XMLRead
                                 End If
 
                                 optionreader.MoveToNextAttribute()
-                                If availabledbname = optiondbname Then
+                                If availabledbname = optiondbname AndAlso id <> "" Then
                                     Strarray = Split(id, ".")
                                     If Strarray.Length > 0 Then
                                         ' The text before the first "." must convert to an
@@ -112,6 +113,8 @@ Public Class XMLRead
             optionreader.Close()
         Catch ex As Exception
             Return ""
+        Finally
+            If optionreader IsNot Nothing Then optionreader.Close()
         End Try
 
     End Function
@@ -120,6 +123,7 @@ Public Class XMLRead
 	''' element still needs text content for the match to be tested.
 	''' </summary>
 	Public Shared Function xmlreadShortName(optiondbname As String, optionvalue As String) As String
+        Dim optionreader As XmlTextReader = Nothing
         Try
             Dim Strarray() As String
             Dim availabledbname As String
@@ -132,7 +136,7 @@ Public Class XMLRead
 
 
             keycatession = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
-            Dim optionreader As New XmlTextReader(keycatession)
+            optionreader = New XmlTextReader(keycatession)
             optionreader.XmlResolver = Nothing
             While optionreader.Read()
                 Select Case optionreader.NodeType
@@ -160,7 +164,7 @@ Public Class XMLRead
                                     optionno = optionreader.Value
                                 End If
                                 optionreader.MoveToNextAttribute()
-                                If availabledbname = optiondbname Then
+                                If availabledbname = optiondbname AndAlso id <> "" Then
                                     Strarray = Split(id, ".")
                                     If Strarray.Length > 0 Then
                                         dblen = Strarray(0)
@@ -184,6 +188,8 @@ Public Class XMLRead
             optionreader.Close()
         Catch ex As Exception
             Return ""
+        Finally
+            If optionreader IsNot Nothing Then optionreader.Close()
         End Try
     End Function
 
