@@ -58,8 +58,8 @@ Partial Public Class Model
 
 #Region "PageLoad"
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Any exception ends the load silently. Hidden fields set after the failing step keep
-        ' their markup values.
+        ' Any exception ends the load and is passed on to the caller, so the page does not
+        ' render with hidden fields left at their markup values.
         Try
             Config.IniPage(Page, "")
 
@@ -85,7 +85,7 @@ Partial Public Class Model
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 #End Region
