@@ -417,15 +417,22 @@ Partial Public Class clsDATAXML
                 rowBD = rsBuildingDetails.NewRow
                 rowBD.BeginEdit()
 
+                lsVName = Nothing : lsPWorkName = Nothing : lsNoFloor = Nothing : lsUse = Nothing : lsCommType = Nothing : lsAllComm = Nothing
+                lsHeight = Nothing : lsTerrace = Nothing : lsStaircase = Nothing : lsLift = Nothing : lsPassage = Nothing : lsTenNo = Nothing
+                lsCoveredPark = Nothing : lsNoOfWC = Nothing : lsVProposed = Nothing : lsVExisting = Nothing : lsPWCExisting = Nothing
+                lsBldgUse = Nothing : lsBldgSubUse = Nothing : lsResiConArea = Nothing : lsNonResiConArea = Nothing
+                lsCommArea = Nothing : lsResArea = Nothing : lsIndArea = Nothing : lsOthersArea = Nothing : lsOffArea = Nothing
+                lsExistingComm = Nothing : lsExistingOff = Nothing : lsExistingResi = Nothing : lsExistingIndus = Nothing : lsExistingOthers = Nothing
+                lsResiBal = Nothing : lsCommBal = Nothing : lsIndBal = Nothing : lsSpecBal = Nothing
+
                 'Table BldgBasicDetls Start
 
                 For Each ControlNode As MSXML2.IXMLDOMNode In vBldgDetailsNode.childNodes
-                    ' The ls variables filled in this loop are declared once for the whole method
-                    ' and never cleared between BLDG_DETAIL elements. A building that omits a node
-                    ' therefore keeps the previous building's value. Margin rows are built at the
-                    ' moment the MARGIN or MARGINS node is reached, so only nodes that come before
-                    ' it in the same BLDG_DETAIL reach those rows. Nodes after it feed the next
-                    ' building instead.
+                    ' The ls variables filled in this loop are cleared at the start of each
+                    ' BLDG_DETAIL element. A building that omits a node therefore gets the column
+                    ' default. Margin rows are built at the moment the MARGIN or MARGINS node is
+                    ' reached, so only nodes that come before it in the same BLDG_DETAIL reach
+                    ' those rows. Nodes after it do not reach them.
                     lsValue = ControlNode.text
                     lsNodeName = UCase(ControlNode.nodeName)
 
@@ -510,7 +517,7 @@ Partial Public Class clsDATAXML
                         Case "PROP_FSI"
                             ' Any exception while reading the PROP_FSI children is discarded.
                             ' Fields read before it keep their new values, and the rest keep
-                            ' whatever they held before, possibly from an earlier building.
+                            ' whatever they held before within this building.
                             Try
 
                                 For Each vTblValue1 In ControlNode.childNodes
