@@ -177,11 +177,11 @@ Partial Public Class AttachFile1
 
                     objSheetView.Cells(intLoop, 3).Value = dt.Rows(intLoop)("AttachedFileName")
                     objSheetView.Cells(intLoop, 4).Value = dt.Rows(intLoop)("Attachment")
-                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
+                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & BPAMSCommon.ScriptText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
                     objSheetView.Cells(intLoop, 1).Text = "Download |"
                     If Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.CurrentActivityID) = seConfigBPAMS.Config_Session.GetConfigValue("DCRCellID") Then
                     Else
-                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
+                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                         objSheetView.Cells(intLoop, 2).Text = "Remove |"
 
                     End If
@@ -257,10 +257,10 @@ Partial Public Class AttachFile1
 
                     objSheetView.Cells(intLoop, 3).Value = dt.Rows(intLoop)("AttachedFileName")
                     objSheetView.Cells(intLoop, 4).Value = dt.Rows(intLoop)("Attachment")
-                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
+                    objSheetView.Cells(intLoop, 1).CellType = New HyperLinkCellType("javascript:clkDownload('" & BPAMSCommon.ScriptText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "')", "", """_self""")
                     objSheetView.Cells(intLoop, 1).Text = "Download |"
                     If dt.Rows(intLoop)("ATTACHEDBY") = Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.Login_ExpertID) Then
-                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
+                        objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText((dt.Rows(intLoop)("Attachment")).ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                         objSheetView.Cells(intLoop, 2).Text = "Remove |"
 
                     End If
@@ -288,11 +288,8 @@ Partial Public Class AttachFile1
             Dim strRemovePath As String = hisRemove.Value.Replace("##", "\")
             Dim strActualPath As String = Config_Session.UploadedFilePhysicalPath & "\" & strRemovePath
             ' Only a file that a row of this grid lists is removed, from the row that lists it.
-            Dim iRow As Integer = -1
-            For j As Integer = 0 To fpAttachmentFile.ActiveSheetView.Rows.Count - 1
-                If strRemovePath = Convert.ToString(fpAttachmentFile.ActiveSheetView.Cells(j, 4).Value) Then iRow = j
-            Next
-            If iRow >= 0 AndAlso IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
+            Dim iRow As Integer = BPAMSCommon.RowOfPath(fpAttachmentFile.ActiveSheetView, strRemovePath)
+            If iRow >= 0 AndAlso BPAMSCommon.IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
                 hidRemoveIndex.Value = iRow
                 File.Delete(strActualPath)
                 If fpAttachmentFile.ActiveSheetView.Cells(hidRemoveIndex.Value, 0).Value <> 0 Then
@@ -316,7 +313,7 @@ Partial Public Class AttachFile1
             Dim strRemovePath As String = hisRemove.Value.Replace("##", "\")
             Dim strActualPath As String = Config_Session.UploadedFilePhysicalPath & "\" & strRemovePath
             Dim physicalpath As String = Config_Session.UploadedFilePAth & "\" & strRemovePath
-            If IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
+            If BPAMSCommon.IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
                 Dim objFileInfo As New System.IO.FileInfo(strActualPath)
                 If objFileInfo.Exists Then
                     Response.Clear()
@@ -388,7 +385,7 @@ Partial Public Class AttachFile1
 
             Dim intLoop As Integer
             For intLoop = 0 To intRecords - 1
-                objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & JsText(objSheetView.Cells(intLoop, 4).Value.ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
+                objSheetView.Cells(intLoop, 2).CellType = New HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText(objSheetView.Cells(intLoop, 4).Value.ToString.Replace("\", "##")) & "','" & intLoop & "')", "", """_self""")
                 objSheetView.Cells(intLoop, 2).Text = "Remove |"
             Next
             objSheetView = Nothing
@@ -421,34 +418,12 @@ Partial Public Class AttachFile1
         hidAttachFPCount.Value = rowIndex
     End Sub
 
-    Private Function IsInsideUploadFolder(ByVal strPath As String) As Boolean
-        Try
-            Dim strBase As String = Path.GetFullPath(Config_Session.UploadedFilePhysicalPath & "\")
-            Dim strFull As String = Path.GetFullPath(strPath)
-            Return strFull.StartsWith(strBase, StringComparison.OrdinalIgnoreCase)
-        Catch ex As Exception
-            Return False
-        End Try
-    End Function
-
-    Private Function JsText(ByVal strValue As String) As String
-        Dim sb As New System.Text.StringBuilder()
-        For Each ch As Char In strValue
-            If (ch >= "a"c AndAlso ch <= "z"c) OrElse (ch >= "A"c AndAlso ch <= "Z"c) OrElse (ch >= "0"c AndAlso ch <= "9"c) Then
-                sb.Append(ch)
-            Else
-                sb.Append("\u").Append(Convert.ToInt32(ch).ToString("X4"))
-            End If
-        Next
-        Return sb.ToString()
-    End Function
-
     Sub Attached12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attached12.Click
 
         Dim strRemovePath As String = hisRemove.Value.Replace("##", "\")
         Dim strActualPath As String = Config_Session.UploadedFilePhysicalPath & "\" & strRemovePath
         Dim physicalpath As String = Config_Session.UploadedFilePAth & "\" & strRemovePath
-        If IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
+        If BPAMSCommon.IsInsideUploadFolder(strActualPath) AndAlso File.Exists(strActualPath) Then
             Dim objFileInfo As New System.IO.FileInfo(strActualPath)
             If objFileInfo.Exists Then
                 Response.Clear()

@@ -285,10 +285,10 @@ Partial Class AttchAffidavitFiles
                         .Cells(i, 0).Value = dt.Rows(i).Item("AttachID")
                         .Cells(i, 3).Value = dt.Rows(i).Item("AttachedFileName")
                         .Cells(i, 4).Value = dt.Rows(i).Item("Attachment")
-                        .Cells(i, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & JsText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "')", "", """_self""")
+                        .Cells(i, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & BPAMSCommon.ScriptText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "')", "", """_self""")
                         .Cells(i, 1).Text = "Download |"
                         If sFileRemove = 0 Then
-                            .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "','" & i & "')", "", """_self""")
+                            .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText(dt.Rows(i).Item("Attachment").ToString.Replace("\", "##")) & "','" & i & "')", "", """_self""")
 
                             .Cells(i, 2).Text = "Remove |"
                         End If
@@ -442,8 +442,8 @@ Partial Class AttchAffidavitFiles
         If e.Argument = "Remove" Then
             Dim filePath As String = hisRemove.Value.Replace("##", "\")
             Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
-            Dim iRow As Integer = RowOfPath(filePath)
-            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
+            Dim iRow As Integer = BPAMSCommon.RowOfPath(fpAttachmentFile.ActiveSheetView, filePath)
+            If BPAMSCommon.IsInsideUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
                 hidRemoveIndex.Value = iRow
                 File.Delete(physicalfileName)
                 If fpAttachmentFile.ActiveSheetView.Cells(CInt(hidRemoveIndex.Value), 0).Value <> 0 Then
@@ -484,8 +484,8 @@ Partial Class AttchAffidavitFiles
         If e.Argument = "TempRemove" Then
             Dim filePath As String = hisRemove.Value.Replace("##", "\")
             Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
-            Dim iRow As Integer = RowOfPath(filePath)
-            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
+            Dim iRow As Integer = BPAMSCommon.RowOfPath(fpAttachmentFile.ActiveSheetView, filePath)
+            If BPAMSCommon.IsInsideUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) AndAlso iRow >= 0 Then
                 File.Delete(physicalfileName)
                 fpAttachmentFile.ActiveSheetView.Rows.Remove(iRow, 1)
             End If
@@ -498,7 +498,7 @@ Partial Class AttchAffidavitFiles
             Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
             Dim localfileName As String = Config_Session.UploadedFilePAth & "\" & filePath
 
-            If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
+            If BPAMSCommon.IsInsideUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
                 Dim FileObj As New FileInfo(physicalfileName)
                 If FileObj.Exists Then
                     Response.Clear()
@@ -530,9 +530,9 @@ Partial Class AttchAffidavitFiles
                         .Cells(iRowcount - 1, 0).Value = 0
                         .Cells(iRowcount - 1, 3).Value = hidFileName.Text
                         .Cells(iRowcount - 1, 4).Value = hidFilePath.Text
-                        .Cells(iRowcount - 1, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & JsText(hidFilePath.Text.ToString.Replace("\", "##")) & "')", "", """_self""")
+                        .Cells(iRowcount - 1, 1).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkDownload('" & BPAMSCommon.ScriptText(hidFilePath.Text.ToString.Replace("\", "##")) & "')", "", """_self""")
                         .Cells(iRowcount - 1, 1).Text = "Download |"
-                        .Cells(iRowcount - 1, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(hidFilePath.Text.ToString.Replace("\", "##")) & "','" & iRowcount - 1 & "')", "", """_self""")
+                        .Cells(iRowcount - 1, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText(hidFilePath.Text.ToString.Replace("\", "##")) & "','" & iRowcount - 1 & "')", "", """_self""")
                         .Cells(iRowcount - 1, 2).Text = "Remove |"
                         hidCount.Value = iRowcount
                         Call fillHidPath()
@@ -551,7 +551,7 @@ Partial Class AttchAffidavitFiles
             With fpAttachmentFile.ActiveSheetView
                 Dim j As Integer
                 For j = 0 To (.Rows.Count - 1)
-                    .Cells(j, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & JsText(.Cells(j, 4).Value.ToString.Replace("\", "##")) & "','" & j & "')", "", """_self""")
+                    .Cells(j, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:clkRemove('" & BPAMSCommon.ScriptText(.Cells(j, 4).Value.ToString.Replace("\", "##")) & "','" & j & "')", "", """_self""")
                     .Cells(j, 2).Text = "Remove |"
                 Next
             End With
@@ -579,36 +579,11 @@ Partial Class AttchAffidavitFiles
         hidAttachFPCount.Value = irowcount
     End Sub
 
-    Private Function IsInUploadFolder(ByVal physicalfileName As String) As Boolean
-        Try
-            Dim baseFolder As String = Path.GetFullPath(Config_Session.UploadedFilePhysicalPath & "\")
-            If Not baseFolder.EndsWith(Path.DirectorySeparatorChar) Then
-                baseFolder = baseFolder & Path.DirectorySeparatorChar
-            End If
-            Dim fullName As String = Path.GetFullPath(physicalfileName)
-            Return fullName.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase)
-        Catch ex As Exception
-            Return False
-        End Try
-    End Function
-
-    ' The grid row that holds this file, or -1 when the file is none of this affidavit's.
-    Private Function RowOfPath(ByVal filePath As String) As Integer
-        For j As Integer = 0 To fpAttachmentFile.ActiveSheetView.Rows.Count - 1
-            If filePath = Convert.ToString(fpAttachmentFile.ActiveSheetView.Cells(j, 4).Value) Then Return j
-        Next
-        Return -1
-    End Function
-
-    Private Function JsText(ByVal value As String) As String
-        Return value.Replace("'", "\x27").Replace("""", "\x22").Replace("<", "\x3C").Replace(">", "\x3E").Replace("&", "\x26")
-    End Function
-
     Sub Attached12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attached12.Click
         Dim filePath As String = hisRemove.Value.Replace("##", "\")
         Dim physicalfileName As String = Config_Session.UploadedFilePhysicalPath & "\" & filePath
         Dim localfileName As String = Config_Session.UploadedFilePAth & "\" & filePath
-        If IsInUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
+        If BPAMSCommon.IsInsideUploadFolder(physicalfileName) AndAlso File.Exists(physicalfileName) Then
             Dim FileObj As New FileInfo(physicalfileName)
             If FileObj.Exists Then
                 Response.Clear()

@@ -337,6 +337,39 @@ Partial Public Class BPAMSCommon
         Return "\Proposal\" & objProposal.FolderPath
     End Function
 
+    ''' <summary>Text for a quoted argument of a script: every character but a letter or a digit as a \u escape. Nothing gives "".</summary>
+    Public Shared Function ScriptText(ByVal s As String) As String
+        If s Is Nothing Then Return ""
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            If (c >= "a"c AndAlso c <= "z"c) OrElse (c >= "A"c AndAlso c <= "Z"c) OrElse (c >= "0"c AndAlso c <= "9"c) Then
+                sb.Append(c)
+            Else
+                sb.Append("\u").Append(Convert.ToInt32(c).ToString("x4"))
+            End If
+        Next
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>Whether a physical path lies inside the upload folder.</summary>
+    Public Shared Function IsInsideUploadFolder(ByVal sPhysicalPath As String) As Boolean
+        Try
+            Dim sBase As String = Path.GetFullPath(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & "\")
+            If Not sBase.EndsWith(Path.DirectorySeparatorChar) Then sBase &= Path.DirectorySeparatorChar
+            Return Path.GetFullPath(sPhysicalPath).StartsWith(sBase, StringComparison.OrdinalIgnoreCase)
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>The row of an attachment sheet whose path column (4) holds this path, or -1 when no row lists it.</summary>
+    Public Shared Function RowOfPath(ByVal oSheet As FarPoint.Web.Spread.SheetView, ByVal sPath As String) As Integer
+        For j As Integer = 0 To oSheet.Rows.Count - 1
+            If sPath = Convert.ToString(oSheet.Cells(j, 4).Value) Then Return j
+        Next
+        Return -1
+    End Function
+
     ''' <summary>A new proposal's folder tree (FolderPath.CreateFolderPath), with the organisation's report logo.</summary>
     Public Shared Sub CreateFolderPath(ByVal iDocId As Long, ByVal sFolderName As String)
         FolderPath.CreateFolderPath(iDocId, sFolderName, seConfigBPAMS.Config_Session.GetConfigValue("ReportLogoName"))

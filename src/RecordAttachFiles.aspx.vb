@@ -565,7 +565,7 @@ Public Class RecordAttachFiles
 
     'Escape a grid value for use inside a quoted javascript string argument
     Private Function JsArg(ByVal sValue As String) As String
-        Return sValue.Replace("\", "##").Replace("'", "\x27").Replace("""", "\x22").Replace("<", "\x3c").Replace(">", "\x3e").Replace("&", "\x26").Replace("%", "\x25")
+        Return BPAMSCommon.ScriptText(sValue.Replace("\", "##"))
     End Function
 
     'on click of ADD button

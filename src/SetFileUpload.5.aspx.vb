@@ -160,7 +160,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If Trim(hidReportFilePath.Value) <> "" AndAlso IsInsideUploadFolder(hidReportFilePath.Value) Then
+            If Trim(hidReportFilePath.Value) <> "" AndAlso BPAMSCommon.IsInsideUploadFolder(Config_Session.UploadedFilePhysicalPath() & hidReportFilePath.Value) Then
                 PreviousCheck = ""
                 PreviousCheck = CheckAutoDCRReportsString(hidPath.Value)
                 strParentFolderName = hidPath.Value
@@ -249,7 +249,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If hidXMLFilePath.Value <> "" AndAlso IsInsideUploadFolder(hidXMLFilePath.Value) Then
+            If hidXMLFilePath.Value <> "" AndAlso BPAMSCommon.IsInsideUploadFolder(Config_Session.UploadedFilePhysicalPath() & hidXMLFilePath.Value) Then
                 If CheckAutoDCRReports(hidPath.Value) = False Then
                     RadAjaxManager1.Alert("Please Run AutoDCR.")
                 Else
@@ -317,7 +317,7 @@ Partial Class SetFileUpload
                 End If
             End If
 
-            If hidCertificateFilePath.Value <> "" AndAlso IsInsideUploadFolder(hidCertificateFilePath.Value) Then
+            If hidCertificateFilePath.Value <> "" AndAlso BPAMSCommon.IsInsideUploadFolder(Config_Session.UploadedFilePhysicalPath() & hidCertificateFilePath.Value) Then
                 If blnApproved Then
                     strParentFolderName = hidPath.Value
                     ParentPhyPath = ""
@@ -472,10 +472,4 @@ Partial Class SetFileUpload
 
     End Function
 
-    Private Function IsInsideUploadFolder(ByVal strRelPath As String) As Boolean
-        Dim strRoot As String = System.IO.Path.GetFullPath(Config_Session.UploadedFilePhysicalPath())
-        Dim strFull As String = System.IO.Path.GetFullPath(Config_Session.UploadedFilePhysicalPath() & strRelPath)
-        If Not strRoot.EndsWith(System.IO.Path.DirectorySeparatorChar) Then strRoot &= System.IO.Path.DirectorySeparatorChar
-        Return strFull.StartsWith(strRoot, StringComparison.OrdinalIgnoreCase)
-    End Function
 End Class

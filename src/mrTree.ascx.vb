@@ -49,13 +49,13 @@ Public Class mrTree1
             If NodeData2.NodeType = mrNodeType.mrParent And NodeData2.NodeParentKey = "" Then
                 ' The ids 'i', 'a' and 'd' plus the key name the image, label and hidden child
                 ' div; NodeClick gets the key, with 'P' for expandable nodes and 'C' for leaves.
-                TreeCode = TreeCode & "<img style=cursor:hand src ='../../library/Tree/Plus.gif' id = 'i" & HtmlText(NodeData2.NodeKey) & "' border = 0 " & " onclick = " & Chr(34) & "javascript:NodeClick('" & ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & ">"
+                TreeCode = TreeCode & "<img style=cursor:hand src ='../../library/Tree/Plus.gif' id = 'i" & HtmlText(NodeData2.NodeKey) & "' border = 0 " & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & ">"
                 If pECtrlType = "1" Then
                     TreeCode = TreeCode & "<input type=checkbox id='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
                 Else
                     TreeCode = TreeCode & "<input type=radio name='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
                 End If
-                TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #3366ff; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & ScriptText(NodeData2.NodeKey) & "','P')" & CStr(Chr(34)) & " id='a" & HtmlText(CStr(NodeData2.NodeKey)) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
+                TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #3366ff; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & CStr(Chr(34)) & " id='a" & HtmlText(CStr(NodeData2.NodeKey)) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
                 TreeCode = TreeCode & "<div id = 'd" & HtmlText(NodeData2.NodeKey) & "' style = " & Chr(34) & "display:none" & Chr(34) & ">"
                 ' PrentKey holds the current root and is compared with each node's
                 ' NodeRootParentKey.
@@ -71,8 +71,8 @@ Public Class mrTree1
                     For i = 0 To NodeData2.NodePrefixSpaces - 1
                         PrestchrNodeValue = PrestchrNodeValue & "&nbsp;"
                     Next
-                    TreeCode = TreeCode & PrestchrNodeValue & "<img style=cursor:hand src = '../../library/Tree/Plus.gif' id = 'i" & HtmlText(NodeData2.NodeKey) & "' border = 0 " & " onclick = " & Chr(34) & "javascript:NodeClick('" & ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & ">" & _
-                    "<span style = " & Chr(34) & "cursor:hand;COLOR: #ff3333; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>"
+                    TreeCode = TreeCode & PrestchrNodeValue & "<img style=cursor:hand src = '../../library/Tree/Plus.gif' id = 'i" & HtmlText(NodeData2.NodeKey) & "' border = 0 " & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & ">" & _
+                    "<span style = " & Chr(34) & "cursor:hand;COLOR: #ff3333; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & Chr(34) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>"
 
                     If pECtrlType = "1" Then
                         TreeCode = TreeCode & PrestchrNodeValue & "<input type=checkbox id='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
@@ -94,7 +94,7 @@ Public Class mrTree1
                     Else
                         TreeCode = TreeCode & PrestchrNodeValue & "<input type=radio name='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
                     End If
-                    TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #ff3333; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & ScriptText(NodeData2.NodeKey) & "','C')" & Chr(34) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
+                    TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #ff3333; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','C')" & Chr(34) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
                     ' Only leaves update curLevel, which the next node uses to close deeper divs.
                     curLevel = NodeData2.NodeLevel
                     ' Below level 2, a leaf closes its parent's div when no later sibling remains.
@@ -121,19 +121,6 @@ Public Class mrTree1
     Private Function HtmlText(ByVal s As String) As String
         If s Is Nothing Then Return ""
         Return System.Web.HttpUtility.HtmlEncode(s).Replace("'", "&#39;")
-    End Function
-
-    Private Function ScriptText(ByVal s As String) As String
-        If s Is Nothing Then Return ""
-        Dim sb As New System.Text.StringBuilder
-        For Each c As Char In s
-            If (c >= "a"c AndAlso c <= "z"c) OrElse (c >= "A"c AndAlso c <= "Z"c) OrElse (c >= "0"c AndAlso c <= "9"c) Then
-                sb.Append(c)
-            Else
-                sb.Append("\u").Append(Convert.ToInt32(c).ToString("x4"))
-            End If
-        Next
-        Return sb.ToString()
     End Function
 
     Public Sub New()
