@@ -83,28 +83,32 @@ Partial Public Class AdditionalCondition
 #Region "Save Add Condition"
 
 
+    ''' <summary>The lowest ConditionId among the conditions of this category and subtype, or 0 when there is none.</summary>
+    Private Function ParentConditionID(ByVal objCond As MSTConditions) As Integer
+        Dim dt1 As New DataTable
+        ' The subtype used here (0 for client subcategories, the dropdown value, or 5) must
+        ' match the one AddNewCondition sets and SaveCondition uses, or the parent lookup and the
+        ' new row disagree.
+        If SubcategoryClient = 1 Then
+            dt1 = objCond.GetLstOfConditions(iCategoryType, 0, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+        Else
+            If Trim(HIDiMultiCategoryType.Value) <> "" Then
+                dt1 = objCond.GetLstOfConditions(iCategoryType, drpCatrgoryType.SelectedValue, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+            Else
+                dt1 = objCond.GetLstOfConditions(iCategoryType, 5, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
+            End If
+        End If
+        ' Rows are sorted by ConditionId, so the lowest matching id becomes the parent.
+        If dt1.Rows.Count > 0 Then
+            Return CInt(dt1.Rows(0)("ConditionID"))
+        End If
+        Return 0
+    End Function
+
     Private Sub AddNewCondition()
         Try
             Dim objCond As New MSTConditions
-            Dim dt1 As New DataTable
-            Dim ConditionID As Integer
-            ' The subtype used here (0 for client subcategories, the dropdown value, or 5) must
-            ' match the one set below and in SaveCondition, or the parent lookup and the new row
-            ' disagree.
-            If SubcategoryClient = 1 Then
-                dt1 = objCond.GetLstOfConditions(iCategoryType, 0, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-            Else
-                If Trim(HIDiMultiCategoryType.Value) <> "" Then
-                    dt1 = objCond.GetLstOfConditions(iCategoryType, drpCatrgoryType.SelectedValue, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-                Else
-                    dt1 = objCond.GetLstOfConditions(iCategoryType, 5, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-                End If
-            End If
-            ' Rows are sorted by ConditionId, so the lowest matching id becomes the parent. With
-            ' no rows, ConditionID stays 0.
-            If dt1.Rows.Count > 0 Then
-                ConditionID = CInt(dt1.Rows(0)("ConditionID"))
-            End If
+            Dim ConditionID As Integer = ParentConditionID(objCond)
             With objCond
                 .CategoryType = CInt(iCategoryType)
                 If Me.SubcategoryClient = 1 Then
@@ -133,18 +137,7 @@ Partial Public Class AdditionalCondition
                     End If
                     .ParentID = 0
                     .CreateConditions()
-                    If SubcategoryClient = 1 Then
-                        dt1 = objCond.GetLstOfConditions(iCategoryType, 0, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-                    Else
-                        If Trim(HIDiMultiCategoryType.Value) <> "" Then
-                            dt1 = objCond.GetLstOfConditions(iCategoryType, drpCatrgoryType.SelectedValue, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-                        Else
-                            dt1 = objCond.GetLstOfConditions(iCategoryType, 5, 0, "", -1, True, "ConditionId,CONDITIONS_SR_No", SortOrder.Ascending)
-                        End If
-                    End If
-                    If dt1.Rows.Count > 0 Then
-                        ConditionID = CInt(dt1.Rows(0)("ConditionID"))
-                    End If
+                    ConditionID = ParentConditionID(objCond)
                 End If
                 .Description = txtCondition.Text
                 .ParentID = ConditionID
