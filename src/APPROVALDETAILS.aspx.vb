@@ -109,7 +109,7 @@ Partial Class APPROVALDETAILS
             dsAreaCategory = Nothing
             xmlDoc.Save(XMLFilePath)
         Catch ex As Exception
-            System.Diagnostics.Trace.TraceError("setAreaNodesValueByNew failed for proposal " & iProposalId & ": " & ex.ToString())
+            RALNETEC.DataAccess.clsFunctions.ErrorLog(Now, "BPAMS.Common", "APPROVALDETAILS", "setAreaNodesValueByNew", ex.Message)
         Finally
             objcond = Nothing
             dsAreaCategory = Nothing
