@@ -177,6 +177,7 @@ Partial Public Class clsDATAXML
             drPlotDetails("DEDUCTION_ROAD_ACQUIR_AREA") = txtDeductionRoadAcquirArea
             drPlotDetails("DEDUCTION_DP_ROAD") = txtDeductionDPRoad
             drPlotDetails("DEDUCTION_EXISTS_ROAD") = txtDeductionExistsRoad
+            drPlotDetails("DEDUCTION_RESERV_AREA") = txtDeductionReservArea
             drPlotDetails("DEDUCTION_AMENITY_AREA") = txtDeductionAmenityArea
 
             drPlotDetails("DEDUCTION_OPEN_SPACE_AREA") = txtDeductionOpenSpaceArea
@@ -189,6 +190,7 @@ Partial Public Class clsDATAXML
             drPlotDetails("ADDITION_ROAD_ACQUIR_AREA") = txtAdditionRoadAcquirArea
             drPlotDetails("ADDITION_DP_ROAD") = txtAdditionDPRoad
             drPlotDetails("ADDITION_EXISTS_ROAD") = txtAdditionExistsRoad
+            drPlotDetails("ADDITION_RESERV_AREA") = txtAdditionReservArea
             drPlotDetails("ADDITION_AMENITY_AREA") = txtAdditionAmenityArea
 
             drPlotDetails("ADDITION_OPEN_SPACE_AREA") = txtAdditionOpenSpaceArea
@@ -242,11 +244,16 @@ Partial Public Class clsDATAXML
         ' land in rsBuildingDetails.
         rsBuilding = rsBuildingDetails
 
-        ' The building variables are not cleared between BLDG_DETAIL elements. A building that
-        ' omits an element carries the previous building's value into its margin rows.
+        ' The building variables, except NO_OF_PWORK, are cleared at the start of each
+        ' BLDG_DETAIL element, so an omitted element leaves its value unset.
         For Each nslNode In objNodePlot.childNodes
 
             If UCase(nslNode.nodeName) = "BLDG_DETAIL" Then
+                txtName = Nothing : txtNameOfPWork = Nothing : txtFloorNo = Nothing : txtBulidingUse_BLDG = Nothing : txtCoverage_BLDG = Nothing : txtHeight = Nothing
+                txtTerrace = Nothing : txtStaircase = Nothing : txtLift = Nothing : txtPassage = Nothing : txtNoOfTeniments = Nothing : txtProfOff = Nothing
+                txtCommFSI_BLDG = Nothing : txtResiFSI_BLDG = Nothing : txtIndFSI_BLDG = Nothing : txtSpecialFSI_BLDG = Nothing
+                txtExistingCommFSI = Nothing : txtExistingProfOff = Nothing : txtExistingResiFSI = Nothing : txtExistingIndFSI = Nothing : txtExistingSpecialFSI = Nothing
+                txtResiBAL = Nothing : txtCommBAL = Nothing : txtIndBAL = Nothing : txtSpecialBAL = Nothing
                 For Each objNode1 In nslNode.childNodes
                     booContinue = False
 
@@ -323,7 +330,7 @@ Partial Public Class clsDATAXML
 
                         Case "BALCONY"
                             ' As with PROP_FSI, unknown BALCONY children are ignored, and
-                            ' missing ones keep the previous building's value.
+                            ' missing ones stay unset.
                             For Each objSubNode In objNode1.childNodes
                                 booContinueBAL = False
                                 Select Case UCase(objSubNode.nodeName)
@@ -353,15 +360,15 @@ Partial Public Class clsDATAXML
                                         drPlotDetails = rsBuilding.NewRow
                                         drPlotDetails.BeginEdit()
 
-                                        ' In a MARGIN block, a blank ID keeps the txtID left
-                                        ' by the previous margin, which may belong to an
-                                        ' earlier building. If the first margin ever read has
-                                        ' a blank ID, txtID is still unset. Each child here
+                                        ' In a MARGIN block, a blank ID is stored as "0". Each
+                                        ' child here
                                         ' must be an element with an ID attribute, because
                                         ' getNamedItem returns Nothing when the attribute is
                                         ' absent and .text then throws.
                                         If Trim(objSubNode.attributes.getNamedItem("ID").text) <> "" Then
                                             txtID = objSubNode.attributes.getNamedItem("ID").text
+                                        Else
+                                            txtID = "0"
                                         End If
                                         drPlotDetails("ID") = txtID
                                         drPlotDetails("NAME") = txtName
@@ -433,17 +440,15 @@ Partial Public Class clsDATAXML
                                 End If
                             End If
                         Case "MARGINS"
-                            ' This branch takes the same path as MARGIN, except for how a
-                            ' blank ID is handled.
+                            ' This branch takes the same path as MARGIN.
                             If intNoOfPWork > 0 Then
                                 If UCase(objNode1.nodeName) = "MARGINS" Then
                                     For Each objSubNode In objNode1.childNodes
                                         drPlotDetails = rsBuilding.NewRow
                                         drPlotDetails.BeginEdit()
 
-                                        ' Unlike the MARGIN branch, a blank ID in a MARGINS
-                                        ' block is stored as "0" rather than reusing the
-                                        ' previous margin's ID.
+                                        ' As in the MARGIN branch, a blank ID in a MARGINS
+                                        ' block is stored as "0".
                                         If Trim(objSubNode.attributes.getNamedItem("ID").text) <> "" Then
                                             txtID = objSubNode.attributes.getNamedItem("ID").text
                                         Else
