@@ -26,10 +26,10 @@ Partial Public Class clsDATAXML
 
     Public Function LoadXML()
         Try
-            ' The flag is set before the load is attempted, so addNode, RemoveNode and SaveXML run
-            ' after any call to LoadXML and do nothing before one. Load errors are swallowed.
-            mbFileExists = True
-            objXML.load(msXMLPath)
+            ' The flag is set from the result of the load, so addNode, RemoveNode and SaveXML run
+            ' only after a successful LoadXML and do nothing otherwise. Load errors are swallowed.
+            mbFileExists = False
+            mbFileExists = objXML.load(msXMLPath)
         Catch ex As Exception
         End Try
     End Function
@@ -122,10 +122,12 @@ Partial Public Class clsDATAXML
                                     ' first attribute.
                                     If objParentNode.childNodes.Item(j).attributes.Item(0).text = psID Then
                                         i = 1
+                                        objSelectedNode = objParentNode.childNodes.Item(j)
                                     End If
                                 Else
                                     If objParentNode.attributes.Item(0).text = psID Then
                                         i = 1
+                                        objSelectedNode = objParentNode.childNodes.Item(j)
                                     End If
                                 End If
                             Else
@@ -167,7 +169,7 @@ Partial Public Class clsDATAXML
                             ' This falls back to the first psParentNode when no element's first
                             ' attribute equals psID.
                             objTargetParentNode = objRoot.getElementsByTagName(psParentNode).Item(0)
-                            If Not psParentNodeOfParent = "NA" Then MsgBox(objSubParentNode.nodeName)
+                            If Not psParentNodeOfParent = "NA" AndAlso objSubParentNode IsNot Nothing Then System.Diagnostics.Debug.WriteLine(objSubParentNode.nodeName)
                             For Each objSelectedNode In objRoot.getElementsByTagName(psParentNode)
                                 If objSelectedNode.attributes.Item(0).text = psID Then
                                     objTargetParentNode = objSelectedNode
@@ -208,9 +210,9 @@ Partial Public Class clsDATAXML
                     End If
                 End If
             Else
-                ' An existing node only has its text replaced. The first psNodeName anywhere under
-                ' objRoot is updated, which may differ from the node found in the loop above.
-                objSelectedNode = objRoot.getElementsByTagName(psNodeName).Item(0)
+                ' An existing node only has its text replaced. When an ID matched, that node is
+                ' updated; otherwise the first psNodeName anywhere under objRoot is updated.
+                If objSelectedNode Is Nothing Then objSelectedNode = objRoot.getElementsByTagName(psNodeName).Item(0)
                 objSelectedNode.text = psNodeText
             End If
 
