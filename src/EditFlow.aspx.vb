@@ -274,6 +274,8 @@ Partial Class EditFlow
 
                 If objDr.Item("InwardDate").Year > 1900 Then
                     sDateIn = objDr("InwardDate").ToString
+                Else
+                    sDateIn = ""
                 End If
 
                 If objDr.Item("OutwardDate").Year > 1900 Then
@@ -349,12 +351,12 @@ Partial Class EditFlow
 
                     sImage = "<img src='" + Config_Session.ImagePath() + "Icons/check.gif' alt='' class='ImageClass' align='right'/>"
 
-                    sDiv4Content = "<div class='portlet' style='border-color:Green; border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w:" + CStr(IIf(objDr("OutwardDate") = "1900-01-01 12:00:00", "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div>" + CStr(IIf(objDr("responderactive") = 4, "<div align='center'><input id='btnMakeActive' type='button' value='Make Active' class='effect1'  onclick='javascript:clkSetActive();'/></div><div style='height: 4px'></div>", "")) + "</div>"
+                    sDiv4Content = "<div class='portlet' style='border-color:Green; border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w:" + CStr(IIf(objDr.Item("OutwardDate").Year <= 1900, "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div>" + CStr(IIf(objDr("responderactive") = 4, "<div align='center'><input id='btnMakeActive' type='button' value='Make Active' class='effect1'  onclick='javascript:clkSetActive();'/></div><div style='height: 4px'></div>", "")) + "</div>"
                     hfEmpName.Value = sTargetName
                 Else
                     If iStopNumber = dt_FlowGroupData.Rows.Count Then
                         sImage = "<img src='" + Config_Session.ImagePath() + "Icons/FlowStop.gif' alt='' class='ImageClass' align='right'/>"
-                        sDiv4Content = "<div class='portlet' style='border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w:" + CStr(IIf(objDr("OutwardDate") = "1900-01-01 12:00:00", "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div></div>"
+                        sDiv4Content = "<div class='portlet' style='border-width:0.2em;' >" + "<div title='" + sWorkFlowTime + "' class='portlet-header'>" + sImage + "<span style='text-align: left; width: 48%;'>" + sTargetName + "</span>" + "<br /><div style='text-align: center;width:100%;'>" + sTimeSpan + "</div>" + "</div>" + "<div class='portlet-content'>" + "I/w:" + fnCommon.convertdate(sDateIn) + "<br />" + "O/w:" + CStr(IIf(objDr.Item("OutwardDate").Year <= 1900, "-", fnCommon.convertdate(objDr("OutwardDate")))) + "</div></div>"
 
                     Else
                         sImage = "<img src='" + sStartImage + "' alt='' class='ImageClass' align='right' /> "

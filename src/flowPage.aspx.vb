@@ -80,6 +80,8 @@ Public Class flowPage
                 ldtInwardDate = CDate(ldrFlow("InwardDate"))
                 If ldtInwardDate.Year > 1900 Then
                     lsDisplayInTooltip = ldrFlow("InwardDate").ToString
+                Else
+                    lsDisplayInTooltip = ""
                 End If
                 ldtOutwardDate = CDate(ldrFlow("OutwardDate"))
                 If ldtOutwardDate.Year > 1900 Then
@@ -157,12 +159,12 @@ Public Class flowPage
                 If ((liRow = ldtFlow.Rows.Count) And (liRowCount = ldtGroup.Rows(0)("column1"))) Then
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/check.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & IIf((ldrFlow("OutwardDate") = "1900-01-01 12:00:00"), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 ElseIf (liRow = ldtFlow.Rows.Count) Then
 
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/FlowStop.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w: " & IIf((ldrFlow("OutwardDate") = "1900-01-01 12:00:00"), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w: " & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 Else
                     lsOutwardDisplay = lsDisplayname
                     If lsDisplayname <> "-" Then lsOutwardDisplay = fnCommon.convertdate(lsDisplayname)

@@ -47,6 +47,8 @@ Public Class WorkflowTests
         c.Get("flowPage.aspx?MessageId=1501")
         Assert.Contains("Submission1", c.Html)
         Assert.Contains("title='Send from Demo Architect (Architect) to Demo Single Window Clerk (Single Window Clerk)'", c.Html)
+        ' The step is still pending, so it has no outward date.
+        Assert.Contains("O/w:-</div>", c.Html)
     End Sub
 
     <Fact>
@@ -59,6 +61,7 @@ Public Class WorkflowTests
         b.Get("EditFlow.aspx?iID=1503")
         Assert.Equal("TMP/1503", b.TextOf("txtVPNo"))
         Assert.Contains("id='btnMakeActive'", b.Html)
+        Assert.Contains("O/w:-</div>", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "MakeActive"}})
         Assert.Equal("Flow Updated!!!", b.TextOf("lblError"))
         Assert.Equal("1", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = (SELECT MIN(FlowId) FROM VMsgFlow WHERE MsgId = 1503)"))
