@@ -338,7 +338,7 @@ Partial Class SetFileUpload
                     CopyToPath = PhyParentPath & "\DevelopmentCertificate.Pdf" 'Path Where Copy Has to store 
 
                     If File.Exists(CopyToPath) Then
-                        File.Copy(CopyToPath, ParentPhyPath & "\" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & "_DevelopmentCertificate.Pdf", True)
+                        File.Copy(CopyToPath, ParentPhyPath & "\" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & "_DevelopmentCertificate.Pdf", True)
                         File.Copy(Config_Session.UploadedFilePhysicalPath() & hidCertificateFilePath.Value, CopyToPath, True)
                     Else
                         File.Copy(Config_Session.UploadedFilePhysicalPath() & hidCertificateFilePath.Value, CopyToPath, True)

@@ -129,7 +129,7 @@ Partial Public Class SetFileUpload
             End If
             If File.Exists(DCRXMLpreFileName) Then
 
-                File.Copy(DCRXMLpreFileName, strNewPath & "\" & Format(Now, "dd-MM-yyyy hh-mm-ss") & "_" & strExten(3).ToString, True)
+                File.Copy(DCRXMLpreFileName, strNewPath & "\" & Format(Now, "dd-MM-yyyy HH-mm-ss") & "_" & strExten(3).ToString, True)
 
 
                 strPrevious = "data"
@@ -405,7 +405,7 @@ Partial Public Class SetFileUpload
                     End If
                     strFilePath = sFilePath & "\" & sFileNo & ".PDF"
                     If File.Exists(strFilePath) Then
-                        File.Copy(strFilePath, sPreviousPath1 & "\" & Format(Now, "dd-MM-yyyy hh-mm-ss") & sFileNo & ".Pdf", True)
+                        File.Copy(strFilePath, sPreviousPath1 & "\" & Format(Now, "dd-MM-yyyy HH-mm-ss") & sFileNo & ".Pdf", True)
                         File.Copy(seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & hidUploadPdfFilePath.Value, strFilePath, True)
 
                     Else

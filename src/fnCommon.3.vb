@@ -263,6 +263,7 @@ Partial Public Class fnCommon
         End If
 
         cboEmp.Dispose()
+        objExpert.Dispose()
     End Sub
     Private Sub fillSupervisorDetails(ByVal cboEmp As System.Web.UI.WebControls.DropDownList, ByVal dtEmp As DataTable, ByVal hideInvalid As Boolean)
         cboEmp.Items.Insert(0, "Select")
@@ -430,11 +431,11 @@ Partial Public Class fnCommon
         Dim sFolderName As String
         Dim sMapPath As String
         Dim objInputFile As System.Web.UI.HtmlControls.HtmlInputFile
-        ' The stored name is Id-dd-MM-yyyy hh-mm-ss$_$name. Path.GetFileName drops any client-side
+        ' The stored name is Id-dd-MM-yyyy HH-mm-ss$_$name. Path.GetFileName drops any client-side
         ' folders, so Id "42" with "C:\docs\plan.pdf" at 14:05:09 gives "42-dd-MM-yyyy
-        ' 02-05-09$_$plan.pdf". The hh pattern is the 12-hour clock with no AM/PM, so 02:05:09 and
-        ' 14:05:09 give the same stamp.
-        sRelativePath = Id & "-" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & "$_$" & Path.GetFileName(psFileNAme)
+        ' 14-05-09$_$plan.pdf". The HH pattern is the 24-hour clock, so 02:05:09 and
+        ' 14:05:09 give different stamps.
+        sRelativePath = Id & "-" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & "$_$" & Path.GetFileName(psFileNAme)
         sFolderName = psRelativepath + "\" + psFoldername + "\" + sRelativePath
         ' The result holds only "\" plus the folder and the generated name; psRelativepath is not
         ' part of it.
@@ -469,7 +470,7 @@ Partial Public Class fnCommon
         Dim sFolderName As String
         Dim sMapPath As String
         Dim objInputFile As System.Web.UI.HtmlControls.HtmlInputFile
-        sRelativePath = Id & "-" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & "$_$" & Path.GetFileName(psFileNAme)
+        sRelativePath = Id & "-" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & "$_$" & Path.GetFileName(psFileNAme)
         sFolderName = psRelativepath + "\" + psFoldername + "\" + sRelativePath
         Return "\" & psFoldername & "\" & sRelativePath
     End Function
@@ -481,10 +482,10 @@ Partial Public Class fnCommon
         Dim lsvalue As String
         liLenAmount = Len(psAmount)
         liPos = InStr(psAmount, ".")
-        ' Takes (length minus dot position) characters from the left. For "1500.25" that is 7 - 5
-        ' = 2 characters, "15", so the result is 15. With no dot the position is 0 and the whole
+        ' Takes (length minus dot position) characters from the right. For "1500.25" that is 7 - 5
+        ' = 2 characters, "25", so the result is 25. With no dot the position is 0 and the whole
         ' string goes to Val.
-        lsvalue = Left(psAmount, liLenAmount - liPos)
+        lsvalue = Right(psAmount, liLenAmount - liPos)
         ' Val reads leading digits and stops at the first other character; its Double result is
         ' rounded into the Integer.
         ldAmount = Val(lsvalue)

@@ -318,7 +318,7 @@ Partial Public Class SetFileUpload
                 Case "failedlist.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\failedlist.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\failedlist_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\failedlist_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "failedlist"
                     Else
                         Return "failedlist"
@@ -326,7 +326,7 @@ Partial Public Class SetFileUpload
                 Case "plotarea.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\plotarea.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\plotarea_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\plotarea_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "plotarea"
                     Else
                         Return "plotarea"
@@ -335,7 +335,7 @@ Partial Public Class SetFileUpload
                 Case "checklist.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\checklist.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\checklist_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\checklist_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "checklist"
                     Else
                         Return "checklist"
@@ -343,7 +343,7 @@ Partial Public Class SetFileUpload
                 Case "ld_amg.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\LD_AMG.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\LD_AMG_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\LD_AMG_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "ldawg"
                     Else
                         Return "ldawg"
@@ -351,7 +351,7 @@ Partial Public Class SetFileUpload
                 Case "pdcrreport.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\PDCRReport.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\PDCRReport_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\PDCRReport_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "pdcrreport"
                     Else
                         Return "pdcrreport"
@@ -359,7 +359,7 @@ Partial Public Class SetFileUpload
                 Case "predcr.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\PreDCR.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\PreDCR_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\PreDCR_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "predcr"
                     Else
                         Return "predcr"
@@ -367,7 +367,7 @@ Partial Public Class SetFileUpload
                 Case "ld_predcr.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\LD_PreDCR.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\LD_PreDCR_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\LD_PreDCR_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "ldpredcr"
                     Else
                         Return "ldpredcr"
@@ -375,7 +375,7 @@ Partial Public Class SetFileUpload
                 Case "firereport.html"
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Report\FireReport.html"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\FireReport_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".html")
+                        File.Copy(sExportPath, sCopyPath & "\FireReport_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".html")
                         Return "firereport"
                     Else
                         Return "firereport"
@@ -409,7 +409,7 @@ Partial Public Class SetFileUpload
                 Case Else
                     sExportPath = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath & spath & "\Data.xml"
                     If File.Exists(sExportPath) = True Then
-                        File.Copy(sExportPath, sCopyPath & "\Data_" & Format(Now(), "dd-MM-yyyy hh-mm-ss") & ".xml", True)
+                        File.Copy(sExportPath, sCopyPath & "\Data_" & Format(Now(), "dd-MM-yyyy HH-mm-ss") & ".xml", True)
                         Return "data"
                     Else
                         Return "data"
