@@ -82,14 +82,15 @@ Partial Public Class fnCommon
         If llPos > 0 Then
             lsRsWord = Left$(tmpPvalue, llPos - 1)
             lsPaiseWord = Right$(tmpPvalue, llStr - llPos)
+            If Len(lsPaiseWord) = 1 Then lsPaiseWord = lsPaiseWord & "0"
         Else
             lsRsWord = tmpPvalue
             lsPaiseWord = ""
         End If
 
         ' Rupees
-        If Len(lsRsWord) > Len("10000000") Then
-            ' With more than eight digits, everything left of the last seven digits is worded as
+        If Len(lsRsWord) >= Len("10000000") Then
+            ' With eight or more digits, everything left of the last seven digits is worded as
             ' crores, and the last seven go on to the lacs step.
             llStr = Len(lsRsWord) - 7
             lsTmpWord = Left$(lsRsWord, llStr)
@@ -102,14 +103,18 @@ Partial Public Class fnCommon
             ' here, then the last three, then the last two.
             llStr = Len(lsRsWord) - 5
             lsTmpWord = Left$(lsRsWord, llStr)
-            lsWords = lsWords & " " & AmountInWordsConvert(Val(lsTmpWord)) & "Lacs"
+            If Val(lsTmpWord) <> 0 Then
+                lsWords = lsWords & " " & AmountInWordsConvert(Val(lsTmpWord)) & "Lacs"
+            End If
             lsRestWord = Right$(lsRsWord, Len(lsRsWord) - llStr)
             lsRsWord = lsRestWord
         End If
         If Len(lsRsWord) >= Len("1000") Then
             llStr = Len(lsRsWord) - 3
             lsTmpWord = Left$(lsRsWord, llStr)
-            lsWords = lsWords & " " & AmountInWordsConvert(Val(lsTmpWord)) & "Thousand"
+            If Val(lsTmpWord) <> 0 Then
+                lsWords = lsWords & " " & AmountInWordsConvert(Val(lsTmpWord)) & "Thousand"
+            End If
             lsRestWord = Right$(lsRsWord, Len(lsRsWord) - llStr)
             lsRsWord = lsRestWord
         End If
@@ -130,8 +135,8 @@ Partial Public Class fnCommon
 
         ' Paisa 
         If Len(lsPaiseWord) > 0 Then
-            ' Paise digits are worded as a whole number exactly as written, so ".05" gives Five
-            ' and ".75" gives Seventy Five.
+            ' Paise digits, a single digit padded to two, are worded as a whole number, so ".05"
+            ' gives Five and ".75" gives Seventy Five.
             lsPaiseWord = AmountInWordsConvert(Val(lsPaiseWord))
         Else
             lsPaiseWord = ""
@@ -323,9 +328,11 @@ Partial Public Class fnCommon
             ' lobjPost is reused, so each pass reads the details just loaded for that PostId.
             lobjPost.GetmyDetails(ldr("PostId"))
             ' The expert is matched by the post's employee name and the first match is used; a
-            ' post whose name finds no expert makes Rows(0) throw and the whole call fails.
+            ' post whose name finds no expert is left out of the list.
             ldt = lobjEmployee.GetExperts(GetConfigValue("CompanyID"), , , lobjPost.EmployeeName, , , , , , , "P.Name")
-            larrPost.Add(ldt.Rows(0)("ExpId") & "#" & Replace(lobjPost.EmployeeName, "$", " "))
+            If ldt.Rows.Count > 0 Then
+                larrPost.Add(ldt.Rows(0)("ExpId") & "#" & Replace(lobjPost.EmployeeName, "$", " "))
+            End If
         Next
         ldtDummy.Dispose()
         Return larrPost
@@ -341,6 +348,10 @@ Partial Public Class fnCommon
 
         If pdtDate.Year = DateTime.MinValue.Year Then
             lsCurrentYear = pdtDate.Year.ToString & "-" & (pdtDate.Year.ToString + 1).ToString
+        ElseIf pdtDate.Month <= 3 Then
+            lsCurrentYear = (pdtDate.Year - 1).ToString & "-" & pdtDate.Year.ToString
+        Else
+            lsCurrentYear = pdtDate.Year.ToString & "-" & (pdtDate.Year + 1).ToString
         End If
 
         Return CStr(lsCurrentYear)
@@ -622,7 +633,7 @@ Partial Public Class fnCommon
 
         If lsSpreadColorCodeBack.Trim() = "" Then lsSpreadColorCodeBack = "#eeeeee"
         If lsSpreadColorCodeBorder.Trim() = "" Then lsSpreadColorCodeBorder = "#666666"
-        If lsSpreadForeColor.Trim() = "" Then liRowColor = Color.Black
+        If lsSpreadForeColor.Trim() = "" Then liRowColor = Color.Black Else liRowColor = ColorTranslator.FromHtml(lsSpreadForeColor)
 
         'Set BackColor for Grey Area in spread
         fpSpreadName.FpSpread.UseClipboard = False
@@ -710,9 +721,9 @@ Partial Public Class fnCommon
     Public Shared Function ChangeDateFormat(ByVal pDate As Date, Optional ByVal pType As Integer = 1) As Object
         Dim ldtNewDate As Date
         If pType = 1 Then
-            ldtNewDate = Format(pDate, "dd/MM/yyyy")
+            Return Format(pDate, "dd/MM/yyyy")
         ElseIf pType = 2 Then
-            ldtNewDate = Format(pDate, "MM/dd/yyyy")
+            Return Format(pDate, "MM/dd/yyyy")
         End If
         Return ldtNewDate
     End Function
