@@ -290,7 +290,7 @@ Partial Public Class fnCommon
                 If Len(Trim(psLocationName)) <> 0 Then sPropertyAdd &= ", Colony : " & psLocationName
                 ' With no plot number, the colony label becomes "Group Housing". This happens
                 ' before the road is appended, so the road text is untouched.
-                If Len(Trim(psPlotNo)) <> 0 Then sPropertyAdd &= ", Plot No. : " & psPlotNo Else sPropertyAdd = sPropertyAdd.Replace(", Colony : ", "Group Housing : ")
+                If Len(Trim(psPlotNo)) <> 0 Then sPropertyAdd &= ", Plot No. : " & psPlotNo Else sPropertyAdd = sPropertyAdd.Replace(", Colony : ", ", Group Housing : ")
                 If Len(Trim(psSPNo)) <> 0 Then sPropertyAdd &= ", Road : " & psSPNo
 
         End Select
@@ -464,7 +464,7 @@ Partial Public Class fnCommon
             dtemp = "0." & strPaise(1)
             dtemp = Int((dtemp + 0.005) * 100)
             dval = dtemp / 100
-            dval = strPaise(0) + dval
+            dval = strPaise(0) + Sign(CDbl(iVal)) * dval
         End If
 
         Return dval
