@@ -99,9 +99,15 @@ Partial Public Class fnCommon
         Dim sCase As String, sCaseType As String, sValidateMsg As String, sBuilder As String
         Appx.getCALRERAProposalAppendixA(enCaseNameType.fullname, piProposalID)
         sCase = Trim(Appx.CaseType)
+        For Each eType As enCaseType In [Enum].GetValues(GetType(enCaseType))
+            If String.Equals(sCase, Convert.ToString(getCaseType(eType, enCaseNameType.fullname)), StringComparison.OrdinalIgnoreCase) Then
+                sCase = CInt(eType).ToString
+                Exit For
+            End If
+        Next
         If seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.mnUserType) = "CALRERA" Then
-            ' sCase holds text from the appendix and is compared against numeric enum values. A
-            ' case type not listed here leaves sCaseType as Nothing, and that is passed on to the
+            ' sCase holds the appendix's case type, its full name turned into the enum value above.
+            ' A case type not listed here leaves sCaseType as Nothing, and that is passed on to the
             ' objection check and the save.
             Select Case sCase
                 Case enCaseType.NewProposal
@@ -393,7 +399,7 @@ Partial Public Class fnCommon
                         objCC.CCDate = Now
                         objCC.ProposalID = objProposal.ProposalID
                         Call objCC.UpdateSanctionDetails()
-                    ElseIf objCC.CCNO.Trim.Length = 0 Then
+                    ElseIf Convert.ToString(objCC.CCNO).Trim.Length = 0 Then
                         sNumber = BPAMSCommon.GenerateNumber(clsDocNumber.enDocumentList.SanctionCommencementCertificate)
                         objCC.CCNO = sNumber
                         objCC.ProposalID = objProposal.ProposalID
