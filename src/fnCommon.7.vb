@@ -218,8 +218,7 @@ Partial Public Class fnCommon
             System.Web.HttpContext.Current.Response.Cookies.Item("myCookie").Expires = expirydate
         Else
             'Notes is already expired
-            System.Web.HttpContext.Current.Response.Cookies.Item("USR").Expires = Date.Now.AddMinutes(-1)
-            System.Web.HttpContext.Current.Response.Cookies.Item("PWD1").Expires = Date.Now.AddMinutes(-1)
+            System.Web.HttpContext.Current.Response.Cookies.Item("myCookie").Expires = Date.Now.AddMinutes(-1)
 
             If bDontCheckSession = True Then System.Web.HttpContext.Current.Response.Cookies.Item("myCookie").Expires = Date.Now.AddMinutes(-1)
 
@@ -257,7 +256,7 @@ Partial Public Class fnCommon
 
     ''Protects a login cookie value with the machine key
     Private Shared Function ProtectCookieValue(ByVal strValue As String) As String
-        Dim b As Byte() = System.Text.Encoding.ASCII.GetBytes(strValue)
+        Dim b As Byte() = System.Text.Encoding.UTF8.GetBytes(strValue)
         Return Convert.ToBase64String(MachineKey.Protect(b, "myCookie"))
     End Function
 
@@ -267,7 +266,7 @@ Partial Public Class fnCommon
         Try
             Dim b As Byte() = MachineKey.Unprotect(Convert.FromBase64String(strValue), "myCookie")
             If b Is Nothing Then Return ""
-            Return System.Text.Encoding.ASCII.GetString(b)
+            Return System.Text.Encoding.UTF8.GetString(b)
         Catch ex As FormatException
             Return ""
         Catch ex As System.Security.Cryptography.CryptographicException
