@@ -230,7 +230,7 @@ Partial Class GeneralChallan
         e.Handled = True
     End Sub
     Private Sub FillFpCombo(ByVal pCbo As DropDownList, ByVal lCol As Integer, ByVal lRow As Integer)
-        Dim VItm(pCbo.Items.Count) As FarPoint.Web.Spread.ListItem
+        Dim VItm(pCbo.Items.Count - 1) As FarPoint.Web.Spread.ListItem
         Dim VCbo As New FarPoint.Web.Spread.ComboBoxCellType
         Dim i As Integer
         For i = 0 To pCbo.Items.Count - 1

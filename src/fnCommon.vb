@@ -202,7 +202,7 @@ Partial Public Class fnCommon
 
     Public Shared Function FillFpCombo(ByVal pCbo As DropDownList) As ComboBoxCellType
 
-        Dim lstCombo(pCbo.Items.Count) As FarPoint.Web.Spread.ListItem
+        Dim lstCombo(pCbo.Items.Count - 1) As FarPoint.Web.Spread.ListItem
         Dim pccbo As New ComboBoxCellType
         Dim pcount As Integer
         Dim ilistItem As FarPoint.Web.Spread.ListItem
@@ -228,7 +228,7 @@ Partial Public Class fnCommon
     ''' </summary>
     Public Shared Function fillSpreadCombo(ByVal pCount As Integer)
 
-        Dim lstCombo(pCount) As FarPoint.Web.Spread.ListItem
+        Dim lstCombo(pCount - 1) As FarPoint.Web.Spread.ListItem
 
         Dim pccbo As New FarPoint.Web.Spread.ComboBoxCellType
 
