@@ -219,6 +219,7 @@ Public Class fnWorkFlow
 
                 End If
             Case "LORRETOR"
+                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 ' The sequence is chosen by comparing the session's ADTPID value with the DP and
                 ' BP config values. If it matches neither, the result is 0.
                 If Config_Session.SessionValue(Config_Session.enConfigKeys.ADTPID) = Config_Session.GetConfigValue("DP") Then
@@ -227,6 +228,7 @@ Public Class fnWorkFlow
                     nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
                 End If
             Case "DALBENOR"
+                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
             Case "RENVOFEN"
                 ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
@@ -245,6 +247,7 @@ Public Class fnWorkFlow
                     nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
                 End If
             Case "TORDAVEX"
+                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 If Trim(psModule) = "BP" Then
                     If pArea <= 200 Then
                         Dim cKey As String = "ProposalFlow1"
