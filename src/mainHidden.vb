@@ -1,13 +1,14 @@
 Imports seConfigBPAMS
+Imports System
 Imports System.Web.UI
 
 
 Public Class mainHidden
 
 
-    Public Shared sORGShortNm As String
-    Public Shared iDesignationID As Integer
-    Public Shared iDepartmentID As Integer
+    <ThreadStatic()> Public Shared sORGShortNm As String
+    <ThreadStatic()> Public Shared iDesignationID As Integer
+    <ThreadStatic()> Public Shared iDepartmentID As Integer
     Public Shared sExpertName As String
     Public Shared sExpertpath As String
     Public Shared iID As Integer
@@ -20,15 +21,15 @@ Public Class mainHidden
         End Set
     End Property
     Public Shared iLoginId As Integer
-    Public Shared iOfficeID As Integer
-    Public Shared sOfficeName As String
-    Public Shared sORGFullNm As String
-    Public Shared iOrgID As Integer
-    Public Shared iParentOfficeID As Integer
-    Public Shared iPostID As Integer
-    Public Shared iProposalID As Integer
-    Public Shared iRoleId As Integer
-    Public Shared sLoginNm As String
+    <ThreadStatic()> Public Shared iOfficeID As Integer
+    <ThreadStatic()> Public Shared sOfficeName As String
+    <ThreadStatic()> Public Shared sORGFullNm As String
+    <ThreadStatic()> Public Shared iOrgID As Integer
+    <ThreadStatic()> Public Shared iParentOfficeID As Integer
+    <ThreadStatic()> Public Shared iPostID As Integer
+    <ThreadStatic()> Public Shared iProposalID As Integer
+    <ThreadStatic()> Public Shared iRoleId As Integer
+    <ThreadStatic()> Public Shared sLoginNm As String
 
 
     'Added on 12/3/2015
