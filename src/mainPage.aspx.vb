@@ -41,7 +41,7 @@ Public Class mainPage
 
 #Region "PageLoad"
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Any exception ends the load silently, and every step after the failing one is skipped.
+        ' Any exception ends the load and is passed on, and every step after the failing one is skipped.
         Try
 
             Config.IniPage(Page, "")
@@ -62,7 +62,7 @@ Public Class mainPage
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 #End Region
@@ -95,7 +95,7 @@ Public Class mainPage
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
 
@@ -105,7 +105,7 @@ Public Class mainPage
 
         End Try
         Dim strchallanundrtakingUrl As String
-        ' The document id stays 0 when the lookup finds nothing or fails, and the frame URL is
+        ' The document id stays 0 when the lookup finds nothing, and the frame URL is
         ' still built. For example, document 57 and proposal 12 give the path followed by
         ' ?MessageId=57&iProposalID=12&sParam=ChallanInfo.
         strchallanundrtakingUrl = getClientPath("mainPage.aspx", FileTypeID.MST_Challan, eDirection.Down) & "?MessageId=" & iProposalAppAId & "&iProposalID=" & ProposalID & "&sParam=ChallanInfo"
