@@ -39,6 +39,10 @@ Public Class mrTree1
                         TreeCode = TreeCode & "</div>"
                     Next
                 End If
+            ElseIf NodeData2.NodeType = mrNodeType.mrParent And NodeData2.NodeNumber <> 1 Then
+                For i = curLevel - 1 To NodeData2.NodeLevel + 2 Step -1
+                    TreeCode = TreeCode & "</div>"
+                Next
             End If
 
             ' Every top-level parent after the first closes the div left open by the one before
@@ -60,6 +64,7 @@ Public Class mrTree1
                 ' PrentKey holds the current root and is compared with each node's
                 ' NodeRootParentKey.
                 PrentKey = NodeData2.NodeKey
+                curLevel = NodeData2.NodeLevel
                 NodeData2.NodeWritten = True
             End If
 
@@ -95,7 +100,7 @@ Public Class mrTree1
                         TreeCode = TreeCode & PrestchrNodeValue & "<input type=radio name='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
                     End If
                     TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #ff3333; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','C')" & Chr(34) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
-                    ' Only leaves update curLevel, which the next node uses to close deeper divs.
+                    ' Leaves update curLevel (roots reset it), which the next node uses to close deeper divs.
                     curLevel = NodeData2.NodeLevel
                     ' Below level 2, a leaf closes its parent's div when no later sibling remains.
                     If Not NodeData2.NodeLevel = 2 Then
@@ -326,8 +331,8 @@ Public Class mrTree1
 
     ''' <summary>
     ''' Returns one closing div when no unwritten node of level ndLvl with the same parent remains,
-    ''' and an empty string while such a sibling is still to come. The scan stops at the first node
-    ''' whose root differs, and then still returns the closing tag.
+    ''' and an empty string while such a sibling is still to come. The scan stops at the first unwritten
+    ''' node whose root differs, and then still returns the closing tag.
     ''' </summary>
     Private Function retdivEndTag(ByVal ndLvl As Integer, ByVal NodeRootParentKey As String, ByVal NodeParentKey As String) As String
         ''************************************************************
@@ -345,7 +350,7 @@ Public Class mrTree1
         ' The loop runs exactly once, for level ndLvl.
         For i = ndLvl To ndLvl
             For Each DataObj In NodeCollection
-                If Not UCase(DataObj.NodeRootParentKey) = UCase(NodeRootParentKey) Then
+                If Not UCase(DataObj.NodeRootParentKey) = UCase(NodeRootParentKey) And Not DataObj.NodeWritten Then
                     Exit For
                 End If
                 If DataObj.NodeLevel = i And UCase(DataObj.NodeRootParentKey) = UCase(NodeRootParentKey) Then
