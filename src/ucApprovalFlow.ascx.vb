@@ -138,9 +138,14 @@ Partial Public Class ucApprovalFlow
         iOdd_Even = 1
         ' The count is held as a Short, so more than 32767 rows throws an OverflowException here.
         lintRowCnt = CType(ldtApprovalAuthorities.Rows.Count, Int16)
-        ' The text variables live outside the loop, so a null column keeps the value from the
-        ' previous row.
+        ' The text variables live outside the loop and are cleared at the start of each row, so a
+        ' null column shows nothing.
         For Each dr In ldtApprovalAuthorities.Rows
+            strPostName = ""
+            strInwardDate = ""
+            strOutwardDate = ""
+            strRemarks = ""
+            strFlowType = ""
             If Not IsDBNull(dr("TargetPostId")) Then
                 Dim lintPostId As Integer = 0
                 lintPostId = CInt(dr("TargetPostId"))
@@ -169,8 +174,8 @@ Partial Public Class ucApprovalFlow
             End If
             If Not IsDBNull(dr("InwardDate")) Then
                 dtCreatedDate = CDate(dr("InwardDate"))
-                ' This exact stored value is shown as "-" rather than as a date.
-                If dtCreatedDate = CDate("1900-01-01 12:00:00") Then
+                ' The 1900 placeholder is shown as "-" rather than as a date.
+                If dtCreatedDate.Year <= 1900 Then
                     strInwardDate = "I/W : " & "-"
                 Else
                     ' Day comes first and the clock is 12-hour with AM/PM.
@@ -180,7 +185,7 @@ Partial Public Class ucApprovalFlow
             End If
             If Not IsDBNull(dr("OutwardDate")) Then
                 dtRejectedDate = CDate(dr("OutwardDate"))
-                If dtRejectedDate = CDate("1900-01-01 12:00:00") Then
+                If dtRejectedDate.Year <= 1900 Then
                     strOutwardDate = "O/W : " & "-"
                 Else
                     strOutwardDate = "O/W : " & Format(dtRejectedDate, "dd/MM/yyyy hh:mm:ss tt")
@@ -197,22 +202,22 @@ Partial Public Class ucApprovalFlow
             strStatus_Img = strApproval_Img
             strFlowImg = strLastWaitingImg
 
-            If dr("FlowStatus") = 4 Then
+            If Not IsDBNull(dr("FlowStatus")) AndAlso dr("FlowStatus") = 4 Then
                 strFlowCurStatus = strOnHoldText
                 strStatus_BGColor = strApproved_BGColor
                 strStatus_Img = strOnHold_Img
                 strFlowImg = strLastOnHoldImg
-            ElseIf dr("FlowStatus") = 3 Then
+            ElseIf Not IsDBNull(dr("FlowStatus")) AndAlso dr("FlowStatus") = 3 Then
                 strFlowCurStatus = strApprovedText
                 strStatus_BGColor = strApprove_BGColor
                 strStatus_Img = strUnderReview_Img
                 strFlowImg = strLastApprovedImg
-            ElseIf strFlowType.ToLower.Equals("partially approved") Then
+            ElseIf String.Equals(strFlowType, "partially approved", StringComparison.OrdinalIgnoreCase) Then
                 strFlowCurStatus = strApprovedText
                 strStatus_BGColor = strUnderReview_BGColor
                 strStatus_Img = strFullApproval_Img
                 strFlowImg = strLastApprovedImg
-            ElseIf strFlowType.ToLower.Equals("reverted") Then
+            ElseIf String.Equals(strFlowType, "reverted", StringComparison.OrdinalIgnoreCase) Then
                 strFlowCurStatus = strApprovedText
                 strStatus_BGColor = strRejected_BGColor
                 strStatus_Img = strRejected_Img
