@@ -188,9 +188,10 @@ Public Class fnWorkFlow
         Dim nTargetDesignationId As Integer = oMsgFlow.TargetDesignationID
         Dim nNextDesignationID As Integer
         Dim ooMsgDocument As New CSMsgFLow.VMsgDocument
+        ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
+
         Select Case pOrgShortName
             Case "CALRERA"
-                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
 
                 If Trim(psModule) <> "" Then
                     Dim configKey As String = "ProposalFlow" & psModule
@@ -219,7 +220,6 @@ Public Class fnWorkFlow
 
                 End If
             Case "LORRETOR"
-                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 ' The sequence is chosen by comparing the session's ADTPID value with the DP and
                 ' BP config values. If it matches neither, the result is 0.
                 If Config_Session.SessionValue(Config_Session.enConfigKeys.ADTPID) = Config_Session.GetConfigValue("DP") Then
@@ -228,10 +228,8 @@ Public Class fnWorkFlow
                     nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
                 End If
             Case "DALBENOR"
-                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
             Case "RENVOFEN"
-                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 ' Step 2 returns to the architect instead of reading level1.
                 If ooMsgDocument.CurrentSequence = 2 Then
 
@@ -247,7 +245,6 @@ Public Class fnWorkFlow
                     nNextDesignationID = ConfigurationSettings.GetConfig("ProposalFlow")("level" & ooMsgDocument.CurrentSequence - 1)
                 End If
             Case "TORDAVEX"
-                ooMsgDocument = ooMsgDocument.GetDocumentById(pMessageID, 0)
                 If Trim(psModule) = "BP" Then
                     If pArea <= 200 Then
                         Dim cKey As String = "ProposalFlow1"
