@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="CommonAttachmentFiles.2.aspx.vb" Inherits="BPAMS.Common.CommonAttachmentFiles" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="CommonAttachmentFiles.aspx.vb" Inherits="BPAMS.Common.CommonAttachmentFiles" %>
 <html>
 <head runat="server"><title>Attach File</title>
 <script type="text/javascript">

@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="CommonAttachmentFiles.aspx.vb" Inherits="BPAMS.Common.TG_Athmt" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="TG_Athmt.aspx.vb" Inherits="BPAMS.Common.TG_Athmt" %>
 <html>
 <head id="Head1" runat="server"><title>Attachments</title>
 <script type="text/javascript" src="/TreeGrid/GridE.js"></script>
