@@ -45,7 +45,7 @@ Public Class AttachmentTests
         b.Login("arch")
         b.Get("CommonAttachmentFiles.aspx?ival=6&Modal=1&sBackFuntion=SetAttachment")
         b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "plan.dwg", Encoding.ASCII.GetBytes("dwg"))
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         b.Get(b.Location.TrimStart("/"c))
         Assert.Equal("Please Attach only .PDF files", b.TextOf("lblError"))
         Assert.DoesNotContain(".split(", b.Html)
@@ -53,7 +53,7 @@ Public Class AttachmentTests
         ' A video over the size setting (1 MB) is refused; a smaller one is taken.
         b.Get("CommonAttachmentFiles.aspx?ival=16&Modal=1&sBackFuntion=SetAttachment")
         b.PostBackWithFile(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSubmitID"}}, "Radupload1", "site.mp4", New Byte(1024 * 1024 + 10) {})
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         b.Get(b.Location.TrimStart("/"c))
         Assert.Equal("Please Attach only .MP4 or .AVI files less than 1 MB", b.TextOf("lblError"))
         Assert.StartsWith("site.mp4##", Upload(b, 16, "site.mp4", "small video"))

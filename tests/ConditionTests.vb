@@ -139,7 +139,7 @@ Public Class ConditionTests
         SaveExisting(b, {"3", Occupation, "1"}, {"6", Clearance, "2"})
         b.Get("AddResources.aspx?" & Query)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "ApprovedIOD"}})
-        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.OK, b.Status)
         Assert.Equal("3", oSite.Query("SELECT State FROM Message WHERE MsgId = 10"))
 
         Dim oDoc As New XmlDocument

@@ -1,3 +1,5 @@
+Imports System.Net
+
 Public Class LoginTests
     Implements IClassFixture(Of Site)
     Private ReadOnly oSite As Site
@@ -10,7 +12,7 @@ Public Class LoginTests
     Public Sub GoodLoginFillsTheSessionWritesTheRecordAndRedirects()
         Dim b As New Browser(oSite)
         b.Login("arch")
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Assert.Equal("/autodcr_cms/MainFram.aspx", b.Location)
         ' The session record holds what the login put into the session.
         Assert.Equal("1|1|1|1|DMC", oSite.Query("SELECT UserId, UserClassId, DesignationId, OfficeId, OrgShortName FROM UserSessionInfo ORDER BY ID DESC LIMIT 1"))
@@ -24,7 +26,7 @@ Public Class LoginTests
     Public Sub OfficerLoginTakesTheDepartmentOfTheServiceRecord()
         Dim b As New Browser(oSite)
         b.Login("dcr")
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         b.Get("")
         Assert.Equal("16", b.ValueOf("HiddenValues1_shidDesignationID"))
         Assert.Equal("1", b.ValueOf("HiddenValues1_shidDepartmentID"))
@@ -36,7 +38,7 @@ Public Class LoginTests
         For Each sName In {"contractor", "admin"}
             Dim b As New Browser(oSite)
             b.Login(sName)
-            Assert.Equal(302, CInt(b.Status))
+            Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Next
         Assert.Equal("-1|0", oSite.Query("SELECT OfficeId, DesignationId FROM UserSessionInfo ORDER BY ID DESC LIMIT 1"))
     End Sub
@@ -45,7 +47,7 @@ Public Class LoginTests
     Public Sub WrongPasswordStaysOnTheLoginPage()
         Dim b As New Browser(oSite)
         b.Login("arch", "wrong")
-        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.OK, b.Status)
         Assert.Contains("Login1$txtLogin", b.Html)
         Assert.Equal("0", b.ValueOf("HiddenValues1_shidDesignationID"))
     End Sub
@@ -54,7 +56,7 @@ Public Class LoginTests
     Public Sub EmptyFieldShowsThePageMessage()
         Dim b As New Browser(oSite)
         b.Login("arch", "   ")
-        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.OK, b.Status)
         Assert.Equal("Enter Login Name & Password.", b.TextOf("Login1_lblError"))
     End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Net
 Imports System.Text.RegularExpressions
 
 Public Class ProposalCreationTests
@@ -16,7 +17,7 @@ Public Class ProposalCreationTests
             oFields(sTick) = "on"
         Next
         b.PostBack(oFields)
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Return CInt(Regex.Match(b.Location, "iProposalId=(\d+)").Groups(1).Value)
     End Function
 
@@ -28,7 +29,7 @@ Public Class ProposalCreationTests
         ' The occupancy application (case type 200) of the proposal ticks another document.
         b.Get("CreateProposalOccupancy.aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         ' The proposal's own checklist is as it was; the application's is its own.
         b.Get("AddProposal1.aspx?iVal=2&iId=" & iId & "&mode=1&FlowId=0")
         Assert.Matches("name=""DocumentChecklistMandatory\$a1"" checked", b.Html)
@@ -63,14 +64,14 @@ Public Class ProposalCreationTests
         Assert.Matches("name=""DocumentChecklistOptional\$a4"" checked", b.Html)
         Assert.DoesNotMatch("name=""DocumentChecklistMandatory\$a2"" checked", b.Html)
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Assert.StartsWith("/ViewProposal.aspx?mode=1&iID=" & iId & "&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
         Assert.Equal("0|1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2, 4) ORDER BY DocumentID)"))
         ' A developer's proposal (case type 6) is announced by a script that goes to the same list.
         b.Get("AddProposal1.aspx?iVal=1")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", "6"}})
-        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.OK, b.Status)
         Assert.StartsWith("<script language='javascript'> {  location.href = 'ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/", b.Html)
     End Sub
 
@@ -174,7 +175,7 @@ Public Class ProposalCreationTests
         Dim iId = CreateProposal(b)
         b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"DocumentChecklistMandatory$a2", "on"}})
-        Assert.Equal(302, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.Redirect, b.Status)
         Assert.Equal("ListProposal.aspx?mode=1&error=Proposal with File Number: TMP/" & Now.Year & "/" & iId.ToString("0000") & " is Created.", b.Location)
         ' The checklist is kept as the application's (its document process), the message is the architect's.
         Assert.Equal("1|" & sProcess, oSite.Query("SELECT AttachedFlag, CaseType FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID = 2 AND CaseType = '" & sProcess & "'"))
@@ -191,7 +192,7 @@ Public Class ProposalCreationTests
         ' For the page's own case type the creation message is shown by script instead.
         b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "save"}, {"__EVENTARGUMENT", ""}, {"txtCaseType", sConfirmCase}})
-        Assert.Equal(200, CInt(b.Status))
+        Assert.Equal(HttpStatusCode.OK, b.Status)
         Assert.Contains("ConfirmMsg('Proposal with File Number: TMP/" & Now.Year & "/" & iId.ToString("0000") & " is Created.'", b.Html)
     End Sub
     <Fact>

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net
 
 ''' <summary>The logged-in shell: the inbox, the messages of an expert, the architect console, the date picker.</summary>
 Public Class ShellTests
@@ -92,7 +93,7 @@ Public Class ShellTests
         Dim b As New Browser(oSite)
         For Each sPage In {"WebForm1.aspx", "RS.aspx", "fnserver.aspx", "ArchitectMainStatus_Ch.aspx"}
             b.Get(sPage)
-            Assert.Equal(200, CInt(b.Status))
+            Assert.Equal(HttpStatusCode.OK, b.Status)
             Assert.Contains("<form", b.Html)
         Next
     End Sub
