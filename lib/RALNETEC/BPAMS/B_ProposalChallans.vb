@@ -59,7 +59,7 @@ Namespace RALNETEC.BPAMS
         ''' <summary>Challans by the filters every list shares; values bound as @p0...</summary>
         Private Shared Function List(ByVal lProposalId As Long, ByVal lChallanId As Long, ByVal sTypes As String, ByVal dFrom As Date, ByVal dTo As Date,
                 ByVal oPaymentStatus As Object, ByVal sOrderBy As String, ByVal iSortOrder As Integer, ByVal lApplicantId As Long, ByVal sChallanNo As String,
-                Optional ByVal iChallanStatus As Integer = -1, Optional ByVal sDeptType As String = "ALL", Optional ByVal strChallanID As String = "") As DataSet
+                Optional ByVal iChallanStatus As Integer = -1, Optional ByVal sDeptType As String = "ALL", Optional ByVal sOfficeCodes As String = "") As DataSet
             Dim oValues As New List(Of Object)
             Dim sWhere As String = "WHERE 1 = 1"
             If lProposalId > 0 Then
@@ -97,9 +97,9 @@ Namespace RALNETEC.BPAMS
                 sWhere &= " AND c.DeptType = @p" & oValues.Count
                 oValues.Add(Trim(sDeptType))
             End If
-            ' strChallanID: the office codes of the officer's zone as PaymentList joins them ("HO','Z1"): the challans of proposals located there
+            ' sOfficeCodes: the office codes of the officer's zone as PaymentList joins them ("HO','Z1"): the challans of proposals located there
             Dim oCodes As New List(Of String)
-            For Each sCode In Split(Replace(If(strChallanID, ""), "'", ""), ",")
+            For Each sCode In Split(Replace(If(sOfficeCodes, ""), "'", ""), ",")
                 If Trim(sCode) <> "" Then
                     oCodes.Add("@p" & oValues.Count)
                     oValues.Add(Trim(sCode))
@@ -130,26 +130,26 @@ Namespace RALNETEC.BPAMS
         ''' <summary>
         ''' The challans of a proposal (0 or -1: of every proposal) by type, date range, challan status
         ''' (0 draft, 1 published; below 0 any), payment status (a number or a list), challan number and
-        ''' the office codes of the proposals' locations (strChallanID, as PaymentList joins them; empty: any).
+        ''' the office codes of the proposals' locations (sOfficeCodes, as PaymentList joins them; empty: any).
         ''' </summary>
         Public Function GetChallanRecordByProposalId(ByVal oProposalId As Object, Optional ByVal iChallanId As Integer = -1, Optional ByVal oChallanType As Object = -1,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal iChallanStatus As Integer = -1,
                 Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0, Optional ByVal oPaymentStatus As Object = -1,
                 Optional ByVal s10 As String = "-1", Optional ByVal sChallanNo As String = "", Optional ByVal s12 As String = "-1",
-                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal strChallanID As String = "") As DataSet
-            Return List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", strChallanID)
+                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal sOfficeCodes As String = "") As DataSet
+            Return List(CLng(Val(If(oProposalId, 0))), iChallanId, CStr(If(oChallanType, "")), dFrom, dTo, oPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", sOfficeCodes)
         End Function
 
-        ''' <summary>Challans by proposal, challan, type list, date range, payment-status list ("0,2") and office codes (strChallanID, as GetChallanRecordByProposalId).</summary>
+        ''' <summary>Challans by proposal, challan, type list, date range, payment-status list ("0,2") and office codes (sOfficeCodes, as GetChallanRecordByProposalId).</summary>
         Public Function GetChallanRecordByType(ByVal oProposalId As Object, ByVal oChallanId As Object, ByVal sChallanTypes As String,
                 Optional ByVal dFrom As Date = #1/1/1900#, Optional ByVal dTo As Date = #1/1/1900#, Optional ByVal iChallanStatus As Integer = -1,
                 Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 0, Optional ByVal sPaymentStatus As String = "",
                 Optional ByVal s10 As String = "-1", Optional ByVal sChallanNo As String = "", Optional ByVal s12 As String = "-1",
-                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal strChallanID As String = "",
+                Optional ByVal s13 As String = "-1", Optional ByVal b14 As Boolean = False, Optional ByVal sOfficeCodes As String = "",
                 Optional ByVal s16 As String = "", Optional ByVal i17 As Integer = 0, Optional ByVal i18 As Integer = 0,
                 Optional ByVal s19 As String = "", Optional ByVal i20 As Integer = -1, Optional ByVal iChallanStage As Integer = 0,
                 Optional ByVal i22 As Integer = 0) As DataSet
-            Return List(CLng(Val(If(oProposalId, 0))), CLng(Val(If(oChallanId, 0))), sChallanTypes, dFrom, dTo, sPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", strChallanID)
+            Return List(CLng(Val(If(oProposalId, 0))), CLng(Val(If(oChallanId, 0))), sChallanTypes, dFrom, dTo, sPaymentStatus, sOrderBy, iSortOrder, -1, sChallanNo, iChallanStatus, "ALL", sOfficeCodes)
         End Function
 
         ''' <summary>The challans of the proposals of an applicant (architect) by type, date range and payment status.</summary>
