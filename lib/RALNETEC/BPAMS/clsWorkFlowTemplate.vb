@@ -10,10 +10,10 @@ Namespace RALNETEC.BPAMS
             "AND (T.Title <= 0 OR @p5 <= 0 OR T.Title = @p5)"
 
         ''' <summary>The templates matching zone, ward and the other keys (-1 or 0: any); ID, ...</summary>
-        Public Function GetAllWorkFlowTemplate(ByVal i1 As Integer, ByVal i2 As Integer, ByVal iZoneID As Integer, ByVal iWardID As Integer,
+        Public Function GetAllWorkFlowTemplate(ByVal iTemplateID As Integer, ByVal i2 As Integer, ByVal iZoneID As Integer, ByVal iWardID As Integer,
                                                ByVal i5 As Integer, ByVal i6 As Integer, ByVal i7 As Integer, ByVal i8 As Integer,
                                                ByVal i9 As Integer, ByVal i10 As Integer) As DataSet
-            Return BP_Rows.AsDataSet(Db.Table("SELECT T.*" & sMatch & " ORDER BY T.ID", i1, iZoneID, iWardID, -1, -1, -1))
+            Return BP_Rows.AsDataSet(Db.Table("SELECT T.*" & sMatch & " ORDER BY T.ID", iTemplateID, iZoneID, iWardID, -1, -1, -1))
         End Function
 
         ''' <summary>
@@ -21,7 +21,7 @@ Namespace RALNETEC.BPAMS
         ''' template matching the keys: i2 1, office i3; i2 2, application type i3 and case title i4;
         ''' otherwise zone i3 and ward i4. No row when there is no such level.
         ''' </summary>
-        Public Function GetNextflowlevel(ByVal i1 As Integer, ByVal i2 As Integer, ByVal i3 As Integer, ByVal i4 As Integer,
+        Public Function GetNextflowlevel(ByVal iTemplateID As Integer, ByVal i2 As Integer, ByVal i3 As Integer, ByVal i4 As Integer,
                                          ByVal i5 As Integer, ByVal i6 As Integer, ByVal i7 As Integer, ByVal i8 As Integer,
                                          ByVal iFlow As Integer, ByVal i10 As Integer, Optional ByVal i11 As Integer = -1,
                                          Optional ByVal i12 As Integer = -1) As DataSet
@@ -40,7 +40,7 @@ Namespace RALNETEC.BPAMS
             Return BP_Rows.AsDataSet(Db.Table("SELECT D.DesignationID, D.PostID, D.LevelNo AS CurrentLevel, D.TemplateID, " &
                 "CASE WHEN T.ZoneID > 0 THEN T.ZoneID ELSE @p3 END AS ZoneID, T.WardID, T.OfficeID FROM WorkFlowTemplateDetails D " &
                 "JOIN WorkFlowTemplate T ON T.ID = D.TemplateID WHERE D.LevelNo = @p6 AND T.ID = (SELECT T.ID" & sMatch & " ORDER BY T.ID LIMIT 1)",
-                i1, iZone, iWard, iOffice, iAppType, iTitle, iFlow))
+                iTemplateID, iZone, iWard, iOffice, iAppType, iTitle, iFlow))
         End Function
     End Class
 End Namespace
