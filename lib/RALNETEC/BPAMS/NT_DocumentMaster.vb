@@ -39,14 +39,14 @@ Namespace RALNETEC.BPAMS
         ''' RemarkBy, RemarkDate, VersionNo, Attachment (path of the latest file), AttachmentFileName and
         ''' AttachID. Filters: oDocumentType (DocumentType), iDocumentGroup (&gt; 0), lDocumentID (&gt; 0),
         ''' oDeptID (&gt; 0: documents of that department or of all), sDocumentIDs (a list of IDs).
-        ''' b13: only the documents received (ValidateFlag) if b14, else those not received. sOrderBy
+        ''' bByReceipt: only the documents received (ValidateFlag) if bReceived, else those not received. sOrderBy
         ''' is a list of columns (NTDM.DocumentID, SortID, ...). The other flags do not narrow the list.
         ''' </summary>
         Public Function GetDocumentCheckList(ByVal oCaseType As Object, ByVal oDocumentType As Object, ByVal oProposalID As Object,
                 Optional ByVal b4 As Boolean = False, Optional ByVal i5 As Integer = 0, Optional ByVal iDocumentGroup As Integer = 0,
                 Optional ByVal lDocumentID As Long = -1, Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 1,
                 Optional ByVal b10 As Boolean = False, Optional ByVal b11 As Boolean = True, Optional ByVal oDeptID As Object = -1,
-                Optional ByVal b13 As Boolean = False, Optional ByVal b14 As Boolean = True, Optional ByVal b15 As Boolean = False,
+                Optional ByVal bByReceipt As Boolean = False, Optional ByVal bReceived As Boolean = True, Optional ByVal b15 As Boolean = False,
                 Optional ByVal b16 As Boolean = True, Optional ByVal i17 As Integer = 0, Optional ByVal sDocumentIDs As String = "",
                 Optional ByVal b19 As Boolean = False, Optional ByVal b20 As Boolean = False, Optional ByVal b21 As Boolean = False,
                 Optional ByVal i22 As Integer = -1, Optional ByVal i23 As Integer = -1, Optional ByVal i24 As Integer = -1,
@@ -79,8 +79,8 @@ Namespace RALNETEC.BPAMS
             If lDocumentID > 0 Then sWhere &= " AND M.DocumentID = @p5"
             If iDept > 0 Then sWhere &= " AND IFNULL(M.DeptID, 0) IN (0, @p6)"
             If Trim(If(sDocumentIDs, "")) <> "" Then sWhere &= " AND M.DocumentID IN (" & clsDataAccessFunctions.IdList(sDocumentIDs) & ")"
-            ' b13: only the documents received (b14 True) or not yet received (b14 False): the receiver's ValidateFlag
-            If b13 Then sWhere &= " AND IFNULL(C.ValidateFlag, 0) = @p7"
+            ' bByReceipt: only the documents received (bReceived True) or not yet received (bReceived False): the receiver's ValidateFlag
+            If bByReceipt Then sWhere &= " AND IFNULL(C.ValidateFlag, 0) = @p7"
             Dim sSql As String =
                 "SELECT * FROM (SELECT M.DocumentID, M.DocumentName, M.OtherLang_Name, M.DocumentType, M.DocumentGroupID, M.SortID, M.CaseType, " &
                 "M.DeptID, M.ObjectionRequire, IFNULL(C.AttachedFlag, 0) AS AttachedFlag, IFNULL(C.VerifiedFlag, 0) AS VerifiedFlag, " &
@@ -92,7 +92,7 @@ Namespace RALNETEC.BPAMS
                 "ORDER BY (X.CaseType = @p0) DESC, (X.CaseType = '') DESC, X.rowid LIMIT 1) " &
                 "LEFT JOIN NT_DocumentAttachment A ON A.AttachID = (SELECT MAX(AttachID) FROM NT_DocumentAttachment X WHERE X.ProposalID = @p2 AND X.DocumentId = M.DocumentID) " &
                 "WHERE 1 = 1" & sWhere & ") AS NTDM" & clsDataAccessFunctions.OrderBy(sOrderBy, "SortID", iSortOrder)
-            Dim dt As DataTable = Db.Table(sSql, sCase, iType, lProposalID, iFirst, iDocumentGroup, lDocumentID, iDept, If(b14, 1, 0))
+            Dim dt As DataTable = Db.Table(sSql, sCase, iType, lProposalID, iFirst, iDocumentGroup, lDocumentID, iDept, If(bReceived, 1, 0))
             dt.TableName = "NT_DocumentMaster"
             Dim ds As New DataSet
             ds.Tables.Add(dt)
@@ -104,11 +104,11 @@ Namespace RALNETEC.BPAMS
                 Optional ByVal b4 As Boolean = False, Optional ByVal i5 As Integer = 0, Optional ByVal iDocumentGroup As Integer = 0,
                 Optional ByVal sDocumentIDs As String = "", Optional ByVal sOrderBy As String = "", Optional ByVal iSortOrder As Integer = 1,
                 Optional ByVal b10 As Boolean = False, Optional ByVal b11 As Boolean = True, Optional ByVal oDeptID As Object = -1,
-                Optional ByVal b13 As Boolean = False, Optional ByVal b14 As Boolean = True, Optional ByVal b15 As Boolean = False,
+                Optional ByVal bByReceipt As Boolean = False, Optional ByVal bReceived As Boolean = True, Optional ByVal b15 As Boolean = False,
                 Optional ByVal b16 As Boolean = True) As DataSet
             If Trim(If(sDocumentIDs, "")) = "" Then sDocumentIDs = "-1"
             Return GetDocumentCheckList(oCaseType, oDocumentType, oProposalID, b4, i5, iDocumentGroup, -1, sOrderBy, iSortOrder, b10, b11, oDeptID,
-                                        b13, b14, b15, b16, 0, sDocumentIDs)
+                                        bByReceipt, bReceived, b15, b16, 0, sDocumentIDs)
         End Function
 
         ''' <summary>
