@@ -43,9 +43,9 @@ Namespace RALNETEC.BPAMS
             Dim sHead As String = HeadColumns("h")
             Dim sJoin As String = ""
             If sHead IsNot Nothing Then
-                Dim s() As String = sHead.Split("|"c)
-                sJoin = " LEFT JOIN B_MstBudgetHeads h ON " & s(0) & " = d.BudgetID"
-                sDesc = s(1) : sParent = s(2) : sSort = s(3)
+                Dim sCols() As String = sHead.Split("|"c)
+                sJoin = " LEFT JOIN B_MstBudgetHeads h ON " & sCols(0) & " = d.BudgetID"
+                sDesc = sCols(1) : sParent = sCols(2) : sSort = sCols(3)
             End If
             Return BP_Rows.AsDataSet(Db.Table("SELECT d.BudgetID AS ID, d.BudgetID, " & sDesc & " AS Description, " & sParent & " AS ParentID, " & sSort & " AS SortID," &
                 " d.Amount, d.Remarks, d.ChallanID FROM CALRERABudgetChallanDetails d" & sJoin &
@@ -59,10 +59,10 @@ Namespace RALNETEC.BPAMS
                 Optional ByVal sOrderBy As String = " SortID ", Optional ByVal iSortOrder As Integer = 1) As DataSet
             Dim sHead As String = HeadColumns("h")
             If sHead Is Nothing Then Return BP_Rows.AsDataSet(Db.Table("SELECT 0 AS ID, '' AS Description, 0 AS ParentID, 0 AS SortID WHERE 0"))
-            Dim s() As String = sHead.Split("|"c)
+            Dim sCols() As String = sHead.Split("|"c)
             Dim sIds As String = BP_Rows.NumberList(oIds)
-            Return BP_Rows.AsDataSet(Db.Table("SELECT " & s(0) & " AS ID, " & s(1) & " AS Description, " & s(2) & " AS ParentID, " & s(3) & " AS SortID FROM B_MstBudgetHeads h" &
-                If(sIds Is Nothing, "", " WHERE " & s(0) & " IN (" & sIds & ")") & " ORDER BY " & s(3) & If(iSortOrder = 2, " DESC", "")))
+            Return BP_Rows.AsDataSet(Db.Table("SELECT " & sCols(0) & " AS ID, " & sCols(1) & " AS Description, " & sCols(2) & " AS ParentID, " & sCols(3) & " AS SortID FROM B_MstBudgetHeads h" &
+                If(sIds Is Nothing, "", " WHERE " & sCols(0) & " IN (" & sIds & ")") & " ORDER BY " & sCols(3) & If(iSortOrder = 2, " DESC", "")))
         End Function
     End Class
 End Namespace

@@ -88,10 +88,10 @@ Namespace RALNETEC.BPAMS
 
         ''' <summary>The ID of building number lUnitNo of that scrutiny; 0 when there is none.</summary>
         Public Function GetBuildingID(ByVal lPrevSanctionID As Long, ByVal lUnitNo As Long) As Long
-            Dim o As Object = Db.Scalar("SELECT ID FROM LORRETORSanctBuildingFloor WHERE PrevSanctionID = @p0 AND UnitType = @p1 AND UnitNo = @p2 ORDER BY ID",
+            Dim oId As Object = Db.Scalar("SELECT ID FROM LORRETORSanctBuildingFloor WHERE PrevSanctionID = @p0 AND UnitType = @p1 AND UnitNo = @p2 ORDER BY ID",
                                         lPrevSanctionID, CInt(enUnitType.enBuilding), lUnitNo)
-            If o Is Nothing OrElse IsDBNull(o) Then Return 0
-            Return CLng(o)
+            If oId Is Nothing OrElse IsDBNull(oId) Then Return 0
+            Return CLng(oId)
         End Function
 
         ''' <summary>
