@@ -90,7 +90,7 @@ Namespace CSMsgFLow
         ''' and FolderName (for a replaced drawing, the number of the folder its reports were moved to).
         ''' </summary>
         Public Shared Function GetApprovedDrawing(ByVal oMsgId As Object, Optional ByVal iAttachOrder As Integer = -1,
-                Optional ByVal iFilterType As Integer = 0, Optional ByVal sOrderBy As String = "AttachedOn",
+                Optional ByVal iFilterType As Integer = RALNETEC.BPAMS.FilterMsgAttachmentTypeEnum.All, Optional ByVal sOrderBy As String = "AttachedOn",
                 Optional ByVal bAscending As Boolean = False, Optional ByVal sExtension As String = "",
                 Optional ByVal iResubmit As Integer = -1) As DataSet
             Dim sSql As String = "SELECT *, CASE WHEN Resubmit > 0 THEN CAST(Resubmit - 1 AS TEXT) ELSE '' END AS FolderName " &
