@@ -179,7 +179,7 @@ Partial Public Class Challan
         Dim dt As New DataTable
         Dim tmptype As Integer
         If Trim(challantype) = "general" Then
-            tmptype = 3 'clsEnums.enChallanType.GeneralChallan
+            tmptype = RALNETEC.BPAMS.clsEnums.enChallanType.GeneralChallan
         Else
             tmptype = -1
         End If
@@ -239,11 +239,11 @@ Partial Public Class Challan
             Dim fn As New fnCommon
             Dim tmptype As Integer
             If Trim(challantype) = "general" Then
-                tmptype = 3 'clsEnums.enChallanType.GeneralChallan
+                tmptype = RALNETEC.BPAMS.clsEnums.enChallanType.GeneralChallan
             ElseIf LCase(Trim(challantype)) = "reg" Then
-                tmptype = 5 'clsEnums.enChallanType.ReissueChallan
+                tmptype = RALNETEC.BPAMS.clsEnums.enChallanType.ReissueChallan
             ElseIf LCase(Trim(challantype)) = "cancellation" Then
-                tmptype = 13 'clsEnums.enChallanType.CancellationChallan
+                tmptype = RALNETEC.BPAMS.clsEnums.enChallanType.CancellationChallan
             Else
                 tmptype = -1
             End If
