@@ -362,7 +362,7 @@ Public Class BuildingDetailsNode_XML
                     ' Floor use and sub-use are written as codes from getFloorCode.
                     ' AddBuildingFloorDetailNode writes the raw ids instead. An empty FloorUse
                     ' makes CInt throw, and nothing here catches it.
-                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORUSE", getFloorCode(CInt(dtBuildingFloors.Rows(iFCount).Item("FloorUse").ToString))) 'New node against Jira 824
+                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORUSE", getFloorCode(CInt(dtBuildingFloors.Rows(iFCount).Item("FloorUse").ToString)))
                     CreateChildNode(xmldoc, FnewFloorNode, "FLOORSUBUSE", getFloorCode(CInt(dtBuildingFloors.Rows(iFCount).Item("FloorSubUse").ToString)))
                     CreateChildNode(xmldoc, FnewFloorNode, "FLOORAREA", dtBuildingFloors.Rows(iFCount).Item("TotalSlabArea").ToString)
                     CreateChildNode(xmldoc, FnewFloorNode, "RESIFLOORAREA", dtBuildingFloors.Rows(iFCount).Item("Residential_Area").ToString)
