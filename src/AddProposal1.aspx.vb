@@ -1319,8 +1319,7 @@ Public Class Addproposal1
         ProjectDetails.GetDetailById(RALNETEC.BPAMS.B_ProjectDetails.enGetByID.Proposal_ID, msgid, "TCDataSource")
 
         If Not ProjectDetails Is Nothing Then
-            Dim Folderpath1 = "Proposal\" + ProjectDetails.FolderPath
-            folderpath = Folderpath1
+            folderpath = "Proposal\" + ProjectDetails.FolderPath
         Else
 
         End If

@@ -372,8 +372,7 @@ Partial Class AttachFile_Grid
         Dim mesid As New B_ProjectDetails
         mesid.GetDetailById(2, msgid)
         If Not mesid Is Nothing Then
-            Dim strReturnFolderPath As String = "Proposal\" + mesid.FolderPath
-            Return strReturnFolderPath
+            Return "Proposal\" + mesid.FolderPath
         End If
     End Function
 

@@ -234,8 +234,7 @@ Partial Public Class BPAMSCommon
             ' leaves both parts Nothing, which concatenates as empty, so the result is just "$$".
             ' A Nothing sDrawingStatus under state 50 throws, and the function then returns
             ' Nothing.
-            Dim retString As String = statusimage + "$$" + statustext
-            Return retString
+            Return statusimage + "$$" + statustext
         Catch ex As Exception
 
         End Try

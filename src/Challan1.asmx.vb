@@ -240,9 +240,7 @@ Public Class Challan1
                 iNewDocId = DT.Rows(0).Item("DocId")
             End If
 
-            Dim sMakey As String
-            sMakey = "../CommonPages/Proposals/ViewProposal.aspx?ival=3&iProceedings=2" & "&iID=" & iDocId & "&iProposalID=" & iProposalId & "&mode=" & "6" & "&FlowId=" & iFlowID & "&iBack=1" & "&iNewMsgId=" & iNewDocId & "&iAttachCount=1"
-            sPath = sMakey
+            sPath = "../CommonPages/Proposals/ViewProposal.aspx?ival=3&iProceedings=2" & "&iID=" & iDocId & "&iProposalID=" & iProposalId & "&mode=" & "6" & "&FlowId=" & iFlowID & "&iBack=1" & "&iNewMsgId=" & iNewDocId & "&iAttachCount=1"
         Else
 
         End If
