@@ -40,17 +40,17 @@ Public Class AddResources
     End Property
     Public ReadOnly Property ShowButton() As String
         Get
-            Return CStr(Request.QueryString("ShowButton"))
+            Return Request.QueryString("ShowButton")
         End Get
     End Property
     Public ReadOnly Property SubcategoryClient() As String
         Get
-            Return CStr(Request.QueryString("SubcategoryClient"))
+            Return Request.QueryString("SubcategoryClient")
         End Get
     End Property
     Public ReadOnly Property iMultiCategoryType() As String
         Get
-            Return Val(CStr(Request.QueryString("iMultiCategoryType")))
+            Return Val(Request.QueryString("iMultiCategoryType"))
         End Get
     End Property
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -374,13 +374,13 @@ Public Class AddResources
         Dim sheetrowIndex As Integer
         Dim i, searchColIndex1, searchColIndex2 As Integer
         For i = 1 To ArrSelectedResources.Length - 2
-            Dim rooNode As Telerik.WebControls.RadTreeNode = RTView.FindNodeByValue(CStr(ArrSelectedResources(i)))
+            Dim rooNode As Telerik.WebControls.RadTreeNode = RTView.FindNodeByValue(ArrSelectedResources(i))
             searchColIndex2 = 3
             searchColIndex1 = 2
             If Not rooNode Is Nothing Then
-                fpSelectedResources.Search(fpSelectedResources.ActiveSheetViewIndex, CStr(rooNode.Attributes("ConditionID")), False, True, False, False, 0, searchColIndex1, rowindex, searchColIndex1)
+                fpSelectedResources.Search(fpSelectedResources.ActiveSheetViewIndex, rooNode.Attributes("ConditionID"), False, True, False, False, 0, searchColIndex1, rowindex, searchColIndex1)
                 If rowindex = -1 Then
-                    fpSelectedResources.Search(fpSelectedResources.ActiveSheetViewIndex, CStr(rooNode.Parent.Value), False, True, False, False, 0, searchColIndex2, rowindex1, searchColIndex2)
+                    fpSelectedResources.Search(fpSelectedResources.ActiveSheetViewIndex, rooNode.Parent.Value, False, True, False, False, 0, searchColIndex2, rowindex1, searchColIndex2)
                     sh.Rows.Add(rowindex1 + 1, 1)
                     sheetrowIndex = rowindex1 + 1
                     sh.Cells(sheetrowIndex, 1).Value = rooNode.Text

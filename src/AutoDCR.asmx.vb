@@ -58,7 +58,7 @@ Public Function GetAutoDCRDetails(ByVal MessageID As String, ByVal iProposalID A
                 oTD.SetAttribute("AttachedmentPath", CType(dtAutoDcrDetails.Rows(i).Item("Attachment"), String))
                 oTD.SetAttribute("AttachID", CType(dtAutoDcrDetails.Rows(i).Item("AttachID"), String))
                 oTD.SetAttribute("FolderNameCursor", "")
-                If Not CType(dtAutoDcrDetails.Rows(i).Item("FolderName").ToString.Trim, String) = "" Then
+                If Not dtAutoDcrDetails.Rows(i).Item("FolderName").ToString.Trim = "" Then
 
                     oTD.SetAttribute("folderName", "Reports")
                     oTD.SetAttribute("folderName1", dtAutoDcrDetails.Rows(i).Item("FolderName").ToString)

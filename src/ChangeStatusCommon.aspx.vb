@@ -1535,7 +1535,7 @@ Partial Public Class ChangeStatusCommon
 
                 Dim objColony As New BP_ColonyMaster
 
-                objColony.GetMyDetail(CType(objProposalAppendix.Sector, String), clsEnums.enColonyType.ColonyType, 0, "")
+                objColony.GetMyDetail(objProposalAppendix.Sector, clsEnums.enColonyType.ColonyType, 0, "")
                 If objColony.IsLegalType = 0 Or objColony.IsLegalType = 2 Then
                     bIsCheckReCheckPermission = True
                 End If
@@ -1554,7 +1554,7 @@ Partial Public Class ChangeStatusCommon
                 End If
 
                 If bIsLegal = True Then
-                    objColony.GetMyDetail(CType(objProposalAppendix.Sector, String), clsEnums.enColonyType.ColonyType, 0, "")
+                    objColony.GetMyDetail(objProposalAppendix.Sector, clsEnums.enColonyType.ColonyType, 0, "")
                     If objColony.IsLegalType = 0 Or objColony.IsLegalType = 2 Then
                         bIsCheckReCheckPermission = True
                     End If

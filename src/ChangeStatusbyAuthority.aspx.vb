@@ -138,7 +138,7 @@ Public Class ChangeStatusbyAuthority
                 objProposalStatus.SiteSubStatus = CInt(cboSite.SelectedValue)
             End If
             ' The remark is always overwritten, even with empty text.
-            objProposalStatus.Remark = CStr(txtRemarks.Text)
+            objProposalStatus.Remark = txtRemarks.Text
             objProposalStatus.Update()
             lblerror.Text = "Status Changed."
 

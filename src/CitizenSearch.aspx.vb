@@ -19,8 +19,8 @@ Public Class CitizenSearch
         Config_Session.SessionValue(Config_Session.enConfigKeys.PortalOrgName) = OrgName
         Web.Config.IniPage(Me.Page)
         If Not IsPostBack Then
-            imgLogo.Src = CStr(getClientPath("CitizenSearch", enFormPaths.Logo))
-            hidBgColor.Value = CStr(getClientPath("CitizenSearch", enFormPaths.BGPath))
+            imgLogo.Src = getClientPath("CitizenSearch", enFormPaths.Logo)
+            hidBgColor.Value = getClientPath("CitizenSearch", enFormPaths.BGPath)
             hidShowDrawingDownload.Value = Trim(Config_Session.GetConfigValue("ShowDownloadDrawingOnPage"))
         End If
     End Sub
