@@ -123,7 +123,7 @@ Partial Public Class AddExistingCondition
             oMessage.GetDocumentById(objB_CD.DocId, 0)
 
 
-            hidProposalStatus.Value = CType(CType(oMessage, CSMsgFLow.Message).State, Integer)
+            hidProposalStatus.Value = CType(oMessage, CSMsgFLow.Message).State
         End If
 
         If ShowButton = "Back" Then

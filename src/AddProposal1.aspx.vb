@@ -1235,12 +1235,12 @@ Public Class Addproposal1
 
                     DocumentChecklistMandatory.ProposalId = Val(hidProposalId.Value)
                     DocumentChecklistMandatory.Casetype = Val(txtCaseType.Value)
-                    DocumentChecklistMandatory.DeptID = CInt(iDepartmentID1)
+                    DocumentChecklistMandatory.DeptID = iDepartmentID1
                     DocumentChecklistMandatory.IsPropsalChkRequired = False
                     DocumentChecklistMandatory.PassAllparameter = False
 
                     DocumentChecklistOptional.Casetype = Val(txtCaseType.Value)
-                    DocumentChecklistOptional.DeptID = CInt(iDepartmentID1)
+                    DocumentChecklistOptional.DeptID = iDepartmentID1
                     DocumentChecklistOptional.IsPropsalChkRequired = False
                     DocumentChecklistOptional.PassAllparameter = False
                     'call to load the documents checklist
@@ -1249,7 +1249,7 @@ Public Class Addproposal1
 
                     DocumentChecklistNoc.ProposalId = Val(hidProposalId.Value)
                     DocumentChecklistNoc.Casetype = Val(txtCaseType.Value)
-                    DocumentChecklistNoc.DeptID = CInt(iDepartmentID1)
+                    DocumentChecklistNoc.DeptID = iDepartmentID1
                     DocumentChecklistNoc.IsPropsalChkRequired = False
                     DocumentChecklistNoc.PassAllparameter = False
                     'call to load the documents checklist
@@ -1257,7 +1257,7 @@ Public Class Addproposal1
 
                     DocumentChecklistAffi.ProposalId = Val(hidProposalId.Value)
                     DocumentChecklistAffi.Casetype = Val(txtCaseType.Value)
-                    DocumentChecklistAffi.DeptID = CInt(iDepartmentID1)
+                    DocumentChecklistAffi.DeptID = iDepartmentID1
                     DocumentChecklistAffi.IsPropsalChkRequired = False
                     DocumentChecklistAffi.PassAllparameter = False
                     'call to load the documents checklist

@@ -287,14 +287,14 @@ Partial Class AddSheetNo
                 If dTotal <= 0 Then
                     CType(RadAjaxManager1, RadAjaxUtils.RadAJAXControl).Alert("No. of Sheet(s) can not be blank or zero.")
                 Else
-                    Call CreateChallan(CDbl(dTotal), txtAddSheet.Text)
+                    Call CreateChallan(dTotal, txtAddSheet.Text)
                 End If
             Else
                 Dim dTotal As Double = CDbl(Me.txtSheet.Text * 150)
                 If dTotal <= 0 Then
                     CType(RadAjaxManager1, RadAjaxUtils.RadAJAXControl).Alert("No. of Sheet(s) can not be blank or zero.")
                 ElseIf Not CheckChallanConditions() Then
-                    Call CreateChallan(CDbl(dTotal), txtSheet.Text)
+                    Call CreateChallan(dTotal, txtSheet.Text)
                 End If
             End If
         Else
@@ -316,14 +316,14 @@ Partial Class AddSheetNo
                             If dTotal > 0 Then
                                 ' One challan is created per valid row. A zero row only raises an
                                 ' alert, and the loop goes on.
-                                Call CreateChallan(CDbl(dTotal), sValue)
+                                Call CreateChallan(dTotal, sValue)
                             Else
                                 CType(RadAjaxManager1, RadAjaxUtils.RadAJAXControl).Alert("No. of Sheet(s) can not be blank or zero.")
                             End If
                         Else
                             sValue = sValue & .Cells(row, 0).Value & "$" & .Cells(row, 2).Value & "##"
                             Dim dTotal As Double = CDbl(.Cells(row, 2).Value) * 150
-                            Call CreateChallan(CDbl(dTotal), sValue)
+                            Call CreateChallan(dTotal, sValue)
                         End If
                     End If
                 Next

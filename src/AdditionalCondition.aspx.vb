@@ -110,7 +110,7 @@ Partial Public Class AdditionalCondition
             Dim objCond As New MSTConditions
             Dim ConditionID As Integer = ParentConditionID(objCond)
             With objCond
-                .CategoryType = CInt(iCategoryType)
+                .CategoryType = iCategoryType
                 If Me.SubcategoryClient = 1 Then
                     ' For client subcategories, category types other than 2, 3 or 4 set no
                     ' CategorySubType.

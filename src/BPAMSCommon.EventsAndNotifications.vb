@@ -335,7 +335,7 @@ Partial Public Class BPAMSCommon
                 If iMsgFlowSrcPostId = -1 Then
                     .MsgFlowSrcPostId = Config_Session.SessionValue(Config_Session.enConfigKeys.CurrentDesignationID)
                 Else
-                    .MsgFlowSrcPostId = CInt(iMsgFlowSrcPostId)
+                    .MsgFlowSrcPostId = iMsgFlowSrcPostId
                 End If
                 'target will always be logged in hno of user
                 .PrevFlowId = piFlowId

@@ -249,10 +249,10 @@ Public Class BuildingDetailsNode_XML
                     objCALRERABuildingDetails = objBuildingHead.objBuildingDetails.Item(i)
                     BUILDINGID = ""
                     BUILDINGNAME = objCALRERABuildingDetails.BuildingName
-                    getUse_SubUse(CInt(objCALRERABuildingDetails.BuildingUse), CInt(objCALRERABuildingDetails.BuildingSubUse)) ' using common getUse_SubUse function
+                    getUse_SubUse(objCALRERABuildingDetails.BuildingUse, objCALRERABuildingDetails.BuildingSubUse) ' using common getUse_SubUse function
                     ' The building type is resolved for the organisation held in session, so
                     ' ORG_ID must be set. BUILDINGTYPE takes the resolved ID, not a code.
-                    bpmisc.GetMyDetail(CInt(Config_Session.SessionValue(Config_Session.enConfigKeys.ORG_ID)), GetType(clsEnums.enBuildingType), CInt(objCALRERABuildingDetails.BuildingType), "TCDataSource")
+                    bpmisc.GetMyDetail(CInt(Config_Session.SessionValue(Config_Session.enConfigKeys.ORG_ID)), GetType(clsEnums.enBuildingType), objCALRERABuildingDetails.BuildingType, "TCDataSource")
                     BUILDINGTYPE = bpmisc.ID
                     BEDSSEATINGCAPACITY = (objCALRERABuildingDetails.BedsSeatingCapacity)
                     ' These are reset on every pass so one building's height and margins are not

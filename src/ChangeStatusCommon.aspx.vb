@@ -346,7 +346,7 @@ Partial Public Class ChangeStatusCommon
                     End With
                     If Val(Config_Session.GetConfigValue("IsBELRIDEXProduct")) = 1 Then
                         Dim objProposal1 As ProposalAppendixA = New ProposalAppendixA
-                        objProposal1.getCALRERAProposalAppendixA(2, CInt(MsgID))
+                        objProposal1.getCALRERAProposalAppendixA(2, MsgID)
                         Try
                             reCheckPermission(objProposal1, objProposalStatus)
                             setNextPostID(objProposal1, objProposalStatus)
