@@ -277,7 +277,7 @@ Public Class BudgetHeads
                     If (PropopsalID > 0) Then
                         .Address = BPAMSCommon.getPropoertyAddress(CStr(PropopsalID))
                     End If
-                    If seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserClass) = CDbl(Val(seConfigBPAMS.Config_Session.GetConfigValue("DCRCellID"))) Then
+                    If seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.UserClass) = Val(seConfigBPAMS.Config_Session.GetConfigValue("DCRCellID")) Then
                         .ChallanNo = BPAMSCommon.GenerateNumber(seConfigBPAMS.clsDocNumber.enDocumentList.BeldatoBDCChallan)
                         .ChallanType = RALNETEC.BPAMS.clsEnums.enChallanType.Scrutiny
                     Else

@@ -367,10 +367,10 @@ Partial Public Class clsDATAXML
                                                                         objDataRow.Item("NO") = objUnitNode.attributes.getNamedItem("NO").text
                                                                         ' Val turns an empty or non-numeric area into 0
                                                                         ' instead of failing, and "12.5 sq" reads as 12.5.
-                                                                        objDataRow.Item("NETPROPAREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("NetPropArea").text))
-                                                                        objDataRow.Item("CARPET_AREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text))
-                                                                        objDataRow.Item("BUA") = CDbl(Val(objUnitNode.attributes.getNamedItem("BUA").text))
-                                                                        objDataRow.Item("BalconyArea") = CDbl(Val(objUnitNode.attributes.getNamedItem("BalconyArea").text))
+                                                                        objDataRow.Item("NETPROPAREA") = Val(objUnitNode.attributes.getNamedItem("NetPropArea").text)
+                                                                        objDataRow.Item("CARPET_AREA") = Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text)
+                                                                        objDataRow.Item("BUA") = Val(objUnitNode.attributes.getNamedItem("BUA").text)
+                                                                        objDataRow.Item("BalconyArea") = Val(objUnitNode.attributes.getNamedItem("BalconyArea").text)
                                                                         objDataRow.Item("TerraceArea") = 0
                                                                         objDataRow.Item("TYPE") = objUnitNode.attributes.getNamedItem("TYPE").text
                                                                         .Rows.Add(objDataRow)
@@ -387,10 +387,10 @@ Partial Public Class clsDATAXML
                                                                         objDataRow.Item("BuildingName") = _buildingName
                                                                         objDataRow.Item("FLOORNAME") = _floorName
                                                                         objDataRow.Item("NO") = objUnitNode.attributes.getNamedItem("NO").text
-                                                                        objDataRow.Item("NETPROPAREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("NetPropArea").text))
-                                                                        objDataRow.Item("CARPET_AREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text))
-                                                                        objDataRow.Item("BUA") = CDbl(Val(objUnitNode.attributes.getNamedItem("BUA").text))
-                                                                        objDataRow.Item("BalconyArea") = CDbl(Val(objUnitNode.attributes.getNamedItem("BalconyArea").text))
+                                                                        objDataRow.Item("NETPROPAREA") = Val(objUnitNode.attributes.getNamedItem("NetPropArea").text)
+                                                                        objDataRow.Item("CARPET_AREA") = Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text)
+                                                                        objDataRow.Item("BUA") = Val(objUnitNode.attributes.getNamedItem("BUA").text)
+                                                                        objDataRow.Item("BalconyArea") = Val(objUnitNode.attributes.getNamedItem("BalconyArea").text)
                                                                         objDataRow.Item("TerraceArea") = 0
                                                                         objDataRow.Item("TYPE") = objUnitNode.attributes.getNamedItem("TYPE").text
                                                                         .Rows.Add(objDataRow)
@@ -407,10 +407,10 @@ Partial Public Class clsDATAXML
                                                                         objDataRow.Item("BuildingName") = _buildingName
                                                                         objDataRow.Item("FLOORNAME") = _floorName
                                                                         objDataRow.Item("NO") = objUnitNode.attributes.getNamedItem("NO").text
-                                                                        objDataRow.Item("NETPROPAREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("NetPropArea").text))
-                                                                        objDataRow.Item("CARPET_AREA") = CDbl(Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text))
-                                                                        objDataRow.Item("BUA") = CDbl(Val(objUnitNode.attributes.getNamedItem("BUA").text))
-                                                                        objDataRow.Item("BalconyArea") = CDbl(Val(objUnitNode.attributes.getNamedItem("BalconyArea").text))
+                                                                        objDataRow.Item("NETPROPAREA") = Val(objUnitNode.attributes.getNamedItem("NetPropArea").text)
+                                                                        objDataRow.Item("CARPET_AREA") = Val(objUnitNode.attributes.getNamedItem("CARPET_AREA").text)
+                                                                        objDataRow.Item("BUA") = Val(objUnitNode.attributes.getNamedItem("BUA").text)
+                                                                        objDataRow.Item("BalconyArea") = Val(objUnitNode.attributes.getNamedItem("BalconyArea").text)
                                                                         objDataRow.Item("TerraceArea") = 0
                                                                         objDataRow.Item("TYPE") = objUnitNode.attributes.getNamedItem("TYPE").text
                                                                         .Rows.Add(objDataRow)
