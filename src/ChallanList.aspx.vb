@@ -200,73 +200,73 @@ Partial Class ChallanList
 
             Dim DraftCountScrutiny As String
             Dim DraftCountradaroda As String
-            For clsParam As Integer = 0 To dtblChallan.Rows.Count - 1
+            For iRow As Integer = 0 To dtblChallan.Rows.Count - 1
                 With Me.fpChallanList.ActiveSheetView
                     ' The row tag carries ChallanID, and the edit links below read it back, so it
                     ' must be set before the status select.
-                    .Rows(clsParam).Tag = dtblChallan.Rows(clsParam)("ChallanID")
+                    .Rows(iRow).Tag = dtblChallan.Rows(iRow)("ChallanID")
                     ' The type key chosen here is passed to EditChallan further down. Unknown
                     ' types get "-" and leave column 5 empty.
-                    Select Case dtblChallan.Rows(clsParam)("ChallanType")
+                    Select Case dtblChallan.Rows(iRow)("ChallanType")
                         Case "3"
-                            .Cells(clsParam, 5).Value = "General Challan"
+                            .Cells(iRow, 5).Value = "General Challan"
                             DraftCountradaroda = "general"
                         Case "1"
-                            .Cells(clsParam, 5).Value = "Scrutiny Challan"
+                            .Cells(iRow, 5).Value = "Scrutiny Challan"
                             DraftCountScrutiny = "1"
                             DraftCountradaroda = "scrutiny"
                         Case "8"
-                            .Cells(clsParam, 5).Value = "Labour Cess"
+                            .Cells(iRow, 5).Value = "Labour Cess"
                             DraftCountradaroda = "LabourCess"
                         Case "13"
-                            .Cells(clsParam, 5).Value = "Cancellation Challan"
+                            .Cells(iRow, 5).Value = "Cancellation Challan"
                             DraftCountradaroda = "Cancellation"
                         Case Else
                             DraftCountradaroda = "-"
                     End Select
 
-                    .Cells(clsParam, 2).Value = dtblChallan.Rows(clsParam)("ChallanNo")
+                    .Cells(iRow, 2).Value = dtblChallan.Rows(iRow)("ChallanNo")
 
-                    .Cells(clsParam, 4).Value = dtblChallan.Rows(clsParam)("TotalAmountByAuthority")
+                    .Cells(iRow, 4).Value = dtblChallan.Rows(iRow)("TotalAmountByAuthority")
 
-                    Select Case dtblChallan.Rows(clsParam)("ChallanStatus")
+                    Select Case dtblChallan.Rows(iRow)("ChallanStatus")
                         Case 0
-                            .Cells(clsParam, 1).Value = "Draft"
-                            .Cells(clsParam, 1).Font.Bold = True
-                            .Cells(clsParam, 1).ForeColor = Drawing.Color.Green
-                            .Cells(clsParam, 1).Font.Size = FontUnit.Point(9)
-                            .Cells(clsParam, 2).CellType = New HyperLinkCellType("javascript:EditChallan(" & Me.ProposalID & "," & .Rows(clsParam).Tag & ",'" & DraftCountradaroda & "'" & ",'" & ScriptUrlArgument(enPlotDetails) & "','" & ScriptUrlArgument(Type) & "' )", "", "_self")
+                            .Cells(iRow, 1).Value = "Draft"
+                            .Cells(iRow, 1).Font.Bold = True
+                            .Cells(iRow, 1).ForeColor = Drawing.Color.Green
+                            .Cells(iRow, 1).Font.Size = FontUnit.Point(9)
+                            .Cells(iRow, 2).CellType = New HyperLinkCellType("javascript:EditChallan(" & Me.ProposalID & "," & .Rows(iRow).Tag & ",'" & DraftCountradaroda & "'" & ",'" & ScriptUrlArgument(enPlotDetails) & "','" & ScriptUrlArgument(Type) & "' )", "", "_self")
                             ' This flag is raised by a draft of any type, not only scrutiny, and
                             ' it is never cleared within the loop.
                             hidDraftCountScrutiny.Text = 1
 
                         Case 1
 
-                            .Cells(clsParam, 1).Value = "Published"
+                            .Cells(iRow, 1).Value = "Published"
                             ' A published challan is linkable for editing only while it is unpaid
                             ' and AllowEditAfterPublish is exactly "1". Otherwise it shows as
                             ' plain text.
-                            If Val(dtblChallan.Rows(clsParam)("PaymentStatus")) = 0 Then
+                            If Val(dtblChallan.Rows(iRow)("PaymentStatus")) = 0 Then
                                 If Trim(seConfigBPAMS.Config_Session.GetConfigValue("AllowEditAfterPublish")) = "1" Then
-                                    .Cells(clsParam, 1).Font.Bold = True
-                                    .Cells(clsParam, 1).ForeColor = Drawing.Color.Red
-                                    .Cells(clsParam, 1).Font.Size = FontUnit.Point(9)
-                                    .Cells(clsParam, 2).CellType = New HyperLinkCellType("javascript:EditChallan(" & Me.ProposalID & "," & .Rows(clsParam).Tag & ",'" & DraftCountradaroda & "'" & ",'" & ScriptUrlArgument(enPlotDetails) & "','" & ScriptUrlArgument(Type) & "' )", "", "_self")
+                                    .Cells(iRow, 1).Font.Bold = True
+                                    .Cells(iRow, 1).ForeColor = Drawing.Color.Red
+                                    .Cells(iRow, 1).Font.Size = FontUnit.Point(9)
+                                    .Cells(iRow, 2).CellType = New HyperLinkCellType("javascript:EditChallan(" & Me.ProposalID & "," & .Rows(iRow).Tag & ",'" & DraftCountradaroda & "'" & ",'" & ScriptUrlArgument(enPlotDetails) & "','" & ScriptUrlArgument(Type) & "' )", "", "_self")
 
                                 End If
 
                             End If
 
                     End Select
-                    Select Case dtblChallan.Rows(clsParam)("PaymentStatus")
+                    Select Case dtblChallan.Rows(iRow)("PaymentStatus")
                         Case 0
-                            .Cells(clsParam, 3).Value = "UnPaid"
+                            .Cells(iRow, 3).Value = "UnPaid"
                         Case 1
-                            .Cells(clsParam, 3).Value = "Paid"
+                            .Cells(iRow, 3).Value = "Paid"
                         Case 2
-                            .Cells(clsParam, 3).Value = "Partially Paid"
+                            .Cells(iRow, 3).Value = "Partially Paid"
                         Case 3
-                            .Cells(clsParam, 3).Value = "Reconciled"
+                            .Cells(iRow, 3).Value = "Reconciled"
                     End Select
 
                 End With
