@@ -352,18 +352,18 @@ Public Class ApplicationFrm
         Dim obj As New BP_Misc
         Dim ds As DataSet
         ds = obj.GetMyDetailByParentId(parentId, "TCDataSource", -1)
-        Dim sident As String
-        Dim sdesc As String
+        Dim sDescriptions As String
+        Dim sIDs As String
         ' Returns descriptions and IDs as two parallel lists joined by "^@^", each starting with a
         ' "Select"/0 entry. Example: rows (A,5),(B,7) give "|Select|A|B^@^|0|5|7". The leading "|"
         ' makes the first split element empty.
-        sident = "|Select"
-        sdesc = "|0"
+        sDescriptions = "|Select"
+        sIDs = "|0"
         For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
-            sident += "|" + ds.Tables(0).Rows(i).Item("Description")
-            sdesc += "|" + ds.Tables(0).Rows(i).Item("ID").ToString
+            sDescriptions += "|" + ds.Tables(0).Rows(i).Item("Description")
+            sIDs += "|" + ds.Tables(0).Rows(i).Item("ID").ToString
         Next
-        Return (sident + "^@^" + sdesc)
+        Return (sDescriptions + "^@^" + sIDs)
     End Function
 
 End Class
