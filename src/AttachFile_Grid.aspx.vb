@@ -225,8 +225,8 @@ Partial Class AttachFile_Grid
             If nodes.Count > 0 Then
                 hidAllName.Value = ""
                 hidAllPath.Value = ""
-                Dim strMessageID As String
-                strMessageID = getFolderpath(MessageID)
+                Dim strFolderPath As String
+                strFolderPath = getFolderpath(MessageID)
                 Dim elem As XmlElement
                 For Each elem In nodes(0)
                     strXMLDocName = elem.GetAttribute("AttachedFileName")
@@ -248,9 +248,9 @@ Partial Class AttachFile_Grid
                         If sType = "DWGPDF" Then
                             Dim strAre() As String
                             strAre = Split(strXMLDocPath.Replace("\Doc\DocDepo\", ""), "$_$")
-                            obj.Attachment = "\" + strMessageID + "\" + strAre(1)
+                            obj.Attachment = "\" + strFolderPath + "\" + strAre(1)
                         Else
-                            obj.Attachment = "\" + strMessageID + "\" + strXMLDocPath.Replace("\Doc\DocDepo\", "")
+                            obj.Attachment = "\" + strFolderPath + "\" + strXMLDocPath.Replace("\Doc\DocDepo\", "")
                         End If
                         Dim oFileInfo As System.IO.FileInfo
                         Dim strTempExtension As String
@@ -263,20 +263,20 @@ Partial Class AttachFile_Grid
 
                         obj.Save()
                         If strTempExtension.ToLower = ".pdf" Then
-                            Dim strTyp As String
-                            strTyp = Config_Session.UploadedFilePhysicalPath
+                            Dim strUploadPath As String
+                            strUploadPath = Config_Session.UploadedFilePhysicalPath
                             Dim objDetails As New B_ProjectDetails
                             objDetails.GetDetailById(2, MessageID)
                             Dim strFolder As String = objDetails.FolderPath
                             Dim strFileN As String = objDetails.FileNo.Replace("\", "_").Replace("/", "_") + ".pdf"
                             If Trim(objDetails.FileNo) = "" Then strFileN = objDetails.TempNo.Replace("\", "_").Replace("/", "_") + ".pdf"
-                            If Not Directory.Exists(strTyp & "Proposal\" + strFolder) Then Directory.CreateDirectory(strTyp & "Proposal\" + strFolder + "")
-                            If BPAMSCommon.IsInsideUploadFolder(strTyp & "\" + strFilename) AndAlso File.Exists(strTyp & "\" + strFilename) Then
-                                If File.Exists(strTyp & "Proposal\" + strFolder + "\" + strFileN) Then
-                                    File.Delete(strTyp & "Proposal\" + strFolder + "\" + strFileN)
-                                    File.Copy(strTyp & "\" + strFilename, strTyp & "Proposal\" + strFolder + "\" + strFileN)
+                            If Not Directory.Exists(strUploadPath & "Proposal\" + strFolder) Then Directory.CreateDirectory(strUploadPath & "Proposal\" + strFolder + "")
+                            If BPAMSCommon.IsInsideUploadFolder(strUploadPath & "\" + strFilename) AndAlso File.Exists(strUploadPath & "\" + strFilename) Then
+                                If File.Exists(strUploadPath & "Proposal\" + strFolder + "\" + strFileN) Then
+                                    File.Delete(strUploadPath & "Proposal\" + strFolder + "\" + strFileN)
+                                    File.Copy(strUploadPath & "\" + strFilename, strUploadPath & "Proposal\" + strFolder + "\" + strFileN)
                                 Else
-                                    File.Copy(strTyp & "\" + strFilename, strTyp & "Proposal\" + strFolder + "\" + strFileN)
+                                    File.Copy(strUploadPath & "\" + strFilename, strUploadPath & "Proposal\" + strFolder + "\" + strFileN)
                                 End If
                             End If
                         End If
@@ -369,10 +369,10 @@ Partial Class AttachFile_Grid
     End Sub
 
     Private Function getFolderpath(ByVal msgid As Integer) As String
-        Dim mesid As New B_ProjectDetails
-        mesid.GetDetailById(2, msgid)
-        If Not mesid Is Nothing Then
-            Return "Proposal\" + mesid.FolderPath
+        Dim objProjectDetails As New B_ProjectDetails
+        objProjectDetails.GetDetailById(2, msgid)
+        If Not objProjectDetails Is Nothing Then
+            Return "Proposal\" + objProjectDetails.FolderPath
         End If
     End Function
 
