@@ -591,13 +591,13 @@ Partial Public Class BuildingDetailsSubmit
     Private Sub fillSubuse(ByVal lRow As Integer, ByVal ivalue As Integer)
         Dim cmb As New ComboBoxCellType
         Dim ObjBuildingSubUse As New BP_Misc
-        Dim dskrnls As DataSet
-        Dim dckrnls As ListItem
-        Dim dcprnls As DataRow
+        Dim ds As DataSet
+        Dim dc As ListItem
+        Dim dcp As DataRow
         cmb.CssClass = "smallfont"
         cmb.ShowButton = True
-        dskrnls = ObjBuildingSubUse.GetMyDetailByParentId(ivalue, "TCDataSource", -1)
-        FillSubUseCombo(dskrnls, lRow, 3)
+        ds = ObjBuildingSubUse.GetMyDetailByParentId(ivalue, "TCDataSource", -1)
+        FillSubUseCombo(ds, lRow, 3)
     End Sub
 
 
