@@ -295,11 +295,11 @@ Partial Public Class AttachFile1
                 If fpAttachmentFile.ActiveSheetView.Cells(hidRemoveIndex.Value, 0).Value <> 0 Then
                     Dim iAttachID As Integer = CInt(fpAttachmentFile.ActiveSheetView.Cells(hidRemoveIndex.Value, 0).Value)
                     If sType = String.Empty Then
-                        Dim objctest As New CSMsgFLow.Attachment
-                        objctest.DeleteAttachmentByAttachId(iAttachID)
+                        Dim objAttachment As New CSMsgFLow.Attachment
+                        objAttachment.DeleteAttachmentByAttachId(iAttachID)
                     Else
-                        Dim clas As New CSWorkFlow.Record_Attachments()
-                        clas.DeleteByRecordAttachID(iAttachID, "")
+                        Dim objRecordAttachments As New CSWorkFlow.Record_Attachments()
+                        objRecordAttachments.DeleteByRecordAttachID(iAttachID, "")
                     End If
                 End If
                 fpAttachmentFile.ActiveSheetView.Rows.Remove(hidRemoveIndex.Value, 1)
