@@ -123,8 +123,8 @@ Partial Class AttchAffidavitFiles
             fillNoteSheetAttachment()
 
             hidProposalid.Value = iProposalid
-            Dim Imple As New RALNETEC.BPAMS.ProposalAppendixA
-            Imple.getTMCProposalAppendixA(1, iProposalid)
+            Dim objProposalAppendixA As New RALNETEC.BPAMS.ProposalAppendixA
+            objProposalAppendixA.getTMCProposalAppendixA(1, iProposalid)
 
             If (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("ArchitectID")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("StructuralEngineer")) Or (Config_Session.SessionValue(enConfigKeys.DesigId) = GetConfigValue("LicenseEngineer")) Then
                 tblOfficerVerification.Visible = False
@@ -135,7 +135,7 @@ Partial Class AttchAffidavitFiles
                 tblOfficerVerification.Visible = True
                 SeTb1.Items(0).Visible = False
                 If iCategory = 11 Then
-                    If Trim(Imple.DeveloperName) = "" Then
+                    If Trim(objProposalAppendixA.DeveloperName) = "" Then
                         SeTb1.Items(1).Visible = False
                         SeTb1.Items(2).Visible = False
                     Else
@@ -144,7 +144,7 @@ Partial Class AttchAffidavitFiles
                         Dim Vdt As New DataTable
                         Dim dtArchitect As New DataTable
                         Dim B_FirmDetails As New B_FirmDetails
-                        B_FirmDetails.GetFirmDetailById(CInt(Imple.DeveloperName))
+                        B_FirmDetails.GetFirmDetailById(CInt(objProposalAppendixA.DeveloperName))
                         Vdt = ArchitectHistoryObj.GetList(0, B_FirmDetails.PersonId, 1)
                         If Vdt.Rows.Count > 0 Then
                             If Trim(Vdt.Rows(0).Item("Status")) = 1 Then
@@ -167,7 +167,7 @@ Partial Class AttchAffidavitFiles
                     Dim dtArchitect As New DataTable
 
 
-                    Vdt = ArchitectHistoryObj.GetList(0, Imple.ArchitectID, 1)
+                    Vdt = ArchitectHistoryObj.GetList(0, objProposalAppendixA.ArchitectID, 1)
                     If Vdt.Rows.Count > 0 Then
                         If Trim(Vdt.Rows(0).Item("Status")) = 1 Then
 
@@ -181,7 +181,7 @@ Partial Class AttchAffidavitFiles
                 If iStatus = 4 Then
                     If iCategory = 12 Then
                     ElseIf iCategory = 11 Then
-                        If Trim(Imple.DeveloperName) = "" Then
+                        If Trim(objProposalAppendixA.DeveloperName) = "" Then
                             SeTb1.Items(1).Visible = False
                             SeTb1.Items(2).Visible = False
                         Else
@@ -813,19 +813,19 @@ Partial Class AttchAffidavitFiles
 
     Public Sub checkIssueWarning()
 
-        Dim Imple As New RALNETEC.BPAMS.ProposalAppendixA
-        Imple.getTMCProposalAppendixA(1, iProposalid)
+        Dim objProposalAppendixA As New RALNETEC.BPAMS.ProposalAppendixA
+        objProposalAppendixA.getTMCProposalAppendixA(1, iProposalid)
 
         Dim dt As New DataTable
         Dim objClsNoti As New RALNETEC.Notification.clsNotification()
 
         If iCategory = enAffidavit.Architect Then
-            dt = objClsNoti.GetAllNotification(clsNotification.enModeType.Architect, Imple.ArchitectID, True, 1, -1, iProposalid, "TCDataSource").Tables(0)
+            dt = objClsNoti.GetAllNotification(clsNotification.enModeType.Architect, objProposalAppendixA.ArchitectID, True, 1, -1, iProposalid, "TCDataSource").Tables(0)
         ElseIf iCategory = enAffidavit.Developer Then
-            If Trim(Imple.DeveloperName) = "" Then
+            If Trim(objProposalAppendixA.DeveloperName) = "" Then
             Else
                 Dim B_FirmDetails As New B_FirmDetails
-                B_FirmDetails.GetFirmDetailById(CInt(Imple.DeveloperName), "TCDataSource")
+                B_FirmDetails.GetFirmDetailById(CInt(objProposalAppendixA.DeveloperName), "TCDataSource")
                 dt = objClsNoti.GetAllNotification(clsNotification.enModeType.Architect, B_FirmDetails.PersonId, True, 1, -1, iProposalid, "TCDataSource").Tables(0)
             End If
         End If
@@ -834,12 +834,12 @@ Partial Class AttchAffidavitFiles
                 Call objClsNoti.GetNotificationByID(dt.Rows(i)("ID"), 0, "TCDataSource")
                 objClsNoti.Mode = clsNotification.enModeType.Architect
                 If iCategory = enAffidavit.Architect Then
-                    objClsNoti.TargetID = Imple.ArchitectID
+                    objClsNoti.TargetID = objProposalAppendixA.ArchitectID
                 ElseIf iCategory = enAffidavit.Developer Then
-                    If Trim(Imple.DeveloperName) = "" Then
+                    If Trim(objProposalAppendixA.DeveloperName) = "" Then
                     Else
                         Dim B_FirmDetails As New B_FirmDetails
-                        B_FirmDetails.GetFirmDetailById(CInt(Imple.DeveloperName), "TCDataSource")
+                        B_FirmDetails.GetFirmDetailById(CInt(objProposalAppendixA.DeveloperName), "TCDataSource")
                         objClsNoti.TargetID = B_FirmDetails.PersonId
                     End If
                 End If
