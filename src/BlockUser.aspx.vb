@@ -197,9 +197,9 @@ Public Class BlockUser
                 If iCategory = 10 Then
                     .ArchitectID = obj.ArchitectID
                 ElseIf iCategory = 11 Then
-                    Dim ComID As New RALNETEC.BPAMS.B_FirmDetails
-                    ComID.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
-                    .ArchitectID = ComID.PersonId
+                    Dim firm As New RALNETEC.BPAMS.B_FirmDetails
+                    firm.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
+                    .ArchitectID = firm.PersonId
                 End If
                 .FromDate = Today.Date
                 .FileNo = lblVPNo1.Text
@@ -216,17 +216,17 @@ Public Class BlockUser
                 If iCategory = 10 Then
                     objexpert.UpdatePersonStatus(obj.ArchitectID, 2)
                 ElseIf iCategory = 11 Then
-                    Dim ComID As New RALNETEC.BPAMS.B_FirmDetails
-                    ComID.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
-                    objexpert.UpdatePersonStatus(ComID.PersonId, 2)
+                    Dim firm As New RALNETEC.BPAMS.B_FirmDetails
+                    firm.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
+                    objexpert.UpdatePersonStatus(firm.PersonId, 2)
                 End If
             Else
                 If iCategory = 10 Then
                     objexpert.UpdatePersonStatus(obj.ArchitectID, 4)
                 ElseIf iCategory = 11 Then
-                    Dim ComID As New RALNETEC.BPAMS.B_FirmDetails
-                    ComID.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
-                    objexpert.UpdatePersonStatus(ComID.PersonId, 4)
+                    Dim firm As New RALNETEC.BPAMS.B_FirmDetails
+                    firm.GetFirmDetailById(obj.DeveloperName, "TCDataSource")
+                    objexpert.UpdatePersonStatus(firm.PersonId, 4)
                 End If
 
             End If
