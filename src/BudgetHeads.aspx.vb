@@ -244,7 +244,7 @@ Public Class BudgetHeads
         Dim sArchitectname As String
         Dim deptArchitect As String
         Dim lChallanID As Long
-        Dim optr As HRMS.Expert
+        Dim objExpert As HRMS.Expert
 
         If idbVal = 0 Then
             If Not Trim(objProposalAppendixA.VPNo) = "" Then
@@ -261,10 +261,10 @@ Public Class BudgetHeads
                 sApplicationFileNo = Trim(objProposal.TempNo)
             End If
             deptArchitect = UCase(Trim(objProposal.CaseDept))
-            optr = New HRMS.Expert
-            optr.GetExpertByID(objProposal.ApplicantId, "DataSource")
-            If Not optr Is Nothing Then
-                sArchitectname = Replace(optr.Name, "$", " ")
+            objExpert = New HRMS.Expert
+            objExpert.GetExpertByID(objProposal.ApplicantId, "DataSource")
+            If Not objExpert Is Nothing Then
+                sArchitectname = Replace(objExpert.Name, "$", " ")
             End If
             sOwnerName = objProposal.OwnerName
         End If
