@@ -294,7 +294,7 @@ Partial Public Class ChangeProposalStage
         Dim oBudgetMasterChallan As New RALNETEC.BPAMS.CALRERABudgetChallanDetails
         Dim dsbudgetmasterfilter As New DataSet
         Dim i As Integer
-        Dim sast As String = "---"
+        Dim sBudgetHeadDescription As String = "---"
 
         dsbudgetmasterfilter = oBudgetMasterChallan.GetBudgetMasterChallan("ALL", "ALL", -1, "ALL", "ALL", -1, " SortID ", iChallanid, System.Windows.Forms.SortOrder.Ascending, False, False, False)
         If dsbudgetmasterfilter.Tables(0).Rows.Count > 0 Then
@@ -303,7 +303,7 @@ Partial Public Class ChangeProposalStage
                     sDescription = sDescription & dsbudgetmasterfilter.Tables(0).Rows(i)("ParentID") & ","
                 End If
             Next
-            If String.IsNullOrEmpty(sDescription) Then Return sast
+            If String.IsNullOrEmpty(sDescription) Then Return sBudgetHeadDescription
             ' Drops the trailing comma left by the loop.
             sDescription = sDescription.TrimEnd(","c)
             If Trim(sDescription) = "0" Then
@@ -317,11 +317,11 @@ Partial Public Class ChangeProposalStage
 
                 ' The list is sorted by SortID descending, and the first row's description is
                 ' used.
-                sast = Trim(dsbudgetmasterfilter.Tables(0).Rows(0)("Description"))
+                sBudgetHeadDescription = Trim(dsbudgetmasterfilter.Tables(0).Rows(0)("Description"))
 
             End If
         End If
-        Return sast
+        Return sBudgetHeadDescription
     End Function
 
 #End Region
