@@ -365,7 +365,7 @@ Partial Class AddRemoveAttachments
         Dim currRow As Integer
         Dim strattach As String
         Dim objAttach As CSMsgFLow.Attachment
-        Dim summTab As String
+        Dim sLocationShortName As String
         Dim pat As String()
         Dim strNewPath As String
         Dim strAttachment As String
@@ -413,10 +413,10 @@ Partial Class AddRemoveAttachments
                 vRec = New CoServer.VRecordLocation
                 vRec.GetLocationById(CLng(areaCode), "DataSource")
                 With vRec
-                    summTab = .LocationShortName
+                    sLocationShortName = .LocationShortName
                 End With
             End If
-            pat = New String() {"Proposal\", summTab, "\", Replace(strProNo, "/", "_"), "\", PageMode, RevNo}
+            pat = New String() {"Proposal\", sLocationShortName, "\", Replace(strProNo, "/", "_"), "\", PageMode, RevNo}
             strPath = String.Concat(pat)
             objVMsgDoc = objVMsgDoc.GetDocumentById(MessageID, 0)
             With objVMsgDoc
