@@ -346,8 +346,8 @@ Partial Public Class Applicant
             Else
                 cboArchitectType.SelectedValue = 0
                 cboArchitectName.Items.Clear()
-                Dim FILLAR As New fnCommon
-                FILLAR.fillArchitect(cboArchitectName, Config_Session.SessionValue(Config_Session.enConfigKeys.ORG_ID), "", True)
+                Dim fnObj As New fnCommon
+                fnObj.fillArchitect(cboArchitectName, Config_Session.SessionValue(Config_Session.enConfigKeys.ORG_ID), "", True)
             End If
             ' Val gives 0 for an empty or non-numeric setting, so a missing
             ' UserInputConsultant means the consultant is picked from the combo. A
