@@ -46,7 +46,7 @@ Public Class CitizenSearch
         objProp = Nothing
     End Sub
     Private Sub DownloadPDF(ByVal sFolderName As String, ByVal sVPNo As String, ByVal sTempNo As String, ByVal ProposalID As Integer)
-        Dim prtFile As String, sqlstr1 As String
+        Dim prtFile As String, sPdfName As String
         Dim bValidatePath As Boolean = False
         Dim bShowMultiplePDF As Boolean
         Dim objProp As New ProposalAppendixA
@@ -67,66 +67,66 @@ Public Class CitizenSearch
                 If Trim(UCase(sSysGenPDF)) = "YES" Then
                     Dim sSysGenPDFPath As String = getFilePath(ProposalID)
                     If objProp.VPNo.Trim <> "" Then
-                        sqlstr1 = objProp.VPNo
-                        sqlstr1 = Replace(sqlstr1, "/", "_")
-                        prtFile = sSysGenPDFPath & "\" & sqlstr1 & ".PDF"
+                        sPdfName = objProp.VPNo
+                        sPdfName = Replace(sPdfName, "/", "_")
+                        prtFile = sSysGenPDFPath & "\" & sPdfName & ".PDF"
                         bValidatePath = ValidateFilPath(prtFile)
                         If bValidatePath = False Then
-                            prtFile = sSysGenPDFPath & "\Certificates\\" & sqlstr1 & ".PDF"
+                            prtFile = sSysGenPDFPath & "\Certificates\\" & sPdfName & ".PDF"
                             bValidatePath = ValidateFilPath(prtFile)
                         End If
                     End If
                     If bValidatePath = False Then
-                        sqlstr1 = objProp.TempNo
-                        sqlstr1 = Replace(sqlstr1, "/", "_")
-                        prtFile = sSysGenPDFPath & "\" & sqlstr1 & ".PDF"
+                        sPdfName = objProp.TempNo
+                        sPdfName = Replace(sPdfName, "/", "_")
+                        prtFile = sSysGenPDFPath & "\" & sPdfName & ".PDF"
                         bValidatePath = ValidateFilPath(prtFile)
                         If bValidatePath = False Then
-                            prtFile = sSysGenPDFPath & "\Certificates\\" & sqlstr1 & ".PDF"
+                            prtFile = sSysGenPDFPath & "\Certificates\\" & sPdfName & ".PDF"
                             bValidatePath = ValidateFilPath(prtFile)
                         End If
                     End If
                 Else
                     If bDownloadFileName <> "" Then
                         If Trim(UCase(bDownloadFileName)) = "FILE" Then
-                            sqlstr1 = objProp.VPNo
+                            sPdfName = objProp.VPNo
                         Else
-                            sqlstr1 = objProp.TempNo
+                            sPdfName = objProp.TempNo
                         End If
                         If Trim(UCase(bDownloadFileName)) = "BOTH" Then
                             If Trim(objProp.VPNo) <> String.Empty Then
-                                sqlstr1 = objProp.VPNo
+                                sPdfName = objProp.VPNo
                             Else
-                                sqlstr1 = objProp.TempNo
+                                sPdfName = objProp.TempNo
                             End If
                         End If
                     Else
-                        sqlstr1 = objProp.TempNo
+                        sPdfName = objProp.TempNo
                     End If
-                    sqlstr1 = Replace(sqlstr1, "/", "_")
-                    prtFile = getFilePath(ProposalID) & "\Certificates\\" & sqlstr1 & ".PDF"
+                    sPdfName = Replace(sPdfName, "/", "_")
+                    prtFile = getFilePath(ProposalID) & "\Certificates\\" & sPdfName & ".PDF"
                 End If
             Else
                 If bDownloadFileName <> "" Then
                     If Trim(UCase(bDownloadFileName)) = "FILE" Then
-                        sqlstr1 = objProp.VPNo
+                        sPdfName = objProp.VPNo
                     Else
-                        sqlstr1 = objProp.TempNo
+                        sPdfName = objProp.TempNo
                     End If
                 Else
-                    sqlstr1 = objProp.TempNo
+                    sPdfName = objProp.TempNo
                 End If
-                sqlstr1 = Replace(sqlstr1, "/", "_")
-                prtFile = getFilePath(ProposalID) & "\Certificates\\" & sqlstr1 & ".PDF"
+                sPdfName = Replace(sPdfName, "/", "_")
+                prtFile = getFilePath(ProposalID) & "\Certificates\\" & sPdfName & ".PDF"
             End If
         Else
             Dim objApp As New CSMsgFLow.VMsgDocument
             Dim dtDrawingPath As New DataTable
             dtDrawingPath = CSMsgFLow.VMsgDocument.GetApprovedDrawing(objProp.DocID, 1, 0, "AttachedOn", False, ".pdf").Tables(0)
             If dtDrawingPath.Rows.Count > 0 Then
-                sqlstr1 = dtDrawingPath.Rows(0)("AttachedFileName")
+                sPdfName = dtDrawingPath.Rows(0)("AttachedFileName")
             End If
-            prtFile = getFilePath(ProposalID) & "\Certificates\\" & sqlstr1
+            prtFile = getFilePath(ProposalID) & "\Certificates\\" & sPdfName
         End If
         bValidatePath = ValidateFilPath(prtFile)
         If bValidatePath = True Then
