@@ -58,11 +58,11 @@ Partial Public Class challan_Finalization
             lngChallanID = Session("challanid")
         End If
         If Trim(Me.challantype) = "general" Then
-            intChallanType = 3
+            intChallanType = RALNETEC.BPAMS.clsEnums.enChallanType.GeneralChallan
         ElseIf LCase(Trim(Me.challantype)) = "reg" Then
-            intChallanType = 5
+            intChallanType = RALNETEC.BPAMS.clsEnums.enChallanType.ReissueChallan
         ElseIf LCase(Trim(Me.challantype)) = "cancellation" Then
-            intChallanType = 13
+            intChallanType = RALNETEC.BPAMS.clsEnums.enChallanType.CancellationChallan
         Else
             intChallanType = -1
         End If
