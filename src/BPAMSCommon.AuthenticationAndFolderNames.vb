@@ -344,14 +344,14 @@ Partial Public Class BPAMSCommon
 
 #Region "WorkFlow"
     Shared Function getNameUSe(ByVal iID As Integer, ByVal eNUmUSe As BP_Misc.enUseType) As String
-        Dim iUse As BP_Misc
+        Dim objMisc As BP_Misc
         Dim sSQL As String
         Dim obj As DataSet
         Dim strUSe As String = ""
         sSQL = ""
-        iUse = New BP_Misc
-        iUse.GetMyDetail(iID, "TCDataSource")
-        strUSe = iUse.Description
+        objMisc = New BP_Misc
+        objMisc.GetMyDetail(iID, "TCDataSource")
+        strUSe = objMisc.Description
         If strUSe Is Nothing Then strUSe = ""
         Return strUSe
     End Function
