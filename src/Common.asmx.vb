@@ -150,7 +150,7 @@ Public Class CommonService
     End Function
     Private Sub LookForAFile(ByRef MyChildI As XmlElement, ByVal sFNColumn As String, ByVal sFPColumn As String, ByVal sFileNameWithFullPath As String, ByVal sFileName As String)
         If My.Computer.FileSystem.FileExists(sFileNameWithFullPath) Then
-            MyChildI.SetAttribute(sFNColumn, CStr(sFileName))
+            MyChildI.SetAttribute(sFNColumn, sFileName)
             MyChildI.SetAttribute(sFNColumn + "Class", "lnk8b")
             MyChildI.SetAttribute(sFPColumn, GetFileServerPath(sFileNameWithFullPath))
         Else

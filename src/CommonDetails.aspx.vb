@@ -108,24 +108,24 @@ Public Class CommonDetails
         Dim oDesg As New CoServer.Designation
         Dim ArrRemarks As New ArrayList
         Dim sDesg As String
-        With DirectCast(New CSWorkFlow.VMsgFlow, CSWorkFlow.VMsgFlow)
+        With New CSWorkFlow.VMsgFlow
 
             ArrRemarks = CSWorkFlow.VMsgFlow.GetFlowOfMessage(MessageId)
             If ArrRemarks.Count > 0 Then
                 For i As Integer = 0 To ArrRemarks.Count - 1
                     Dim objFlowTemp As New CSWorkFlow.VMsgFlow(ArrRemarks(i).FlowId)
                     If Not (objFlowTemp Is Nothing) Then
-                        With DirectCast(objFlowTemp, CSWorkFlow.VMsgFlow)
+                        With objFlowTemp
 
                             If Not .Remarks = " " Then
                                 fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                                 Dim iRowPos As Integer = fpsUserRemarks.Rows.Count - 1
 
-                                objIExpert = DirectCast((New HRMS.Expert).GetExpertByID(.MsgFlowSrcId, "DataSource"), HRMS.Expert)
+                                objIExpert = (New HRMS.Expert).GetExpertByID(.MsgFlowSrcId, "DataSource")
 
 
                                 If Not objIExpert Is Nothing Then
-                                    oDesg = DirectCast((New CoServer.Designation).GetDesignationByID(objIExpert.DesignationID), CoServer.Designation)
+                                    oDesg = (New CoServer.Designation).GetDesignationByID(objIExpert.DesignationID)
                                     sDesg = ""
 
 

@@ -106,8 +106,8 @@ Partial Public Class CreateProposalOccupancy
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Config.IniPage(Me.Page)
-            SeTb1.ImagePath = CType(Config_Session.ImagePath(), String) & "/icons"
-            seTB2.ImagePath = CType(Config_Session.ImagePath(), String) & "/icons"
+            SeTb1.ImagePath = Config_Session.ImagePath() & "/icons"
+            seTB2.ImagePath = Config_Session.ImagePath() & "/icons"
             Dim SkinName As String = Config_Session.GetConfigValue("SkinNameCreateProposal")
             Dim SkinImagePath As String = Config_Session.GetConfigValue("SkinImagePathCreateProposal")
             If Not (Trim(SkinName) = "") Then RadTabStrip1.Skin = SkinName

@@ -41,7 +41,7 @@ Public Class DCRCell
             bodyElement.AppendChild(BElement)
             Dim ds As New DataSet
             Dim wfd As New CSWorkFlow.VRecordFlow
-            ds = wfd.GetAllEvents(CType(BPPS.MsgID, Long), 0, 4, 0, 4, 5)
+            ds = wfd.GetAllEvents(BPPS.MsgID, 0, 4, 0, 4, 5)
             fillDCRCellRemarks(ds, xmlDoc, BElement)
             Return xmlDoc.InnerXml
         Catch ex As Exception
@@ -235,7 +235,7 @@ Public Class DCRCell
                                             arySplitans = Split(arySplitQues(1), ",")
                                             If arySplitans.Length > 0 Then
                                                 altouser.Add(arySplitans(0))
-                                                Dim sUserName As String = Convert.ToString(arySplitans(0))
+                                                Dim sUserName As String = arySplitans(0)
                                                 If sUserName <> sOccuredAuth Then
                                                     ElementResource.SetAttribute("LOR", "")
                                                     If Val(Config_Session.GetConfigValue("chkRemarkOccure")) > 0 Then

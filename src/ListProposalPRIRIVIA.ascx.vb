@@ -399,7 +399,7 @@ Partial Class ListProposalPRIRIVIA
                                         CaseType = "Renewal"
                                 End Select
                             End If
-                            fplistProposal.ActiveSheetView.Cells(i, 5).Value = CType(CaseType, String)
+                            fplistProposal.ActiveSheetView.Cells(i, 5).Value = CaseType
                         End If
                         If piMsgSubTypeID = 0 Then
                             If Not IsDBNull(dt.Rows(i).Item("ProposalInwardDate")) Then

@@ -148,7 +148,7 @@ Partial Public Class PaymentList
                     .Rows(iRow).Tag = dsChallan.Tables(0).Rows(iRow)("ChallanID")
                     sChallanType = CStr(dsChallan.Tables(0).Rows(iRow)("ChallanType"))
                     sChallanStatus = Trim(dsChallan.Tables(0).Rows(iRow).Item("ChallanStatus"))
-                    iProposalId = CInt(CType(dsChallan.Tables(0).Rows(iRow)("ProposalID"), Integer))
+                    iProposalId = CType(dsChallan.Tables(0).Rows(iRow)("ProposalID"), Integer)
                     FNo = CStr(dsChallan.Tables(0).Rows(iRow)("FileNo"))
                     ' Amounts of zero or below are shown as 0.
                     If dsChallan.Tables(0).Rows(iRow)("TotalAmountByAuthority") > 0 Then

@@ -120,7 +120,7 @@ Partial Class PaymentRecipt
             hidProposalId.Value = ProposalId
             hidChallanID.Value = ChallanID
             hidisParentRefreshed.Value = isParentRefreshed()
-            HidActScanCopyAttach.Value = Val(Convert.ToString((Config_Session.GetConfigValue("ActivePaymentScanCopy"))))
+            HidActScanCopyAttach.Value = Val(Config_Session.GetConfigValue("ActivePaymentScanCopy"))
             hidShowNEFTLabel.Value = iPaymentFlagFromHomePageForNEFT()
 
             SetPaymentMode()          'In Function is used to set mode of payment

@@ -240,7 +240,7 @@ Public Class ReadDataXML
                     ' example, element PLOT with attribute ID gives column PLOTID. A repeated
                     ' name is skipped, so two sources that build the same name share one
                     ' column.
-                    rsCommonDetails.Columns.Add(New DataColumn(CStr(myAL.Item(Jc).ToString()), System.Type.GetType("System.String")))
+                    rsCommonDetails.Columns.Add(New DataColumn(myAL.Item(Jc).ToString(), System.Type.GetType("System.String")))
                 Catch DuplicateNameException As DuplicateNameException
                     'Just avoid duplicate columns 
                 End Try

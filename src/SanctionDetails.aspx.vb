@@ -185,7 +185,7 @@ Public Class SanctionDetails
                 If oProposalAppendixA.ApprovedById > 0 Then
                     Dim oApprover As HRMS.Expert
                     oApprover = New HRMS.Expert()
-                    oApprover.GetByID(CLng(oProposalAppendixA.ApprovedById))
+                    oApprover.GetByID(oProposalAppendixA.ApprovedById)
 
                     If Not (oApprover Is Nothing) Then
                         lblAuthName.Text = Replace(oApprover.Name, "$", " ")

@@ -354,7 +354,7 @@ Partial Public Class fnCommon
             lsCurrentYear = pdtDate.Year.ToString & "-" & (pdtDate.Year + 1).ToString
         End If
 
-        Return CStr(lsCurrentYear)
+        Return lsCurrentYear
     End Function
     Public Shared Function GetNextBDYear() As String
         Dim lsCurrentYear As String

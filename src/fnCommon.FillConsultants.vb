@@ -403,7 +403,7 @@ Partial Public Class fnCommon
 
     Public Function DateComp(ByVal d1 As Date, ByVal d2 As Date) As Boolean
         ' Strictly earlier: equal dates return False.
-        If CDate(d1) < CDate(d2) Then
+        If d1 < d2 Then
             Return True
         Else
             Return False

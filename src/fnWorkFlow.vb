@@ -164,7 +164,7 @@ Public Class fnWorkFlow
         Dim oProposalAppendixA As New RALNETEC.BPAMS.ProposalAppendixA
         ' The module is passed empty, so CALRERA uses the area rules.
         nNextDesignationID = fnWorkFlow.getPreviousDesignationId(pOrgShortName, pMessageID, pFlowID, pArea, "")
-        oProposalAppendixA = CType(oProposalAppendixA.getCALRERAProposalAppendixA(2, pMessageID), RALNETEC.BPAMS.ProposalAppendixA)
+        oProposalAppendixA = oProposalAppendixA.getCALRERAProposalAppendixA(2, pMessageID)
         dtEmpList = omsgFlow2.GetFlowOfMessageTarget(pMessageID)
         If nNextDesignationID = Config_Session.GetConfigValue("ArchitectID") Then
             ' Row 0 of the message's target rows is taken as the architect and row 1 as the single

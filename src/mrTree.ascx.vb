@@ -59,7 +59,7 @@ Public Class mrTree1
                 Else
                     TreeCode = TreeCode & "<input type=radio name='chkGroups' value = '" & HtmlText(NodeData2.NodeKey & "#$#" & NodeData2.NodeValue) & "'>"
                 End If
-                TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #3366ff; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & CStr(Chr(34)) & " id='a" & HtmlText(CStr(NodeData2.NodeKey)) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
+                TreeCode = TreeCode & "<span style = " & Chr(34) & "cursor:hand;COLOR: #3366ff; FONT-FAMILY: Arial" & Chr(34) & " onclick = " & Chr(34) & "javascript:NodeClick('" & BPAMSCommon.ScriptText(NodeData2.NodeKey) & "','P')" & CStr(Chr(34)) & " id='a" & HtmlText(NodeData2.NodeKey) & "'>" & HtmlText(NodeData2.NodeValue) & "</span><br>"
                 TreeCode = TreeCode & "<div id = 'd" & HtmlText(NodeData2.NodeKey) & "' style = " & Chr(34) & "display:none" & Chr(34) & ">"
                 ' PrentKey holds the current root and is compared with each node's
                 ' NodeRootParentKey.
