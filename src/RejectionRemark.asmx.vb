@@ -39,7 +39,7 @@ Public Class RejectionRemark
         If dtStatusHistory.Rows.Count > 0 Then
             For iRow = 0 To dtStatusHistory.Rows.Count - 1
                 elmr = xmlDOM.CreateElement("I")
-                elmr.SetAttribute("RejectResubmitBy", dtStatusHistory.Rows(iRow)("Name").ToString.Replace("$", " ").ToString)
+                elmr.SetAttribute("RejectResubmitBy", dtStatusHistory.Rows(iRow)("Name").ToString.Replace("$", " "))
                 If Trim(CType(dtStatusHistory.Rows(iRow)("DwgRemarks"), String)) <> String.Empty Then
                     elmr.SetAttribute("DrawingRejectionRemarks", CType(dtStatusHistory.Rows(iRow)("DwgRemarks"), String))
                     If Val(dtStatusHistory.Rows(iRow)("GroupId")) = 0 Then

@@ -375,7 +375,7 @@ Partial Public Class fnCommon
         If Date.Now.Month <= 3 Then
             lsPrevBDYear = (Date.Now.Year - 2).ToString & "-" & (Date.Now.Year - 1).ToString
         Else
-            lsPrevBDYear = (Date.Now.Year - 1).ToString & "-" & Date.Now.Year.ToString.ToString
+            lsPrevBDYear = (Date.Now.Year - 1).ToString & "-" & Date.Now.Year.ToString
         End If
         Return lsPrevBDYear
     End Function

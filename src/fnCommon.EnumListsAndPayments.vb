@@ -360,7 +360,7 @@ Partial Public Class fnCommon
             Return ""
         Else
             ' The en-US culture keeps month names in English whatever the server culture is.
-            Return CDate(sdate).ToString("dd MMMM, yyyy", System.Globalization.CultureInfo.CreateSpecificCulture("en-US")).ToString
+            Return CDate(sdate).ToString("dd MMMM, yyyy", System.Globalization.CultureInfo.CreateSpecificCulture("en-US"))
         End If
     End Function
 
