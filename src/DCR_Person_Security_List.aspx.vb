@@ -111,9 +111,7 @@ Partial Class DCR_Person_Security_List
             Throw New ArgumentException("Length must be between 1 and " + CStr(AllowableCharacters.Length))
         End If
 
-        Dim res As String = AllowableCharacters.Substring(0, length)
-
-        Return res
+        Return AllowableCharacters.Substring(0, length)
 
     End Function
     Private Sub SendNotificationForUser(ByVal bIsActivate As Boolean, ByVal sSecurityCode As String, ByVal sMobileNo As String)

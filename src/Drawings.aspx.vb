@@ -267,8 +267,7 @@ Partial Public Class Drawings
         Dim bProj As New B_ProjectDetails
         bProj.GetDetailById(B_ProjectDetails.enGetByID.Id, msgid, "TCDataSource")
         If Not bProj Is Nothing Then
-            Dim strFolder As String = ("Proposal" & "\" & bProj.FolderPath)
-            Return strFolder
+            Return ("Proposal" & "\" & bProj.FolderPath)
         End If
         Return Nothing
     End Function

@@ -91,10 +91,8 @@ Partial Public Class NewAttachFile
         If bIsFileExist = True Then
             strDestiPath = Config_Session.UploadedFilePhysicalPath & sFolderPath & sUniqueFileName
 
-            Dim spath As String = strSourcePath
-            Dim dPath As String = strDestiPath
             Try
-                My.Computer.FileSystem.CopyFile(spath, dPath)
+                My.Computer.FileSystem.CopyFile(strSourcePath, strDestiPath)
 
             Catch ex As ArgumentException
 
@@ -117,15 +115,12 @@ Partial Public Class NewAttachFile
 
     Private Function GetUniqueFileName(sFileName As String) As String
         Dim number1 As Integer
-        Dim strUniqueFilename As String
         Dim generator As Random = New Random()
         number1 = generator.Next()
-        strUniqueFilename = number1 & "-" _
+        Return number1 & "-" _
                      & Format(Now(), "dd-MM-yyyy hh-mm-ss") _
                      & "$_$" _
                      & Path.GetFileName(sFileName)
-
-        Return strUniqueFilename
     End Function
 
     Private Sub InsertRecord(objXmlElement As XmlElement)

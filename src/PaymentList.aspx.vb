@@ -272,8 +272,7 @@ Partial Public Class PaymentList
     Protected Function getZoneID() As String
         If seConfigBPAMS.Config_Session.GetConfigValue("EstateOfficeFaridabad") = String.Empty Then
             Dim iPostId As Integer = seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.PostId)
-            Dim strOfficeCode As String = OfficeCode(iPostId)
-            Return strOfficeCode
+            Return OfficeCode(iPostId)
         Else
             Return String.Empty
         End If

@@ -122,8 +122,7 @@ Partial Class Postpone
         objProjectSiteVisits.Status = B_ProjectSiteVisits.enStatus.Pending
         objProjectSiteVisits.ProposalID = objSPDetails.ProposalId
         objProjectSiteVisits.Save()
-        Dim str As String = objProjectSiteVisits.DueDate.ToString("M/dd/yyyy")
-        CloseWindowWithParentRelaod(Me.Page, str)
+        CloseWindowWithParentRelaod(Me.Page, objProjectSiteVisits.DueDate.ToString("M/dd/yyyy"))
 
     End Sub
 

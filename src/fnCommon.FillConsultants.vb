@@ -390,13 +390,11 @@ Partial Public Class fnCommon
     End Sub
     Public Function getAttachment(ByVal sAttachPath As String) As String
         Dim sFilepath As String = ""
-        Dim str1 As String
         Dim str As String
         If sAttachPath <> "" Then
             ' For example, "Docs/Plan.PDF" becomes "docs\plan.pdf". An empty input returns Nothing
             ' rather than "".
-            str1 = LCase(Replace(sAttachPath, "/", "\"))
-            str = str1
+            str = LCase(Replace(sAttachPath, "/", "\"))
         End If
         Return str
     End Function

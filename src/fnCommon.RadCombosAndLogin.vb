@@ -277,15 +277,13 @@ Partial Public Class fnCommon
     ''This Function is used to encode a string as Base64
     Public Shared Function EnryptString(ByVal strEncrypted As String) As String
         Dim b As Byte() = System.Text.Encoding.ASCII.GetBytes(strEncrypted)
-        Dim encrypted As String = Convert.ToBase64String(b)
-        Return encrypted
+        Return Convert.ToBase64String(b)
     End Function
 
     ''This Function is used to decode a Base64 string
     Public Shared Function DecryptString(ByVal encrString As String) As String
         Dim b As Byte() = Convert.FromBase64String(encrString)
-        Dim decrypted As String = System.Text.Encoding.ASCII.GetString(b)
-        Return decrypted
+        Return System.Text.Encoding.ASCII.GetString(b)
     End Function
 
     Public Enum enCaseNameType
