@@ -14,7 +14,7 @@ Public Class RejectionRemark
     Public Function GetRejectionRemarkDetails(ByVal sProposalID As Integer) As String
         Dim dtStatusHistory As New DataTable
         Dim objBP_Proposal_StatusHistory As New BP_Proposal_StatusHistory
-        dtStatusHistory = objBP_Proposal_StatusHistory.GetProposalStatusHistory(sProposalID, 0, "", "", "", CType(-1, BP_Proposal_StatusHistory.enEventType), CType(-1, BP_Proposal_StatusHistory.enProcessType), "ID", False).Tables(0)
+        dtStatusHistory = objBP_Proposal_StatusHistory.GetProposalStatusHistory(sProposalID, 0, "", "", "", BP_Proposal_StatusHistory.enEventType.ALL, BP_Proposal_StatusHistory.enProcessType.ALL, "ID", False).Tables(0)
 
         Dim xmlDOM As New XmlDocument
         Dim elmCell As XmlElement
@@ -49,14 +49,14 @@ Public Class RejectionRemark
                     elmr.SetAttribute("DrawingRejectionRemarks", "-")
                 End If
 
-                If Val(dtStatusHistory.Rows(iRow)("EventType")) = 3 Then
+                If Val(dtStatusHistory.Rows(iRow)("EventType")) = BP_Proposal_StatusHistory.enEventType.Accepted Then
                     elmr.SetAttribute("EventExecuted", "Accepted")
-                ElseIf Val(dtStatusHistory.Rows(iRow)("EventType")) = 1 Then
+                ElseIf Val(dtStatusHistory.Rows(iRow)("EventType")) = BP_Proposal_StatusHistory.enEventType.Rejection Then
                     elmr.SetAttribute("EventExecuted", "Rejected")
                     If Not (Trim(seConfigBPAMS.Config_Session.GetConfigValue("LblNameForRejectionActiveParticiple")) = "") Then
                         elmr.SetAttribute("EventExecuted", Trim(seConfigBPAMS.Config_Session.GetConfigValue("LblNameForRejectionActiveParticiple")))
                     End If
-                ElseIf Val(dtStatusHistory.Rows(iRow)("EventType")) = 2 Then
+                ElseIf Val(dtStatusHistory.Rows(iRow)("EventType")) = BP_Proposal_StatusHistory.enEventType.Resubmission Then
                     elmr.SetAttribute("EventExecuted", "Resubmitted")
                 Else
                     elmr.SetAttribute("EventExecuted", "-")
