@@ -61,14 +61,14 @@ Partial Public Class GeneralChallanList
                         tasktype = "1"
                         .Cells(i, 7).Value = "Scrutiny"
 
-                        Dim b1 As String
+                        Dim strChallanStatus As String
                         ' hidPaymentmode is overwritten for every row, so when the link is built
                         ' it holds this row's status. After the loop it holds the last row's
                         ' status.
-                        b1 = Trim(ds.Tables(0).Rows(i)("ChallanStatus"))
-                        If b1 = 0 Then
+                        strChallanStatus = Trim(ds.Tables(0).Rows(i)("ChallanStatus"))
+                        If strChallanStatus = 0 Then
                             hidPaymentmode.Text = 0
-                        ElseIf b1 = 1 Then
+                        ElseIf strChallanStatus = 1 Then
                             hidPaymentmode.Text = 1
                         End If
                         ' A blank challan number shows as "-". IIf evaluates both branches, so
@@ -93,7 +93,7 @@ Partial Public Class GeneralChallanList
                         End If
                         .Cells(i, 6).Text = ds.Tables(0).Rows(i)("TotalAmountByAuthority")
                         Dim strstatus As String
-                        strstatus = b1
+                        strstatus = strChallanStatus
                         Select Case strstatus
                             Case 0
                                 .Cells(i, 1).Value = "Draft"
@@ -167,19 +167,19 @@ Partial Public Class GeneralChallanList
                             Dim tasktype As String
                             sstrchallan = ds.Tables(0).Rows(i)("ChallanType")
                             tasktype = "1"
-                            Dim b1 As String
-                            b1 = Trim(ds.Tables(0).Rows(i)("ChallanStatus"))
-                            If b1 = 0 Then
+                            Dim strChallanStatus As String
+                            strChallanStatus = Trim(ds.Tables(0).Rows(i)("ChallanStatus"))
+                            If strChallanStatus = 0 Then
                                 hidPaymentmode.Text = 0
-                            ElseIf b1 = 1 Then
+                            ElseIf strChallanStatus = 1 Then
                                 hidPaymentmode.Text = 1
                             End If
                             ' Only draft rows get the edit link, and column 1 shows the status.
-                            If b1 = 0 Then
+                            If strChallanStatus = 0 Then
                                 .Cells(i, 1).Value = "Draft"
                                 .Cells(i, 2).CellType = New FarPoint.Web.Spread.HyperLinkCellType("javascript:EditChallanDetails(" & tasktype & "," & .Rows(i).Tag & "," & hidPaymentmode.Text & ")", "", "_self")
                             Else
-                                .Cells(i, 1).Value = IIf(b1 = 1, "Published", "")
+                                .Cells(i, 1).Value = IIf(strChallanStatus = 1, "Published", "")
                                 .Cells(i, 2).CellType = Nothing
                             End If
                             .Cells(i, 2).Text = IIf((ds.Tables(0).Rows(i)("ChallanNo").trim.length = 0), "-", ds.Tables(0).Rows(i)("ChallanNo"))
