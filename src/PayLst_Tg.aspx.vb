@@ -43,10 +43,10 @@ Public Class PayLst_Tg
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Config.IniPage(Me.Page)
         If Not IsPostBack Then
-            Dim sUserID As String
-            sUserID = Config_Session.SessionValue(enConfigKeys.DesignationID)
+            Dim sDesignationID As String
+            sDesignationID = Config_Session.SessionValue(enConfigKeys.DesignationID)
             If Config_Session.SessionValue(enConfigKeys.OrgCode) = "FENRILIA" Then
-                If sUserID <> Config_Session.GetConfigValue("ArchitectID") Then
+                If sDesignationID <> Config_Session.GetConfigValue("ArchitectID") Then
                     hidOrgName.Value = "FENRILIA"
                 End If
             End If
@@ -64,7 +64,7 @@ Public Class PayLst_Tg
 
             HidPaymentWSPath.Value = "../DataServices/Challan.asmx"
 
-            If sUserID = Config_Session.GetConfigValue("DCRCellID") Then
+            If sDesignationID = Config_Session.GetConfigValue("DCRCellID") Then
                 hidChallanType.Value = 1
             Else
                 If Val(ChallanType) > 0 Then
