@@ -48,7 +48,7 @@ Public Class flowPage
         Dim lsTotalTime As String
         Dim ltsTotalTime As System.TimeSpan
         Dim liMaxColumns As Integer
-        Dim lsTotalFlowTime As String
+        Dim lsTargetName As String
         Dim lsTotalFlowTimeForSingleUser As String
         Dim ldtInwardDate As Date
         Dim ldtOutwardDate As Date
@@ -147,29 +147,29 @@ Public Class flowPage
                     End If
                 End If
 
-                lsTotalFlowTime = Trim(ldrFlow("TargetName"))
+                lsTargetName = Trim(ldrFlow("TargetName"))
 
-                If lsTotalFlowTime.Length > 20 Then
-                    lsTotalFlowTime = lsTotalFlowTime.Substring(0, 20) + ".."
+                If lsTargetName.Length > 20 Then
+                    lsTargetName = lsTargetName.Substring(0, 20) + ".."
                 End If
-                lsTotalFlowTime = Server.HtmlEncode(lsTotalFlowTime)
+                lsTargetName = Server.HtmlEncode(lsTargetName)
                 lsToolTip = Server.HtmlEncode(lsToolTip)
 
 
                 If ((liRow = ldtFlow.Rows.Count) And (liRowCount = ldtGroup.Rows(0)("column1"))) Then
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/check.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 ElseIf (liRow = ldtFlow.Rows.Count) Then
 
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/FlowStop.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w: " & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w: " & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 Else
                     lsOutwardDisplay = lsDisplayname
                     If lsDisplayname <> "-" Then lsOutwardDisplay = fnCommon.convertdate(lsDisplayname)
                     lsImageTag = "<img src='" & lsImagepath & "' alt='' class='ImageClass' align='right' /> "
-                    lsColumnString = "<div class='portlet'><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTotalFlowTime & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & lsOutwardDisplay & "</div></div>"
+                    lsColumnString = "<div class='portlet'><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & lsOutwardDisplay & "</div></div>"
 
                 End If
 
