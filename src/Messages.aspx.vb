@@ -85,17 +85,17 @@ Public Class Messages
         End If
 
         If BPAMSCommon.IsInsideUploadFolder(sVirtualPath) AndAlso File.Exists(sVirtualPath) Then
-            Dim CHecklist As New FileInfo(sVirtualPath)
-            If CHecklist.Exists Then
+            Dim objFile As New FileInfo(sVirtualPath)
+            If objFile.Exists Then
 
                 Response.Clear()
 
                 Response.AddHeader("Content-Disposition", "attachment; filename=" & Split(Path.GetFileName(sVirtualPath), "$_$")(1).ToString())
 
-                Response.AddHeader("Content-Length", CHecklist.Length.ToString())
+                Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
 
-                Response.WriteFile(CHecklist.FullName)
+                Response.WriteFile(objFile.FullName)
                 Response.End()
 
             Else
