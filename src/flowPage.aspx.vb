@@ -39,7 +39,7 @@ Public Class flowPage
         Dim lsColumn4 As String
         Dim lsPending As String
         Dim lsLastStopStatus As String
-        Dim lsDisplayInTooltip As String
+        Dim lsInwardDate As String
 
         Dim liDiffDay As Integer
         Dim liDiffHours As Integer
@@ -54,7 +54,7 @@ Public Class flowPage
         Dim ldtOutwardDate As Date
         Dim lsSourcePostname As String
 
-        Dim lsDisplayname As String
+        Dim lsOutwardDate As String
         Dim lsOutwardDisplay As String
 
 
@@ -79,15 +79,15 @@ Public Class flowPage
                 liForEach = liForEach + 1
                 ldtInwardDate = CDate(ldrFlow("InwardDate"))
                 If ldtInwardDate.Year > 1900 Then
-                    lsDisplayInTooltip = ldrFlow("InwardDate").ToString
+                    lsInwardDate = ldrFlow("InwardDate").ToString
                 Else
-                    lsDisplayInTooltip = ""
+                    lsInwardDate = ""
                 End If
                 ldtOutwardDate = CDate(ldrFlow("OutwardDate"))
                 If ldtOutwardDate.Year > 1900 Then
-                    lsDisplayname = ldrFlow("OutwardDate").ToString
+                    lsOutwardDate = ldrFlow("OutwardDate").ToString
                 Else
-                    lsDisplayname = "-"
+                    lsOutwardDate = "-"
                 End If
 
                 Dim ldtTime1 As Date = CDate(ldrFlow("InwardDate"))
@@ -159,17 +159,17 @@ Public Class flowPage
                 If ((liRow = ldtFlow.Rows.Count) And (liRowCount = ldtGroup.Rows(0)("column1"))) Then
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/check.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-color:Green; border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsInwardDate) & "<br />" & "O/w:" & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 ElseIf (liRow = ldtFlow.Rows.Count) Then
 
                     lsImageTag = "<img src='" + Config_Session.ImagePath() + "Icons/FlowStop.gif' alt='' class='ImageClass' align='right'/>"
 
-                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w: " & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
+                    lsColumnString = "<div class='portlet' style='border-width:0.2em;' ><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsInwardDate) & "<br />" & "O/w: " & IIf((ldtOutwardDate.Year <= 1900), "-", fnCommon.convertdate(ldrFlow("OutwardDate"))) & "</div></div>"
                 Else
-                    lsOutwardDisplay = lsDisplayname
-                    If lsDisplayname <> "-" Then lsOutwardDisplay = fnCommon.convertdate(lsDisplayname)
+                    lsOutwardDisplay = lsOutwardDate
+                    If lsOutwardDate <> "-" Then lsOutwardDisplay = fnCommon.convertdate(lsOutwardDate)
                     lsImageTag = "<img src='" & lsImagepath & "' alt='' class='ImageClass' align='right' /> "
-                    lsColumnString = "<div class='portlet'><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsDisplayInTooltip) & "<br />" & "O/w:" & lsOutwardDisplay & "</div></div>"
+                    lsColumnString = "<div class='portlet'><div title='" & lsToolTip & "' class='portlet-header'>" & lsImageTag & "<span style='text-align: left; width: 48%;'>" & lsTargetName & "</span>" & "<br /><div style='text-align: center;width:100%;'>" + lsTotalTime + "</div>" & "</div>" & "<div class='portlet-content'>" + "I/w:" & fnCommon.convertdate(lsInwardDate) & "<br />" & "O/w:" & lsOutwardDisplay & "</div></div>"
 
                 End If
 
