@@ -43,20 +43,20 @@ Public Class WS_BuildingDetails
                 If (objProjDetails.CaseType = 11 Or objProjDetails.CaseType = 2) And objProjDetails.ParentProposalId <> 0 Then
                     If ds.Tables(0).Rows.Count = 0 Then
                         ds = objBuildings.GetAllProjectBuildings(-1, objProjDetails.ParentProposalId, "", "TCDataSource")
-                        Call OtherCarop(ds, resourceXml, treeInode, mode, objProjDetails.ParentProposalId)
+                        Call FillBuildingRows(ds, resourceXml, treeInode, mode, objProjDetails.ParentProposalId)
                     Else
-                        Call OtherCarop(ds, resourceXml, treeInode, mode, iProposalId)
+                        Call FillBuildingRows(ds, resourceXml, treeInode, mode, iProposalId)
                     End If
                 Else
-                    Call OtherCarop(ds, resourceXml, treeInode, mode, iProposalId)
+                    Call FillBuildingRows(ds, resourceXml, treeInode, mode, iProposalId)
                 End If
             Else
-                Call OtherCarop(ds, resourceXml, treeInode, mode, iProposalId)
+                Call FillBuildingRows(ds, resourceXml, treeInode, mode, iProposalId)
 
             End If
             ' Add Building: a blank row after the saved ones.
             If isAdding = 1 Then
-                Call OtherCarop(ds.Clone(), resourceXml, treeInode, mode, iProposalId)
+                Call FillBuildingRows(ds.Clone(), resourceXml, treeInode, mode, iProposalId)
                 CType(treeInode.LastChild, XmlElement).SetAttribute("SN", treeInode.ChildNodes.Count)
             End If
             Return resourceXml.InnerXml
@@ -82,16 +82,16 @@ Public Class WS_BuildingDetails
         Dim xmldoc As New System.Xml.XmlDocument
         Dim objRemarks As New RALNETEC.BPAMS.B_ScrutinyRemarks
         Dim RemarksDataTable As New DataTable
-        Dim sites As XmlElement
-        Dim allele As XmlElement
+        Dim xmlGrid As XmlElement
+        Dim xmlBody As XmlElement
         Dim ele As XmlElement
 
         Try
 
-            sites = xmldoc.CreateElement("Grid") : xmldoc.AppendChild(sites)
-            sites.AppendChild(ServiceCommonFunctions.GetTGKey(xmldoc))
-            allele = xmldoc.CreateElement("Body") : sites.AppendChild(allele)
-            ele = xmldoc.CreateElement("B") : allele.AppendChild(ele)
+            xmlGrid = xmldoc.CreateElement("Grid") : xmldoc.AppendChild(xmlGrid)
+            xmlGrid.AppendChild(ServiceCommonFunctions.GetTGKey(xmldoc))
+            xmlBody = xmldoc.CreateElement("Body") : xmlGrid.AppendChild(xmlBody)
+            ele = xmldoc.CreateElement("B") : xmlBody.AppendChild(ele)
 
             RemarksDataTable = objRemarks.GetScrutinyRemarksByProposalId(iProposalID, "1,2,12", -1, -1, -1, iMessageID)
 
@@ -140,82 +140,82 @@ Public Class WS_BuildingDetails
         Return Enums + "^@^" + EnumKeys
 
     End Function
-    Private Function OtherCarop(ByVal ds As DataSet, ByVal resourceXml As System.Xml.XmlDocument, ByVal B As System.Xml.XmlElement, ByVal mode As Integer, ByVal ProposeID As Integer)
-        Dim colknob As XmlElement
-        Dim Enumss As String
-        Dim EnumKeyss As String
+    Private Function FillBuildingRows(ByVal ds As DataSet, ByVal resourceXml As System.Xml.XmlDocument, ByVal B As System.Xml.XmlElement, ByVal mode As Integer, ByVal ProposeID As Integer)
+        Dim xmlRow As XmlElement
+        Dim sSubUseEnums As String
+        Dim sSubUseEnumKeys As String
         Dim objplot As New RALNETEC.BPAMS.B_Colony_Plots
         objplot.GetPlotDetails(, ProposeID)
         If ds.Tables(0).Rows.Count > 0 Then
             For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
-                colknob = resourceXml.CreateElement("I")
+                xmlRow = resourceXml.CreateElement("I")
 
-                colknob.SetAttribute("SN", i + 1)
-                colknob.SetAttribute("Name", ds.Tables(0).Rows(i).Item("BuildingName"))
-                colknob.SetAttribute("USE", ds.Tables(0).Rows(i).Item("BuildingUse"))
-                Enumss = "" : EnumKeyss = ""
-                fillSubUse(ds.Tables(0).Rows(i).Item("BuildingUse"), Enumss, EnumKeyss)
-                colknob.SetAttribute("SUSE", ds.Tables(0).Rows(i).Item("BuildingSubUse"))
-                colknob.SetAttribute("SUSEEnum", Enumss)
-                colknob.SetAttribute("SUSEEnumKeys", EnumKeyss)
-                colknob.SetAttribute("TYP", ds.Tables(0).Rows(i).Item("BuildingType"))
-                colknob.SetAttribute("BED", ds.Tables(0).Rows(i).Item("SeatingCapacity"))
-                colknob.SetAttribute("HGT", ds.Tables(0).Rows(i).Item("BuildingHeight"))
-                colknob.SetAttribute("FLR", ds.Tables(0).Rows(i).Item("NoofFloors"))
-                colknob.SetAttribute("BST", ds.Tables(0).Rows(i).Item("BuildingStructure"))
-                colknob.SetAttribute("BID", ds.Tables(0).Rows(i).Item("BuildingId"))
-                colknob.SetAttribute("NWC", ds.Tables(0).Rows(i).Item("NoOfWCs"))
-                colknob.SetAttribute("BUA", ds.Tables(0).Rows(i).Item("BuiltUpArea"))
-                colknob.SetAttribute("MF", ds.Tables(0).Rows(i).Item("Margin_Front"))
-                colknob.SetAttribute("MR", ds.Tables(0).Rows(i).Item("Margin_Rear"))
-                colknob.SetAttribute("MS1", ds.Tables(0).Rows(i).Item("Margin_Side1"))
-                colknob.SetAttribute("MS2", ds.Tables(0).Rows(i).Item("Margin_Side2"))
+                xmlRow.SetAttribute("SN", i + 1)
+                xmlRow.SetAttribute("Name", ds.Tables(0).Rows(i).Item("BuildingName"))
+                xmlRow.SetAttribute("USE", ds.Tables(0).Rows(i).Item("BuildingUse"))
+                sSubUseEnums = "" : sSubUseEnumKeys = ""
+                fillSubUse(ds.Tables(0).Rows(i).Item("BuildingUse"), sSubUseEnums, sSubUseEnumKeys)
+                xmlRow.SetAttribute("SUSE", ds.Tables(0).Rows(i).Item("BuildingSubUse"))
+                xmlRow.SetAttribute("SUSEEnum", sSubUseEnums)
+                xmlRow.SetAttribute("SUSEEnumKeys", sSubUseEnumKeys)
+                xmlRow.SetAttribute("TYP", ds.Tables(0).Rows(i).Item("BuildingType"))
+                xmlRow.SetAttribute("BED", ds.Tables(0).Rows(i).Item("SeatingCapacity"))
+                xmlRow.SetAttribute("HGT", ds.Tables(0).Rows(i).Item("BuildingHeight"))
+                xmlRow.SetAttribute("FLR", ds.Tables(0).Rows(i).Item("NoofFloors"))
+                xmlRow.SetAttribute("BST", ds.Tables(0).Rows(i).Item("BuildingStructure"))
+                xmlRow.SetAttribute("BID", ds.Tables(0).Rows(i).Item("BuildingId"))
+                xmlRow.SetAttribute("NWC", ds.Tables(0).Rows(i).Item("NoOfWCs"))
+                xmlRow.SetAttribute("BUA", ds.Tables(0).Rows(i).Item("BuiltUpArea"))
+                xmlRow.SetAttribute("MF", ds.Tables(0).Rows(i).Item("Margin_Front"))
+                xmlRow.SetAttribute("MR", ds.Tables(0).Rows(i).Item("Margin_Rear"))
+                xmlRow.SetAttribute("MS1", ds.Tables(0).Rows(i).Item("Margin_Side1"))
+                xmlRow.SetAttribute("MS2", ds.Tables(0).Rows(i).Item("Margin_Side2"))
                 If Not BPAMSCommon.checkIDAvailable(seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.iUserID), seConfigBPAMS.Config_Session.GetConfigValue("ApplicantIDs")) Then
-                    colknob.SetAttribute("RIcon", "")
-                    colknob.SetAttribute("R", "-")
+                    xmlRow.SetAttribute("RIcon", "")
+                    xmlRow.SetAttribute("R", "-")
                 Else
                     If mode > 1 Then
-                        colknob.SetAttribute("RIcon", "")
-                        colknob.SetAttribute("R", "-")
+                        xmlRow.SetAttribute("RIcon", "")
+                        xmlRow.SetAttribute("R", "-")
                     Else
                         If Val(seConfigBPAMS.Config_Session.GetConfigValue("HideRmvBtn")) > 0 Then
                             Dim oMsg As New CSMsgFLow.Message()
                             oMsg.GetMessageById(iMsgId)
                             Dim iState As Integer = oMsg.State
                             If (mode = 1 And iState = CSMsgFLow.MsgFlwStates.PendingWithScrutiny) Then
-                                colknob.SetAttribute("RIcon", "")
-                                colknob.SetAttribute("R", "-")
+                                xmlRow.SetAttribute("RIcon", "")
+                                xmlRow.SetAttribute("R", "-")
                             End If
                         End If
                     End If
                 End If
-                B.AppendChild(colknob)
+                B.AppendChild(xmlRow)
             Next
         Else
-            colknob = resourceXml.CreateElement("I")
-            colknob.SetAttribute("SN", 1)
-            colknob.SetAttribute("Name", "")
-            colknob.SetAttribute("TYP", "")
-            colknob.SetAttribute("BED", "")
+            xmlRow = resourceXml.CreateElement("I")
+            xmlRow.SetAttribute("SN", 1)
+            xmlRow.SetAttribute("Name", "")
+            xmlRow.SetAttribute("TYP", "")
+            xmlRow.SetAttribute("BED", "")
 
-            colknob.SetAttribute("FLR", "")
+            xmlRow.SetAttribute("FLR", "")
 
-            colknob.SetAttribute("HGT", "")
-            colknob.SetAttribute("BST", "")
+            xmlRow.SetAttribute("HGT", "")
+            xmlRow.SetAttribute("BST", "")
 
-            colknob.SetAttribute("BID", "")
-            colknob.SetAttribute("NWC", "")
+            xmlRow.SetAttribute("BID", "")
+            xmlRow.SetAttribute("NWC", "")
             With objplot
-                If .LandUse > 0 Then colknob.SetAttribute("USE", .LandUse)
-                Enumss = "" : EnumKeyss = ""
-                fillSubUse(.LandUse, Enumss, EnumKeyss)
+                If .LandUse > 0 Then xmlRow.SetAttribute("USE", .LandUse)
+                sSubUseEnums = "" : sSubUseEnumKeys = ""
+                fillSubUse(.LandUse, sSubUseEnums, sSubUseEnumKeys)
                 If .LandSubUse > 0 Then
-                    colknob.SetAttribute("SUSE", .LandSubUse)
-                    colknob.SetAttribute("SUSEEnum", Enumss)
-                    colknob.SetAttribute("SUSEEnumKeys", EnumKeyss)
+                    xmlRow.SetAttribute("SUSE", .LandSubUse)
+                    xmlRow.SetAttribute("SUSEEnum", sSubUseEnums)
+                    xmlRow.SetAttribute("SUSEEnumKeys", sSubUseEnumKeys)
                 End If
             End With
-            B.AppendChild(colknob)
+            B.AppendChild(xmlRow)
         End If
     End Function
 End Class
