@@ -20,13 +20,13 @@ Public Class XMLRead
             Dim optionno As Integer
             Dim id As String
 
-            Dim keycatession As String
+            Dim sXmlFilePath As String
             availabledbname = ""
             id = ""
 
 
-            keycatession = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
-            optionreader = New XmlTextReader(keycatession)
+            sXmlFilePath = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
+            optionreader = New XmlTextReader(sXmlFilePath)
             ' With no resolver, DTDs and external entities are not fetched while scanning.
             optionreader.XmlResolver = Nothing
             While optionreader.Read()
@@ -132,11 +132,11 @@ Public Class XMLRead
             Dim id As String
             Dim ShortName As String
 
-            Dim keycatession As String
+            Dim sXmlFilePath As String
 
 
-            keycatession = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
-            optionreader = New XmlTextReader(keycatession)
+            sXmlFilePath = seConfigBPAMS.Config_Session.ORGConfigPhysicalPath() & "\" & seConfigBPAMS.Config_Session.SessionValue(seConfigBPAMS.Config_Session.enConfigKeys.ProjectCode) & "\AddProposal.xml"
+            optionreader = New XmlTextReader(sXmlFilePath)
             optionreader.XmlResolver = Nothing
             While optionreader.Read()
                 Select Case optionreader.NodeType
