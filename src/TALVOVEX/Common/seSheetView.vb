@@ -54,10 +54,10 @@ Namespace Global.TALVOVEX.Common
     Overrides ReadOnly Property ChildRelationCount() As Integer
         Get
             Dim i As Integer = 0
-            Dim ParentJob As SheetView = Me
-            While Not (ParentJob.Parent Is Nothing)
+            Dim parentSheet As SheetView = Me
+            While Not (parentSheet.Parent Is Nothing)
                 i += 1
-                ParentJob = ParentJob.Parent
+                parentSheet = parentSheet.Parent
             End While
             ' Only the top sheet and its direct children report a relation, so grandchildren have
             ' none.
