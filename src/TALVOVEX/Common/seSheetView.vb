@@ -68,13 +68,11 @@ Namespace Global.TALVOVEX.Common
         End Get
     End Property
     Public Overrides Function GetChildRelation(ByVal index As Integer) As String
-        Dim sSheetName As String = ""
-        Return sSheetName
+        Return ""
     End Function
     Public Overrides Function GetChildView(ByVal Row As Integer, ByVal relationIndex As Integer) As SheetView
         Dim sSheetName As String = "" & Me.GetModelRowFromViewRow(Row)
-        Dim FChildsheetView As SheetView = FindChildView(Row, relationIndex)
-        Return FChildsheetView
+        Return FindChildView(Row, relationIndex)
     End Function
     Public Sub AddChildView(ByVal ChildSheet As SheetView, ByVal Row As Integer)
         Dim sSheetName As String = "" & GetModelRowFromViewRow(Row)
