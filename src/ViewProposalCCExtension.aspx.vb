@@ -487,8 +487,8 @@ Partial Class ViewProposalCCExtension
     End Sub
     Private Sub fillUserRemarks()
 
-        Dim vFlowId As Integer
-        Dim iroected, i As Integer
+        Dim iRow As Integer
+        Dim iFlow, i As Integer
         Dim fn As New fnCommon
         Dim objExpert As New Expert
         Dim objDesig As New Designation
@@ -497,13 +497,13 @@ Partial Class ViewProposalCCExtension
         Dim VFlow As New VMsgFlow
         ArrList = VMsgFlow.GetFlowOfMessage(MessageId)
         If ArrList.Count > 0 Then
-            For iroected = 0 To ArrList.Count - 1
-                VFlow = New VMsgFlow(CInt(ArrList.Item(iroected).FlowId))
+            For iFlow = 0 To ArrList.Count - 1
+                VFlow = New VMsgFlow(CInt(ArrList.Item(iFlow).FlowId))
                 If Not VFlow Is Nothing Then
                     With VFlow
                         If .Remarks <> " " Then
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
-                            vFlowId = fpsUserRemarks.Rows.Count - 1
+                            iRow = fpsUserRemarks.Rows.Count - 1
                             objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
                             If Not objExpert Is Nothing Then
                                 strUserDesignation = ""
@@ -511,14 +511,14 @@ Partial Class ViewProposalCCExtension
                                 If Not objDesig Is Nothing Then
                                     strUserDesignation = objDesig.DesignationName
                                 End If
-                                fpsUserRemarks.Cells(vFlowId, 0).Value = Replace(objExpert.Name, "$", " ")
-                                fpsUserRemarks.Cells(vFlowId, 1).Value = ":"
-                                fpsUserRemarks.Cells(vFlowId, 2).Value = "(" & strUserDesignation & ")"
-                                fpsUserRemarks.Cells(vFlowId, 3).Value = "-"
-                                fpsUserRemarks.Cells(vFlowId, 4).Value = Format(.InwardDate, "dd/MM/yyyy")
+                                fpsUserRemarks.Cells(iRow, 0).Value = Replace(objExpert.Name, "$", " ")
+                                fpsUserRemarks.Cells(iRow, 1).Value = ":"
+                                fpsUserRemarks.Cells(iRow, 2).Value = "(" & strUserDesignation & ")"
+                                fpsUserRemarks.Cells(iRow, 3).Value = "-"
+                                fpsUserRemarks.Cells(iRow, 4).Value = Format(.InwardDate, "dd/MM/yyyy")
 
                             End If
-                            fpsUserRemarks.Cells(vFlowId, 5).Value = .Remarks
+                            fpsUserRemarks.Cells(iRow, 5).Value = .Remarks
                         End If
                     End With
                 End If
