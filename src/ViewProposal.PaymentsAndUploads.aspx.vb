@@ -117,7 +117,7 @@ Partial Public Class ViewProposal
         Dim objMsgDocument As CSMsgFLow.VMsgDocument = New CSMsgFLow.VMsgDocument
         Dim dt As DataTable = New DataTable()
         Dim iRow As Integer
-        Dim ProposalId As String
+        Dim strAttachPath As String
         Dim ProposalFolder As String
 
         ProposalFolder = BPAMSCommon.getFilePath(Val(hidProposalID.Text))
@@ -126,12 +126,12 @@ Partial Public Class ViewProposal
         If dt.Rows.Count > 0 Then
             iRow = hidFileNo.Text
             With dt
-                ProposalId = .Rows(iRow).Item("Attachment")
+                strAttachPath = .Rows(iRow).Item("Attachment")
 
             End With
         End If
         Dim StrPhysicalPath As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath()
-        Dim arrFilename() As String = Split(ProposalId, "\Doc\DocDepo\")
+        Dim arrFilename() As String = Split(strAttachPath, "\Doc\DocDepo\")
         If arrFilename.Length > 1 Then
 
 
