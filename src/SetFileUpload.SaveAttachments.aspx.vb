@@ -379,21 +379,21 @@ Partial Public Class SetFileUpload
         Dim strphyPath As String
         Dim Local_path As String
         Dim fileNmae As String
-        Dim Differences() As String
-        Dim sExtension As String
+        Dim arrFilePath() As String
+        Dim sFullPath As String
         Dim sPhysicalPath As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath
-        Differences = Split(strAttachment, "\Doc\DocDepo\")
-        If Differences.Length > 1 Then
-            fileNmae = Differences(1)
+        arrFilePath = Split(strAttachment, "\Doc\DocDepo\")
+        If arrFilePath.Length > 1 Then
+            fileNmae = arrFilePath(1)
             strphyPath = sPath & "\" & fileNmae
             Local_path = sPhysicalPath & sPath & "\Drawings\" & fileNmae
-            sExtension = sPhysicalPath & strphyPath
+            sFullPath = sPhysicalPath & strphyPath
 
-            Dim sPathorNew As String = sExtension
+            Dim sPathorNew As String = sFullPath
             If File.Exists(sPhysicalPath & sPath & "\" & dtrview.Rows(iCount)("AttachedFileName")) Then
                 sPathorNew = sPhysicalPath & sPath & "\" & dtrview.Rows(iCount)("AttachedFileName")
-            ElseIf File.Exists(sExtension) Then
-                sPathorNew = sExtension
+            ElseIf File.Exists(sFullPath) Then
+                sPathorNew = sFullPath
             ElseIf File.Exists(Local_path) Then
                 sPathorNew = sPhysicalPath & sPath & "\Drawings\" & fileNmae
             Else
