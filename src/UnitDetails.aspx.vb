@@ -45,8 +45,7 @@ Partial Public Class UnitDetails
                 Dim ColumnsDisable As String = System.Configuration.ConfigurationSettings.AppSettings("UnitDetailsDisableColumns")
                 If ColumnsDisable IsNot Nothing Then
                     If ColumnsDisable.Trim() <> "" Then
-                        Dim pash As String = ColumnsDisable
-                        Dim arDisabled() As String = pash.Split(",")
+                        Dim arDisabled() As String = ColumnsDisable.Split(",")
                         If arDisabled.Length > 0 Then
                             For k As Integer = 0 To arDisabled.Length - 1
                                 fpUnitDetails.ActiveSheetView.Columns(Val(arDisabled(k))).Visible = False
