@@ -181,10 +181,9 @@ Partial Class SetFileUpload
                                 lblArchitectName.Text = "Supervisor B"
 
                             End If
-                            Dim strWords1 As String = objPerson.Name
                             ' "$" survives HtmlEncode unchanged, so stored "$" separators in the
                             ' name can still be turned into spaces after encoding.
-                            lblArchitectName.Text = Replace(Server.HtmlEncode(strWords1), "$", " ") & "(" & Server.HtmlEncode(objPerson.RegistrationNo) & ")"
+                            lblArchitectName.Text = Replace(Server.HtmlEncode(objPerson.Name), "$", " ") & "(" & Server.HtmlEncode(objPerson.RegistrationNo) & ")"
 
                         End If
 
@@ -326,8 +325,7 @@ Partial Class SetFileUpload
                                     lblArchitectName.Text = "Supervisor B"
 
                                 End If
-                                Dim strWords1 As String = objPerson.Name
-                                lblArchitectName.Text = Replace(Server.HtmlEncode(strWords1), "$", " ") & "(" & Server.HtmlEncode(objPerson.RegistrationNo) & ")"
+                                lblArchitectName.Text = Replace(Server.HtmlEncode(objPerson.Name), "$", " ") & "(" & Server.HtmlEncode(objPerson.RegistrationNo) & ")"
                             End If
 
                         End If
