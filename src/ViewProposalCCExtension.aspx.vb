@@ -394,8 +394,7 @@ Partial Class ViewProposalCCExtension
                         .Cells(iFileNo, 1).Value = dt.Rows(iFileNo)("AttachedFileName")
                         .Cells(iFileNo, 2).Value = "Added By"
                         .Cells(iFileNo, 3).Value = " :"
-                        Dim ifld As Integer = CInt(dt.Rows(iFileNo)("AttachedBy"))
-                        objExpert = objExpert.GetExpertByID(ifld, "DataSource")
+                        objExpert = objExpert.GetExpertByID(CInt(dt.Rows(iFileNo)("AttachedBy")), "DataSource")
                         .Cells(iFileNo, 4).Value = Replace(objExpert.Name, "$", " ")
                         .Cells(iFileNo, 5).Value = "Date"
                         .Cells(iFileNo, 6).Value = " :"
