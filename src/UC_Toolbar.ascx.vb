@@ -1946,8 +1946,7 @@ Public Class UC_Toolbar
         Dim objBProjectSiteVisits As New B_ProjectSiteVisits
         Try
             If Val(hidClientSpecific.Value) > 0 Then
-                Dim istemp As Integer = objBProjectSiteVisits.GetMaxSiteVisitId(ProposalId)
-                dttbl = objBSiteInfoChk.getSiteVistCheckList(ProposalId, 1, , , , , istemp)
+                dttbl = objBSiteInfoChk.getSiteVistCheckList(ProposalId, 1, , , , , objBProjectSiteVisits.GetMaxSiteVisitId(ProposalId))
                 If dttbl.Rows.Count > 0 Then
                     For Each dr In dttbl.Rows
                         If dr.Item("VerifiedFlag") > 0 Then
