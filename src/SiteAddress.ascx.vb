@@ -11,7 +11,7 @@ Partial Class SiteAddress
         Get
             ' The getter returns what the box holds after postback, including input typed into a
             ' line that the XML hid.
-            Return (CType(Me.txtAddress1.Text, String))
+            Return Me.txtAddress1.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress1.Text = Value
@@ -20,7 +20,7 @@ Partial Class SiteAddress
 
     Public Property Address2() As String
         Get
-            Return (CType(Me.txtAddress2.Text, String))
+            Return Me.txtAddress2.Text
         End Get
         Set(ByVal value As String)
             Me.txtAddress2.Text = value
@@ -29,7 +29,7 @@ Partial Class SiteAddress
 
     Public Property Address3() As String
         Get
-            Return (CType(Me.txtAddress3.Text, String))
+            Return Me.txtAddress3.Text
         End Get
         Set(ByVal value As String)
             Me.txtAddress3.Text = value
@@ -38,7 +38,7 @@ Partial Class SiteAddress
 
     Public Property Address4() As String
         Get
-            Return (CType(Me.txtAddress4.Text, String))
+            Return Me.txtAddress4.Text
         End Get
         Set(ByVal value As String)
             Me.txtAddress4.Text = value
@@ -47,7 +47,7 @@ Partial Class SiteAddress
 
     Public Property Address5() As String
         Get
-            Return (CType(Me.txtAddress5.Text, String))
+            Return Me.txtAddress5.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress5.Text = Value
@@ -56,7 +56,7 @@ Partial Class SiteAddress
 
     Public Property Address6() As String
         Get
-            Return (CType(Me.txtAddress6.Text, String))
+            Return Me.txtAddress6.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress6.Text = Value
@@ -65,7 +65,7 @@ Partial Class SiteAddress
 
     Public Property Address7() As String
         Get
-            Return (CType(Me.txtAddress7.Text, String))
+            Return Me.txtAddress7.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress7.Text = Value
@@ -74,7 +74,7 @@ Partial Class SiteAddress
 
     Public Property Address8() As String
         Get
-            Return (CType(Me.txtAddress8.Text, String))
+            Return Me.txtAddress8.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress8.Text = Value
@@ -83,7 +83,7 @@ Partial Class SiteAddress
 
     Public Property Address9() As String
         Get
-            Return (CType(Me.txtAddress9.Text, String))
+            Return Me.txtAddress9.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress9.Text = Value
@@ -105,7 +105,7 @@ Partial Class SiteAddress
 
     Public Property Address10() As String
         Get
-            Return (CType(Me.txtAddress10.Text, String))
+            Return Me.txtAddress10.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress10.Text = Value
@@ -114,7 +114,7 @@ Partial Class SiteAddress
 
     Public Property Address11() As String
         Get
-            Return (CType(Me.txtAddress11.Text, String))
+            Return Me.txtAddress11.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress11.Text = Value
@@ -123,7 +123,7 @@ Partial Class SiteAddress
 
     Public Property Address12() As String
         Get
-            Return (CType(Me.txtAddress12.Text, String))
+            Return Me.txtAddress12.Text
         End Get
         Set(ByVal value As String)
             Me.txtAddress12.Text = value
@@ -132,7 +132,7 @@ Partial Class SiteAddress
 
     Public Property Address13() As String
         Get
-            Return (CType(Me.txtAddress13.Text, String))
+            Return Me.txtAddress13.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress13.Text = Value
@@ -141,7 +141,7 @@ Partial Class SiteAddress
 
     Public Property Address14() As String
         Get
-            Return (CType(Me.txtAddress14.Text, String))
+            Return Me.txtAddress14.Text
         End Get
         Set(ByVal value As String)
             Me.txtAddress14.Text = value
@@ -150,7 +150,7 @@ Partial Class SiteAddress
 
     Public Property Address15() As String
         Get
-            Return (CType(Me.txtAddress15.Text, String))
+            Return Me.txtAddress15.Text
         End Get
         Set(ByVal Value As String)
             Me.txtAddress15.Text = Value
