@@ -19,7 +19,7 @@ Partial Public Class TG_Athmt
 
     Public ReadOnly Property bDisable() As String
         Get
-            Return CType(Request.QueryString("bDisable"), String)
+            Return Request.QueryString("bDisable")
         End Get
     End Property
 
@@ -31,7 +31,7 @@ Partial Public Class TG_Athmt
 
     Public ReadOnly Property sError() As String
         Get
-            Return CType(Request.QueryString("sError"), String)
+            Return Request.QueryString("sError")
         End Get
     End Property
 
@@ -44,25 +44,25 @@ Partial Public Class TG_Athmt
 
     Public ReadOnly Property bSingleAttachment() As String
         Get
-            Return CType(Request.QueryString("bSingleAttachment"), String)
+            Return Request.QueryString("bSingleAttachment")
         End Get
     End Property
 
     Public ReadOnly Property sType() As String
         Get
-            Return CType(Request.QueryString("sType"), String)
+            Return Request.QueryString("sType")
         End Get
     End Property
 
     Public ReadOnly Property iCondID() As String
         Get
-            Return CType(Request.QueryString("iCondID"), String)
+            Return Request.QueryString("iCondID")
         End Get
     End Property
 
     Public ReadOnly Property iSubCategory() As String
         Get
-            Return CType(Request.QueryString("iSubCategory"), String)
+            Return Request.QueryString("iSubCategory")
         End Get
     End Property
 
@@ -75,24 +75,24 @@ Partial Public Class TG_Athmt
 
     Public ReadOnly Property iShowMessage() As String
         Get
-            Return CType(Request.QueryString("iShowMessage"), String)
+            Return Request.QueryString("iShowMessage")
         End Get
     End Property
 
     Public ReadOnly Property GroupName() As String
         Get
-            Return CType(Request.QueryString("GroupName"), String)
+            Return Request.QueryString("GroupName")
         End Get
     End Property
 
     Public ReadOnly Property sRecordType() As String
         Get
-            Return CType(Request.QueryString("sRecordType"), String)
+            Return Request.QueryString("sRecordType")
         End Get
     End Property
     Public ReadOnly Property sRecordSubType() As String
         Get
-            Return CType(Request.QueryString("sRecordSubType"), String)
+            Return Request.QueryString("sRecordSubType")
         End Get
     End Property
 #End Region
