@@ -141,7 +141,7 @@ Public Class UC_Tg_BldgDet
         Dim objOrgEnumConfigs As New clsOrgEnumConfigs
         Dim stLU As String = "|Select"
         Dim stEnums As String = "|0"
-        objOrgEnumConfigs.GetOrgEnums(, GetType(clsEnums.enBuildingType), CStr(""))
+        objOrgEnumConfigs.GetOrgEnums(, GetType(clsEnums.enBuildingType), "")
         For Each OrgEnumConfig As clsOrgEnumConfig In objOrgEnumConfigs
             stLU += "|" & OrgEnumConfig.Description
             stEnums += "|" & OrgEnumConfig.MemberValue.ToString
@@ -154,7 +154,7 @@ Public Class UC_Tg_BldgDet
     Private Sub FillBuildStructureCombo()
 
         Dim objOrgEnumConfigs As New clsOrgEnumConfigs
-        objOrgEnumConfigs.GetOrgEnums(, GetType(clsEnums.enPlotStructure), CStr(""))
+        objOrgEnumConfigs.GetOrgEnums(, GetType(clsEnums.enPlotStructure), "")
         Dim stLU As String = "|Select"
         Dim stEnums As String = "|0"
         If Val(Config_Session.GetConfigValue("ChkDesignationCondition")) > 0 Then
