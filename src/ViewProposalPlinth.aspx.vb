@@ -257,7 +257,7 @@ Public Class ViewProposalPlinth
 #End Region
 #Region "Show Client Toolbar"
     Private Sub getClientToolBar()
-        Dim strPath As String = CStr(BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 0))
+        Dim strPath As String = BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 0)
         If Not Trim(strPath) = "" Then
             Try
                 Me.IfrmToolBarClient.Attributes.Remove("src")
@@ -283,7 +283,7 @@ Public Class ViewProposalPlinth
         Catch ex As Exception
 
         End Try
-        Dim strSrc As String = CStr(BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 2) & "?MessageId=" & Me.MessageId & "&iProposalID=" & Me.hidProposalID.Text)
+        Dim strSrc As String = BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 2) & "?MessageId=" & Me.MessageId & "&iProposalID=" & Me.hidProposalID.Text
         Me.IfBasic.Attributes.Add("src", strSrc)
 
 
@@ -297,7 +297,7 @@ Public Class ViewProposalPlinth
         Catch ex As Exception
 
         End Try
-        Dim strSrc As String = CStr(BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 1) & Me.MessageId)
+        Dim strSrc As String = BPAMSCommon.getClientPath("ViewPlinth", LSupport.ClientPath.ViewPlinth, 1) & Me.MessageId
         Me.IframeProposalInformation.Attributes.Add("src", strSrc)
         If Not Mode() = 2 Then
             With New VMsgFlow(Me.FlowId)
@@ -346,7 +346,7 @@ Public Class ViewProposalPlinth
 
         End Try
 
-        Dim strPath As String = CStr(BPAMSCommon.getClientPath("AddProposal.aspx", LSupport.ClientPath.CKYC, 2))
+        Dim strPath As String = BPAMSCommon.getClientPath("AddProposal.aspx", LSupport.ClientPath.CKYC, 2)
         If Trim(strPath) = "" Then
             strPath = "../BuildingDetailsSubmit.aspx?iProposalId="
         Else
@@ -746,7 +746,7 @@ Public Class ViewProposalPlinth
                 .GetByProcessID(Me.hidProposalID.Text)
                 .ProposalID = Me.hidProposalID.Text
                 .DocSubStatus = 1
-                .DocReceiveDate = CStr(fnCommon.convertdate(Me.hidDate.Value) & " " & strTime)
+                .DocReceiveDate = fnCommon.convertdate(Me.hidDate.Value) & " " & strTime
                 .DwgSubStatus = .DwgSubStatus
                 .SiteSubStatus = .SiteSubStatus
                 .Update()
