@@ -695,13 +695,13 @@ Public Class ViewProposalProgress
     End Sub
     Private Sub DownloadDwgAttach()
         Dim objMsgDocument As New CSMsgFLow.VMsgDocument(), dt As New DataTable(), iAttachOrderID As String, irowTag As Integer
-        Dim strProposalPath As String = CStr(getFilePath(CInt(hidProposalID.Text))), strDocPath As String, strfilePath As String, strFileName As String, strFileNewPath As String
+        Dim strProposalPath As String = getFilePath(CInt(hidProposalID.Text)), strDocPath As String, strfilePath As String, strFileName As String, strFileNewPath As String
         dt = CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageId, -1, 0, "AttachedOn", False, ".DWG").Tables(0)
         If dt.Rows.Count > 0 Then
             irowTag = CInt(hidFileNo.Text)
             iAttachOrderID = dt.Rows(irowTag)("Attachment")
         End If
-        strFileNewPath = CStr(Config_Session.UploadedFilePhysicalPath)
+        strFileNewPath = Config_Session.UploadedFilePhysicalPath
         Dim strSearchString As String = "\Doc\DocDepo\"
         Dim strFindMe As String()
         strFindMe = Split(iAttachOrderID, strSearchString)
