@@ -13,7 +13,7 @@ Namespace Global.TALVOVEX.Common
         Dim cc As Control
         Dim ButtonPath As Control
         cc = MyBase.PaintCell(id, parent, style, margin, value, upperLevel)
-        ButtonPath = CType(cc, Control)
+        ButtonPath = cc
         ' Every click runs FpButtonClick with no arguments. The cast requires the base control to
         ' be a WebControl.
         CType(ButtonPath, WebControls.WebControl).Attributes.Add("onclick", "javascript:FpButtonClick(); return ;")
