@@ -694,17 +694,17 @@ Public Class ViewProposalProgress
         objChallans = Nothing
     End Sub
     Private Sub DownloadDwgAttach()
-        Dim objMsgDocument As New CSMsgFLow.VMsgDocument(), dt As New DataTable(), iAttachOrderID As String, irowTag As Integer
+        Dim objMsgDocument As New CSMsgFLow.VMsgDocument(), dt As New DataTable(), strAttachPath As String, irowTag As Integer
         Dim strProposalPath As String = getFilePath(CInt(hidProposalID.Text)), strDocPath As String, strfilePath As String, strFileName As String, strFileNewPath As String
         dt = CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageId, -1, 0, "AttachedOn", False, ".DWG").Tables(0)
         If dt.Rows.Count > 0 Then
             irowTag = CInt(hidFileNo.Text)
-            iAttachOrderID = dt.Rows(irowTag)("Attachment")
+            strAttachPath = dt.Rows(irowTag)("Attachment")
         End If
         strFileNewPath = Config_Session.UploadedFilePhysicalPath
         Dim strSearchString As String = "\Doc\DocDepo\"
         Dim strFindMe As String()
-        strFindMe = Split(iAttachOrderID, strSearchString)
+        strFindMe = Split(strAttachPath, strSearchString)
         If strFindMe.Length > 1 Then
             strFileName = strFindMe(1)
             strDocPath = strProposalPath & "\" & strFileName
