@@ -324,8 +324,8 @@ Public Class UC_Toolbar
                 flagButnEnable = True
             End If
         End If
-        Dim ArchitectID As Object = Config_Session.SessionValue(Config_Session.enConfigKeys.lDesignationID)
-        Select Case ArchitectID
+        Dim oDesignationID As Object = Config_Session.SessionValue(Config_Session.enConfigKeys.lDesignationID)
+        Select Case oDesignationID
             Case Val(Config_Session.GetConfigValue("ArchitectID"))
                 hidChallantype.Value = "Before_Submission"
             Case Val(Config_Session.GetConfigValue("SupervisorID"))
