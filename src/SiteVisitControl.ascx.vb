@@ -30,8 +30,8 @@ Public Class SiteVisitControl
     End Property
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim gdt As New fnCommon
-        gdt.SetSpreadHeaders(Me.fpSiteVisitChecklist.ActiveSheetView)
+        Dim objCommon As New fnCommon
+        objCommon.SetSpreadHeaders(Me.fpSiteVisitChecklist.ActiveSheetView)
 
 
     End Sub
@@ -54,7 +54,7 @@ Public Class SiteVisitControl
         Dim oseoption As seOptionCellType
         Dim sheetView As FarPoint.Web.Spread.SheetView
         Dim clickflag As Integer
-        Dim gdt As New fnCommon
+        Dim objCommon As New fnCommon
 
         ' Rows come back ordered by SortID. The visibility pass below relies on each child
         ' following its parent.
@@ -197,7 +197,7 @@ Public Class SiteVisitControl
         objCL = Nothing
         ' The height is set after visibility is final, so hidden rows are accounted for.
         Call fnCommon.setExactSpreadHeight(fpSiteVisitChecklist, 0)
-        gdt = Nothing
+        objCommon = Nothing
         objSiteVisit = Nothing
 
     End Sub
