@@ -290,6 +290,7 @@ Public Class CreateProposalCCExtension
         Dim PersonName = Replace(objFile.Name, "$", "")
         'Downloading from New Const Part
         Dim allDocPath As String = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath()
+        DownloadFile = hidDocAttachFilePath.Text
         fileToDown = allDocPath & DownloadFile
         If objFs.FileExists(fileToDown) Then
             Dim FileDet As Object = objFs.GetFile(fileToDown)

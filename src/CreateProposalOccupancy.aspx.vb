@@ -347,6 +347,7 @@ Partial Public Class CreateProposalOccupancy
         Dim strFilename1 As String
 
         Dim applicationPath As String = Config_Session.UploadedFilePhysicalPath
+        strFilename1 = hidDocAttachFilePath.Text
         strFileToCopy = applicationPath & strFilename1
         If FS.FileExists(strFileToCopy) Then
 

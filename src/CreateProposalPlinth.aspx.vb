@@ -233,6 +233,7 @@ Partial Public Class CreateProposalPlinth
         Dim iPos As String
         Dim ext As String
         Dim strAplicationPhysicalPath As String = Config_Session.UploadedFilePhysicalPath()
+        AttachedFileName = hidDocAttachFilePath.Text
         FilePath = strAplicationPhysicalPath & AttachedFileName
         If objFile.FileExists(FilePath) Then
             If objFile.GetFile(FilePath).Size > 0 Then

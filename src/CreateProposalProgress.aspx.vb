@@ -312,6 +312,7 @@ Public Class CreateProposalProgress
         Dim strPhysicalFilePath As String = Config_Session.UploadedFilePhysicalPath
         Dim FilePath As Object
         Dim dblFileSize As Double
+        strShortFilePath = hidDocAttachFilePath.Value
         strFilePath = strPhysicalFilePath & strShortFilePath
         If objFSO.FileExists(strFilePath) Then
             FilePath = objFSO.GetFile(strFilePath)

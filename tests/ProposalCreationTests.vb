@@ -188,6 +188,12 @@ Public Class ProposalCreationTests
         Assert.StartsWith(sView & "?mode=1&iID=" & iId & "&FlowId=0&", b.Location)
         Assert.EndsWith("&sError=Proposal Updated.", b.Location)
         Assert.Equal("1|0", oSite.Query("SELECT group_concat(AttachedFlag, '|') FROM (SELECT AttachedFlag FROM NT_DocumentChecklist WHERE ProposalID = " & iId & " AND DocumentID IN (1, 2) AND CaseType = '" & sProcess & "' ORDER BY DocumentID)"))
+        ' A document from the document depot is sent by the page's download link.
+        IO.Directory.CreateDirectory(IO.Path.Combine(oSite.DataFolder, "UploadedFiles/Doc/DocDepo"))
+        IO.File.WriteAllText(IO.Path.Combine(oSite.DataFolder, "UploadedFiles/Doc/DocDepo/" & iId & "_note.pdf"), "NOTE-PDF")
+        b.Get(sPage & ".aspx?iVal=2&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "DocAttached"}, {"__EVENTARGUMENT", ""}, {"hidDocAttachFilePath", "Doc\DocDepo\" & iId & "_note.pdf"}})
+        Assert.StartsWith("NOTE-PDF", b.Html)
 
         ' For the page's own case type the creation message is shown by script instead.
         b.Get(sPage & ".aspx?iVal=1&iId=" & iId & "&iMsgSubTypeID=6&mode=1&FlowId=0")
