@@ -204,7 +204,7 @@ Partial Public Class ViewProposalOccupancy
             End If
 
             If Not sErr = "" Then
-                lblerror.Text = sErr
+                lblerror.Text = Server.HtmlEncode(sErr)
             End If
             If Trim(UCase(ManDoc)) = "YES" Then
                 pnlManDoc.Visible = True

@@ -83,7 +83,7 @@ Partial Class ViewProposal
                     RadTabStrip1.FindTabByText("Payment Details").Text = sTextPaymentDetailstab
                 End If
                 If sErr <> "" Then
-                    lblerror.Text = sErr
+                    lblerror.Text = Server.HtmlEncode(sErr)
                 End If
                 If Trim(UCase(ManDoc)) = "YES" Then
                     pnlManDoc.Visible = True

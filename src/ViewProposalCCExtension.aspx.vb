@@ -127,7 +127,7 @@ Partial Class ViewProposalCCExtension
                 RadTabStrip1.Tabs(0).Text = sTabText
             End If
             If sErr <> "" Then
-                lblerror.Text = sErr
+                lblerror.Text = Server.HtmlEncode(sErr)
             End If
             If Trim(UCase(ManDoc)) = "YES" Then
                 pnlManDoc.Visible = True

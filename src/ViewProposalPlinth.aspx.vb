@@ -149,7 +149,7 @@ Public Class ViewProposalPlinth
 
             End If
             If Not sErr = "" Then
-                Me.lblerror.Text = sErr
+                Me.lblerror.Text = Server.HtmlEncode(sErr)
             End If
             If Trim(UCase(ManDoc)) = "YES" Then
                 Me.pnlManDoc.Visible = True
