@@ -170,8 +170,8 @@ Partial Public Class AddAffidavits
 
                     txtCaseType.Text = ofncom.getCaseType(.CaseType, fnCommon.enCaseNameType.FullName) & "  " & rev
                     txtProposalDate.Text = fnCommon.convertdate(.ProposalDate)
-                    txtFullNameofApplicant.Text = .ApplicantName
-                    txtAddressofApplicant.Text = .ApplicantAddress
+                    txtFullNameofApplicant.Text = Server.HtmlEncode(.ApplicantName)
+                    txtAddressofApplicant.Text = Server.HtmlEncode(.ApplicantAddress)
 
 
                     ozone = New CoServer.VRecordLocation

@@ -57,6 +57,7 @@ Public Class WS_Affidavits
             theExpert = New HRMS.Expert
 
             If Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("ArchitectID") OrElse Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("StructuralEngineer") OrElse Config_Session.SessionValue(Config_Session.enConfigKeys.SessionType) = Config_Session.GetConfigValue("LicenseEngineer") Then
+                SessionId = Config_Session.SessionValue(Config_Session.enConfigKeys.UserId)
                 If sStatus = 1 Then
                     dtNewProposalList = proposalAffidavits.GetAffidavitPendingList(3, 0, 3, "RT", sYear, sMonth, RALNETEC.BPAMS.B_ProjectAffidavits.enAffidavitStatus.Submitted, SessionId, 0, "1,4,5", "1,4,5", "1,4,5", "", "")
 
@@ -69,6 +70,7 @@ Public Class WS_Affidavits
                 End If
 
             Else
+                SessionId = Config_Session.SessionValue(Config_Session.enConfigKeys.iDesignationID)
                 If sStatus = 1 Then
                     dtNewProposalList = proposalAffidavits.GetAffidavitPendingList(3, 0, 3, "RT", sYear, sMonth, RALNETEC.BPAMS.B_ProjectAffidavits.enAffidavitStatus.Resubmitted, "", 0, "1,4,5", "1,4,5", "1,4,5", SessionId, "1,6")
                 ElseIf sStatus = 4 Then

@@ -25,8 +25,10 @@ Public Class AffidavitTests
         Assert.Contains("Data_Param_SessionId=""1"" Data_Param_sStatus=""1""", a.Html)
 
         ' The header of the sanctioned proposal, with its commencement certificate
+        oSite.Query("UPDATE B_ProjectDetails SET OwnerAddress = 'Plots 4 & 5, Sector 2' WHERE ProposalId = " & ProposalId)
         a.Get("AddAffidavits.aspx?iProposalID=" & ProposalId & "&iStatus=1")
         Assert.Equal("BP/2025/0010", a.TextOf("txtVPNo"))
+        Assert.Contains(">Plots 4 &amp; 5, Sector 2<", a.Html)
         Assert.Equal("Approved", a.TextOf("lblProposalStatus"))
         Assert.Equal("Demo Developers Pvt Ltd", a.TextOf("lblDeveloperName"))
         Assert.Equal("Zone 1 Office", a.TextOf("cboSector"))
@@ -70,6 +72,10 @@ Public Class AffidavitTests
         Assert.Contains(ListRows(o, "9", "4"), Function(r) r("BCPNO") = "BP/2025/0010" AndAlso r("AttachmentStatus") = "Validated")
         Assert.DoesNotContain(ListRows(o, "9", "1"), Function(r) r("BCPNO") = "BP/2025/0010")
         Assert.Contains(ListRows(a, "1", "4"), Function(r) r("BCPNO") = "BP/2025/0010")
+        ' Another engineer naming the architect's ID gets his own list.
+        Dim l As New Browser(oSite)
+        l.Login("le")
+        Assert.DoesNotContain(ListRows(l, "1", "4"), Function(r) r("BCPNO") = "BP/2025/0010")
         Assert.DoesNotContain(ListRows(a, "1", "1"), Function(r) r("BCPNO") = "BP/2025/0010")
     End Sub
 
