@@ -434,7 +434,7 @@ Partial Class EditFlow
         iFlowId = CInt(hfFlowId.Value)
         objMsgFlowTarget = New VMsgFlowTarget(iFlowId)
 
-        If objMsgFlowTarget IsNot Nothing Then
+        If objMsgFlowTarget IsNot Nothing AndAlso New VMsgFlow(iFlowId).MsgId = MessageId AndAlso objMsgFlowTarget.ResponderActive = VMsgFlowTarget.ResponderStatus.Closed Then
             With objMsgFlowTarget
                 .ResponderActive = VMsgFlowTarget.ResponderStatus.Active
                 .Update()

@@ -65,6 +65,12 @@ Public Class WorkflowTests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "MakeActive"}})
         Assert.Equal("Flow Updated!!!", b.TextOf("lblError"))
         Assert.Equal("1", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = (SELECT MIN(FlowId) FROM VMsgFlow WHERE MsgId = 1503)"))
+        ' The page activates its own file's flow only.
+        Dim sOther = oSite.Query("INSERT INTO VMsgFlow (MsgId, FlowStatus, InwardDate, MsgFlowSrcId) VALUES (1599, 0, '2024-05-02 10:00:00', 1);" &
+            "INSERT INTO VMsgFlowTarget (FlowId, TargetId, TargetPostId, ResponderActive) VALUES (last_insert_rowid(), 9, 9, 4) RETURNING FlowId;")
+        b.Get("EditFlow.aspx?iID=1503")
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager1"}, {"__EVENTARGUMENT", "MakeActive"}, {"hfFlowId", sOther}})
+        Assert.Equal("4", oSite.Query("SELECT ResponderActive FROM VMsgFlowTarget WHERE FlowId = " & sOther))
     End Sub
 
     <Fact>
