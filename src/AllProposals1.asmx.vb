@@ -10,10 +10,13 @@ Imports seConfigBPAMS
 Public Class AllProposals1
     Inherits System.Web.Services.WebService
 
-    <WebMethod()> _
+    <WebMethod(EnableSession:=True)> _
     Public Function GetAllProposalData(ByVal iValue As Integer, ByVal radChecked As String, ByVal DesignationID As String, ByVal PersonID As String, ByVal PersonPostID As String) As String
 
         Try
+            DesignationID = Config_Session.SessionValue(Config_Session.enConfigKeys.AS_PST_ID)
+            PersonID = Config_Session.SessionValue(Config_Session.enConfigKeys.AS_PSN_ID)
+            PersonPostID = Config_Session.SessionValue(Config_Session.enConfigKeys.AS_POI_ID)
             Dim iState As Integer = Val(iValue)
             Dim doc As New XmlDocument()
             Dim elG As XmlElement = doc.CreateElement("Grid")

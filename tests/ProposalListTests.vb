@@ -150,11 +150,15 @@ Public Class ProposalListTests
         Assert.Contains("I7/RJ/7241", b.Html)
         Assert.DoesNotContain("I7/RJ/7242", b.Html)
         Assert.DoesNotContain("I7/RJ/7243", b.Html)
-        ' The building inspector's console lists the files sent to his post.
-        Dim sGrid As String = GridXml(b.Post("DataServices/AllProposals1.asmx/GetAllProposalData", New Dictionary(Of String, String) From {
+        ' The building inspector's console lists the files sent to his post; the architect naming another post gets his own list.
+        Dim i As New Browser(oSite)
+        i.Login("bi")
+        Dim sGrid As String = GridXml(i.Post("DataServices/AllProposals1.asmx/GetAllProposalData", New Dictionary(Of String, String) From {
             {"iValue", "1"}, {"radChecked", "0"}, {"DesignationID", "8"}, {"PersonID", "8"}, {"PersonPostID", "8"}}))
         Assert.Contains("I7/RJ/7243", sGrid)
         Assert.DoesNotContain("I7/RJ/7244", sGrid)
+        Assert.DoesNotContain("I7/RJ/7244", GridXml(b.Post("DataServices/AllProposals1.asmx/GetAllProposalData", New Dictionary(Of String, String) From {
+            {"iValue", "1"}, {"radChecked", "0"}, {"DesignationID", "9"}, {"PersonID", "9"}, {"PersonPostID", "9"}})))
     End Sub
 
     <Fact>
