@@ -347,10 +347,10 @@ Partial Class AttachFile_Grid
                 If RecordAttachID > 0 Then
                     If sType = String.Empty Then
                         Dim objAttachment As New CSMsgFLow.Attachment
-                        objAttachment.DeleteAttachmentByAttachId(RecordAttachID)
+                        If CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageID).Tables(0).Select("AttachID = " & RecordAttachID).Length > 0 Then objAttachment.DeleteAttachmentByAttachId(RecordAttachID)
                     Else
                         Dim objAttachment As New CSWorkFlow.Record_Attachments
-                        objAttachment.DeleteByRecordAttachID(RecordAttachID, "")
+                        If objAttachment.GetRecordAttachmentById(RecordAttachID).ReferenceId = MessageID Then objAttachment.DeleteByRecordAttachID(RecordAttachID, "")
                     End If
                 End If
                 hidAllPath.Value = ""

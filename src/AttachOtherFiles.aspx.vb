@@ -580,10 +580,10 @@ Partial Public Class AttachOtherFiles
                 If lAttachId > 0 Then
                     If hidCallFun.Value = "GetNTFile" Then
                         Dim ObjNTAttach As New NT_DocumentAttachment
-                        ObjNTAttach.DeleteByAttachID(lAttachId)
+                        If ObjNTAttach.GetAttachmentDetails(iProposalId, 0).Tables(0).Select("AttachID = " & lAttachId).Length > 0 Then ObjNTAttach.DeleteByAttachID(lAttachId)
                     Else
                         Dim ObjRecAttach As New CSWorkFlow.Record_Attachments
-                        ObjRecAttach.DeleteByRecordAttachID(lAttachId, "")
+                        If ObjRecAttach.GetRecordAttachmentById(lAttachId).ProposalId = iProposalId Then ObjRecAttach.DeleteByRecordAttachID(lAttachId, "")
                     End If
                 End If
 

@@ -257,10 +257,10 @@ Partial Public Class TG_Athmt
                 If iattachid > 0 Then
                     If sType = String.Empty Then
                         Dim attachment As New CSMsgFLow.Attachment
-                        attachment.DeleteAttachmentByAttachId(iattachid)
+                        If CSMsgFLow.VMsgDocument.GetApprovedDrawing(MessageID).Tables(0).Select("AttachID = " & iattachid).Length > 0 Then attachment.DeleteAttachmentByAttachId(iattachid)
                     Else
                         Dim recordAttachments As New CSWorkFlow.Record_Attachments
-                        recordAttachments.DeleteByRecordAttachID(iattachid, "")
+                        If recordAttachments.GetRecordAttachmentById(iattachid).ReferenceId = MessageID Then recordAttachments.DeleteByRecordAttachID(iattachid, "")
                     End If
 
                 End If

@@ -119,6 +119,12 @@ Public Class AttachmentTests
             {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Attachment WHERE AttachID = " & m.Groups(1).Value))
         Assert.False(File.Exists(Path.Combine(oSite.DataFolder, "UploadedFiles", sSaved.TrimStart("\"c).Replace("\", "/"))))
+        ' The drawing of another message is not removed from this frame.
+        File.WriteAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "spare.dwg"), "AC1018 spare")
+        Dim sOther = oSite.Query("INSERT INTO Attachment (MsgId, AttachedFileName, Attachment, Extension, AttachOrder) VALUES (2, 'other.dwg', '\other.dwg', '.dwg', 1) RETURNING AttachID")
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Remove"}, {"hisRemove", "spare.dwg"}, {"hidRemoveIndex", sOther}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM Attachment WHERE AttachID = " & sOther))
     End Sub
 
     <Fact>
@@ -314,6 +320,13 @@ Public Class AttachmentTests
             {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B></B></Body></Grid>"}})
         Assert.Contains("clkReloadGrid()", b.Html)
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE FlowId = 33"))
+        ' A record of another message is not removed from this frame.
+        File.WriteAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "spare.pdf"), "%PDF-1.4 spare")
+        Dim sOther = oSite.Query("INSERT INTO Record_Attachments (ReferenceId, FlowId, RecordType, RecordSubType, AttachedFileName, Attachment) VALUES (2, 33, 5, 1, 'other.pdf', '\other.pdf') RETURNING AttachID")
+        b.Get(sFrame)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManager12"}, {"__EVENTARGUMENT", "Remove"}, {"hisRemove", "spare.pdf"},
+            {"hidRemoveIndex", sOther}, {"hdnGridXML", "<Grid><Body><B></B></Body></Grid>"}})
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE AttachID = " & sOther))
         ' Another user sees the frame read-only and no Save.
         Dim o As New Browser(oSite)
         o.Login("bi")
@@ -374,6 +387,13 @@ Public Class AttachmentTests
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Remove"},
             {"hisRemove", m.Groups(2).Value.Replace("\", "##")}, {"hidRemoveIndex", m.Groups(1).Value}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
         Assert.Equal("0", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE ReferenceId = 52"))
+        ' A record of another proposal is not removed from this one's panel.
+        File.WriteAllText(Path.Combine(oSite.DataFolder, "UploadedFiles", "spare.jpg"), "JPEG spare")
+        Dim sOther = oSite.Query("INSERT INTO Record_Attachments (ReferenceId, ProposalId, RecordType, RecordSubType, AttachedFileName, Attachment) VALUES (53, 2, 4, 3, 'west.jpg', '\west.jpg') RETURNING AttachID")
+        b.Get(sPage)
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadAjaxManagerOther"}, {"__EVENTARGUMENT", "Remove"},
+            {"hisRemove", "spare.jpg"}, {"hidRemoveIndex", sOther}, {"hdnGridXML", "<Grid><Body><B/></Body></Grid>"}})
+        Assert.Equal("1", oSite.Query("SELECT COUNT(*) FROM Record_Attachments WHERE AttachID = " & sOther))
     End Sub
     <Fact>
     Public Sub DrawingPdfMustCarryTheFileNumberAndIsCopiedIntoTheProposalFolder()
