@@ -80,7 +80,7 @@ Partial Public Class AutoDCRFiles
 
         Dim i As Integer = Math.Max(0, DtAutoDCR.Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) CStr(r("Attachment")) = hidFilePath.Value))
         If DtAutoDCR.Rows.Count > 0 Then
-            sourcepath = hidFilePath.Value
+            sourcepath = DtAutoDCR.Rows(i).Item("Attachment")
         End If
         ProposalAttached = seConfigBPAMS.Config_Session.UploadedFilePhysicalPath()
         If Trim(seConfigBPAMS.Config_Session.GetConfigAPPValue("RALNETECAttachFilePath")) <> "" Then
