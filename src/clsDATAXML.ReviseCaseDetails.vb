@@ -74,8 +74,8 @@ Partial Public Class clsDATAXML
 
                         For Each objNode1 In nslNode.childNodes
                             ' This Select compares names exactly, so DEDUCTION children must
-                            ' be upper case. The ADDITION block below upper-cases its names
-                            ' first.
+                            ' be written as named here. The ADDITION block below upper-cases
+                            ' its names first.
                             Select Case objNode1.nodeName
                                 Case "ROAD_ACQUIR_AREA"
                                     txtDeductionRoadAcquirArea = objNode1.text
@@ -95,8 +95,8 @@ Partial Public Class clsDATAXML
                                     txtDeductionPropAccessRoad = objNode1.text
                                 Case "TRANSFORMER_AREA"
                                     txtDeductionTransformerArea = objNode1.text
-                                Case "Road Setback Area (RW)"
-                                    txtDeductionRoadSetbackArea = objNode1.text
+                                Case "Areas"
+                                    If objNode1.attributes.getNamedItem("AName").text = "Road Setback Area (RW)" Then txtDeductionRoadSetbackArea = objNode1.text
                                 Case "OTHER"
                                     txtDeductionOther = objNode1.text
                             End Select
