@@ -146,8 +146,6 @@ Public Class ChangeStatusbyAuthority
 
         Catch ex As Exception
             lblerror.Text = ex.Message
-            ' The popup closes and the opener reloads on failure too.
-            CloseWindowWithParentRelaod(Page)
         End Try
 
 
