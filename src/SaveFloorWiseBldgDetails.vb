@@ -309,7 +309,7 @@ Public Class SaveFloorWiseBldgDetails
             rsCommonDetails.TableName = "CommonDetails"
             dtDetailsData = rsCommonDetails
         Catch ex As Exception
-            ' If a node hits a column that does not exist, filling stops there and the error
+            ' If an ancestor's value hits a column that does not exist, filling stops there and the error
             ' goes to the caller.
             dtDetailsData = rsCommonDetails
             Throw
@@ -364,13 +364,16 @@ Public Class SaveFloorWiseBldgDetails
         strPTag = m_node.Name
         iAttributesCount = m_node.Attributes.Count
         For i As Integer = 0 To iAttributesCount - 1
-            If (m_node.Attributes(i).Value <> "") Then
-                ' An unknown attribute column throws here, outside the Try below, and the error
-                ' reaches the caller's handler.
-                ayRow.Item(strPTag & m_node.Attributes(i).Name) = m_node.Attributes(i).Value
-            Else
-                ayRow.Item(strPTag & m_node.Attributes(i).Name) = ""
-            End If
+            Try
+                ' An attribute with no column (one the first node lacks) is skipped, as an
+                ' unknown child is below.
+                If (m_node.Attributes(i).Value <> "") Then
+                    ayRow.Item(strPTag & m_node.Attributes(i).Name) = m_node.Attributes(i).Value
+                Else
+                    ayRow.Item(strPTag & m_node.Attributes(i).Name) = ""
+                End If
+            Catch Exp As ArgumentException
+            End Try
         Next
         For Each node1 As Object In m_node
             Try
