@@ -227,7 +227,7 @@ Partial Public Class SetFileUpload
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub UpdateAttachmentDetails(ByVal iMessageID As Integer, ByVal iResubmit As Integer)
@@ -304,11 +304,11 @@ Partial Public Class SetFileUpload
 
 
             Catch ex As Exception
-
+                Throw
             End Try
 
         Catch ex As Exception
-
+            Throw
 
         End Try
     End Sub
@@ -354,7 +354,7 @@ Partial Public Class SetFileUpload
                 End If
             End If
         Catch ex As Exception
-
+            lblError.Text = ex.Message
         End Try
     End Sub
 
@@ -492,7 +492,7 @@ Partial Public Class SetFileUpload
             objBPAMSCommon.setDWG(objMsgDocument.DocID, Me.Page, -1)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 

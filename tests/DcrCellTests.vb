@@ -538,8 +538,8 @@ Public Class DcrCellTests
         Dim sFolder As String = AddProposal(1361, 2, "DMC/BP/1361")
         ' The AutoDCR runner has written its results into the proposal's Data.xml.
         File.WriteAllText(Path.Combine(sFolder, "Data.xml"), "<INWARDINFO><PLOT_DETAILS><PLOT_USE>Commercial</PLOT_USE><GROSS_PLOT_AREA>800</GROSS_PLOT_AREA></PLOT_DETAILS>" &
-            "<SANCTIONS_DETAILS><FLOORWISEBLDGDETAILS><FLOOR Name=""Ground Floor""><BUILDING Name=""Wing A"" FloorTotFSIArea=""150.5"" FloorBuiltupArea=""160.25"" /></FLOOR>" &
-            "</FLOORWISEBLDGDETAILS></SANCTIONS_DETAILS></INWARDINFO>")
+            "<SANCTIONS_DETAILS><FLOORWISEBLDGDETAILS><FLOOR Name=""Ground Floor""><BUILDING Name=""Wing A"" FloorTotFSIArea=""150.5"" FloorBuiltupArea=""160.25"" />" &
+            "<BUILDING Name=""Wing B"" FloorTotFSIArea=""90"" FloorBuiltupArea=""95"" Height=""12"" /></FLOOR></FLOORWISEBLDGDETAILS></SANCTIONS_DETAILS></INWARDINFO>")
         b.Get("SetFileUpload.aspx")
         b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "GetFileData"}, {"txtFileno", "DMC/BP/1361"}})
         Dim sFound As String = b.Html
@@ -550,9 +550,16 @@ Public Class DcrCellTests
         oSite.Query("UPDATE Message SET State = 1 WHERE MsgId = 1361")
         b.Html = sFound
         Ajax(b, "Sanction")
-        Assert.Equal("Ground Floor|Wing A|150.5|160.25", oSite.Query("SELECT FloorName || '|' || BuildingName || '|' || FloorFSI || '|' || FloorBUArea FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361"))
+        ' A later building with an attribute the first lacks is saved as well.
+        Assert.Equal("Ground Floor|Wing A|150.5|160.25" & vbLf & "Ground Floor|Wing B|90.0|95.0", oSite.Query("SELECT FloorName || '|' || BuildingName || '|' || FloorFSI || '|' || FloorBUArea FROM B_FloorWiseBuildDetails WHERE ProposalId = 1361 ORDER BY BuildingName"))
         Assert.Equal("Commercial|800.0", oSite.Query("SELECT BuildingUseGroup || '|' || GrossPlotAreaMini FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
         Assert.Equal("4", oSite.Query("SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361"))
+
+        ' A save that fails shows its error and neither drops the sanction data nor sends the drawing back.
+        b.Html = sFound
+        b.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkSave"}, {"hidAllName", "plan.dwg$$$elev.dwg"}, {"hidAllPath", "\Doc\DocDepo\plan.dwg$$$\Doc\DocDepo\elev.dwg"}, {"hidAttachId", "0"}})
+        Assert.NotEqual("", b.TextOf("lblError"))
+        Assert.Equal("1|4", oSite.Query("SELECT COUNT(*) || '|' || (SELECT DwgSubStatus FROM BP_Proposal_Status WHERE ProposalID = 1361) FROM LORRETORPreviousSanctionData WHERE ProposalID = 1361"))
 
         ' Saving the file for a new run drops that sanction data, resets Data.xml and sends the drawing back to conversion.
         b.Html = sFound
@@ -568,13 +575,18 @@ Public Class DcrCellTests
         AddProposal(1381, 2)
         oSite.Query("INSERT INTO Expert (ExpertID, Name, DesignationID, OfficeID, OrgId) VALUES (1381, 'Former$Officer', 999, 1, 1);" &
             "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-06 10:00:00', 5, 7, 'Site plan unclear');" &
-            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-07 10:00:00', 5, 1381, 'Checked again');")
+            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-07 10:00:00', 5, 1381, 'Checked again');" &
+            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-08 10:00:00', 5, 99999, 'Sent on');" &
+            "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (1381, '2024-03-09 10:00:00', 5, 7, 'Checked once more');")
         Dim b As New Browser(oSite)
         b.Login("dcr")
         b.Get("ViewDcrCell.aspx?iID=1381&mode=1&DrawingState=2&FlowId=0&Scrutiny=1")
         Assert.Equal("(Zonal Building Clerk)", b.ValueOf("fpsUserRemarks_r0c2"))
         Assert.Equal("Former Officer", b.ValueOf("fpsUserRemarks_r1c0"))
         Assert.Equal("()", b.ValueOf("fpsUserRemarks_r1c2"))
+        ' A sender who is no expert leaves his row's name empty; the rows after it still show theirs.
+        Assert.Equal("Sent on", b.ValueOf("fpsUserRemarks_r2c5"))
+        Assert.Equal("(Zonal Building Clerk)", b.ValueOf("fpsUserRemarks_r3c2"))
     End Sub
 
     <Fact>
