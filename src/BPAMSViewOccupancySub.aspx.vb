@@ -610,10 +610,10 @@ Partial Public Class ViewProposalOccupancy
 
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             cntR = fpsUserRemarks.Rows.Count - 1
-                            objHrmsExpert = objHrmsExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
+                            objHrmsExpert = New HRMS.Expert().GetExpertByID(.MsgFlowSrcId, "DataSource")
                             If Not objHrmsExpert Is Nothing Then
                                 sDesignation = ""
-                                objDesignation = objDesignation.GetDesignationByID(objHrmsExpert.DesignationID)
+                                objDesignation = New CoServer.Designation().GetDesignationByID(objHrmsExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then
                                     sDesignation = objDesignation.DesignationName
                                 End If

@@ -351,12 +351,12 @@ Partial Public Class ViewDcrCell
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             iRow = fpsUserRemarks.Rows.Count - 1
 
-                            oExpert = oExpert.GetExpertByID(oMsgFlows.MsgFlowSrcId, "DataSource")
+                            oExpert = New HRMS.Expert().GetExpertByID(oMsgFlows.MsgFlowSrcId, "DataSource")
                             ' When no expert is found, the name, designation and date cells stay
                             ' empty, but the remark in column 5 is still written.
                             If Not (oExpert Is Nothing) Then
                                 sDesignation = ""
-                                oDesignation = oDesignation.GetDesignationByID(oExpert.DesignationID)
+                                oDesignation = New Designation().GetDesignationByID(oExpert.DesignationID)
                                 If Not oDesignation Is Nothing Then
                                     sDesignation = oDesignation.DesignationName
                                 End If

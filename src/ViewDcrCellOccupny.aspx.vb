@@ -458,10 +458,10 @@ Partial Public Class ViewDcrCellOccupny
                         If Not .Remarks = " " Then
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             Dim iIndex As Integer = fpsUserRemarks.Rows.Count - 1
-                            objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
+                            objExpert = New HRMS.Expert().GetExpertByID(.MsgFlowSrcId, "DataSource")
                             Dim strDesignation As String = ""
                             If Not objExpert Is Nothing Then
-                                objDesignation = objDesignation.GetDesignationByID(objExpert.DesignationID)
+                                objDesignation = New CoServer.Designation().GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then
                                     strDesignation = objDesignation.DesignationName
                                 End If

@@ -241,11 +241,11 @@ Partial Public Class ViewProposal
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             iRow = fpsUserRemarks.Rows.Count - 1
                             '-----Getting Remarks Sender Information----
-                            oExpert = oExpert.GetExpertByID(vFlow.MsgFlowSrcId, "DataSource")
+                            oExpert = New HRMS.Expert().GetExpertByID(vFlow.MsgFlowSrcId, "DataSource")
                             If Not oExpert Is Nothing Then
                                 expertDesignation = ""
                                 Try
-                                    oDesignation = oDesignation.GetDesignationByID(oExpert.DesignationID)
+                                    oDesignation = New Designation().GetDesignationByID(oExpert.DesignationID)
                                     If Not oDesignation Is Nothing Then
                                         expertDesignation = oDesignation.DesignationName
                                     End If

@@ -503,10 +503,10 @@ Partial Class ViewProposalCCExtension
                         If .Remarks <> " " Then
                             fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                             iRow = fpsUserRemarks.Rows.Count - 1
-                            objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
+                            objExpert = New HRMS.Expert().GetExpertByID(.MsgFlowSrcId, "DataSource")
                             If Not objExpert Is Nothing Then
                                 strUserDesignation = ""
-                                objDesig = objDesig.GetDesignationByID(objExpert.DesignationID)
+                                objDesig = New Designation().GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesig Is Nothing Then
                                     strUserDesignation = objDesig.DesignationName
                                 End If

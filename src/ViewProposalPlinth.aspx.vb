@@ -543,10 +543,10 @@ Public Class ViewProposalPlinth
                         If Not .Remarks = " " Then
                             Me.fpsUserRemarks.Rows.Add(Me.fpsUserRemarks.Rows.Count, 1)
                             l = (Me.fpsUserRemarks.Rows.Count - 1)
-                            objExpert = objExpert.GetExpertByID(.MsgFlowSrcId)
+                            objExpert = New HRMS.Expert().GetExpertByID(.MsgFlowSrcId)
                             If Not objExpert Is Nothing Then
                                 strDesignation = ""
-                                objDesignation = objDesignation.GetDesignationByID(objExpert.DesignationID)
+                                objDesignation = New CoServer.Designation().GetDesignationByID(objExpert.DesignationID)
                                 If Not objDesignation Is Nothing Then
                                     strDesignation = objDesignation.DesignationName
 

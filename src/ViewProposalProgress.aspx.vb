@@ -532,9 +532,10 @@ Public Class ViewProposalProgress
                     If .Remarks <> " " Then
                         fpsUserRemarks.Rows.Add(fpsUserRemarks.Rows.Count, 1)
                         CountUserR = fpsUserRemarks.Rows.Count - 1
-                        objExpert = objExpert.GetExpertByID(.MsgFlowSrcId, "DataSource")
+                        objExpert = New HRMS.Expert().GetExpertByID(.MsgFlowSrcId, "DataSource")
                         If Not objExpert Is Nothing Then
-                            objDesignation = objDesignation.GetDesignationByID(objExpert.DesignationID)
+                            strDesignationShort = ""
+                            objDesignation = New CoServer.Designation().GetDesignationByID(objExpert.DesignationID)
                             If Not objDesignation Is Nothing Then
                                 strDesignationShort = objDesignation.DesignationName
                             End If

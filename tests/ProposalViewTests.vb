@@ -134,6 +134,8 @@ Public Class ProposalViewTests
         Assert.Null(b.ValueOf("Tab5", "id"))
         Assert.NotNull(b.ValueOf("Tab4", "id"))
         oSite.Query("INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (85, '2024-03-06 10:00:00', 5, 7, 'Site plan unclear');" &
+                    "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (85, '2024-03-07 10:00:00', 5, 99999, 'Sent on');" &
+                    "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (85, '2024-03-08 10:00:00', 5, 7, 'Site plan checked');" &
                     "INSERT INTO BP_Proposal_StatusHistory (ProposalID, RejectedBy, RejectionDate, DocSubStatus, DwgSubStatus, SiteSubStatus, DocRemarks, DwgRemarks, SiteVisitRemarks, OtherRemarks) " &
                     "VALUES (85, 7, '2024-03-07', 2, 12, 1, 'Sale deed missing', 'Setback short', 'Plot not found', 'Resubmit');" &
                     "INSERT INTO BP_Proposal_Status (ProposalID, MsgID, DwgRemark) VALUES (85, 85, 'Plot$#$Area$:$500$($SD$)$<br>');" &
@@ -142,6 +144,7 @@ Public Class ProposalViewTests
         Assert.Equal("Demo Zonal Building Clerk", b.ValueOf("fpsUserRemarks_r0c0"))
         Assert.Equal("(Zonal Building Clerk)", b.ValueOf("fpsUserRemarks_r0c2"))
         Assert.Equal("Site plan unclear", b.ValueOf("fpsUserRemarks_r0c5"))
+        Assert.Equal("Site plan checked", b.ValueOf("fpsUserRemarks_r2c5"))
         Assert.Equal("Failed In Rules", b.ValueOf("FpRejectionRemarks_r0c1"))
         Assert.Equal("Document Not Valid", b.ValueOf("FpRejectionRemarks_r0c3"))
         Assert.Equal("Sitevisit Rejected", b.ValueOf("FpRejectionRemarks_r0c5"))
@@ -198,9 +201,13 @@ Public Class ProposalViewTests
         ' The message is now with the architect's designation.
         Assert.Equal("1", oSite.Query("SELECT CurrentDesignationID FROM Message WHERE MsgId = " & iId))
         Assert.Equal("plan" & iId & ".dwg,1|elev" & iId & ".dwg,1", oSite.Query("SELECT group_concat(AttachedFileName || ',' || AttachedBy, '|') FROM (SELECT * FROM Attachment WHERE MsgId = " & iId & " ORDER BY AttachID)"))
+        ' A remark whose sender is no expert is listed, and so is the one after it.
+        oSite.Query("INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (" & iId & ", '2024-03-06 10:00:00', 5, 99999, 'Sent on');" &
+                    "INSERT INTO VMsgFlow (MsgId, InwardDate, MsgFlowSrcClsId, MsgFlowSrcId, Remarks) VALUES (" & iId & ", '2024-03-07 10:00:00', 5, 7, 'Site plan checked');")
         Dim o As New Browser(oSite)
         o.Login("bi")
         o.Get(sUrl & "&VisibleToolBar=STATUS")
+        Assert.Contains("Site plan checked", o.Html)
         Assert.Equal("Demo Architect", o.ValueOf("fpAttachment_r0c4"))
         o.PostBack(New Dictionary(Of String, String) From {{"__EVENTTARGET", "Attached"}, {"hidFileNo", "1"}})
         Assert.Equal("PLAN" & iId, o.Html)
