@@ -163,6 +163,7 @@ Partial Public Class ViewProposal
                 Response.AddHeader("Content-Length", FileObj.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(FileObj.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If

@@ -723,6 +723,7 @@ Partial Class ViewProposalCCExtension
                 Response.AddHeader("Content-Length", fl.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(fl.FullName)
+                Response.End()
 
             Else
                 lblerror.Text = "File Does not Exist!"

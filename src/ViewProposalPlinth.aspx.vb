@@ -713,6 +713,7 @@ Public Class ViewProposalPlinth
                     Response.ContentType = "application/octet-stream"
                     ' Write the file into the response
                     Response.WriteFile(objFile.FullName)
+                    Response.End()
 
                 Else
                     lblerror.Text = "File Does not Exist!"

@@ -735,6 +735,7 @@ Public Class ViewProposalProgress
                 Response.AddHeader("Content-Length", objFile.Length.ToString())
                 Response.ContentType = "application/octet-stream"
                 Response.WriteFile(objFile.FullName)
+                Response.End()
             Else
                 lblerror.Text = "File Does not Exist!"
             End If
