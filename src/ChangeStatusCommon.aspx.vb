@@ -860,7 +860,7 @@ Partial Public Class ChangeStatusCommon
             End If
 
 
-            SendNotificationForUser(strfile, iArchitectID, cboStatus.SelectedValue, strTaksankNo, strFinalPlotNo)
+            SendNotificationForUser(strfile, iArchitectID, cboStatus.SelectedValue, strOwnerName, strOwnerMName)
 
             lblerror.Text = "Status has been changed."
             Try
