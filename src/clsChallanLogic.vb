@@ -284,12 +284,12 @@ Public Class clsChallanLogic
     End Sub
     ''' <summary>
     ''' This rounds up to a multiple of ten by adding the gap to the next ten. For example, 1234 Mod
-    ''' 10 is 4, and 1234 + 6 gives 1240.
+    ''' 10 is 4, and 1234 + 6 gives 1240; 1240 stays 1240.
     ''' </summary>
     Private Function RoundToNext10(ByVal dChallanAmount As Double)
         Dim iRemainder As Integer
         iRemainder = dChallanAmount Mod 10
-        iRemainder = 10 - iRemainder
+        iRemainder = (10 - iRemainder) Mod 10
         dChallanAmount = dChallanAmount + iRemainder
         Return dChallanAmount
     End Function
