@@ -115,7 +115,7 @@ Public Class AddMasterConditions1
             End If
             Return xmlDoc.InnerXml
         Catch ex As Exception
-            Return ServiceCommonFunctions.GetTGBlank
+            Return ServiceCommonFunctions.GetTGError("")
         End Try
     End Function
 
