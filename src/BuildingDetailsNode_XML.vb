@@ -361,9 +361,9 @@ Public Class BuildingDetailsNode_XML
                     CreateChildNode(xmldoc, FnewFloorNode, "FLOORNAME", dtBuildingFloors.Rows(iFCount).Item("FloorName").ToString)
                     ' Floor use and sub-use are written as codes from getFloorCode.
                     ' AddBuildingFloorDetailNode writes the raw ids instead. An empty FloorUse
-                    ' makes CInt throw, and nothing here catches it.
-                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORUSE", getFloorCode(CInt(dtBuildingFloors.Rows(iFCount).Item("FloorUse").ToString)))
-                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORSUBUSE", getFloorCode(CInt(dtBuildingFloors.Rows(iFCount).Item("FloorSubUse").ToString)))
+                    ' reads as 0, which has no code.
+                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORUSE", getFloorCode(Val(dtBuildingFloors.Rows(iFCount).Item("FloorUse").ToString)))
+                    CreateChildNode(xmldoc, FnewFloorNode, "FLOORSUBUSE", getFloorCode(Val(dtBuildingFloors.Rows(iFCount).Item("FloorSubUse").ToString)))
                     CreateChildNode(xmldoc, FnewFloorNode, "FLOORAREA", dtBuildingFloors.Rows(iFCount).Item("TotalSlabArea").ToString)
                     CreateChildNode(xmldoc, FnewFloorNode, "RESIFLOORAREA", dtBuildingFloors.Rows(iFCount).Item("Residential_Area").ToString)
                     CreateChildNode(xmldoc, FnewFloorNode, "COMMFLOORAREA", dtBuildingFloors.Rows(iFCount).Item("Commercial_Area").ToString)
